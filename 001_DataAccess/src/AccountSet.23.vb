@@ -1,0 +1,501 @@
+Imports System.Data.SqlClient
+
+Partial Public Class AccountSet
+
+#Region "升级，日期版本号:6.3.20070531"
+    Private Sub PAfterCreate6_3_20070531()
+
+
+
+        Dim StrSql As String
+        ' Only suppliers not yet in TSupplyDept are copied, so rerunning adds no duplicate pairs.
+        StrSql = "Insert into TSupplyDept Select JID,JDeptID from TSupClient " & _
+        "Where JFunctionID=30700 and JID not in (Select JSupplyID from TSupplyDept)"
+        PRunTransCmd(StrSql)
+
+        StrSql = "insert into TBodyCol values(61901,145,'JCreditCardNo','储值卡','',25,1,1,0) "
+        PRunTransCmd(StrSql)
+
+        StrSql = "insert into TBodyCol values(61225,1,'JGoodsCode','货品编码','',25,1,1,0) " & _
+        "insert into TBodyCol values(61225,2,'JGoodsName','货品名称','',50,1,1,0) " & _
+        "insert into TBodyCol values(61225,3,'JModel','规格','',30,1,1,0) " & _
+        "insert into TBodyCol values(61225,4,'JUnit','单位','',15,1,1,0) "
+        PRunTransCmd(StrSql)
+
+        StrSql = "insert into TPageSetup values(61225,'A4',0,150,150,200,200) "
+        PRunTransCmd(StrSql)
+        StrSql = "insert into TBodyCol values(61226,1,'JSupClientCode','单位编码','',25,1,1,0) " & _
+        "insert into TBodyCol values(61226,2,'JSupClientName','单位名称','',50,1,1,0) " & _
+        "insert into TBodyCol values(61226,3,'JGridPrice','单价','',30,1,1,0) "
+        PRunTransCmd(StrSql)
+
+        StrSql = "insert into TPageSetup values(61226,'A4',0,150,150,200,200) "
+        PRunTransCmd(StrSql)
+
+        StrSql = "insert into tbillinfo values(1207,'零售单据','',0) "
+        PRunTransCmd(StrSql)
+
+
+        ' Existing column numbers are scaled by 10 to open gaps, and this must run before the
+        ' insert below. For example, 7 and 8 become 70 and 80, so the new 75 sits between them.
+        ' Reversing the order would also scale the new row.
+        StrSql = "update tbodyCol set JNameNumber=JNameNumber*10 where JFunctionID=61815 "
+        PRunTransCmd(StrSql)
+
+        StrSql = "insert into TBodyCol values(61815,75,'JGridPrice','单价','',20,1,1,0) "
+        PRunTransCmd(StrSql)
+
+        StrSql = "update tbodyCol set JNameNumber=JNameNumber*10 where JFunctionID=61816 "
+        PRunTransCmd(StrSql)
+
+        StrSql = "insert into TBodyCol values(61816,75,'JGridPrice','单价','',20,1,1,0) "
+        PRunTransCmd(StrSql)
+
+
+        ' The three arrays are read in parallel: position i of each forms one entry. They must
+        ' stay the same length and in step; this set has 7 entries.
+        iArr1 = New Integer() {1, 1, 1, _
+                       1, 1, 1, 1}
+        iArr2 = New Integer() {61225, 61225, 61225, _
+                         61226, 61226, 61226, 30170}
+        iArr3 = New Integer() {35050, 35060, 35051, _
+                         35050, 35060, 35051, 35010}
+
+
+        PInsUserFuncValue(iArr1, iArr2, iArr3)
+
+
+        ' Fourteen parallel entries. The first array mixes 1 and 2, while the call above passes
+        ' only 1.
+        iArr1 = New Integer() {1, 1, 1, _
+                         2, 2, 2, 1, _
+                         1, 1, 2, 2, 2, 1, 2}
+        iArr2 = New Integer() {61225, 61225, 61225, _
+                                61225, 61225, 61225, _
+                                61226, 61226, 61226, 61226, 61226, _
+                                61226, 30170, 30170}
+        iArr3 = New Integer() {35050, 35060, 35051, _
+                                 35050, 35060, 35051, _
+                                35050, 35060, 35051, 35050, 35060, 35051, _
+                                35010, 35010}
+        PInsUserGroupFuncValue(iArr1, iArr2, iArr3)
+
+
+        StrSql = "insert into TBasicSort values('001','一电一充',0,30170,0)"
+        PRunTransCmd(StrSql)
+
+        StrSql = "insert into TBasicSort values('002','两电两充',0,30170,0)"
+        PRunTransCmd(StrSql)
+
+        ' CREATE VIEW fails if the name already exists, so any existing view is dropped first and
+        ' then rebuilt with the current definition.
+        If PSelectDSWithTrans("sysobjects", " where name = 'VGoodsStock2'").Tables(0).Rows.Count > 0 Then
+            StrSql = " Drop View VGoodsStock2"
+            PRunTransCmd(StrSql)
+        End If
+
+        StrSql = "CREATE VIEW VGoodsStock2 as " & _
+                   "select VGoodsStock.JDeptID,VGoodsStock.JStockID,TGoods.JClassID, VGoodsStock.JGoodsID,TGoods.JBarCode,TGoods.JGoodsCode,TGoods.JGoodsName,TGoods.JModel,TGoods.JUnit, VGoodsStock.JStockQty,VGoodsStock.JNowQty,VGoodsStock.JEnsendQty,TGoods.JNoUse from VGoodsStock left outer join TGoods on VGoodsStock.JGoodsID=TGoods.JID"
+
+        PRunTransCmd(StrSql)
+
+
+    End Sub
+#End Region
+
+
+#Region "升级，日期版本号:6.3.20070613"
+    Private Sub PAfterCreate6_3_20070613()
+        Dim tDS As DataSet
+        Dim StrSql As String
+        Dim iPeriodDay As Integer
+
+        Dim tDR As DataRow
+        Dim tS As String
+
+        ' SQL Server will not alter the type of a column that still has a default constraint. The
+        ' constraint name is generated by the server, so it is looked up by pattern and dropped
+        ' before the column is changed below.
+        tDS = PSelectDSWithTrans("sysobjects", " where name like 'DF__TPromoSal__JPeri%' and info = 9")
+        If tDS IsNot Nothing Then
+            If tDS.Tables(0).Rows.Count > 0 Then
+                tS = CType(tDS.Tables(0).Rows(0).Item("name"), String)
+                StrSql = " if Exists (select * from sysobjects where name like 'DF__TPromoSal__JPeri%' and info = 9) alter table TPromoSale drop constraint " & tS
+                PRunTransCmd(StrSql)
+            End If
+        End If
+
+        ' JPeriodDay must become varchar before the rows are read and written back. Otherwise the
+        ' letter codes produced by the loop could not be stored in the column.
+        StrSql = "if exists (Select * From sysobjects where name ='TPromoSale') " & _
+         "If  Exists (SELECT * FROM syscolumns WHERE name = 'JPeriodDay' and id = " & _
+         "(Select id From sysobjects where name ='TPromoSale')) " & _
+         "ALTER TABLE TPromoSale Alter column JPeriodDay varchar(200) "
+
+        PRunTransCmd(StrSql)
+        tDS = PSelectDSWithTrans("TPromoSale", "JID,JIsPeriod,JPeriodDay", "")
+        For Each tDR In tDS.Tables(0).Rows
+            ' Every row needs a numeric JPeriodDay here. A null or an already converted letter
+            ' code such as "E" makes CInt throw, so this conversion can run only once against the
+            ' old integer values.
+            iPeriodDay = CInt(tDR("JPeriodDay"))
+            '调整促销周期值
+            '负数为一次后顺延 零为最后一日促销而后每天顺延 1到9为号码促销 10顺延1M 11-31为号码促销 大于99 为号码周促销
+            '转换为S号码促销s M号码顺延月促销 E 最后一日促销 W顺延周促销
+            Select Case iPeriodDay
+                Case Is < 0
+                    tDR("JPeriodDay") = "N"
+                Case Is = 0
+                    tDR("JPeriodDay") = "E"
+                Case 1 To 9
+                    tDR("JPeriodDay") = "M" & CType(iPeriodDay, String)
+                Case 10
+                    ' 10 gives "M0", so "M0" to "M9" hold the old 10 and 1 to 9 with no overlap.
+                    tDR("JPeriodDay") = "M" & CType(0, String) '号码顺延月促销
+                Case 11 To 31
+                    ' Days 11 to 31 become one letter so that every M code has a single character
+                    ' after the M: Chr(11 + 54) = Chr(65) = "A", so 11 gives "MA", 20 gives "MJ"
+                    ' and 31 gives "MU".
+                    tDR("JPeriodDay") = "M" & CType(Chr(iPeriodDay + 54), String)
+                Case Is >= 100
+                    ' Only the last digit is kept, so 103 gives "W3" and 110 gives "W0".
+                    tDR("JPeriodDay") = "W" & Right(iPeriodDay.ToString, 1)
+            End Select
+        Next
+        ' With no rows in TPromoSale there is nothing to write back, so the update call is
+        ' skipped.
+        If tDS.Tables(0).Rows.Count > 0 Then
+            PUpDateTableByTrans(tDS, "TPromoSale", "JID,JIsPeriod,JPeriodDay", "")
+        End If
+
+        ' Each shift table is created only when absent, so rerunning leaves an existing table and
+        ' its data as they are.
+        If PSelectDSWithTrans("sysobjects", " where name = 'TShiftRecordBill'").Tables(0).Rows.Count <= 0 Then
+            StrSql = "CREATE TABLE TShiftRecordBill( " & _
+                      "   JID int IDENTITY(1,1)," & _
+                      "    JInputrID int DEFAULT 0," & _
+                      "  JMachineID int DEFAULT 0," & _
+                      "  JShiftCode varchar(60) DEFAULT ''," & _
+                      "  JBeginTime datetime," & _
+                      "    JEndTime datetime," & _
+                      "  JShiftStateID int DEFAULT 0," & _
+                      "  JOpenAmt decimal(18,4) DEFAULT 0," & _
+                      "    PRIMARY KEY(JID))  "
+            PRunTransCmd(StrSql)
+        End If
+        If PSelectDSWithTrans("sysobjects", " where name = 'TShiftRecordGrid'").Tables(0).Rows.Count <= 0 Then
+            StrSql = "CREATE TABLE TShiftRecordGrid(  " & _
+                      "  JID int IDENTITY(1,1), " & _
+                      "  JBillID int DEFAULT 0,  " & _
+                      " JShiftClrBillID int DEFAULT 0, " & _
+                      "JSettlementID int DEFAULT 0,  " & _
+                      " JSettleAmt decimal(18,4) DEFAULT 0,  " & _
+                      " JClrAmt decimal(18,4) DEFAULT 0,   " & _
+                      " JMemo varchar(200) DEFAULT '', " & _
+                      "PRIMARY KEY(JID))  "
+
+            PRunTransCmd(StrSql)
+        End If
+        If PSelectDSWithTrans("sysobjects", " where name = 'TShiftClrBill'").Tables(0).Rows.Count <= 0 Then
+            StrSql = "CREATE TABLE TShiftClrBill( " & _
+                      "    JID int IDENTITY(1,1), " & _
+                      "    JBilltype int DEFAULT 0, " & _
+                      "    JBillDate smalldatetime, " & _
+                      "    JDeptID int DEFAULT 0,  " & _
+                      " JBankID int DEFAULT 0,   " & _
+                      " JBillCode varchar(20), " & _
+                      "   JPosOperatorID  int DEFAULT 0, " & _
+                      " JInputrID int DEFAULT 0,   " & _
+                      " JChkrID int DEFAULT 0,   " & _
+                      " JUseID int DEFAULT 0, " & _
+                      " JMemo varchar(200) DEFAULT '', " & _
+                      "PRIMARY KEY(JID))  "
+
+            PRunTransCmd(StrSql)
+        End If
+
+
+        ' The index is created only when no index of that name exists.
+        StrSql = "if not exists (select * from sysindexes where name = 'TPosBill_JSupClientID') " & _
+                   "Create Index TPosBill_JSupClientID on TPosBill (JSupClientID) "
+        PRunTransCmd(StrSql)
+
+
+        StrSql = "if not exists (select * from sysindexes where name = 'TPosBillHist_JSupClientID') " & _
+                   "Create Index TPosBillHist_JSupClientID on TPosBillHist (JSupClientID) "
+        PRunTransCmd(StrSql)
+
+
+        ' Adding a nullable column with a default leaves existing rows NULL in SQL Server, hence
+        ' the update that follows.
+        StrSql = "if exists (Select * From sysobjects where name ='TSupClient')  " & _
+                     "If Not Exists (SELECT * FROM syscolumns WHERE name = 'JHandleID' and id = " & _
+                     "(Select id From sysobjects   where name ='TSupClient')) " & _
+                     "ALTER Table TSupClient ADD JHandleID int default 0 "
+        PRunTransCmd(StrSql)
+
+        ' This sets every row to 0, including when the column already existed and held other
+        ' values.
+        StrSql = "update tsupclient set JHandleID=0"
+        PRunTransCmd(StrSql)
+        ' The 1509 bill-info and body-location rows are inserted only if missing; the header and
+        ' column rows below have no such check.
+        StrSql = " if not Exists (select * from TBillInfo where JID =1509) " & _
+                    "insert into TBillInfo values(1509,'交班清款单','JB',0) "
+        PRunTransCmd(StrSql)
+        PInsTBillNumber(1509)
+        StrSql = " if not Exists (select * from TBodyLocation where JFunctionID =1509) " & _
+            "insert into TBodyLocation values(1509,15,36,8,8,1,1,0,1,'本页小计','合    计',0) "
+        PRunTransCmd(StrSql)
+
+
+        StrSql = "insert into topbottom values(1509,0,'交班清款单','交班清款单',90,10,0,1,'') " & _
+            "insert into topbottom values(1509,10,'机构','机构:',20,25,0,1,'') " & _
+            "insert into topbottom values(1509,20,'日期','日期:',85,25,0,1,'') " & _
+            "insert into topbottom values(1509,30,'单据编号','单据编号:',135,25,0,1,'') " & _
+            "insert into topbottom values(1509,40,'制单人','制单人:',20,117,0,1,'') " & _
+            "insert into topbottom values(1509,50,'审核人','审核人:',75,117,0,1,'') " & _
+        "insert into topbottom values(1509,55,'交款人','交款人:',20,31,0,1,'') " & _
+            "insert into topbottom values(1509,60,'备注','备注:',20,123,0,1,'') " & _
+ "insert into topbottom values(1509,70,'自定义1','自定义文本1',20,135,0,0,'') " & _
+            "insert into topbottom values(1509,75,'自定义2','自定义文本2',20,135,0,0,'') " & _
+            "insert into topbottom values(1509,80,'自定义3','自定义文本3',20,135,0,0,'') " & _
+            "insert into topbottom values(1509,85,'自定义4','自定义文本4',20,135,0,0,'') " & _
+            "insert into topbottom values(1509,90,'自定义5','自定义文本5',20,135,0,0,'') " & _
+            "insert into topbottom values(1509,95,'打印时间','打印时间:',90,10,0,0,'JPrintTime')"
+        PRunTransCmd(StrSql)
+
+        StrSql = "insert into tbodyCol values(1509,10,'JMachineID','台号','台号',25,1,1,1) " & _
+      "insert into tbodyCol values(1509,20,'JShiftCode','班次','班次',25,1,1,1) " & _
+      "insert into tbodyCol values(1509,30,'JBeginTime','当班时间','当班时间',25,1,1,1) " & _
+       "insert into tbodyCol values(1509,40,'JEndTime','交班时间','交班时间',25,1,1,1) " & _
+      "insert into tbodyCol values(1509,50,'JOpenAmt','初始金额','初始金额',25,1,1,1) " & _
+      "insert into tbodyCol values(1509,60,'JSettlementName','结算方式','结算方式',25,1,1,1) " & _
+       "insert into tbodyCol values(1509,70,'JSettleAmt','应收金额','应收金额',25,1,1,1) " & _
+        "insert into tbodyCol values(1509,80,'JClrAmt','清款金额','清款金额',25,1,1,1) " & _
+  "insert into tbodyCol values(1509,90,'JDebitAmt','长款','长款',25,1,1,1) " & _
+  "insert into tbodyCol values(1509,100,'JCreditAmt','短款','短款',25,1,1,1) " & _
+   "insert into tbodyCol values(1509,110,'JMemo','备注','备注',25,1,1,1)"
+
+        PRunTransCmd(StrSql)
+
+
+        StrSql = "insert into TBodyCol values(61917,1,'JPosOperatorCode','编码','',25,1,1,0) " & _
+        "insert into TBodyCol values(61917,2,'JPosOperatorName','名称','',25,1,1,0) " & _
+        "insert into TBodyCol values(61917,3,'JSettlementName','结算方式','',30,1,1,0) " & _
+        "insert into TBodyCol values(61917,4,'JSettleAmt','应交金额','',25,1,1,0) " & _
+        "insert into TBodyCol values(61917,5,'JClrAmt','清款金额','',25,1,1,0) " & _
+        "insert into TBodyCol values(61917,6,'JLongAmt','长款','',25,1,1,0) " & _
+        "insert into TBodyCol values(61917,7,'JShortAmt','短款','',25,1,1,0) "
+
+        PRunTransCmd(StrSql)
+
+        StrSql = "insert into TPageSetup values(61917,'A4',0,150,150,200,200) "
+        PRunTransCmd(StrSql)
+
+        PInsTBottomMemo(1509)
+
+        iArr1 = New Integer() {1, 1, 1, 1, 1, 1, 1}
+        iArr2 = New Integer() {1509, 1509, 1509, 1509, 1509, 1509, 1509}
+        iArr3 = New Integer() {35010, 35020, 35030, 35040, 35050, 35051, 35060}
+
+        PInsUserFuncValue(iArr1, iArr2, iArr3)
+
+        iArr1 = New Integer() {1, 1, 1, 1, 1, 1, 1, 2, _
+                               2, 2, 2, 2, 2, 2}
+        iArr2 = New Integer() {1509, 1509, 1509, 1509, 1509, 1509, 1509, 1509, 1509, _
+                               1509, 1509, 1509, 1509, 1509}
+        iArr3 = New Integer() {35010, 35020, 35030, 35040, 35050, 35051, 35060, _
+                               35010, 35020, 35030, 35040, 35050, 35051, 35060}
+        PInsUserGroupFuncValue(iArr1, iArr2, iArr3)
+
+        iArr1 = New Integer() {1, 1, 1}
+        iArr2 = New Integer() {61917, 61917, 61917}
+        iArr3 = New Integer() {35050, 35051, 35060}
+
+        PInsUserFuncValue(iArr1, iArr2, iArr3)
+
+        iArr1 = New Integer() {1, 1, 1, 2, 2, 2}
+        iArr2 = New Integer() {61917, 61917, 61917, 61917, 61917, 61917}
+        iArr3 = New Integer() {35050, 35051, 35060, 35050, 35051, 35060}
+
+        PInsUserGroupFuncValue(iArr1, iArr2, iArr3)
+
+        PInsTDeptParaValue(7023, 0)
+
+        '创建预收冲收余额试图
+        If PSelectDSWithTrans("sysobjects", " where name = 'VPrePayCollectBalance'").Tables(0).Rows.Count > 0 Then
+            StrSql = " Drop View VPrePayCollectBalance"
+            PRunTransCmd(StrSql)
+        End If
+        ' Balance example: with JBillAmt 500 and cleared sum -200, JClrBalance is 300, because the
+        ' cleared sum is added, not subtracted. A bill with no grid rows gets JClrAmt 0, so its
+        ' balance equals JBillAmt. Only rows with JPayCollectType 1 and JUseID >= 0 are included.
+        StrSql = "Create View VPrePayCollectBalance    " & _
+                 "as select    " & _
+                 " TPayCollectBill.JID,TPayCollectBill.JInputrID, TPayCollectBill.JChkrID, TPayCollectBill.JHandleID, TPayCollectBill.JBillType, TPayCollectBill.JBillDate,    " & _
+                 " TPayCollectBill.JBillCode, TPayCollectBill.JSupClientID,   " & _
+                 " JSupClientName =case when TPayCollectBill.JBillType in (1501,1502) then isnull(TSupClient.JSupClientName,'')" & _
+                 " when TPayCollectBill.JBillType in (1507,1508) then isnull(TDepartment1.JClassName,'') else '' end,      " & _
+                 " TPayCollectBill.JBillAmt, JClrAmt=isnull(tpaycollectClred.JClrAmt,0),    " & _
+                 " JClrBalance =TPayCollectBill.JBillAmt+isnull(tpaycollectClred.JClrAmt,0),    " & _
+                 " TPayCollectBill.JDeptID, JDeptName =case TPayCollectBill.JDeptID when 0 then '' else   " & _
+                 "  TDepartment.JClassName end,    " & _
+                 " TPayCollectBill.JUseID From (select * from TPayCollectBill    where JPayCollectType =1 and JUseID >=0)    as TPayCollectBill  " & _
+                 "LEFT OUTER JOIN TDepartment on TPayCollectBill.JDeptID = TDepartment.JID   " & _
+                 " LEFT OUTER JOIN TDepartment as TDepartment1 on TPayCollectBill.JSupClientID = TDepartment1.JID   " & _
+                 " LEFT OUTER JOIN TSupClient on TPayCollectBill.JSupClientID = TSupClient.JID   " & _
+                 " LEFT OUTER JOIN (select JUseBillType,juseid,sum(jcurclramt+jcurdiscamt)as JClrAmt from tpaycollectgrid group by JUseBillType,juseid ) " & _
+                 "   as tpaycollectClred  on TPayCollectBill.JID = tpaycollectClred.JUseID and  tpaycollectClred.JUseBillType=TPayCollectBill.JBillType  "
+        PRunTransCmd(StrSql)
+    End Sub
+#End Region
+
+
+#Region "升级，日期版本号:6.3.20070619"
+    Private Sub PAfterCreate6_3_20070619()
+        Dim strSql As String
+        If PSelectDSWithTrans("sysobjects", " where name = 'TPosOperGoodsDisc'").Tables(0).Rows.Count = 0 Then
+            strSql = "CREATE TABLE TPosOperGoodsDisc(JID int IDENTITY(1,1) , JInputrID int DEFAULT 0,  " & _
+           "  JClassID int DEFAULT 0,  " & _
+           "  JWholeDiscRate decimal(18,6) DEFAULT 0,   " & _
+           "  JSingleDiscRate decimal(18,6) DEFAULT 0, JChooseID bit DEFAULT 0, PRIMARY KEY(JID))"
+
+            PRunTransCmd(strSql)
+        End If
+
+        strSql = "if exists (Select * From sysobjects where name ='TGoods')   " & _
+                  "   If Not Exists (SELECT * FROM syscolumns WHERE name = 'JSale6Price' and id = " & _
+                  "(Select id From sysobjects   " & _
+                  "    where name ='TGoods')) ALTER TABLE TGoods ADD JSale6Price decimal(18,4) default 0   "
+        PRunTransCmd(strSql)
+
+        strSql = "if exists (Select * From sysobjects where name ='TGoods')   " & _
+                    "   If Not Exists (SELECT * FROM syscolumns WHERE name = 'JSale7Price' and id = " & _
+                    "(Select id From sysobjects   " & _
+                    "    where name ='TGoods')) ALTER TABLE TGoods ADD JSale7Price decimal(18,4) default 0   "
+        PRunTransCmd(strSql)
+
+        ' Fills the new price columns for existing rows, which the ADD leaves NULL. It also resets
+        ' any prices already stored in them.
+        strSql = "update tgoods set jsale6price=0,jsale7price=0"
+        PRunTransCmd(strSql)
+
+
+        strSql = "if exists (Select * From sysobjects where name ='TGoodsPrice')   " & _
+                  "   If Not Exists (SELECT * FROM syscolumns WHERE name = 'JSale6Price' and id = " & _
+                  "(Select id From sysobjects   " & _
+                  "    where name ='TGoodsPrice')) ALTER TABLE TGoodsPrice ADD JSale6Price decimal(18,4) default 0   "
+        PRunTransCmd(strSql)
+
+        strSql = "if exists (Select * From sysobjects where name ='TGoodsPrice')   " & _
+                    "   If Not Exists (SELECT * FROM syscolumns WHERE name = 'JSale7Price' and id = " & _
+                    "(Select id From sysobjects   " & _
+                    "    where name ='TGoodsPrice')) ALTER TABLE TGoodsPrice ADD JSale7Price decimal(18,4) default 0   "
+        PRunTransCmd(strSql)
+        strSql = "update TGoodsPrice set jsale6price=0,jsale7price=0"
+        PRunTransCmd(strSql)
+
+
+        strSql = "if exists (Select * From sysobjects where name ='TSupClient')   " & _
+                  "   If Not Exists (SELECT * FROM syscolumns WHERE name = 'JPriceType' and id = " & _
+                  "(Select id From sysobjects   " & _
+                  "    where name ='TSupClient')) ALTER TABLE TSupClient ADD JPriceType int default 0   "
+        PRunTransCmd(strSql)
+
+        ' Resets every supplier or client to price type 0, whether or not the column is new.
+        strSql = "update TSupClient set JPriceType=0"
+        PRunTransCmd(strSql)
+
+        strSql = "update TopBottom set JSystemName='往来单位电话' where JSystemName='供应商电话' and jfunctionid=1101"
+        PRunTransCmd(strSql)
+        ' Scaling by 10 first lets 175 and 176 fall between the old 17 and 18, which are now 170
+        ' and 180.
+        strSql = "update TopBottom set JNameNumber=JNameNumber*10 where jfunctionid=1101"
+        PRunTransCmd(strSql)
+
+        strSql = "insert into TopBottom values(1101,175,'货运地址','货运地址:',85,145,0,1,'') " & _
+                  "insert into TopBottom values(1101,176,'货运站','货运站:',135,145,0,1,'')"
+        PRunTransCmd(strSql)
+
+
+        strSql = "update TopBottom set JSystemName='往来单位电话' where JSystemName='供应商电话' and jfunctionid=1299"
+        PRunTransCmd(strSql)
+        ' Same gap-making for 1299, so 155 and 156 land between the old 15 and 16.
+        strSql = "update TopBottom set JNameNumber=JNameNumber*10 where jfunctionid=1299"
+        PRunTransCmd(strSql)
+
+        strSql = "insert into TopBottom values(1299,155,'货运地址','货运地址:',85,145,0,1,'') " & _
+                 "insert into TopBottom values(1299,156,'货运站','货运站:',135,145,0,1,'')"
+        PRunTransCmd(strSql)
+
+        strSql = "update TopBottom set JNameNumber=JNameNumber*10 where jfunctionid=1201"
+        PRunTransCmd(strSql)
+
+        strSql = "insert into TopBottom values(1201,175,'货运地址','货运地址:',85,145,0,1,'') " & _
+                   "insert into TopBottom values(1201,176,'货运站','货运站:',135,145,0,1,'')"
+        PRunTransCmd(strSql)
+
+
+        strSql = "update TopBottom set JNameNumber=JNameNumber*10 where jfunctionid=1199"
+        PRunTransCmd(strSql)
+
+        strSql = "insert into TopBottom values(1199,155,'货运地址','货运地址:',85,145,0,1,'') " & _
+                " insert into TopBottom values(1199,156,'货运站','货运站:',135,145,0,1,'')"
+        PRunTransCmd(strSql)
+
+        '创建视图VPosOperGoodsDisc
+        If PSelectDSWithTrans("sysobjects", " where name = 'VPosOperGoodsDisc'").Tables(0).Rows.Count > 0 Then
+            strSql = " Drop View VPosOperGoodsDisc"
+            PRunTransCmd(strSql)
+        End If
+
+        ' An ID of 0 shows an empty name or code instead of whatever the join returns.
+        strSql = "create view VPosOperGoodsDisc as " & _
+            "select TPosOperGoodsDisc.JID, " & _
+            " JInputrID = TUser.JID, JInputrName = case TPosOperGoodsDisc.JInputrID when 0 then '' else TUser.JUserName end, " & _
+            "TPosOperGoodsDisc.JClassID, " & _
+            "JClassCode = case TPosOperGoodsDisc.JClassID when 0 then '' else TBasicsort.JClassCode end, " & _
+            "JClassName = case TPosOperGoodsDisc.JClassID when 0 then '' else TBasicsort.JClassName end, " & _
+            "TPosOperGoodsDisc.JWholeDiscRate, TPosOperGoodsDisc.JSingleDiscRate , " & _
+            "TPosOperGoodsDisc.JChooseID " & _
+           "from TPosOperGoodsDisc " & _
+           "left outer join TUser on TPosOperGoodsDisc.JInputrID = TUser.JID " & _
+           "left outer join TBasicsort on TPosOperGoodsDisc.JClassID = TBasicsort.JID"
+
+
+        PRunTransCmd(strSql)
+
+
+        '删除已创建的视图
+        If PSelectDSWithTrans("sysobjects", " where name = 'VShiftClrBill'").Tables(0).Rows.Count > 0 Then
+            strSql = " Drop View VShiftClrBill"
+            PRunTransCmd(strSql)
+        End If
+
+        If PSelectDSWithTrans("sysobjects", " where name = 'VShiftClrBillBrow'").Tables(0).Rows.Count > 0 Then
+            strSql = " Drop View VShiftClrBillBrow"
+            PRunTransCmd(strSql)
+        End If
+
+        ' TUser is joined three times under separate aliases for inputter, POS operator and
+        ' checker. JUseID -1 shows as 作废, and any other value leaves JUseState empty.
+        strSql = "create view VShiftClrBillBrow as " & _
+        " select " & _
+        " TShiftClrBill.JID, TShiftClrBill.JBillType, TShiftClrBill.JBillDate, TShiftClrBill.JDeptID, " & _
+        "JDeptName=isnull(TDepartment.JClassName,''), TShiftClrBill.JBillCode, TShiftClrBill.JPosOperatorID, " & _
+        "JPosOperatorName=isnull(TUser2.JUserName,''), TShiftClrBill.JBankID, JBankName=isnull(TBank.JBankName,''), " & _
+        "TShiftClrBill.JInputrID, JInputrName=isnull(TUser1.JUserName,''), TShiftClrBill.JChkrID, " & _
+        "JChkrName=isnull(TUser3.JUserName,''), TShiftClrBill.JUseID, TShiftClrBill.JMemo, " & _
+        "JUseState=case TShiftClrBill.JUseID when -1 then '作废' else '' end " & _
+         " from TShiftClrBill left outer join tdepartment on TDepartment.JID=TShiftClrBill.JDeptID" & _
+        " left outer join TUser  as TUser1 on TUser1.JID=TShiftClrBill.JInputrID" & _
+        " left outer join TUser  as TUser2 on TUser2.JID=TShiftClrBill.JPosOperatorID" & _
+        " left outer join TUser  as TUser3 on TUser3.JID=TShiftClrBill.JChkrID" & _
+        " left outer join TBank on TBank.JID=TShiftClrBill.JBankID "
+        PRunTransCmd(strSql)
+    End Sub
+#End Region
+
+
+End Class

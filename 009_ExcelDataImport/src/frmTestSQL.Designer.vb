@@ -1,0 +1,226 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> Partial Class frmTestSQL
+    Inherits System.Windows.Forms.Form
+
+    'Form 重写 Dispose，以清理组件列表。
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Windows 窗体设计器所必需的
+    Private components As System.ComponentModel.IContainer
+
+    Friend WithEvents pnlConnect As System.Windows.Forms.Panel
+    Friend WithEvents pnlSQL As System.Windows.Forms.Panel
+    Friend WithEvents txtJLogUser As System.Windows.Forms.TextBox
+    Friend WithEvents lblJLogUser As System.Windows.Forms.Label
+    Friend WithEvents txtJLogPw As System.Windows.Forms.TextBox
+    Friend WithEvents lblJLogPw As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents rdbSQL As System.Windows.Forms.RadioButton
+    Friend WithEvents rdbWindows As System.Windows.Forms.RadioButton
+    Friend WithEvents txtJServer As System.Windows.Forms.TextBox
+    Friend WithEvents lblJServer As System.Windows.Forms.Label
+    Friend WithEvents lblSplitter2 As System.Windows.Forms.Label
+    Friend WithEvents lblSplitter As System.Windows.Forms.Label
+    Friend WithEvents btnPSure As System.Windows.Forms.Button
+    Friend WithEvents btnPCancel As System.Windows.Forms.Button
+
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmTestSQL))
+        Me.pnlConnect = New System.Windows.Forms.Panel
+        Me.pnlSQL = New System.Windows.Forms.Panel
+        Me.txtJLogUser = New System.Windows.Forms.TextBox
+        Me.lblJLogUser = New System.Windows.Forms.Label
+        Me.txtJLogPw = New System.Windows.Forms.TextBox
+        Me.lblJLogPw = New System.Windows.Forms.Label
+        Me.Label1 = New System.Windows.Forms.Label
+        Me.rdbSQL = New System.Windows.Forms.RadioButton
+        Me.rdbWindows = New System.Windows.Forms.RadioButton
+        Me.txtJServer = New System.Windows.Forms.TextBox
+        Me.lblJServer = New System.Windows.Forms.Label
+        Me.lblSplitter2 = New System.Windows.Forms.Label
+        Me.lblSplitter = New System.Windows.Forms.Label
+        Me.btnPSure = New System.Windows.Forms.Button
+        Me.btnPCancel = New System.Windows.Forms.Button
+        Me.pnlConnect.SuspendLayout()
+        Me.pnlSQL.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'pnlConnect
+        '
+        Me.pnlConnect.BackColor = System.Drawing.Color.Transparent
+        Me.pnlConnect.Controls.Add(Me.pnlSQL)
+        Me.pnlConnect.Controls.Add(Me.Label1)
+        Me.pnlConnect.Controls.Add(Me.rdbSQL)
+        Me.pnlConnect.Controls.Add(Me.rdbWindows)
+        Me.pnlConnect.Location = New System.Drawing.Point(33, 68)
+        Me.pnlConnect.Name = "pnlConnect"
+        Me.pnlConnect.Size = New System.Drawing.Size(342, 138)
+        Me.pnlConnect.TabIndex = 30
+        '
+        'pnlSQL
+        '
+        Me.pnlSQL.Controls.Add(Me.txtJLogUser)
+        Me.pnlSQL.Controls.Add(Me.lblJLogUser)
+        Me.pnlSQL.Controls.Add(Me.txtJLogPw)
+        Me.pnlSQL.Controls.Add(Me.lblJLogPw)
+        Me.pnlSQL.Location = New System.Drawing.Point(24, 72)
+        Me.pnlSQL.Name = "pnlSQL"
+        Me.pnlSQL.Size = New System.Drawing.Size(296, 64)
+        Me.pnlSQL.TabIndex = 26
+        '
+        'txtJLogUser
+        '
+        Me.txtJLogUser.Location = New System.Drawing.Point(120, 6)
+        Me.txtJLogUser.MaxLength = 30
+        Me.txtJLogUser.Name = "txtJLogUser"
+        Me.txtJLogUser.Size = New System.Drawing.Size(152, 21)
+        Me.txtJLogUser.TabIndex = 10
+        '
+        'lblJLogUser
+        '
+        Me.lblJLogUser.AutoSize = True
+        Me.lblJLogUser.Location = New System.Drawing.Point(8, 8)
+        Me.lblJLogUser.Name = "lblJLogUser"
+        Me.lblJLogUser.Size = New System.Drawing.Size(53, 12)
+        Me.lblJLogUser.TabIndex = 9
+        Me.lblJLogUser.Text = "登录名："
+        '
+        'txtJLogPw
+        '
+        Me.txtJLogPw.Location = New System.Drawing.Point(120, 34)
+        Me.txtJLogPw.MaxLength = 20
+        Me.txtJLogPw.Name = "txtJLogPw"
+        Me.txtJLogPw.PasswordChar = "*"c
+        Me.txtJLogPw.Size = New System.Drawing.Size(152, 21)
+        Me.txtJLogPw.TabIndex = 12
+        '
+        'lblJLogPw
+        '
+        Me.lblJLogPw.AutoSize = True
+        Me.lblJLogPw.Location = New System.Drawing.Point(8, 36)
+        Me.lblJLogPw.Name = "lblJLogPw"
+        Me.lblJLogPw.Size = New System.Drawing.Size(41, 12)
+        Me.lblJLogPw.TabIndex = 11
+        Me.lblJLogPw.Text = "密码："
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Location = New System.Drawing.Point(2, 2)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(65, 12)
+        Me.Label1.TabIndex = 25
+        Me.Label1.Text = "连接使用："
+        '
+        'rdbSQL
+        '
+        Me.rdbSQL.Location = New System.Drawing.Point(16, 48)
+        Me.rdbSQL.Name = "rdbSQL"
+        Me.rdbSQL.Size = New System.Drawing.Size(144, 24)
+        Me.rdbSQL.TabIndex = 24
+        Me.rdbSQL.Text = "SQL Server身份验证"
+        '
+        'rdbWindows
+        '
+        Me.rdbWindows.Location = New System.Drawing.Point(16, 22)
+        Me.rdbWindows.Name = "rdbWindows"
+        Me.rdbWindows.Size = New System.Drawing.Size(128, 24)
+        Me.rdbWindows.TabIndex = 23
+        Me.rdbWindows.Text = "Windows身份验证"
+        '
+        'txtJServer
+        '
+        Me.txtJServer.Location = New System.Drawing.Point(177, 30)
+        Me.txtJServer.MaxLength = 80
+        Me.txtJServer.Name = "txtJServer"
+        Me.txtJServer.Size = New System.Drawing.Size(152, 21)
+        Me.txtJServer.TabIndex = 25
+        '
+        'lblJServer
+        '
+        Me.lblJServer.AutoSize = True
+        Me.lblJServer.BackColor = System.Drawing.Color.Transparent
+        Me.lblJServer.Location = New System.Drawing.Point(33, 34)
+        Me.lblJServer.Name = "lblJServer"
+        Me.lblJServer.Size = New System.Drawing.Size(131, 12)
+        Me.lblJServer.TabIndex = 24
+        Me.lblJServer.Text = "SQL服务器名称(或IP)："
+        '
+        'lblSplitter2
+        '
+        Me.lblSplitter2.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+                    Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.lblSplitter2.BackColor = System.Drawing.Color.OldLace
+        Me.lblSplitter2.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.lblSplitter2.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.lblSplitter2.Location = New System.Drawing.Point(33, 210)
+        Me.lblSplitter2.Name = "lblSplitter2"
+        Me.lblSplitter2.Size = New System.Drawing.Size(0, 2)
+        Me.lblSplitter2.TabIndex = 29
+        '
+        'lblSplitter
+        '
+        Me.lblSplitter.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+                    Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.lblSplitter.BackColor = System.Drawing.SystemColors.Control
+        Me.lblSplitter.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.lblSplitter.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.lblSplitter.Location = New System.Drawing.Point(33, 62)
+        Me.lblSplitter.Name = "lblSplitter"
+        Me.lblSplitter.Size = New System.Drawing.Size(0, 2)
+        Me.lblSplitter.TabIndex = 28
+        '
+        'btnPSure
+        '
+        Me.btnPSure.BackColor = System.Drawing.SystemColors.Control
+        Me.btnPSure.Location = New System.Drawing.Point(93, 222)
+        Me.btnPSure.Name = "btnPSure"
+        Me.btnPSure.Size = New System.Drawing.Size(96, 27)
+        Me.btnPSure.TabIndex = 26
+        Me.btnPSure.Text = "测试"
+        Me.btnPSure.UseVisualStyleBackColor = True
+        '
+        'btnPCancel
+        '
+        Me.btnPCancel.BackColor = System.Drawing.SystemColors.Control
+        Me.btnPCancel.Location = New System.Drawing.Point(221, 222)
+        Me.btnPCancel.Name = "btnPCancel"
+        Me.btnPCancel.Size = New System.Drawing.Size(96, 27)
+        Me.btnPCancel.TabIndex = 27
+        Me.btnPCancel.Text = "取消"
+        Me.btnPCancel.UseVisualStyleBackColor = True
+        '
+        'frmTestSQL
+        '
+        Me.AutoScaleBaseSize = New System.Drawing.Size(6, 14)
+        Me.ClientSize = New System.Drawing.Size(408, 269)
+        Me.Controls.Add(Me.pnlConnect)
+        Me.Controls.Add(Me.txtJServer)
+        Me.Controls.Add(Me.lblJServer)
+        Me.Controls.Add(Me.lblSplitter2)
+        Me.Controls.Add(Me.lblSplitter)
+        Me.Controls.Add(Me.btnPSure)
+        Me.Controls.Add(Me.btnPCancel)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "frmTestSQL"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "SQL调试"
+        Me.pnlConnect.ResumeLayout(False)
+        Me.pnlConnect.PerformLayout()
+        Me.pnlSQL.ResumeLayout(False)
+        Me.pnlSQL.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+End Class

@@ -1,0 +1,51 @@
+Partial Class MDIForm3
+    Inherits SystemShare.ImeForm
+
+    Friend WithEvents lblTitle6 As System.Windows.Forms.Label
+    Friend WithEvents lklbl7 As System.Windows.Forms.LinkLabel
+    Friend WithEvents lblTitle7 As System.Windows.Forms.Label
+    Private WithEvents BarMdiChildrenListItem1 As DevExpress.XtraBars.BarMdiChildrenListItem
+    Private WithEvents domReportAndInfo As DevExpress.XtraBars.Docking.DockManager
+    Private WithEvents hcrReport As DevExpress.XtraBars.Docking.AutoHideContainer
+    Private WithEvents bsiWindowForm As DevExpress.XtraBars.BarSubItem
+    Private WithEvents bbtnFull As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents trvSystemFun As System.Windows.Forms.TreeView
+    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
+    Friend WithEvents NotifyIcon1 As System.Windows.Forms.NotifyIcon
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents Panel5 As System.Windows.Forms.Panel
+    Friend WithEvents Panel6 As System.Windows.Forms.Panel
+    Friend WithEvents Panel7 As System.Windows.Forms.Panel
+    Private WithEvents BarButtonItem1 As DevExpress.XtraBars.BarButtonItem
+    Private WithEvents BarButtonItem3 As DevExpress.XtraBars.BarButtonItem
+    Private WithEvents dopFunction As DevExpress.XtraBars.Docking.DockPanel
+    Private WithEvents bbtnFunction As DevExpress.XtraBars.BarButtonItem
+    Private WithEvents bbtnMsg As DevExpress.XtraBars.BarButtonItem
+    Private WithEvents bbtnInfoAndReport As DevExpress.XtraBars.BarButtonItem
+    Private WithEvents pctInfoAndReport As DevExpress.XtraBars.Docking.DockPanel
+    Friend WithEvents lblSetInfo As System.Windows.Forms.Label
+    Friend WithEvents lblSetReport As System.Windows.Forms.Label
+    Friend WithEvents munOpen As System.Windows.Forms.MenuItem
+    Private WithEvents bbtnOldDesk1 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents imgWarning As System.Windows.Forms.ImageList
+    Private WithEvents dopWarning As DevExpress.XtraBars.Docking.DockPanel
+    Private WithEvents ControlContainer4 As DevExpress.XtraBars.Docking.ControlContainer
+    Private WithEvents NavBarControl1 As DevExpress.XtraNavBar.NavBarControl
+    Private WithEvents NavBarGroup2 As DevExpress.XtraNavBar.NavBarGroup
+    Private WithEvents NavBarGroupControlContainer2 As DevExpress.XtraNavBar.NavBarGroupControlContainer
+    Friend WithEvents pnlWarning As System.Windows.Forms.Panel
+    Friend WithEvents lsvWarning As System.Windows.Forms.ListView
+    Private WithEvents BarButtonItem4 As DevExpress.XtraBars.BarButtonItem
+    Private WithEvents BarSubItem1 As DevExpress.XtraBars.BarSubItem
+    Private WithEvents BarButtonItem5 As DevExpress.XtraBars.BarButtonItem
+    Private WithEvents bbtnGainErrlog As DevExpress.XtraBars.BarButtonItem
+    Private WithEvents BarButtonItem7 As DevExpress.XtraBars.BarButtonItem
+    Private WithEvents BarListItem1 As DevExpress.XtraBars.BarListItem
+    Private WithEvents bbtnProblem As DevExpress.XtraBars.BarButtonItem
+    Private WithEvents hideContainerRight As DevExpress.XtraBars.Docking.AutoHideContainer
+    Friend WithEvents lblEdition As System.Windows.Forms.Label
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Private WithEvents bbtnOldDesk As DevExpress.XtraBars.BarButtonItem
+End Class

@@ -1,0 +1,52 @@
+Partial Class frmPosInterfaceForm
+    Inherits frmEventSupport
+
+    Friend WithEvents lblJTeamCodeText As System.Windows.Forms.Label
+    Friend WithEvents btnJTeamCode As System.Windows.Forms.Button
+    Friend WithEvents mnuGetTeamAmt As System.Windows.Forms.MenuItem
+    Friend WithEvents btnJMarkAcc As System.Windows.Forms.Button
+    Friend WithEvents lblJSupclientIDTxt As System.Windows.Forms.Label
+    Friend WithEvents lblJSupclientID As System.Windows.Forms.Label
+    Friend WithEvents stbPos As System.Windows.Forms.StatusBar
+    Friend WithEvents stp1 As System.Windows.Forms.StatusBarPanel
+    Friend WithEvents stp2 As System.Windows.Forms.StatusBarPanel
+    Friend WithEvents stp3 As System.Windows.Forms.StatusBarPanel
+    Friend WithEvents mnuDoanLoadECData As System.Windows.Forms.MenuItem
+    Friend WithEvents FlgBill As C1.Win.C1FlexGrid.C1FlexGrid
+    Friend WithEvents mnuWithDrawID As System.Windows.Forms.MenuItem
+    Friend WithEvents stp4 As System.Windows.Forms.StatusBarPanel
+    Friend WithEvents mnuModifyPaw As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuOnDuty As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuOutDuty As System.Windows.Forms.MenuItem
+    Friend WithEvents lblJClientName As System.Windows.Forms.Label
+    Friend WithEvents lblJClientAddress As System.Windows.Forms.Label
+    Friend WithEvents txtJClientName As System.Windows.Forms.TextBox
+    Friend WithEvents txtJClientAddress As System.Windows.Forms.TextBox
+    Friend WithEvents stp5 As System.Windows.Forms.StatusBarPanel
+    Friend WithEvents lblJStock As System.Windows.Forms.Label
+    Friend WithEvents lblJTakeMethod As System.Windows.Forms.Label
+    Friend WithEvents cmbJStock As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbJTakeMethod As System.Windows.Forms.ComboBox
+    Friend WithEvents lblName As System.Windows.Forms.Label
+    Friend WithEvents lblQtyText As System.Windows.Forms.Label
+    Friend WithEvents mnuRealizeprice1 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuRealizeprice As System.Windows.Forms.MenuItem
+    Friend WithEvents cmuCardOutPut As System.Windows.Forms.MenuItem
+    Friend WithEvents cmuCardFull As System.Windows.Forms.MenuItem
+    Friend WithEvents cmuCardMaintenance As System.Windows.Forms.MenuItem
+    Friend WithEvents cmuCardFullQuery As System.Windows.Forms.MenuItem
+    Friend WithEvents cmuCardOutPutQuery As System.Windows.Forms.MenuItem
+    Friend WithEvents tipFlgBill As System.Windows.Forms.ToolTip
+    Friend WithEvents lblReceipt As System.Windows.Forms.Label
+    Friend WithEvents btnSaleCard As System.Windows.Forms.Button
+    Friend WithEvents rdbService As System.Windows.Forms.RadioButton
+    Friend WithEvents rdbGoods As System.Windows.Forms.RadioButton
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents lblWeather As System.Windows.Forms.Label
+    Friend WithEvents btnFillCard As System.Windows.Forms.Button
+    Friend WithEvents ptOpenDia1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents cmuReplaceCard As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuSelected As System.Windows.Forms.MenuItem
+    Friend WithEvents btnCardReplace As System.Windows.Forms.Button
+    Friend WithEvents btnCardMaintenance As System.Windows.Forms.Button
+End Class
