@@ -1,0 +1,19 @@
+#!/usr/bin/env bash
+# Builds every part into bin/ and runs the tests under Mono; prints the runner's summary and fails when a test fails.
+set -euo pipefail
+cd "$(dirname "$0")"
+export MONO_IOMAP=all
+dotnet build BackEnd.sln -nologo -v q -clp:ErrorsOnly
+[ "${1:-}" = "--no-test" ] && exit 0
+runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
+set +e
+mono "$runner" tests/bin/Tests.dll -noshadow | tee /tmp/xunit-summary.txt
+rc=${PIPESTATUS[0]}
+set -e
+line=$(grep "Tests  Total:" /tmp/xunit-summary.txt | tail -1)
+total=$(sed -E 's/.*Total: ([0-9]+).*/\1/' <<<"$line")
+failed=$(sed -E 's/.*Failed: ([0-9]+).*/\1/' <<<"$line")
+errors=$(sed -E 's/.*Errors: ([0-9]+).*/\1/' <<<"$line")
+skipped=$(sed -E 's/.*Skipped: ([0-9]+).*/\1/' <<<"$line")
+echo "$((total - failed - skipped)) passed, $((failed + errors)) failed"
+exit "$rc"
