@@ -440,3 +440,196 @@ Public Class PUpdateByCmdCompletedEventArgs
         End Get
     End Property
 End Class
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.1433")>  _
+Public Delegate Sub PUpdateByCmdCompletedEventHandler(ByVal sender As Object, ByVal e As PUpdateByCmdCompletedEventArgs)
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.1433")>  _
+Public Delegate Sub PChkServerIDCompletedEventHandler(ByVal sender As Object, ByVal e As PChkServerIDCompletedEventArgs)
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.1433"),  _
+ System.Diagnostics.DebuggerStepThroughAttribute(),  _
+ System.ComponentModel.DesignerCategoryAttribute("code")>  _
+Public Class PChkServerIDCompletedEventArgs
+    Inherits System.ComponentModel.AsyncCompletedEventArgs
+    
+    Private results() As Object
+    
+    Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+        MyBase.New(exception, cancelled, userState)
+        Me.results = results
+    End Sub
+    
+    '''<remarks/>
+    Public ReadOnly Property Result() As System.Data.DataSet
+        Get
+            Me.RaiseExceptionIfNecessary
+            Return CType(Me.results(0),System.Data.DataSet)
+        End Get
+    End Property
+End Class
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.1433")>  _
+Public Delegate Sub PSetServerIPCompletedEventHandler(ByVal sender As Object, ByVal e As PSetServerIPCompletedEventArgs)
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.1433"),  _
+ System.Diagnostics.DebuggerStepThroughAttribute(),  _
+ System.ComponentModel.DesignerCategoryAttribute("code")>  _
+Public Class PSetServerIPCompletedEventArgs
+    Inherits System.ComponentModel.AsyncCompletedEventArgs
+    
+    Private results() As Object
+    
+    Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+        MyBase.New(exception, cancelled, userState)
+        Me.results = results
+    End Sub
+    
+    '''<remarks/>
+    Public ReadOnly Property Result() As Boolean
+        Get
+            Me.RaiseExceptionIfNecessary
+            Return CType(Me.results(0),Boolean)
+        End Get
+    End Property
+End Class
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.1433")>  _
+Public Delegate Sub PClearIPCompletedEventHandler(ByVal sender As Object, ByVal e As PClearIPCompletedEventArgs)
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.1433"),  _
+ System.Diagnostics.DebuggerStepThroughAttribute(),  _
+ System.ComponentModel.DesignerCategoryAttribute("code")>  _
+Public Class PClearIPCompletedEventArgs
+    Inherits System.ComponentModel.AsyncCompletedEventArgs
+    
+    Private results() As Object
+    
+    Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+        MyBase.New(exception, cancelled, userState)
+        Me.results = results
+    End Sub
+    
+    '''<remarks/>
+    Public ReadOnly Property Result() As Boolean
+        Get
+            Me.RaiseExceptionIfNecessary
+            Return CType(Me.results(0),Boolean)
+        End Get
+    End Property
+End Class
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.1433")>  _
+Public Delegate Sub PChkClientIDCompletedEventHandler(ByVal sender As Object, ByVal e As PChkClientIDCompletedEventArgs)
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.1433"),  _
+ System.Diagnostics.DebuggerStepThroughAttribute(),  _
+ System.ComponentModel.DesignerCategoryAttribute("code")>  _
+Public Class PChkClientIDCompletedEventArgs
+    Inherits System.ComponentModel.AsyncCompletedEventArgs
+    
+    Private results() As Object
+    
+    Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+        MyBase.New(exception, cancelled, userState)
+        Me.results = results
+    End Sub
+    
+    '''<remarks/>
+    Public ReadOnly Property Result() As System.Data.DataSet
+        Get
+            Me.RaiseExceptionIfNecessary
+            Return CType(Me.results(0),System.Data.DataSet)
+        End Get
+    End Property
+End Class
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.1433")>  _
+Public Delegate Sub PPutQuestionCompletedEventHandler(ByVal sender As Object, ByVal e As PPutQuestionCompletedEventArgs)
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.1433"),  _
+ System.Diagnostics.DebuggerStepThroughAttribute(),  _
+ System.ComponentModel.DesignerCategoryAttribute("code")>  _
+Public Class PPutQuestionCompletedEventArgs
+    Inherits System.ComponentModel.AsyncCompletedEventArgs
+    
+    Private results() As Object
+    
+    Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+        MyBase.New(exception, cancelled, userState)
+        Me.results = results
+    End Sub
+    
+    '''<remarks/>
+    Public ReadOnly Property Result() As Boolean
+        Get
+            Me.RaiseExceptionIfNecessary
+            Return CType(Me.results(0),Boolean)
+        End Get
+    End Property
+End Class
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.1433")>  _
+Public Delegate Sub PSelectFromDBCompletedEventHandler(ByVal sender As Object, ByVal e As PSelectFromDBCompletedEventArgs)
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.1433"),  _
+ System.Diagnostics.DebuggerStepThroughAttribute(),  _
+ System.ComponentModel.DesignerCategoryAttribute("code")>  _
+Public Class PSelectFromDBCompletedEventArgs
+    Inherits System.ComponentModel.AsyncCompletedEventArgs
+    
+    Private results() As Object
+    
+    Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+        MyBase.New(exception, cancelled, userState)
+        Me.results = results
+    End Sub
+    
+    '''<remarks/>
+    Public ReadOnly Property Result() As System.Data.DataSet
+        Get
+            Me.RaiseExceptionIfNecessary
+            Return CType(Me.results(0),System.Data.DataSet)
+        End Get
+    End Property
+End Class
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.1433")>  _
+Public Delegate Sub PUpdateByDS1CompletedEventHandler(ByVal sender As Object, ByVal e As PUpdateByDS1CompletedEventArgs)
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.1433"),  _
+ System.Diagnostics.DebuggerStepThroughAttribute(),  _
+ System.ComponentModel.DesignerCategoryAttribute("code")>  _
+Public Class PUpdateByDS1CompletedEventArgs
+    Inherits System.ComponentModel.AsyncCompletedEventArgs
+    
+    Private results() As Object
+    
+    Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+        MyBase.New(exception, cancelled, userState)
+        Me.results = results
+    End Sub
+    
+    '''<remarks/>
+    Public ReadOnly Property Result() As Boolean
+        Get
+            Me.RaiseExceptionIfNecessary
+            Return CType(Me.results(0),Boolean)
+        End Get
+    End Property
+End Class
