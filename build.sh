@@ -6,7 +6,7 @@ export MONO_IOMAP=all
 dotnet build BackEnd.sln -nologo -v q -clp:ErrorsOnly
 # The native stand-ins (stubs/Native) beside the programs and the tests: Mono loads libX.so for X.dll.
 for dir in bin tests/bin; do
-  for lib in TSDLLDriver JL_ISP; do gcc -shared -fPIC -O2 -o "$dir/lib$lib.so" "stubs/Native/$lib.c"; done
+  for lib in TSDLLDriver JL_ISP kernel32 imm32; do gcc -shared -fPIC -O2 -o "$dir/lib$lib.so" "stubs/Native/$lib.c"; done
 done
 [ "${1:-}" = "--no-test" ] && exit 0
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)

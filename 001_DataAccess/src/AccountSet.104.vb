@@ -5,7 +5,6 @@ Imports System.Windows.Forms
 Imports System.Data.SqlClient
 
 Partial Public Class AccountSet
-    Inherits DBConnection
 
 #Region "以前发过的补丁"
     Private Sub PAfterCreate2010_12_20101220()

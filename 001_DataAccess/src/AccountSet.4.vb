@@ -1,5 +1,4 @@
 Partial Public Class AccountSet
-    Inherits DBIFAccess
 
     Private Sub PAfterCreate4_8_20050903()
         ' The sysobjects lookup makes each CREATE TABLE run only once. Later upgrades can repeat

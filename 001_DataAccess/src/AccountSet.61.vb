@@ -2,7 +2,6 @@ Option Strict Off
 Option Explicit On
 
 Imports System.Data.SqlClient
-Imports Interop.Excel
 Imports System.Data.OleDb
 Imports System.Object
 Imports System.reflection

@@ -6,7 +6,7 @@ Partial Public Class QueryData
     Implements SystemShare.IQueryData
 
 #Region "获取Excel"
-    Public Function PAccGetExcelReport(ByVal iJID As Integer, ByVal sVSelectCondition As String, ByVal iDALPara() As Integer, ByVal bExportServer As Boolean, Optional ByVal iBeginYear As Integer = 0, Optional ByVal iBeginMonth As Integer = 0, Optional ByVal iEndYear As Integer = 0, Optional ByVal iEndMonth As Integer = 0, Optional ByVal sDeptName As String = "", Optional ByVal iBeginDay As Integer = 0, Optional ByVal iEndDay As Integer = 0, Optional ByVal sGroupByFields As String = "") As Byte()
+    Public Function PAccGetExcelReport(ByVal iJID As Integer, ByVal sVSelectCondition As String, ByVal iDALPara() As Integer, ByVal bExportServer As Boolean, Optional ByVal iBeginYear As Integer = 0, Optional ByVal iBeginMonth As Integer = 0, Optional ByVal iEndYear As Integer = 0, Optional ByVal iEndMonth As Integer = 0, Optional ByVal sDeptName As String = "", Optional ByVal iBeginDay As Integer = 0, Optional ByVal iEndDay As Integer = 0, Optional ByVal sGroupByFields As String = "") As Byte() Implements SystemShare.IQueryData.PAccGetExcelReport
         Dim bReturn() As Byte = Nothing
         Dim iJReportType As Integer
         Dim dsdatabill As DataSet = PSelectByFields("tuserreportbill", " JExcel,JCode,JReportType ", " where jid=" + iJID.ToString, iDALPara, False)

@@ -3,7 +3,7 @@ Partial Public Class QueryData
     Inherits TransBasic
     Implements IQueryData
 
-    Public Function PCreateCurStockAccQueue(ByVal iCurYear As Int32, ByVal iCurMonth As Int32, ByVal sAddCon As String, ByVal bCreateStockQueueAcc As Boolean, ByVal iDALPara() As Int32) As Int32
+    Public Function PCreateCurStockAccQueue(ByVal iCurYear As Int32, ByVal iCurMonth As Int32, ByVal sAddCon As String, ByVal bCreateStockQueueAcc As Boolean, ByVal iDALPara() As Int32) As Int32 Implements SystemShare.IQueryData.PCreateCurStockAccQueue
         Dim i As Int32 = -1, sTempCon As String = Nothing, oRow As DataRow, oRow2 As DataRow
         Dim sTempField As String, oDs As DataSet, oDs2 As DataSet
         Dim oDs3 As DataSet, oDs4 As DataSet, oDs5 As DataSet, oDs6 As DataSet, oRowNew As DataRow
@@ -186,4 +186,14 @@ Partial Public Class QueryData
             End Select
         Next
     End Sub
+    ''' <summary>
+    ''' 同PCurSaleBillGoodsCost，返回该出库行的成本单价（成本金额/出库数量）
+    ''' </summary>
+    Private Function PCurSaleBillGoodsCost2(ByVal iBillType As Integer, ByVal iBillJID As Integer, ByVal iGridID As Integer, _
+        ByVal oCurGoodsQueueDataTable As DataTable, ByVal oOpenPriceQueueDataTable As DataTable, ByVal bWithOpen As Boolean, ByVal iDALPara() As Integer) As Decimal
+        Dim oRows() As DataRow = oCurGoodsQueueDataTable.Select("JBillType=" & iBillType & " and JID=" & iBillJID & " and JGridID=" & iGridID)
+        Dim dCostAmt As Decimal = PCurSaleBillGoodsCost(iBillType, iBillJID, iGridID, oCurGoodsQueueDataTable, oOpenPriceQueueDataTable, bWithOpen, iDALPara)
+        If oRows.Length = 0 OrElse oRows(0)("JCurrentOutQty") = 0 Then Return 0
+        Return Math.Round(dCostAmt / oRows(0)("JCurrentOutQty"), iPriceBitID)
+    End Function
 End Class

@@ -21,7 +21,7 @@ Partial Public Class QueryData
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function PSaleAnalyseReport(ByVal iFirstYM As Integer, ByVal iLastYM As Integer, ByVal sSelectCon As String, ByVal sMaxDeptCon As String, ByVal sMaxClassCon As String, ByVal iGoodsID As Integer, _
-                                            ByVal sGroupByID As String, ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet
+                                            ByVal sGroupByID As String, ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet Implements SystemShare.IQueryData.PSaleAnalyseReport
 
         sVTableName = "VSaleStatus"
         sGroupByFields = Mid(sGroupByID, 1, Len(sGroupByID) - 2)
@@ -85,7 +85,7 @@ Partial Public Class QueryData
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function PSaleProfitDeatilReport(ByVal sBeginDate As String, ByVal sEndDate As String, ByVal sSelectCon As String, ByVal sMaxDeptCon As String, ByVal sMaxClassCon As String, ByVal iGoodsID As Integer, _
-                                             ByVal iFuncID As Integer, ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet
+                                             ByVal iFuncID As Integer, ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet Implements SystemShare.IQueryData.PSaleProfitDeatilReport
 
         sVTableName = "VSaleStatus"
         If iFuncID = 61209 Then
@@ -140,7 +140,7 @@ Partial Public Class QueryData
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function PSaleAnalyseDetailReport(ByVal sBeginDate As String, ByVal sEndDate As String, ByVal sSelectCon As String, ByVal sMaxDeptCon As String, ByVal sMaxClassCon As String, ByVal iGoodsID As Integer, _
-                                             ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet
+                                             ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet Implements SystemShare.IQueryData.PSaleAnalyseDetailReport
 
         sVTableName = "VSaleStatus"
         sFields = " JID,JBillDate,JBillCode,JBillType,JPurchSaleMethod,JStockID,JGridID,JGoodsID,JGoodsCode,JSupClientCode,JSupClientName,JGoodsName,JModel,JUnit,JSaleQty,JSaleQuantityPercent=0.0,JGridAmt,JSaleAmt,JSaleAmountPercent=0.0,JCostAmt=0.0,JGPAmt=0.0,JGPPercent=0.0,JSingleGPPercent=0.0,JHandleName,JMemo ,JByRefBillID,JInOutMethodID,JByRefGridID "
@@ -183,7 +183,7 @@ Partial Public Class QueryData
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function PGoodsIOSListReport(ByVal sCon As String, ByVal iYear As Integer, ByVal iMonth As Integer, ByVal iStockID As Integer, ByVal iGoodsID As Integer, _
-                                        ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet
+                                        ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet Implements SystemShare.IQueryData.PGoodsIOSListReport
         Dim myDataSet, dsPre As DataSet
         Dim sSql As String
         Try
@@ -222,7 +222,7 @@ Partial Public Class QueryData
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function PCurGoodsCostPriceForBill(ByVal sCon As String, ByVal dBillDate As Date, ByVal iStockID As Integer, ByVal iGoodsID As Integer, _
-                                            ByVal iUseID As Integer, ByVal iBilltype As Integer, ByVal dQty As Decimal, ByVal iDALPara() As Integer) As Decimal
+                                            ByVal iUseID As Integer, ByVal iBilltype As Integer, ByVal dQty As Decimal, ByVal iDALPara() As Integer) As Decimal Implements SystemShare.IQueryData.PCurGoodsCostPriceForBill
         Dim myDataSet, dsPre As DataSet
         Dim drs() As DataRow
         Dim sSql As String
@@ -278,7 +278,7 @@ Partial Public Class QueryData
     ''' <param name="iDALPara"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function PGetPYMnemonicCode(ByVal sSourText As String, ByVal iDALPara() As Integer) As String
+    Public Function PGetPYMnemonicCode(ByVal sSourText As String, ByVal iDALPara() As Integer) As String Implements SystemShare.IQueryData.PGetPYMnemonicCode
         Dim myDataSet As DataSet
         Dim pyCon As String
         pyCon = oMnemonicCode.PGetChnCharCon(sSourText)
@@ -298,7 +298,7 @@ Partial Public Class QueryData
     ''' <param name="bCompress"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function PStockBatchReport(ByVal sCondition As String, ByVal sBatchCode As String, ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet
+    Public Function PStockBatchReport(ByVal sCondition As String, ByVal sBatchCode As String, ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet Implements SystemShare.IQueryData.PStockBatchReport
         Dim rDataSet, dsStock, dsSaleOut As DataSet
         Dim dsData As DataSet = Nothing
         Try
@@ -334,7 +334,7 @@ Partial Public Class QueryData
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function PImportGoodsBySortVer5(ByVal sCon As String, ByVal iDeptID As Integer, ByVal iFuncID As Integer, _
-                                         ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet
+                                         ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet Implements SystemShare.IQueryData.PImportGoodsBySortVer5
 
         Dim dsTmp As DataSet
         Dim drTemp, drNew As DataRow
@@ -402,7 +402,7 @@ Partial Public Class QueryData
         End If
     End Function
 
-    Public Function PGetLastRecordByPos(ByVal iYear As Integer, ByVal iMonth As Integer, ByVal iBillCode As Integer, ByVal iMachineID As Integer, ByVal iDALPara() As Integer) As DataSet
+    Public Function PGetLastRecordByPos(ByVal iYear As Integer, ByVal iMonth As Integer, ByVal iBillCode As Integer, ByVal iMachineID As Integer, ByVal iDALPara() As Integer) As DataSet Implements SystemShare.IQueryData.PGetLastRecordByPos
         Dim dsHeadBill, dsHeadBillHist, dsGrid, dsTPosCollectGrid As DataSet
         Dim dsBillCode As DataSet = Nothing
         Dim sSql As String = " Where JMachineID =" & iMachineID & " and year(JBillDate) =" & iYear & " and month(JBillDate) =" & iMonth & " and JSequenceID =" & iBillCode

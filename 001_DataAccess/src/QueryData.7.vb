@@ -21,7 +21,7 @@ Partial Public Class QueryData
     ''' <summary>
     ''' 销售分析
     ''' </summary>
-    Public Function PSaleStatusReport(ByVal iFirstYM As Integer, ByVal iLastYM As Integer, ByVal sSelectCon As String, ByVal sMaxDeptCon As String, ByVal sMaxClassCon As String, ByVal iGoodsID As Integer, ByVal sGroupByID As String, ByVal iTradeVer As Integer, ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet
+    Public Function PSaleStatusReport(ByVal iFirstYM As Integer, ByVal iLastYM As Integer, ByVal sSelectCon As String, ByVal sMaxDeptCon As String, ByVal sMaxClassCon As String, ByVal iGoodsID As Integer, ByVal sGroupByID As String, ByVal iTradeVer As Integer, ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet Implements SystemShare.IQueryData.PSaleStatusReport
         Dim dsReturn As DataSet
         Dim iGroupID As Integer = 0
         Dim Sql As String
@@ -147,7 +147,7 @@ Partial Public Class QueryData
     ''' <summary>
     ''' 销售订单分析
     ''' </summary>
-    Public Function PSaleOrderStatusReport(ByVal iFirstYM As Integer, ByVal iLastYM As Integer, ByVal sSelectCon As String, ByVal sMaxDeptCon As String, ByVal sMaxClassCon As String, ByVal iGoodsID As Integer, ByVal sGroupByID As String, ByVal iTradeVer As Integer, ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet
+    Public Function PSaleOrderStatusReport(ByVal iFirstYM As Integer, ByVal iLastYM As Integer, ByVal sSelectCon As String, ByVal sMaxDeptCon As String, ByVal sMaxClassCon As String, ByVal iGoodsID As Integer, ByVal sGroupByID As String, ByVal iTradeVer As Integer, ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet Implements SystemShare.IQueryData.PSaleOrderStatusReport
         Dim dsReturn As DataSet
         Dim Sql As String
         sVTableName = "VSaleOrderStatus"

@@ -6,7 +6,7 @@ Partial Public Class QueryData
 
     '按销售税目统计表
     Public Function PSaleStatusReportByTax(ByVal iFirstYM As Integer, ByVal iLastYM As Integer, ByVal sSelectCon As String, ByVal sMaxDeptCon As String, ByVal sMaxClassCon As String, ByVal iGoodsID As Integer, ByVal sGroupByID As String, ByVal iDALPara() As Integer, _
-                                   Optional ByVal bCompress As Boolean = True) As DataSet
+                                   Optional ByVal bCompress As Boolean = True) As DataSet Implements SystemShare.IQueryData.PSaleStatusReportByTax
         sVTableName = "VSaleAnalyse"
         sGroupByFields = Mid(sGroupByID, 1, Len(sGroupByID) - 2)
         If sGroupByID = "JGoodsID" Then
@@ -73,7 +73,7 @@ Partial Public Class QueryData
         End If
     End Function
     Public Function PSaleProfitDeatilReport2(ByVal sBeginDate As String, ByVal sEndDate As String, ByVal sSelectCon As String, ByVal sMaxDeptCon As String, ByVal sMaxClassCon As String, ByVal iGoodsID As Integer, ByVal iFuncID As Integer, ByVal iDALPara() As Integer, _
-                                   Optional ByVal bCompress As Boolean = True) As DataSet
+                                   Optional ByVal bCompress As Boolean = True) As DataSet Implements SystemShare.IQueryData.PSaleProfitDeatilReport2
         sVTableName = "VSaleAnalyse"
         If iFuncID = 61209 Then
             sFields = " JID,JDeptID,JDeptCode,JDeptName,JBillDate,JBillCode,JBillType, JSupClientCode,JSupClientName,JGoodsCode,JGoodsName,JGoodsID,JModel,JUnit,JSaleQty,JSaleAmt,JSaleTax as JTaxAmt,JGridAmt,JCostAmt,JGPAmt,JSingleGPPercent,JHandleName,JMemo,JSupClientID "

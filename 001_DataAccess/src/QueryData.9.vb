@@ -18,7 +18,7 @@ Partial Public Class QueryData
     ''' <summary>
     ''' 统计每日的库存 (按照先进先出原则计算成本
     ''' </summary>
-    Public Function PGetGoodsDailyGenLedgerByFirstIn(ByVal sMyFirstDate As String, ByVal sMyLastDate As String, ByVal sMyAddCon As String, ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet
+    Public Function PGetGoodsDailyGenLedgerByFirstIn(ByVal sMyFirstDate As String, ByVal sMyLastDate As String, ByVal sMyAddCon As String, ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet Implements SystemShare.IQueryData.PGetGoodsDailyGenLedgerByFirstIn
         Dim C_YEAR, C_MONTH, C_DAY As Integer
         Dim L_YEAR, L_MONTH, L_DAY As Integer
 

@@ -123,7 +123,7 @@ Partial Public Class QueryData : Inherits TransBasic : Implements IQueryData
         Return iID
     End Function
 
-    Public Function PCalculateReturnByJoin(ByVal iSupClientID As Integer, ByVal iSettleType As Integer, ByVal iContractBillID As Integer, ByVal dClrDate As Date, ByRef iRetID As Integer, ByVal iDALPara() As Int32, Optional ByVal bCompress As Boolean = True) As System.Data.DataSet
+    Public Function PCalculateReturnByJoin(ByVal iSupClientID As Integer, ByVal iSettleType As Integer, ByVal iContractBillID As Integer, ByVal dClrDate As Date, ByRef iRetID As Integer, ByVal iDALPara() As Int32, Optional ByVal bCompress As Boolean = True) As System.Data.DataSet Implements SystemShare.IQueryData.PCalculateReturnByJoin
         'Returns Null as ErrCode Value
         Dim dDateBegin, dDateEnd As Date
         Dim dJointDiscRate As Decimal
@@ -336,7 +336,7 @@ Partial Public Class QueryData : Inherits TransBasic : Implements IQueryData
         Return oReturnGridDS
     End Function
 
-    Public Function PRunSqlArray(ByVal sTName As String, ByVal sSqlText() As String, ByVal iDALPara() As Int32, Optional ByVal bCompress As Boolean = True) As DataSet
+    Public Function PRunSqlArray(ByVal sTName As String, ByVal sSqlText() As String, ByVal iDALPara() As Int32, Optional ByVal bCompress As Boolean = True) As DataSet Implements SystemShare.IQueryData.PRunSqlArray
         Dim iLength As Int32 = sSqlText.Length
         Dim i As Int32
         Dim sColumn() As DataColumn
@@ -405,7 +405,7 @@ Partial Public Class QueryData : Inherits TransBasic : Implements IQueryData
         Return arrDS
     End Function
 
-    Public Function PIniSchDataSet(ByVal iDALPara() As Int32) As DataSet
+    Public Function PIniSchDataSet(ByVal iDALPara() As Int32) As DataSet Implements SystemShare.IQueryData.PIniSchDataSet
         Dim sSqlText As String = "select syscolumns.name,syscolumns.isnullable,sysobjects.name as tablename  from syscolumns" _
                                     & " left outer join sysobjects on sysobjects.id=syscolumns.id" _
                                     & " where (sysobjects.name like 'T%' or sysobjects.name in ('VOrderGrid', 'VAdjGrid', 'VInventTableGrid', 'VStockIOGrid', 'VIncomeExpensesGrid', 'VInOneAccGrid', 'VPayCollectGrid', 'VPromoSale','VClientPromoSale', 'VPayCollectAcc', 'VStockAcc', 'VLoanConsAcc', 'VStockQtyAnalyse', 'VStockIOGridAux','VOrderGridAux','VInventTableGridAux','VPurchSalePlanGrid', 'VPayCollectGoodsGrid','VPayCollectAccGrid', 'VConstruction','VConstructionGrid','VGoodsClassDisc','VQuotationGrid','VInvoiceGrid','VSettleConReturnGrid','VSettleRelationGrid','VSettleJointSaleGrid','VMemberCardIssueGrid'))  and isnullable =0 and syscolumns.name <> 'JID' order by sysobjects.name"

@@ -14,7 +14,7 @@ Partial Public Class QueryData
     ''' -25245 when the supplier has no contract, and -25246 when no contract has begun by dClrDate.
     ''' </summary>
     Public Function PCalculateReturnBySale(ByVal iSupClientID As Integer, ByVal iBillType As Integer, ByVal dInSelectAmt As Decimal, ByVal sOldIOBillID As String, _
-                                            ByVal dClrDate As Date, ByVal dEndDate As Date, ByRef iRetID As Integer, ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet
+                                            ByVal dClrDate As Date, ByVal dEndDate As Date, ByRef iRetID As Integer, ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet Implements SystemShare.IQueryData.PCalculateReturnBySale
         Dim dSupDS As DataSet
         Dim dRetDS As DataSet '结算单主
         Dim dReturnSetDS As DataSet '返利设置单主

@@ -225,7 +225,7 @@ Public Class TransAccBill
 #Region "记账"
     '记账、反记账
     Public Function PChargeAccount(ByVal iDALPara() As Integer, _
-           ByVal bMark As Boolean, ByVal iMarkerID As Integer) As Integer
+           ByVal bMark As Boolean, ByVal iMarkerID As Integer) As Integer Implements SystemShare.ITransAccBill.PChargeAccount
         ' Returns 1 on success, -25242 or -25241 when a check blocks marking, -25033 on an
         ' exception, or a negative build code. When a check fails nothing is updated, and the
         ' empty transaction is still committed.
@@ -309,7 +309,7 @@ Public Class TransAccBill
     ''' </summary>
     Public Function PAutoCarryOverProfitBill(ByVal iDeptID() As Integer, ByVal iBillTypeID As Integer, _
             ByVal iYearProfitID As Integer, ByVal iInputID As Integer, ByVal sRetBillCode As String, _
-            ByVal iDALPara() As Integer) As Integer
+            ByVal iDALPara() As Integer) As Integer Implements SystemShare.ITransAccBill.PAutoCarryOverProfitBill
         Dim iVID As Integer = 0
         Dim iSQL As Integer
         Dim objDS As DataSet
@@ -435,7 +435,7 @@ Public Class TransAccBill
     Public Function PAutoTransferAccBill(ByVal iDeptID As Integer, _
                             ByVal sTransCode As String, ByVal iInputID As Integer, _
                             ByRef sRetBillCode As String, ByVal iDALPara() As Integer, _
-                            ByVal sIncludeNoMarkBill As String) As Integer
+                            ByVal sIncludeNoMarkBill As String) As Integer Implements SystemShare.ITransAccBill.PAutoTransferAccBill
         '过入财务系统生成凭证,每个过账编码生成一张凭证
         '参数说明：sTransCode：过账编码，";"号分隔，如“B001;B002;B003”；iDeptID：部门；iInputID：制单人ID，
         '参数说明：sRetBillCode--传入凭证日期，iDALPara--权限参数
@@ -604,7 +604,7 @@ Public Class TransAccBill
     Public Function PAutoAccBillByFixAsset( _
                 ByVal iDeptID As Integer, ByVal iBuildType As Integer, ByVal iBillClassID As Integer, _
                 ByVal iInputID As Integer, ByVal dBuildDate As Date, ByVal iJID As Integer, ByVal iYearMonth As Integer, _
-                ByRef sError As String, ByVal iDALPara() As Integer) As Integer
+                ByRef sError As String, ByVal iDALPara() As Integer) As Integer Implements SystemShare.ITransAccBill.PAutoAccBillByFixAsset
         'iBuildType:1,资产新增;2,资产清理;3,原值变动;4,折旧调整;5, 计提折旧;
         Dim iVID, iSQL As Integer, sTable, sCodCondition As String
         Dim oTempRow, oCurAssetRow, oBuildRow As DataRow
@@ -831,7 +831,7 @@ Public Class TransAccBill
                    ByVal sIDs As String, ByVal iBillType As Integer, _
                    ByVal iClipPages As Integer, ByVal sBillDate As String, ByVal sMemo As String, _
                    ByVal iTransMethodID As Integer, ByVal iInputrID As Integer, ByVal bSetAccBillID As Boolean, _
-                   ByVal iFunctionID As Integer, ByVal iCostMethodID As Integer, ByVal sAmtDecBit As String, ByVal iDALPara() As Integer) As Integer
+                   ByVal iFunctionID As Integer, ByVal iCostMethodID As Integer, ByVal sAmtDecBit As String, ByVal iDALPara() As Integer) As Integer Implements SystemShare.ITransAccBill.PAutoTransAccBill
         '转入参数：sTransTableName-过账视图
         '作用：过账
         Dim iRetuCode As Integer
@@ -1161,7 +1161,7 @@ Public Class TransAccBill
                    ByVal sIDs As String, ByVal iBillType As Integer, _
                    ByVal iClipPages As Integer, ByVal sBillDate As String, ByVal sMemo As String, _
                    ByVal iTransMethodID As Integer, ByVal sInputrName As String, ByVal iFunctionID As Integer, _
-                   ByVal bSetAccBillID As Boolean, ByVal iDALPara() As Integer) As DataSet
+                   ByVal bSetAccBillID As Boolean, ByVal iDALPara() As Integer) As DataSet Implements SystemShare.ITransAccBill.PAutoTransAccBillForUF
         '转入参数：sTransTableName-过账视图
         '作用：过账
         '应答：凭证数据集
@@ -1475,7 +1475,7 @@ Public Class TransAccBill
        ByVal sIDs As String, ByVal iBillType As Integer, _
        ByVal iClipPages As Integer, ByVal sBillDate As String, ByVal sMemo As String, _
        ByVal iTransMethodID As Integer, ByVal sInputrName As String, ByVal bSetAccBillID As Boolean, _
-                   ByVal iFunctionID As Integer, ByVal iCostMethodID As Integer, ByVal sAmtDecBit As String, ByVal iDALPara() As Integer) As DataSet
+                   ByVal iFunctionID As Integer, ByVal iCostMethodID As Integer, ByVal sAmtDecBit As String, ByVal iDALPara() As Integer) As DataSet Implements SystemShare.ITransAccBill.PAutoTransAccBillForUF2
         '应答：凭证数据集
         Dim iRetuCode As Integer
         Dim iRowCount As Integer = 0
@@ -1983,7 +1983,7 @@ Public Class TransAccBill
 #Region "过账"
     '重新排凭证编号
     Public Function PReOrderBillCode(ByVal iYear As Integer, ByVal iMonth As Integer, _
-                 ByVal oDeptDS As DataSet, ByVal iBillType As Integer, ByVal iDALPara() As Integer) As Integer
+                 ByVal oDeptDS As DataSet, ByVal iBillType As Integer, ByVal iDALPara() As Integer) As Integer Implements SystemShare.ITransAccBill.PReOrderBillCode
         ' Renumbers the period's vouchers 1 to n for each department row and voucher type, all
         ' types when iBillType is 0 or less. The existing JBillCode order is kept, and the counter
         ' is set to n. Returns 1 on success; on failure the value from PBuildStringForFinace is

@@ -563,7 +563,7 @@ L0:
                     Dim decOldMthRate As Decimal = rowFixAsset("JMonthDeprecRate")
                     '月折旧额
                     Dim decOldMthAmt As Decimal = rowFixAsset("JMonthDeprecAmt")
-                    SystemLogic.PDeprecMethod(CType(imyDeprecaMethod, SystemLogic.DeprectionMethod), decMyOpenAmt, decMyDepAmt, decMyNetAmt, decMySalvage, decMyRate, decMyUsMon, decMyUsedMon, decMyUsMon1, decMyUsedMon1, decOldMthRate, decOldMthAmt, SystemLogic.CalcMethod.BackCarrry)
+                    SystemLogic.PDeprecMethod(CType(imyDeprecaMethod, SystemLogic.DeprectionMethod), decMyOpenAmt, decMyDepAmt, decMyNetAmt, decMySalvage, decMyRate, decMyUsMon, decMyUsedMon, decMyUsMon1, decMyUsedMon1, decOldMthRate, decOldMthAmt, SystemLogic.CalcMethod.NetAmt)
 
                     rowFixAsset("JMonthDeprecAmt") = decOldMthAmt
                     rowFixAsset("JMonthDeprecRate") = decOldMthRate

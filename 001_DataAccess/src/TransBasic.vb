@@ -332,7 +332,7 @@ Partial Public Class TransBasic
         End If
     End Function
 
-    Public Sub PRunSelectCmdNoReturn(ByVal sCreStr As String, ByVal iDALPara() As Integer)
+    Public Sub PRunSelectCmdNoReturn(ByVal sCreStr As String, ByVal iDALPara() As Integer) Implements SystemShare.ITransBasic.PRunSelectCmdNoReturn
         If PBuildString(iDALPara) < 0 Then
             Exit Sub
         Else
@@ -355,7 +355,7 @@ Partial Public Class TransBasic
 
 
 #Region " DA查询函数 2006年1月12日"
-    Public Function PGetDataToFillOneDSByCon(ByVal sCon() As String, ByVal sTName() As String, ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet
+    Public Function PGetDataToFillOneDSByCon(ByVal sCon() As String, ByVal sTName() As String, ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet Implements SystemShare.ITransBasic.PGetDataToFillOneDSByCon
         'dataaccess 校正日期改动
         Dim objDataSet As New DataSet
         Dim iReturn As Integer
@@ -392,7 +392,7 @@ Partial Public Class TransBasic
 
     End Function
 
-    Public Function PRunSelectCmdByTime(ByVal sCreStr As String, ByVal iSeleTime As Integer, ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet
+    Public Function PRunSelectCmdByTime(ByVal sCreStr As String, ByVal iSeleTime As Integer, ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet Implements SystemShare.ITransBasic.PRunSelectCmdByTime
         'dataaccess 校正日期改动
         Dim objDataSet As New DataSet
         If PBuildString(iDALPara) < 0 Then

@@ -299,7 +299,7 @@ Public Class TransBill
         If iMyBillType > 1200 And iMyBillType < 1300 Then bIO = False
         Return bIO
     End Function
-    Public Function PUpdateBill(ByVal UpDataSet1 As DataSet, ByVal UpDataSet2 As DataSet, ByVal bCodeModify As Boolean, ByRef iBillNum As Integer, ByVal iDALPara() As Integer, Optional ByVal iOperationID As Integer = 0) As Integer ''PUpdateBill将UpDataSet3对应的VID赋值给表头，除非是红冲才有明细数据集
+    Public Function PUpdateBill(ByVal UpDataSet1 As DataSet, ByVal UpDataSet2 As DataSet, ByVal bCodeModify As Boolean, ByRef iBillNum As Integer, ByVal iDALPara() As Integer, Optional ByVal iOperationID As Integer = 0) As Integer Implements SystemShare.ITransBill.PUpdateBill ''PUpdateBill将UpDataSet3对应的VID赋值给表头，除非是红冲才有明细数据集
         If Not oTransXml.PCheckArray(iDALPara) Then
             iVID = -25228
             Return iVID
@@ -334,7 +334,7 @@ Public Class TransBill
     ''' <param name="iDALPara">数据库操作控制</param>
     ''' <returns>大于0为操作成功正常返回的连接编号 小于0为操作失败返回的错误编号</returns>
     ''' <remarks></remarks>
-    Public Function PUpdateBillWithAux(ByVal UpDataSet1 As DataSet, ByVal UpDataSet2 As DataSet, ByVal UpDataSet3 As DataSet, ByVal bCodeModify As Boolean, ByRef iBillNum As Integer, ByVal iDALPara() As Integer) As Integer
+    Public Function PUpdateBillWithAux(ByVal UpDataSet1 As DataSet, ByVal UpDataSet2 As DataSet, ByVal UpDataSet3 As DataSet, ByVal bCodeModify As Boolean, ByRef iBillNum As Integer, ByVal iDALPara() As Integer) As Integer Implements SystemShare.ITransBill.PUpdateBillWithAux
         Dim bHasAux As Boolean
         If Not oTransXml.PCheckArray(iDALPara) Then
             iVID = -25228
@@ -367,7 +367,7 @@ Public Class TransBill
         End If
         Return iVID
     End Function
-    Public Function PUpdateBillWithDS4(ByVal UpDataSet1 As DataSet, ByVal UpDataSet2 As DataSet, ByVal UpDataSet3 As DataSet, ByVal UpDataSet4 As DataSet, ByVal bCodeModify As Boolean, ByRef iBillNum As Integer, ByRef sMyErrCode As String, ByVal iDALPara() As Integer, Optional ByVal iOperationID As Integer = 0) As Integer
+    Public Function PUpdateBillWithDS4(ByVal UpDataSet1 As DataSet, ByVal UpDataSet2 As DataSet, ByVal UpDataSet3 As DataSet, ByVal UpDataSet4 As DataSet, ByVal bCodeModify As Boolean, ByRef iBillNum As Integer, ByRef sMyErrCode As String, ByVal iDALPara() As Integer, Optional ByVal iOperationID As Integer = 0) As Integer Implements SystemShare.ITransBill.PUpdateBillWithDS4
         Dim bHasAux, bChkProd As Boolean
         If Not oTransXml.PCheckArray(iDALPara) Then
             iVID = -25228
@@ -430,7 +430,7 @@ Public Class TransBill
         End If
         Return iVID
     End Function
-    Public Function PUpdateBillWithCode(ByVal UpDataSet1 As DataSet, ByVal UpDataSet2 As DataSet, ByVal UpDataSet3 As DataSet, ByVal bCodeModify As Boolean, ByRef iBillNum As Integer, ByRef sMyErrCode As String, ByVal iDALPara() As Integer, Optional ByVal iOperationID As Integer = 0) As Integer
+    Public Function PUpdateBillWithCode(ByVal UpDataSet1 As DataSet, ByVal UpDataSet2 As DataSet, ByVal UpDataSet3 As DataSet, ByVal bCodeModify As Boolean, ByRef iBillNum As Integer, ByRef sMyErrCode As String, ByVal iDALPara() As Integer, Optional ByVal iOperationID As Integer = 0) As Integer Implements SystemShare.ITransBill.PUpdateBillWithCode
         Dim bChkProd As Boolean
         If Not oTransXml.PCheckArray(iDALPara) Then
             iVID = -25228
@@ -805,7 +805,7 @@ Public Class TransBill
     '''<param name="sCon">查询条件</param>
     ''' <returns></returns>
     ''' <remarks>按供应商、供应类型、部门分组，循环自动生单</remarks>
-    Public Function PToPurchOrderBill(ByVal iInputrID As Integer, ByVal sCon As String, ByVal iBuildType As Integer, ByVal iDALPara() As Integer) As Integer
+    Public Function PToPurchOrderBill(ByVal iInputrID As Integer, ByVal sCon As String, ByVal iBuildType As Integer, ByVal iDALPara() As Integer) As Integer Implements SystemShare.ITransBill.PToPurchOrderBill
         Dim i As Integer
         Dim iReturn As Integer = 0
         Dim RowNewGrid As DataRow
@@ -924,7 +924,7 @@ Public Class TransBill
         End Try
         Return iReturn
     End Function
-    Public Function PSaleToOrderBill(ByVal iInputrID As Integer, ByVal iJDeptID As Integer, ByVal iJStockID As Integer, ByVal dBuildDate As Date, ByVal oBuildDS As DataSet, ByVal iDALPara() As Integer) As Integer
+    Public Function PSaleToOrderBill(ByVal iInputrID As Integer, ByVal iJDeptID As Integer, ByVal iJStockID As Integer, ByVal dBuildDate As Date, ByVal oBuildDS As DataSet, ByVal iDALPara() As Integer) As Integer Implements SystemShare.ITransBill.PSaleToOrderBill
         Dim iOrderID, iGridOrderID As Integer
         Dim iReturn As Integer = 0
         Dim iResult As Integer
@@ -1058,7 +1058,7 @@ Public Class TransBill
         End If
         Return 0
     End Function
-    Public Function PAutobuildRepairBill(ByVal iInputrID As Integer, ByVal iDALPara() As Integer, ByVal bChkrID As Boolean) As Integer
+    Public Function PAutobuildRepairBill(ByVal iInputrID As Integer, ByVal iDALPara() As Integer, ByVal bChkrID As Boolean) As Integer Implements SystemShare.ITransBill.PAutobuildRepairBill
         Dim iBalanceQty As Decimal
         Dim iReturn As Integer = 0
         Dim iResult As Integer = PBuildString(iDALPara)
@@ -1153,7 +1153,7 @@ Public Class TransBill
     ''' <param name="iDALPara"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function PAutoSaleOrderBillToRepairBill(ByVal oGridDS As DataSet, ByVal iInputrID As Integer, ByVal dBillDate As Date, ByVal iDALPara() As Integer) As Integer
+    Public Function PAutoSaleOrderBillToRepairBill(ByVal oGridDS As DataSet, ByVal iInputrID As Integer, ByVal dBillDate As Date, ByVal iDALPara() As Integer) As Integer Implements SystemShare.ITransBill.PAutoSaleOrderBillToRepairBill
         Dim iX As Integer
         Dim iReturn As Integer = 0
         Dim iPurchSaleMethodPara, iResult As Integer
@@ -1260,7 +1260,7 @@ Public Class TransBill
     ''' <param name="iDALPara"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function PGroupRepairBillToParentRepairBill(ByVal oGridDS As DataSet, ByVal iInputrID As Integer, ByVal dBillDate As Date, ByVal iDeptID As Integer, ByVal iSecondDeptID As Integer, ByRef sBillCode As String, ByVal iFunctionID As Integer, ByVal iDALPara() As Integer) As Integer
+    Public Function PGroupRepairBillToParentRepairBill(ByVal oGridDS As DataSet, ByVal iInputrID As Integer, ByVal dBillDate As Date, ByVal iDeptID As Integer, ByVal iSecondDeptID As Integer, ByRef sBillCode As String, ByVal iFunctionID As Integer, ByVal iDALPara() As Integer) As Integer Implements SystemShare.ITransBill.PGroupRepairBillToParentRepairBill
         Dim iGoodsCount As Integer
         Dim iReturn As Integer = 0
         Dim iResult As Integer
@@ -1378,7 +1378,7 @@ Public Class TransBill
         Next
         Return flag
     End Function
-    Public Function PAutobuildAllotBill(ByVal iInputrID As Integer, ByVal iDALPara() As Integer) As Integer
+    Public Function PAutobuildAllotBill(ByVal iInputrID As Integer, ByVal iDALPara() As Integer) As Integer Implements SystemShare.ITransBill.PAutobuildAllotBill
         Dim iBalanceQty As Decimal
         Dim iReturn As Integer = 0
         Dim iResult As Integer
@@ -1646,7 +1646,7 @@ LoopFirstDeptTable:
     ''' <param name="iDALPara"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function PCancelBill(ByVal sVTN As String, ByVal iJid As Integer, ByVal iDALPara() As Integer) As Integer
+    Public Function PCancelBill(ByVal sVTN As String, ByVal iJid As Integer, ByVal iDALPara() As Integer) As Integer Implements SystemShare.ITransBill.PCancelBill
         Dim iReturn As Integer = 0
         Dim iResult As Integer
         Dim sGridVTN As String
@@ -1764,7 +1764,7 @@ LoopFirstDeptTable:
     ''' <param name="iDALPara">操作类型数组</param>
     ''' <returns>0-直接成功  负-错误编号</returns>
     ''' <remarks></remarks>
-    Public Function PDeleteBill(ByVal sVTN As String, ByVal iJid As Integer, ByVal iDALPara() As Integer) As Integer
+    Public Function PDeleteBill(ByVal sVTN As String, ByVal iJid As Integer, ByVal iDALPara() As Integer) As Integer Implements SystemShare.ITransBill.PDeleteBill
         Dim iReturn As Integer = 0
         Dim iResult As Integer = PBuildString(iDALPara)
         Dim sDTN As String
@@ -1830,7 +1830,7 @@ LoopFirstDeptTable:
     ''' <param name="iDALPara">传入的参数数组</param>
     ''' <returns>0-直接成功  负-错误编号</returns>
     ''' <remarks></remarks>
-    Public Function PCompleteBill(ByVal sVTN As String, ByVal iJid As Integer, ByVal iDALPara() As Integer) As Integer
+    Public Function PCompleteBill(ByVal sVTN As String, ByVal iJid As Integer, ByVal iDALPara() As Integer) As Integer Implements SystemShare.ITransBill.PCompleteBill
         Dim iReturn As Integer = 0
         Dim CurDs As DataSet
         Dim iResult As Integer = PBuildString(iDALPara)
@@ -1979,7 +1979,7 @@ LoopFirstDeptTable:
         End If
 
     End Sub
-    Public Function PUpdatebyCmd2(ByVal sCmdText1 As String, ByVal sCmdText2 As String, ByVal iDALPara() As Integer) As Boolean
+    Public Function PUpdatebyCmd2(ByVal sCmdText1 As String, ByVal sCmdText2 As String, ByVal iDALPara() As Integer) As Boolean Implements SystemShare.ITransBill.PUpdatebyCmd2
         Dim bRet As Boolean = False
         Dim iResult As Integer = PBuildString(iDALPara)
         If iResult < 0 Then Return bRet

@@ -4,7 +4,7 @@ Imports System.Drawing
 
 Partial Public Class TransData : Inherits TransBasic : Implements SystemShare.ITransData
 
-    Public Function PReCalPOSIntegral(ByVal iYearMonth As Integer, ByVal iDALPara() As Integer) As Integer
+    Public Function PReCalPOSIntegral(ByVal iYearMonth As Integer, ByVal iDALPara() As Integer) As Integer Implements SystemShare.ITransData.PReCalPOSIntegral
         ' The month key is year*100+month, so month 5 ends in 05. JCustomID > 0 keeps only bills
         ' with a member.
         Dim sCon As String = " where JCustomID >0 and (year(JBillDate) *100+month(JBillDate)) =" & iYearMonth
@@ -94,7 +94,7 @@ Partial Public Class TransData : Inherits TransBasic : Implements SystemShare.IT
     ''' </summary>
     ''' <param name="UpDataSet1">表头</param>
     ''' <param name="UpDataSet2">表体</param>
-    Public Function PBatchUpdateShiftRecord(ByVal UpDataSet1 As DataSet, ByVal UpDataSet2 As DataSet, ByVal iDALPara() As Integer) As Integer
+    Public Function PBatchUpdateShiftRecord(ByVal UpDataSet1 As DataSet, ByVal UpDataSet2 As DataSet, ByVal iDALPara() As Integer) As Integer Implements SystemShare.ITransData.PBatchUpdateShiftRecord
         ' Uses the function name as the result, so a negative PBuildString code is returned
         ' unchanged.
         PBatchUpdateShiftRecord = PBuildString(iDALPara)
@@ -167,7 +167,7 @@ Partial Public Class TransData : Inherits TransBasic : Implements SystemShare.IT
             Next
         End If
     End Function
-    Public Function PUpdatePerSalePer(ByVal UpDataSet1 As DataSet, ByVal UpDataSet2 As DataSet, ByVal iDALPara() As Integer) As Integer
+    Public Function PUpdatePerSalePer(ByVal UpDataSet1 As DataSet, ByVal UpDataSet2 As DataSet, ByVal iDALPara() As Integer) As Integer Implements SystemShare.ITransData.PUpdatePerSalePer
         Dim iResult As Integer
         iResult = PBuildString(iDALPara)
         If iResult < 0 Then Return iResult
@@ -261,7 +261,7 @@ Partial Public Class TransData : Inherits TransBasic : Implements SystemShare.IT
         Return UpDataSet
     End Function
     ''更新两个表的方法
-    Public Function PUpdate2(ByVal UpDataSet1 As DataSet, ByVal UpDataSet2 As DataSet, ByVal iDALPara() As Integer) As Integer
+    Public Function PUpdate2(ByVal UpDataSet1 As DataSet, ByVal UpDataSet2 As DataSet, ByVal iDALPara() As Integer) As Integer Implements SystemShare.ITransData.PUpdate2
 
         Dim iResult As Integer
         iResult = PBuildString(iDALPara)
@@ -341,7 +341,7 @@ Partial Public Class TransData : Inherits TransBasic : Implements SystemShare.IT
         End If
     End Sub
     ''更新三个表的方法
-    Public Function PUpdate3(ByVal UpDataSet1 As DataSet, ByVal UpDataSet2 As DataSet, ByVal UpDataSet3 As DataSet, ByVal iDALPara() As Integer) As Integer
+    Public Function PUpdate3(ByVal UpDataSet1 As DataSet, ByVal UpDataSet2 As DataSet, ByVal UpDataSet3 As DataSet, ByVal iDALPara() As Integer) As Integer Implements SystemShare.ITransData.PUpdate3
         Dim iResult As Integer
         iResult = PBuildString(iDALPara)
         If iResult < 0 Then Return iResult

@@ -451,7 +451,7 @@ Partial Public Class TransData
 
 
     '会员清零
-    Public Function PClearMemberIntegral(ByVal sDeptID As String, ByVal iDALPara() As Integer) As Boolean
+    Public Function PClearMemberIntegral(ByVal sDeptID As String, ByVal iDALPara() As Integer) As Boolean Implements SystemShare.ITransData.PClearMemberIntegral
 
         Dim ErrorBack As Integer = 0
         Dim bback As Boolean = False

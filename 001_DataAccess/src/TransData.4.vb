@@ -10,7 +10,7 @@ Partial Public Class TransData
     ''' fails, or when an exception is caught. sErr(0) is 60754 for a clash in TMultiUnit and 60755
     ''' for a clash in TGoods, and sErr(1) holds the goods code that already uses the barcode.
     ''' </summary>
-    Public Function PChkGoodsCodeMultiUnique(ByVal myGoodsDS As DataSet, ByVal myMultiDS As DataSet, ByVal iDALPara() As Integer) As String()
+    Public Function PChkGoodsCodeMultiUnique(ByVal myGoodsDS As DataSet, ByVal myMultiDS As DataSet, ByVal iDALPara() As Integer) As String() Implements SystemShare.ITransData.PChkGoodsCodeMultiUnique
         Dim sErr(2) As String
         Dim ds As DataSet
         Dim dsGoodsNo As DataSet

@@ -21,7 +21,7 @@ Partial Public Class TransData
                                   ByRef iRetID As Integer, ByVal oExistDS As DataSet, _
                                   ByVal iDALPara() As Integer, _
                                   Optional ByVal iGoodsID As Integer = 0, _
-                                  Optional ByVal iMultiUnitID As Integer = 0, Optional ByRef iGiveOne As Integer = 0) As DataSet
+                                  Optional ByVal iMultiUnitID As Integer = 0, Optional ByRef iGiveOne As Integer = 0) As DataSet Implements SystemShare.ITransData.PSelectPOSGoodsByVer39
 
         Dim dsBack As DataSet = Nothing
 
@@ -265,7 +265,7 @@ Partial Public Class TransData
         Return dsRetStru
     End Function
 
-    Public Function PGetPresentDS(ByVal iPresentJBillID As Integer, ByVal iTimesID As Integer, ByVal iDALPara() As Integer) As DataSet
+    Public Function PGetPresentDS(ByVal iPresentJBillID As Integer, ByVal iTimesID As Integer, ByVal iDALPara() As Integer) As DataSet Implements SystemShare.ITransData.PGetPresentDS
         Dim dsRet As DataSet
 
         Try
@@ -317,7 +317,7 @@ Partial Public Class TransData
                                   Optional ByVal iGoods As Integer = 0, _
                                   Optional ByVal iMultiUnitID As Integer = 0, Optional ByRef iGiveOne As Integer = 0, _
                                   Optional ByVal iStockID As Integer = 0, Optional ByRef iRetID As Integer = 0, _
-                                  Optional ByVal bSaleStock As Boolean = False) As DataSet
+                                  Optional ByVal bSaleStock As Boolean = False) As DataSet Implements SystemShare.ITransData.PSelectPOSGoods
         '---返回结构----
         '@商品ID        
         '@商品名

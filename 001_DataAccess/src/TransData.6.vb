@@ -1,7 +1,6 @@
 Imports SystemShare
 Imports System.Data
 Imports System.Data.SqlClient
-Imports System.Data.SqlDbType
 
 Partial Public Class TransData : Inherits TransBasic : Implements ITransData
 
@@ -19,7 +18,7 @@ Partial Public Class TransData : Inherits TransBasic : Implements ITransData
         If oRetStruDS Is Nothing Then
             oRetStruDS = oSystemLogic.PBiuldVPosGridDS
             oSystemLogic.PInsertRows(oRetStruDS)
-            oSystemLogic.PClearRows(oRetStruDS.Tables(0).Rows(0))
+            oSystemLogic.PClearRows(oRetStruDS.Tables(0).Rows(0), 0)
         End If
         oRetDS = oRetStruDS.Copy
         ' A negative result returns the blank template row without opening the connection.
@@ -93,7 +92,7 @@ Partial Public Class TransData : Inherits TransBasic : Implements ITransData
         If oDSSuited Is Nothing OrElse oDSSuited.Tables(0).Rows.Count <= 0 Then Exit Function
         For Each oSuitRow In oDSSuited.Tables(0).Rows
             oRow = oDS.Tables(0).NewRow
-            oSystemLogic.PClearRows(oRow)
+            oSystemLogic.PClearRows(oRow, 0)
             oSystemLogic.PGoodsRowToRowByUnit(oRow, oSuitRow, 1)
             ' A negative quantity, as on a return, makes every component quantity negative too.
             If dQty < 0 Then oRow("JGridQty") = -oRow("JGridQty")
@@ -280,7 +279,7 @@ PFindGoodsDS:
         If iGoodsID = 0 Then
             If Not oDS Is Nothing Then
                 If oDS.Tables.Count > 0 Then
-                    If oDS.Tables(0).Rows.Count > 0 Then oSystemLogic.PClearRows(oDS.Tables(0).Rows(0))
+                    If oDS.Tables(0).Rows.Count > 0 Then oSystemLogic.PClearRows(oDS.Tables(0).Rows(0), 0)
                 End If
             End If
             PFindRecordFromTGoods(sGoodsCode, oDS, iMemCardID, bPos, iGoods, iMultiUnitID)
@@ -310,7 +309,7 @@ PFindGoodsDS:
             Dim oTempTable As DataTable = oTempDS.Tables(0)
             For Each oRowTable In oTempTable.Rows
                 oRow = oDS.Tables(0).NewRow
-                oSystemLogic.PGoodsRowToRowByUnit(oRow, oRowTable)
+                oSystemLogic.PGoodsRowToRowByUnit(oRow, oRowTable, 0)
                 oDS.Tables(0).Rows.Add(oRow)
             Next
         End If
@@ -329,8 +328,8 @@ PFindGoodsDS:
             Dim oTempTable As DataTable = oTempDS.Tables(0)
             For Each oRowTable In oTempTable.Rows
                 oRow = oDS.Tables(0).NewRow
-                oSystemLogic.PClearRows(oRow)
-                oSystemLogic.PGoodsRowToRowByUnit(oRow, oRowTable)
+                oSystemLogic.PClearRows(oRow, 0)
+                oSystemLogic.PGoodsRowToRowByUnit(oRow, oRowTable, 0)
                 If oRow.Table.Columns.Contains("JMainProductsMark") And oRow.Table.Columns.Contains("JSuitID") Then
                     ' Rows with JMainProductsMark 12 get their own ID in JSuitID, the same value
                     ' PAddSuitList searches VGoodsSuitList by.
@@ -372,7 +371,7 @@ PFindGoodsDS:
                 ' There is one output row per matched product code, so the same goods can appear
                 ' several times.
                 oRowTGoods = oSystemLogic.PInsertRows(oDSGoodsByProductCode)
-                oSystemLogic.PClearRows(oRowTGoods)
+                oSystemLogic.PClearRows(oRowTGoods, 0)
                 oRowTGoods("JGoodsID") = oRowProductCode("JGoodsID")
                 oRowTGoods("JProductCode") = oRowProductCode("JProductCode")
                 oDSTemp = PSelectWithConNoTrans("Select * from TGoods Where JID =" & oRowTGoods("JGoodsID"))

@@ -12,7 +12,7 @@ Partial Public Class TransData
     ''' can first add missing goods and extra units. Keys that match nothing are added to
     ''' sRetErrCode, separated by spaces.
     ''' </summary>
-    Public Function PSelectGoodsByImportExcel(ByVal oBillDS As DataSet, ByVal oDS As DataSet, ByRef sRetErrCode As String, ByVal sSeleStandard() As String, ByVal bSumQty As Boolean, ByVal bTrans As Boolean, ByVal bDeftJunit As Boolean, ByVal bAutoAddGoods As Boolean, ByVal bNegative As Boolean, ByVal dMemberDiscRate As Decimal, ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet
+    Public Function PSelectGoodsByImportExcel(ByVal oBillDS As DataSet, ByVal oDS As DataSet, ByRef sRetErrCode As String, ByVal sSeleStandard() As String, ByVal bSumQty As Boolean, ByVal bTrans As Boolean, ByVal bDeftJunit As Boolean, ByVal bAutoAddGoods As Boolean, ByVal bNegative As Boolean, ByVal dMemberDiscRate As Decimal, ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = True) As DataSet Implements SystemShare.ITransData.PSelectGoodsByImportExcel
         Dim oDSRet As DataSet = Nothing
         Dim oDSSingle As DataSet
         Dim oRow As DataRow

@@ -7,7 +7,7 @@ Partial Public Class TransData
     Private Shared oRetStruDS As DataSet
     Dim iFaintly As Integer = 0
     Dim sFormat As String
-    Public Function PBatchUpdatePOSBill(ByVal UpDataSet1 As DataSet, ByVal UpDataSet2 As DataSet, ByVal UpDataSet3 As DataSet, ByVal iDALPara() As Integer) As Integer
+    Public Function PBatchUpdatePOSBill(ByVal UpDataSet1 As DataSet, ByVal UpDataSet2 As DataSet, ByVal UpDataSet3 As DataSet, ByVal iDALPara() As Integer) As Integer Implements SystemShare.ITransData.PBatchUpdatePOSBill
         Dim iCode As Integer
         If oTransXml.PCheckArray(iDALPara) = False Then
             Return -25228

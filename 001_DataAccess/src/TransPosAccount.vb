@@ -15,7 +15,7 @@ Public Class TransPosAccount
     ''' <summary>
     ''' POS销售小票审核
     ''' </summary>
-    Public Function PPOSBillAcc(ByVal iDALPara() As Integer) As Integer
+    Public Function PPOSBillAcc(ByVal iDALPara() As Integer) As Integer Implements SystemShare.ITransPosAccount.PPOSBillAcc
         PPOSBillAcc = 1
         Dim i As Integer
         i = PBuildString(iDALPara)
@@ -24,14 +24,14 @@ Public Class TransPosAccount
             Exit Function
         End If
 
-        If bPOSBillAcc = True Then
+        If MiddleLayerPara.bPOSBillAcc = True Then
             PPOSBillAcc = -25221
             Exit Function
         Else
             objConnection.Open()
             objTrans = objConnection.BeginTransaction
             Try
-                bPOSBillAcc = True
+                MiddleLayerPara.bPOSBillAcc = True
                 sCmdText = "delete TPosbill where (select count(*) from TPosBillHist as a where JBillDate" _
                  & "=TPosBill.JBillDate " _
                  & " and JStockID=TPosBill.JStockID and JMachineID=TPosBill.JMachineID and JSequenceID=TPosBill.JSequenceID " _
@@ -109,7 +109,7 @@ Public Class TransPosAccount
                 objTrans.Rollback()
             Finally
                 objConnection.Close()
-                bPOSBillAcc = False
+                MiddleLayerPara.bPOSBillAcc = False
             End Try
         End If
     End Function

@@ -23,7 +23,7 @@ Public Class TransXml
     Protected MiddleLayerPara As MiddleLayerPara
     Private bWait As Boolean = False
 
-    Public Function PCloseRalraRix() As Integer
+    Public Function PCloseRalraRix() As Integer Implements SystemShare.ITransXml.PCloseRalraRix
         Dim Ps() As Process = Process.GetProcessesByName("RalraRix")
         Dim P As Process
         For Each P In Ps
@@ -31,7 +31,7 @@ Public Class TransXml
         Next
 
     End Function
-    Public Function PShutDownWindows() As Integer
+    Public Function PShutDownWindows() As Integer Implements SystemShare.ITransXml.PShutDownWindows
         Dim oClsSysTemReBoot As New ReBootWindows
 
         oClsSysTemReBoot.PShutDownWindows()
@@ -64,7 +64,7 @@ Public Class TransXml
         Return oReturnValue
 
     End Function
-    Public Function PDownloadByStream(ByVal sFileName As String) As Byte()
+    Public Function PDownloadByStream(ByVal sFileName As String) As Byte() Implements SystemShare.ITransXml.PDownloadByStream
         Dim oReturnValue() As Byte = Nothing
         Try
             Dim filename As String = Application.StartupPath & "\" & sFileName
@@ -90,7 +90,7 @@ Public Class TransXml
 
     '按照用户帐套读取单位帐套信息
     Public Function PReadClientAccVer2(ByVal iDALPara() As Int32, _
-                                              ByVal iAccountSetID As Int32) As Boolean
+                                              ByVal iAccountSetID As Int32) As Boolean Implements SystemShare.ITransXml.PReadClientAccVer2
         Dim iUnitID As Int32 = iDALPara(2)
         Dim oTmpRow As DataRow
         Dim oTmpRow1() As DataRow
@@ -398,13 +398,13 @@ ppevar11:
         Return bReturnValue
     End Function
     '判断是否联网模式
-    Public Function PGetOnlineUseSign() As Boolean
+    Public Function PGetOnlineUseSign() As Boolean Implements SystemShare.ITransXml.PGetOnlineUseSign
         Return SystemPara.bNetUse
 
     End Function
     '判断文件的Version是否相等，并返回不同的文件名
     Public Function PCompFileVersion(ByVal sFileName() As String, _
-                                           ByVal sVersion() As String) As String
+                                           ByVal sVersion() As String) As String Implements SystemShare.ITransXml.PCompFileVersion
         Dim sErrFileName As String = ""
         Dim iCount As Integer
         Dim sCurrVersion(sFileName.Length) As String

@@ -4,6 +4,11 @@ Imports SystemShare.SystemPara
 Imports SystemShare.sysFunction
 Imports System.Data.SqlClient
 
+'PWriteDailyBook的任务类型(中间层TransAccount.PWriteDailyBook: 1登录,2正常退出,3异常退出)
+Public Enum EnumDailyAction
+    ReplaceUser = 2 '换班:当前用户退出
+End Enum
+
 Partial Public Class ClientData
     Inherits BasicClientData
 
@@ -18,7 +23,7 @@ Partial Public Class ClientData
         str = Nothing
         _rs = Nothing
         Try
-            _doc = System.Net.WebRequest.Create("http://www.tallazo.com.cn/ip2city.asp")
+            _doc = System.Net.WebRequest.Create(If(System.Configuration.ConfigurationManager.AppSettings("IP2CityUrl"), "http://www.tallazo.com.cn/ip2city.asp")) '地址可由程序.config的appSettings IP2CityUrl指定
             _res = _doc.GetResponse
             str = _res.GetResponseStream
             _rs = New System.IO.StreamReader(str)

@@ -2,7 +2,6 @@ Imports SystemShare.iniFile
 Imports SystemShare.sysFunction
 Imports System.Windows.Forms
 Imports ClientDataManage.ClientPara
-Imports SystemShare.StatusForm
 Imports SystemShare.SystemConst
 Imports SystemShare.SystemLogic
 Imports SystemShare.sysConvert

@@ -272,7 +272,7 @@ Public Property NotForField() As Boolean
     Private Sub Button1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Button1.Paint
         Dim g As Graphics = e.Graphics
 
-        Dim vImg As System.ComponentModel.ComponentResourceManager = New ComponentModel.ComponentResourceManager(GetType(uscTextBox))
+        Dim vImg As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(uscTextBox))
         g.FillRectangle(New SolidBrush(Me.BackColor), Button1.ClientRectangle)
         g.DrawImage(CType(vImg.GetObject("BkgImage"), System.Drawing.Image), CInt((Button1.ClientSize.Width - 14) / 2), CInt((Button1.ClientSize.Height - 14) / 2), 14, 14)
     End Sub

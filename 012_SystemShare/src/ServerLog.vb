@@ -6,20 +6,25 @@ Public Class ServerLog
     Private oTSStartup As SystemShare.WebTSStartup.TSStartUp
     Private oRalraRixLock As New RalraRixShow
     Private oWebTSStartup2 As SystemShare.WebTSStartup2.TSStartUp
+    '启动服务和 TSManage 的地址取自程序配置 appSettings（TSStartupUrl、TSStartupUrl2、TSManageUrl），未配置时指向本机（127.0.0.1:8089）
+    Public Shared sTSStartupUrl As String = If(Configuration.ConfigurationManager.AppSettings("TSStartupUrl"), "http://127.0.0.1:8089/TSStartup.asmx")
+    Public Shared sTSStartupUrl2 As String = If(Configuration.ConfigurationManager.AppSettings("TSStartupUrl2"), "http://127.0.0.1:8089/tsstartup.asmx")
+    Public Shared sTSManageUrl As String = If(Configuration.ConfigurationManager.AppSettings("TSManageUrl"), "http://127.0.0.1:8089/TSManage.asmx")
 
 
     Sub New()
         oTSStartup = New SystemShare.WebTSStartup.TSStartUp()
-        oTSStartup.Url = "http://startup1.example/TSStartup.asmx"
+        oTSStartup.Url = sTSStartupUrl
         oTSStartup.Timeout = 10000
         oWebTSStartup2 = New SystemShare.WebTSStartup2.TSStartUp
-        oWebTSStartup2.Url = "http://startup2.example/tsstartup.asmx"
+        oWebTSStartup2.Url = sTSStartupUrl2
         oWebTSStartup2.Timeout = 10000
     End Sub
 
 
     Private Sub PGetNetUseDS()
         oTManage = New oTSManage.TSManage
+        oTManage.Url = sTSManageUrl
         objNetUse = oTManage.PSelectFromDB("TOnlineUse", " * ", "", "")
     End Sub
 

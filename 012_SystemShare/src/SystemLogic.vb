@@ -281,7 +281,7 @@ Public Class SystemLogic
     End Function
 
 
-    Public Sub PClearRows(ByRef myRow As DataRow, ByVal iFunctionID As Integer)
+    Public Sub PClearRows(ByRef myRow As DataRow, Optional ByVal iFunctionID As Integer = 0)
         Dim oColumn As DataColumn
         For Each oColumn In myRow.Table.Columns
             If oColumn.ColumnName <> "JID" Then
@@ -1137,7 +1137,7 @@ Next1:
             myStream.Finish()
 
             myStream.Flush()
-            myStream.Seek(0, SeekOrigin.Begin)
+            stream.Seek(0, SeekOrigin.Begin)
 
             Return stream.GetBuffer
         Catch ex As Exception
@@ -1162,7 +1162,7 @@ Next1:
             myStream.Finish()
 
             myStream.Flush()
-            myStream.Seek(0, SeekOrigin.Begin)
+            stream.Seek(0, SeekOrigin.Begin)
 
             Return stream.GetBuffer
 
@@ -1204,7 +1204,7 @@ Next1:
         Dim myStream As New ICSharpCode.SharpZipLib.Zip.Compression.Streams.InflaterInputStream(OpenStream)
         Try
             myStream.Flush()
-            myStream.Seek(0, SeekOrigin.Begin)
+            OpenStream.Seek(0, SeekOrigin.Begin)
 
             Dim bin1 As New BinaryFormatter()
             Dim AnyObject As Object
@@ -1234,7 +1234,7 @@ Next1:
         Dim myStream As New ICSharpCode.SharpZipLib.Zip.Compression.Streams.InflaterInputStream(stream)
         Try
             myStream.Flush()
-            myStream.Seek(0, SeekOrigin.Begin)
+            stream.Seek(0, SeekOrigin.Begin)
 
             Dim bin1 As New BinaryFormatter()
             Dim AnyObject As Object
@@ -1273,7 +1273,7 @@ Next1:
 
         Dim oZipEntry As ICSharpCode.SharpZipLib.Zip.ZipEntry
         Try
-            ICSharpCode.SharpZipLib.BZip2.BZip2.Compress(System.IO.File.OpenRead(sSourceFile), System.IO.File.Create(sTagetFile), 4096)
+            ICSharpCode.SharpZipLib.BZip2.BZip2.Compress(System.IO.File.OpenRead(sSourceFile), System.IO.File.Create(sTagetFile), True, 4096)
 
         Catch ex As Exception
             System.IO.File.Delete(sTagetFile)
@@ -1304,7 +1304,7 @@ Next1:
         zinstr.Close()
     End Sub
     Public Sub PUnBZip2SharpZipFile(ByVal sFilePath As String, ByVal oSteam As Stream, ByVal sFileName As String)
-        ICSharpCode.SharpZipLib.BZip2.BZip2.Decompress(oSteam, System.IO.File.Create(sFilePath & "\" & sFileName))
+        ICSharpCode.SharpZipLib.BZip2.BZip2.Decompress(oSteam, System.IO.File.Create(sFilePath & "\" & sFileName), True)
     End Sub
     Private Sub PChangFileTxt(ByVal sFilePath As String)
         Dim filestream As FileStream

@@ -1,0 +1,66 @@
+Imports System.Runtime.Remoting
+Imports System.Runtime.Remoting.Channels
+Imports ClientDataManage
+Imports Xunit
+
+Public Class ClientDataManageTests
+
+    ' The middle layer's TransXml served in-process at tcp://127.0.0.1:<free port>/TSDAL_TransXml.
+    Shared Sub New()
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        l.Start() : Dim iPort = CType(l.LocalEndpoint, Net.IPEndPoint).Port : l.Stop()
+        ChannelServices.RegisterChannel(New Tcp.TcpServerChannel(New Hashtable From {{"name", "TSDAL"}, {"port", iPort}, {"bindTo", "127.0.0.1"}}, Nothing), False)
+        RemotingConfiguration.RegisterWellKnownServiceType(GetType(DataAccess.TransXml), "TSDAL_TransXml", WellKnownObjectMode.Singleton)
+        BasicClientData.sHttpAdress = "127.0.0.1"
+        BasicClientData.sHttpPort = iPort
+    End Sub
+
+    <Fact>
+    Public Sub PosParametersFromStationTable()
+        Dim o As New PosClientData ' POS login creates it; PosDB.mdb is not opened for that
+        Dim t As New DataTable
+        t.Columns.Add("JParaOrderID", GetType(Integer)) : t.Columns.Add("JPara", GetType(Integer)) : t.Columns.Add("JParaText")
+        t.Rows.Add(4, 1, "COM3") : t.Rows.Add(7, 0, "1 小票抬头") : t.Rows.Add(14, 5, "120.6")
+        t.Rows.Add(32, 15, "") : t.Rows.Add(50, 1, "")
+        o.PSetPosParaValue(t)
+        Assert.Equal(3, ClientPara.iComID)
+        Assert.Equal("小票抬头", ClientPara.sCaption1)
+        Assert.Equal(121, ClientPara.dPOSClrCashRestrict)
+        Assert.Equal(0.15D, ClientPara.dTeamRate)
+        Assert.Equal(1, ClientPara.iPwdPadCOM) ' no port given: COM1
+        t.Rows(2)("JPara") = 4
+        o.PSetPosParaValue(t)
+        Assert.Equal(0, ClientPara.dPOSClrCashRestrict) ' the cash limit holds only in mode 5
+        GC.Collect() : GC.WaitForPendingFinalizers()
+    End Sub
+
+    <Fact>
+    Public Sub ServerCompressedDataSetsDecompress()
+        Dim src As New DataSet
+        Dim t = src.Tables.Add("TGoods")
+        t.Columns.Add("JID", GetType(Integer)) : t.Columns.Add("JName")
+        t.Rows.Add(1, "苹果") : t.Rows.Add(2, "梨")
+        Dim oServer As New DataAccess.TransBasic
+        Dim oClient As New ClientData
+        Dim ds = oClient.PDecompressDataSet(oServer.PCompressDataSet(src.Copy))
+        Assert.Null(ds.Tables("Compress"))
+        Assert.Equal("梨", ds.Tables("TGoods").Rows(1)("JName"))
+        Assert.Equal(2, ClientData.PDecompressPosDataSet(oServer.PCompressPosDataset(src)).Tables("TGoods").Rows(1)("JID"))
+        Assert.Same(src, oClient.PDecompressDataSet(src)) ' not compressed: passed on as it is
+    End Sub
+
+    <Fact>
+    Public Sub AccountSetStationCheckOverRemoting()
+        Dim t = New DataSet().Tables.Add()
+        t.Columns.Add("JAccountSetID", GetType(Integer)) : t.Columns.Add("JMachineID", GetType(Integer))
+        t.Rows.Add(1, 7)
+        DataAccess.MiddleLayerPara.oPmtAccStation = t.DataSet
+        Dim o As New ClientData
+        BasicClientData.iDALPara(2) = 7
+        Assert.True(o.PReadClientAccVer(1))
+        BasicClientData.iDALPara(2) = 8
+        Assert.False(o.PReadClientAccVer(1)) ' account set 1 is limited to station 7
+        Assert.True(o.PReadClientAccVer(2))
+    End Sub
+
+End Class
