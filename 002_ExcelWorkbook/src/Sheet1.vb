@@ -9,7 +9,7 @@ Partial Public NotInheritable Class Sheet1
     Private oExcelStyle As ExcelStyle
     Private App As Excel.Application
     Private Sheet As Excel.Worksheet
-    Private Book As Excel.Workbook
+    Private WithEvents Book As Excel.Workbook
     Private iSave As Integer
     Private sPath As String
     Private iJid As Integer
@@ -33,11 +33,11 @@ Partial Public NotInheritable Class Sheet1
     Private oFormulaExplain As FormulaExplainForm
     Private objTreeDS As DataSet
     ''' <summary>
-    ''' Saves a copy to sBookPath instead of the open file. Saved and Cancel are then set so Excel
-    ''' neither prompts nor writes over the opened workbook. They are set even when the copy throws,
-    ''' because that error is swallowed.
+    ''' Saves a copy, with the print options, to sBookPath in place of Excel's own save. Saved and
+    ''' Cancel are then set so Excel neither prompts nor saves the workbook itself. They are set even
+    ''' when the copy throws, because that error is swallowed.
     ''' </summary>
-    Private Sub PSave(ByVal SaveUI As Boolean, ByRef Cancel As Boolean)
+    Private Sub PSave(ByVal SaveUI As Boolean, ByRef Cancel As Boolean) Handles Book.BeforeSave
         sPath = sBookPath + "\" + Book.Name
         Try
             PAddCustomPropery()
@@ -68,7 +68,7 @@ Partial Public NotInheritable Class Sheet1
             oFile.Delete()
         Next
     End Sub
-    Private Sub _OnBeforeClose(ByRef Cancel As Boolean)
+    Private Sub _OnBeforeClose(ByRef Cancel As Boolean) Handles Book.BeforeClose
         Dim sSaveRemind As String
 
         Select Case sLanguage
@@ -476,10 +476,10 @@ OUT:
         App.DisplayAlerts = bIsShutdown
     End Sub
 
-    Private mnuAddMacro As CommandBarButton
-    Private mnuDataRow As CommandBarButton
-    Private mnuPageSetting As CommandBarButton
-    Private mnuTitle As CommandBarButton
+    Private WithEvents mnuAddMacro As CommandBarButton
+    Private WithEvents mnuDataRow As CommandBarButton
+    Private WithEvents mnuPageSetting As CommandBarButton
+    Private WithEvents mnuTitle As CommandBarButton
     Private cbbAddMacro As Microsoft.Office.Core.CommandBarButton
     Private cbbDataRow As Microsoft.Office.Core.CommandBarButton
     Private cbbPageSetting As Microsoft.Office.Core.CommandBarButton
@@ -488,7 +488,7 @@ OUT:
     Private commentDataRow As Excel.Comment
     Private commentTitle As Excel.Comment
     Private menuAbout As Microsoft.Office.Core.CommandBarButton
-    Private Sub mnuAddMacro_Click()
+    Private Sub mnuAddMacro_Click() Handles mnuAddMacro.Click
         If iVstoType = 0 Or iVstoType = 3 Then
             ' This refreshes the field list for the active cell's row before the dialog opens.
             Sheet1_BeforeRightClick(App.ActiveCell, True)
@@ -529,7 +529,7 @@ OUT:
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub mnuDataRow_Click()
+    Private Sub mnuDataRow_Click() Handles mnuDataRow.Click
         ' The marker comment goes in the last used column of the active row. For a used range of
         ' B1:F20 this is 2 + 5 - 1 = 6, which is "F".
         Dim sLastCol As String = PGetColumnText(Sheet.UsedRange.Column + Sheet.UsedRange.Columns.Count - 1)
@@ -587,7 +587,7 @@ OUT:
         cbbDataRow.TooltipText = mnuDataRow.Caption
     End Sub
 
-    Private Sub mnuTitle_Click()
+    Private Sub mnuTitle_Click() Handles mnuTitle.Click
         Dim sLastCol As String = PGetColumnText(Sheet.UsedRange.Column + Sheet.UsedRange.Columns.Count - 1)
         Dim rngLast As Excel.Range = Sheet.Range(sLastCol & App.ActiveCell.Row, Missing.Value)
         If Not commentTitle Is Nothing Then
@@ -631,7 +631,7 @@ OUT:
         cbbTitle.TooltipText = mnuTitle.Caption
     End Sub
 
-    Private Sub mnuPageSetting_Click()
+    Private Sub mnuPageSetting_Click() Handles mnuPageSetting.Click
         oFrmPageSetting.iPrintCount = iPrintCount
         oFrmPageSetting.bPrintNull = bIsPrintNull
         oFrmPageSetting.iFormatID = iFormatID
@@ -689,13 +689,18 @@ OUT:
     End Sub
 
     Private Sub Sheet1_Startup(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Startup
+        App = Me.Application
+        Book = Globals.ThisWorkbook.InnerObject
+        Sheet = Me.InnerObject
+        ' PSave writes its copy to the folder the workbook was opened from.
+        sBookPath = Book.Path
 
         oFormulaExplain = New FormulaExplainForm()
-        If iVstoType = 2 Or iVstoType = 4 Then
-            oFrmSetData = New frmSetData
-            oFrmPageSetting = New frmPageSetting
+        ' Both dialogs are made for every type: the field picker serves types 0, 2 and 3, the print
+        ' settings all types (iVstoType is read from the command line only below).
+        oFrmSetData = New frmSetData
+        oFrmPageSetting = New frmPageSetting
 
-        End If
         Globals.Sheet1.Activate()
 
         ' The command line must be read before the properties and the grid file, because
@@ -706,6 +711,8 @@ OUT:
         ' PAddCustomPropery writes them back on save.
         PGetCustomPropery()
         PGetGridData()
+        ' Markers saved in the template are taken up, so the buttons remove them rather than add more.
+        PSetComment()
 
         If iVstoType = 0 Then
             ' The fifth argument makes each button temporary. Each is inserted at position 1, so
@@ -722,14 +729,17 @@ OUT:
             mnuPageSetting = CType(Application.CommandBars("Cell").Controls.Add(Microsoft.Office.Core.MsoControlType.msoControlButton, Missing.Value, Missing.Value, 1, True), Microsoft.Office.Core.CommandBarButton)
             mnuPageSetting.Caption = "打印设置"
             mnuPageSetting.Style = MsoButtonStyle.msoButtonCaption
+            ' The click and right-click code also sets the tooltips of the toolbar buttons.
+            cbbDataRow = mnuDataRow
+            cbbTitle = mnuTitle
         Else
             cbbAddMacro = CType(App.CommandBars("Standard").Controls.Add(Microsoft.Office.Core.MsoControlType.msoControlButton, Missing.Value, Missing.Value, 1, True), Microsoft.Office.Core.CommandBarButton)
             cbbAddMacro.Tag = "设置"
             cbbAddMacro.Caption = "设置"
             cbbAddMacro.TooltipText = "设置"
             cbbAddMacro.DescriptionText = "设置"
-            cbbAddMacro.Picture = Microsoft.VisualBasic.Compatibility.VB6.Support.ImageToIPictureDisp(ImageList1.Images(3))
-            cbbAddMacro.Mask = Microsoft.VisualBasic.Compatibility.VB6.Support.ImageToIPictureDisp(New System.Drawing.Bitmap(ImageList1.Images(3)))
+            cbbAddMacro.Picture = ImageList1.Images(3)
+            cbbAddMacro.Mask = New System.Drawing.Bitmap(ImageList1.Images(3))
             cbbAddMacro.Style = MsoButtonStyle.msoButtonIconAndCaption
 
 
@@ -744,6 +754,11 @@ OUT:
             cbbPageSetting = CType(App.CommandBars("Standard").Controls.Add(Microsoft.Office.Core.MsoControlType.msoControlButton, Missing.Value, Missing.Value, 1, True), Microsoft.Office.Core.CommandBarButton)
             cbbPageSetting.Caption = "打印设置"
             cbbPageSetting.Style = MsoButtonStyle.msoButtonCaption
+            ' The toolbar buttons take the menu items' part: their clicks and captions.
+            mnuAddMacro = cbbAddMacro
+            mnuDataRow = cbbDataRow
+            mnuTitle = cbbTitle
+            mnuPageSetting = cbbPageSetting
 
         End If
     End Sub

@@ -59,7 +59,7 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public Function Open(ByVal Filename As String) As Workbook
             Dim oBook As Workbook
-            ' Windows paths ("…\Tmp\x.xls") are taken as this machine's, so that Path and Name come out right.
+            ' Windows paths (StartupPath & "\Tmp\x.xls") are taken as this machine's, so that Path and Name come out right.
             Filename = System.IO.Path.GetFullPath(Filename.Replace("\"c, System.IO.Path.DirectorySeparatorChar))
             Using fs As New FileStream(Filename, FileMode.Open, FileAccess.Read)
                 oBook = New Workbook(oApp, New HSSFWorkbook(fs), Filename)
@@ -277,12 +277,6 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
-        Public ReadOnly Property Cells As Range
-            Get
-                Return New Range(Me, 1, 1, 65536, 256)
-            End Get
-        End Property
-
         Public ReadOnly Property Rows As Range
             Get
                 Return New Range(Me, 1, 1, 65536, 256, 1)
@@ -330,18 +324,6 @@ Namespace Microsoft.Office.Interop.Excel
         Friend Sub New(ByVal ws As Worksheet, ByVal iR1 As Integer, ByVal iC1 As Integer, ByVal iR2 As Integer, ByVal iC2 As Integer, Optional ByVal kind As Integer = 0)
             Sheet = ws : R1 = iR1 : C1 = iC1 : R2 = iR2 : C2 = iC2 : iKind = kind
         End Sub
-
-        Public ReadOnly Property Worksheet As Worksheet
-            Get
-                Return Sheet
-            End Get
-        End Property
-
-        Public ReadOnly Property Application As Application
-            Get
-                Return Sheet.Application
-            End Get
-        End Property
 
         Public ReadOnly Property Row As Integer
             Get
