@@ -86,6 +86,7 @@ Namespace C1.Win.C1FlexGrid
             BackColor = SystemColors.Window
             mRows.Count = 50
             mCols.Count = 10
+            mRow = 1 : mCol = 1 : mRowSel = 1 : mColSel = 1
             mVBar.Visible = False
             mHBar.Visible = False
             AddHandler mVBar.ValueChanged, AddressOf PScrolled
@@ -245,9 +246,6 @@ Namespace C1.Win.C1FlexGrid
                     mRows.List.Add(oRow)
                 Next
             End If
-            If mRow >= mRows.List.Count Then mRow = mRows.List.Count - 1
-            If mRow < mRows.Fixed Then mRow = -1
-            mRowSel = mRow
             PChanged()
         End Sub
 
@@ -267,7 +265,13 @@ Namespace C1.Win.C1FlexGrid
             If mDirty Then PBindRows()
         End Sub
 
+        ''' <summary>After a change of rows or columns: keeps the cursor on the grid and redraws.</summary>
         Friend Sub PChanged()
+            If mRow >= mRows.List.Count OrElse mCol >= mCols.List.Count Then
+                mRow = Math.Min(mRow, mRows.List.Count - 1) : mCol = Math.Min(mCol, mCols.List.Count - 1)
+                If mRow < mRows.Fixed OrElse mCol < 0 Then mRow = -1
+                mRowSel = mRow : mColSel = mCol
+            End If
             Invalidate()
         End Sub
 
@@ -704,7 +708,7 @@ Namespace C1.Win.C1FlexGrid
             If Not mRedraw Then Return
             PSync()
             PUpdateScrollBars()
-            e.Graphics.Clear(BackColor)
+            MyBase.OnPaintBackground(e)
             Dim oLayout As GridLayout = PLayout()
             PDrawBands(e.Graphics, oLayout.RowBands, oLayout.ColBands, oLayout.Area)
             e.Graphics.ResetClip()
