@@ -9,6 +9,8 @@ for dir in bin tests/bin; do
   for lib in TSDLLDriver JL_ISP kernel32 imm32; do gcc -shared -fPIC -O2 -o "$dir/lib$lib.so" "stubs/Native/$lib.c"; done
 done
 [ "${1:-}" = "--no-test" ] && exit 0
+# The SQL Server stand-in's tests need PostgreSQL (Debian's package) with the login sa/sa.
+bash stubs/SqlServer/pg-start.sh
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 set +e
 mono "$runner" tests/bin/Tests.dll -noshadow | tee /tmp/xunit-summary.txt

@@ -1,0 +1,67 @@
+Imports System.Data.SqlClient
+Imports Xunit
+
+' The SQL Server stand-in (stubs/SqlServer) on PostgreSQL, reached through the middle layer's own code.
+' Needs PostgreSQL running with role sa / password sa (the README's start command).
+Public Class SqlServerTests
+    Private Shared ReadOnly oServer As New SqlServerStandIn.TdsServer(0, "127.0.0.1:5432")
+
+    ' iDALPara: account set, client version (as the middle layer expects), machine, call, unit, month.
+    Private Shared Function iDalPara(Optional ByVal iAccID As Integer = 9901) As Integer()
+        Return {iAccID, DataAccess.MiddleLayerPara.iClientVer, 0, 0, 0, 0}
+    End Function
+
+    Shared Sub New()
+        oServer.PStart()
+        ' SAdminCon.xml as the server manager writes it; JLogPw holds "sa" coded by sysFunction.
+        Dim ds As New DataSet("NewDataSet")
+        Dim t = ds.Tables.Add("SAdminCon")
+        For Each s In {"JServer", "JLogUser", "JLogPw"} : t.Columns.Add(s) : Next
+        t.Columns.Add("JTallaZoPara2", GetType(Integer))
+        t.Rows.Add("127.0.0.1," & oServer.iPort, "sa", SystemShare.sysFunction.PSetPassNumber("sa"), 0)
+        ds.WriteXml(IO.Path.Combine(Windows.Forms.Application.StartupPath, "SAdminCon.xml"), XmlWriteMode.WriteSchema)
+        DataAccess.MiddleLayerPara.oServerParaDS = Nothing
+        ' Account set 9901 with the TSystemPara rows that every call reads by position.
+        Using c As New SqlConnection("data source=127.0.0.1," & oServer.iPort & ";initial Catalog=Master;user id=sa;password=sa")
+            c.Open()
+            Dim sSql = "DROP DATABASE MELVARIX9902 DROP DATABASE MELVARIX9901 CREATE DATABASE MELVARIX9901 USE MELVARIX9901 " &
+                "CREATE TABLE TSystemPara (JID int PRIMARY KEY, JPara int NOT NULL) INSERT TSystemPara (JID, JPara) " &
+                "SELECT JID, 2 FROM (VALUES (41001),(41002),(41005),(41013),(41018),(41019),(41020),(41025),(41031),(41039),(41043),(41044),(41051)) v(JID) " &
+                "INSERT TSystemPara VALUES (41006, year(getdate())) INSERT TSystemPara VALUES (41007, month(getdate()))"
+            Call New SqlCommand(sSql, c).ExecuteNonQuery()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MiddleLayerReadsAndWritesThroughStandIn()
+        Dim o As New DataAccess.TransBasic
+        o.PRunSelectCmdNoReturn("UPDATE TSystemPara SET JPara = 41 WHERE JID = 41018", iDalPara)
+        Dim ds = o.PRunSelectCmd("SELECT TOP 1 JPara, isnull(JID, 0) AS JKey FROM TSystemPara WHERE JID >= 41018 ORDER BY JID", iDalPara)
+        Assert.Equal("JPara", ds.Tables(0).Columns(0).ColumnName)
+        Assert.Equal(41, ds.Tables(0).Rows(0)("JPara"))
+    End Sub
+
+    <Fact>
+    Public Sub WrongSqlComesBackAsSqlExceptionWithServerMessage()
+        Dim sLog = IO.Path.Combine(Windows.Forms.Application.StartupPath, "ErrorLog.txt")
+        IO.File.Delete(sLog)
+        Assert.Null(New DataAccess.TransBasic().PRunSelectCmd("SELECT JPara FROM TNoSuchTable", iDalPara))
+        Dim sText = IO.File.ReadAllText(sLog)
+        Assert.Contains("SqlException", sText)
+        Assert.Contains("""tnosuchtable"" does not exist", sText)
+    End Sub
+
+    <Fact>
+    Public Sub AccountSetBacksUpRestoresAndDropsThroughStandIn()
+        Dim sFile = IO.Path.Combine(IO.Path.GetTempPath(), "MELVARIX9901.TS")
+        Dim o As New DataAccess.AccountSet
+        Dim iCount = o.PChkDBCountByTry()
+        Assert.Equal(1, o.PBackUpDataBase("MELVARIX9901", sFile, ""))
+        Assert.Equal(1, o.PReStoreDataBase("MELVARIX9902", "MELVARIX9901", sFile, IO.Path.GetTempPath(), ""))
+        Dim ds = New DataAccess.TransBasic().PRunSelectCmd("SELECT JPara FROM TSystemPara WHERE JID = 41013", iDalPara(9902))
+        Assert.Equal(2, ds.Tables(0).Rows(0)("JPara"))
+        Assert.Equal(iCount + 1, o.PChkDBCountByTry())
+        Assert.Equal(1, o.PDropDataBase("MELVARIX9902"))
+        Assert.Equal(iCount, o.PChkDBCountByTry())
+    End Sub
+End Class
