@@ -6,14 +6,14 @@ export MONO_IOMAP=all
 dotnet build BackEnd.sln -nologo -v q -clp:ErrorsOnly
 # The native stand-ins (stubs/Native) beside the programs and the tests: Mono loads libX.so for X.dll.
 for dir in bin tests/bin; do
-  for lib in TSDLLDriver JL_ISP kernel32 imm32; do gcc -shared -fPIC -O2 -o "$dir/lib$lib.so" "stubs/Native/$lib.c"; done
+  for lib in TSDLLDriver JL_ISP kernel32 imm32 user32; do gcc -shared -fPIC -O2 -o "$dir/lib$lib.so" "stubs/Native/$lib.c"; done
 done
 [ "${1:-}" = "--no-test" ] && exit 0
 # The SQL Server stand-in's tests need PostgreSQL (Debian's package) with the login sa/sa.
 bash stubs/SqlServer/pg-start.sh
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 set +e
-mono "$runner" tests/bin/Tests.dll -noshadow | tee /tmp/xunit-summary.txt
+xvfb-run -a mono "$runner" tests/bin/Tests.dll -noshadow -parallel none | tee /tmp/xunit-summary.txt
 rc=${PIPESTATUS[0]}
 set -e
 line=$(grep "Tests  Total:" /tmp/xunit-summary.txt | tail -1)

@@ -1,0 +1,96 @@
+Imports System.Runtime.Remoting.Messaging
+Imports Xunit
+Imports ClientDataManage
+Imports SystemShare
+Imports UserManage
+
+<Collection("AStationPara.dat")>
+Public Class UserManageTests
+
+    ' The middle layer's answer to PSelectIntoDataset1: the named table (empty if not given).
+    Private Class FakeTransBasic
+        Inherits System.Runtime.Remoting.Proxies.RealProxy
+        Private ReadOnly oTables As DataTable()
+        Sub New(ParamArray tables As DataTable())
+            MyBase.New(GetType(ITransBasic)) : oTables = tables
+        End Sub
+        Public Overrides Function Invoke(m As IMessage) As IMessage
+            Dim c = CType(m, IMethodCallMessage), ds As New DataSet
+            Dim t = oTables.FirstOrDefault(Function(x) x.TableName = CStr(c.Args(0)))
+            ds.Tables.Add(If(t Is Nothing, New DataTable, t.Copy))
+            Return New ReturnMessage(ds, Nothing, 0, Nothing, c)
+        End Function
+    End Class
+
+    ' Runs f against the fake middle layer, then puts back the client's proxies (New ClientData sets them).
+    Private Shared Function WithServer(Of T)(f As Func(Of T), ParamArray tables As DataTable()) As T
+        Dim aProxies = GetType(BasicClientData).GetFields().Where(Function(x) x.IsStatic AndAlso x.FieldType.IsInterface).ToArray
+        Dim aOld = aProxies.Select(Function(x) x.GetValue(Nothing)).ToArray
+        Try
+            ClientShare.UISupportForm.objClientData = New ClientData
+            BasicClientData.objTransBasic = CType(New FakeTransBasic(tables).GetTransparentProxy, ITransBasic)
+            Return f()
+        Finally
+            For i = 0 To aProxies.Length - 1 : aProxies(i).SetValue(Nothing, aOld(i)) : Next
+        End Try
+    End Function
+
+    ' Runs f with AStationPara.dat (the station's settings) holding the given lines, then puts the file back.
+    Private Shared Sub WithStation(sLines As String, f As Action)
+        Dim sFile = IO.Path.Combine(Windows.Forms.Application.StartupPath, "AStationPara.dat")
+        Dim sOld = If(IO.File.Exists(sFile), IO.File.ReadAllText(sFile), Nothing)
+        Try
+            IO.File.WriteAllText(sFile, sLines.Replace("|", vbCrLf) & vbCrLf)
+            f()
+        Finally
+            If sOld Is Nothing Then IO.File.Delete(sFile) Else IO.File.WriteAllText(sFile, sOld)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MenuFilteredByUserRightsAndEdition()
+        Dim t As New DataTable("TUserFunc")
+        t.Columns.Add("JUserID", GetType(Integer)) : t.Columns.Add("JFunctionID", GetType(Integer)) : t.Columns.Add("JOperationID", GetType(Integer))
+        For Each r In {({1101, 35010}), ({1102, 35020}), ({30011, 35020})} : t.Rows.Add(5, r(0), r(1)) : Next
+        ClientPara.iUserID = 5
+        Dim menu = {1101, 1102, 110299, 30011, 85016, 85002, 80014}
+        WithStation("1000012965",
+            Sub()
+                ' Clothing edition, code ending in 3: 1000-1999 need the add right, 85016 is hidden
+                SystemPara.iVerID = 60 : AboutSoftWare.iUserRegCode = "1000000003"
+                Dim o = WithServer(Function() New PopedomControl, t)
+                Assert.Equal({1101, 110299, 30011, 85002}, menu.Where(AddressOf o.PPassByPopedom))
+                ' Distribution edition, code ending in 8: 30011 is not part of it, 85016 is
+                SystemPara.iVerID = 30 : AboutSoftWare.iUserRegCode = "1000000008"
+                o = WithServer(Function() New PopedomControl, t)
+                Assert.Equal({1101, 110299, 85016, 85002}, menu.Where(AddressOf o.PPassByPopedom))
+                Assert.False(o.PTreePassByPopedom(80014)) ' no network edition named in AStationPara.dat
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PosLoginReadsStationFilesAndTrialAccountSet()
+        Dim sDir = Windows.Forms.Application.StartupPath
+        Try
+            IO.File.WriteAllText(IO.Path.Combine(sDir, "PosPara.dat"), "7" & vbCrLf & "1005" & vbCrLf)
+            IO.File.WriteAllBytes(IO.Path.Combine(sDir, "PBasicData.dat"), New SystemLogic().CompressObject(New DataSet)) ' the POS's local data
+            For Each s In {"0", "3"}
+                WithStation("1000012965||||" & s,
+                    Sub()
+                        ' station 7 has no TPosPara row: the POS login is refused
+                        Assert.Equal(-25231, WithServer(Function()
+                                                            LoginSoftWare.objPosClientData = New PosClientData
+                                                            Return New LoginSoftWare().PGetDataByFunctinID(80008, 0, "", "")
+                                                        End Function, New DataTable("TPosPara")))
+                        Assert.Equal(CInt(s), SystemPara.iNetTryID)
+                        Assert.Equal(If(s = "0", 1005, 1002), BasicClientData.iDALPara(0)) ' trial 3: account set 1002
+                        Assert.Equal(If(s = "0", 7, 1), ClientPara.iMachineID)
+                    End Sub)
+            Next
+        Finally
+            SystemPara.iNetTryID = 0
+            IO.File.Delete(IO.Path.Combine(sDir, "PosPara.dat")) : IO.File.Delete(IO.Path.Combine(sDir, "PBasicData.dat"))
+        End Try
+    End Sub
+
+End Class
