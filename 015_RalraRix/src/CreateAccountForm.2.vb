@@ -581,7 +581,7 @@ Partial Public Class CreateAccountForm
     ''' <summary>
     ''' Caps the color code at 3 digits when focus leaves.
     ''' </summary>
-    Private Sub nudColorCodeBit_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub nudColorCodeBit_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles nudColorCodeBit.Leave
         If nudColorCodeBit.Value > 3 Then
             nudColorCodeBit.Value = 3
         End If
@@ -590,7 +590,7 @@ Partial Public Class CreateAccountForm
     ''' <summary>
     ''' Caps the size code at 3 digits when focus leaves.
     ''' </summary>
-    Private Sub nudSizeCodeBit_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub nudSizeCodeBit_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles nudSizeCodeBit.Leave
         If nudSizeCodeBit.Value > 3 Then
             nudSizeCodeBit.Value = 3
         End If

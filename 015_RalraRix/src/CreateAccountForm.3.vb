@@ -13,6 +13,44 @@ Partial Public Class CreateAccountForm
 
 #End Region
 
+#Region "窗口初始化"
+    ''' <summary>
+    ''' 35010 新建：账套列表中加一行，参数取默认值；35020 修改：取该账套的行和参数(TSystemPara)，
+    ''' 账套结构参数不可改。oDBDS 为服务器上已有的账套数据库。
+    ''' </summary>
+    Private Sub CreateAccountForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        objDataset = oServerData.PReadXML("SAccUnitSet.XML")
+        oDBDS = oServerData.PSelectIntoDSByAcc("sysdatabases", " where name like 'MELVARIX%'", 0)
+        If iOperationID = 35010 Then
+            Me.Text = "新建账套"
+            objRow = objDataset.Tables(0).NewRow
+            objRow("JStateID") = 0
+            objDataset.Tables(0).Rows.Add(objRow)
+            For Each oCmb As ComboBox In New ComboBox() {cmbVer, cmbCostMethod, cmbUseAccClrBill, cmbAllowShortStock, cmbClientCreditManage, _
+                                                        cmbGoodsLowerestPriceManage, cmbBarCodeMethod, cmbCutBarCode, cmbCardType, cmbCardCom}
+                oCmb.SelectedIndex = 0
+            Next
+            nudUseYear.Value = Now.Year
+            nudUseMonth.Value = Now.Month
+            PCtrlEnable(True)
+        Else
+            Me.Text = "修改账套参数"
+            objRow = objDataset.Tables(0).Select("JAccountSetID = " & iAccountID)(0)
+            txtAccountCode.Text = CStr(iAccountID)
+            txtAccountCode.ReadOnly = True
+            txtAccountName.Text = CStr(objRow("JAccountSetName"))
+            txtDataName.Text = CStr(objRow("JDBName"))
+            oAccParaDS = oServerData.PSelectIntoDSByAcc("TSystemPara", "", iAccountID)
+            If oAccParaDS Is Nothing Then
+                Me.Close()
+                Exit Sub
+            End If
+            PSetCtrlValueByDS(oAccParaDS.Tables(0))
+            PCtrlEnable(False)
+        End If
+    End Sub
+#End Region
+
 #Region "其他方法"
     Private Sub cmbCardType_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbCardType.SelectedIndexChanged
         Dim oFindRows() As DataRow

@@ -17,12 +17,19 @@ Public Module SubMain
             Application.EnableVisualStyles()
             ' This must run before any window is created, so it comes before Application.Run.
             Application.SetCompatibleTextRenderingDefault(False)
-            Application.Run(New ServerManagerForm)
+            ' The default instance, so UpdateSet reaches this running window's timer.
+            Application.Run(My.Forms.ServerManagerForm)
         End If
     End Sub
 
     Private Function PIsInstallService() As Boolean
-        Dim srvs As ServiceProcess.ServiceController() = ServiceProcess.ServiceController.GetServices()
+        Dim srvs As ServiceProcess.ServiceController()
+        ' Where there is no Windows service manager (Linux) no service is installed.
+        Try
+            srvs = ServiceProcess.ServiceController.GetServices()
+        Catch ex As Exception
+            Return False
+        End Try
 
         Dim bInstallService As Boolean = False
         For Each TempSrv As ServiceProcess.ServiceController In srvs
