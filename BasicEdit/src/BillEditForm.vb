@@ -1,0 +1,197 @@
+''' <summary>
+''' 单据（或一条基础资料记录）的编辑窗体：表头 sVTableName 的一行以字段列表显示在 pnlHead，
+''' 明细 sGridTableName 显示在表格 flgGrid（按 JBillID 关联表头 JID）。
+''' iOperationID 35010 为新增（新单按 TBillInfo.JCode + 部门 + 年月 + 流水号取单号），35020 按 iRecJID（或 iJVID）读出修改。
+''' 保存：有单号、明细的单据经 PUpdateBill，无单号的表头加明细经 PUpdate2，只有表头的单据经 PUpdateOnlyBill，
+''' 基础资料（bBill = False）经 PUpdate。
+''' 每次显示都重新读出，所以浏览窗体可以用 ShowDialog 反复打开同一个实例。
+''' </summary>
+Public Class BillEditForm
+    Inherits UISupportForm
+
+#Region " 调用者设置的变量 "
+    Public bStandard As Boolean
+    Public bMemSys As Boolean
+    Public bReadOnly As Boolean
+    Public iChooseID As Integer
+    Public iChooseType As Integer
+    Public iRecJID As Integer
+    Public iJVID As Integer
+    Public iSeleID As Integer
+    Public iFunID As Integer
+    Public iPurchSaleMethod As Integer
+    Public iSendFunctionID As Integer
+#End Region
+
+    Public sGridTableName As String = ""
+    ' False：基础资料记录，不取单号，经 PUpdate 保存
+    Protected bBill As Boolean = True
+    Protected oGridDS As DataSet
+    ' 新记录的固定字段值（不显示）
+    Protected oNewValues As New Hashtable
+    Protected WithEvents pnlHead As New FlowLayoutPanel
+    Protected WithEvents flgGrid As New C1FlexGrid
+
+    Public Sub New()
+        MyBase.New()
+        pnlHead.Dock = DockStyle.Top
+        pnlHead.AutoScroll = True
+        pnlHead.Height = 110
+        flgGrid.Dock = DockStyle.Fill
+        Controls.Add(pnlHead)
+        Controls.SetChildIndex(pnlHead, 0)
+        Controls.Add(flgGrid)
+        Controls.SetChildIndex(flgGrid, 0)
+        BasicGridForm.PShowButtons(tlbUISupport, "PSave", "PClear", "PAdding", "PDeleteLine", "PExcel", "PExit")
+    End Sub
+
+    Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
+        MyBase.OnVisibleChanged(e)
+        If Visible Then PLoadRecord()
+    End Sub
+
+    ''' <summary>读出（或新建）表头与明细并显示。</summary>
+    Protected Overridable Sub PLoadRecord()
+        ' 浏览窗体传来的是浏览功能号（如 130199）
+        If iFunctionID > 9999 AndAlso iFunctionID Mod 100 = 99 Then iFunctionID \= 100
+        If iJVID > 0 Then iRecJID = iJVID
+        Dim iID As Integer = IIf(iOperationID = 35020, iRecJID, 0)
+        objDataSet = objClientData.PSelect(sVTableName, " where JID = " & iID)
+        If objDataSet Is Nothing Then Exit Sub
+        If iID = 0 Then
+            Dim oRow As DataRow = objDataSet.Tables(0).NewRow
+            Dim oValues As New Hashtable
+            oValues("JBillType") = iFunctionID
+            oValues("JBillDate") = Today
+            oValues("JDeptID") = ClientPara.iDeptID
+            oValues("JInputrID") = ClientPara.iUserID
+            If bBill AndAlso oRow.Table.Columns.Contains("JBillCode") Then oValues("JBillCode") = PNewBillCode(Today, ClientPara.iDeptID)
+            If iPurchSaleMethod > 0 Then oValues("JPurchSaleMethod") = iPurchSaleMethod
+            For Each sKey As String In oNewValues.Keys
+                oValues(sKey) = oNewValues(sKey)
+            Next
+            BasicGridForm.PFillNewRow(oRow, oValues)
+            objDataSet.Tables(0).Rows.Add(oRow)
+        End If
+        PBindHead(objDataSet.Tables(0))
+        flgGrid.Visible = sGridTableName <> ""
+        pnlHead.Dock = IIf(sGridTableName <> "", DockStyle.Top, DockStyle.Fill)
+        If sGridTableName <> "" Then
+            oGridDS = objClientData.PSelect(sGridTableName, " where JBillID = " & iID)
+            If oGridDS Is Nothing Then Exit Sub
+            flgGrid.SetDataBinding(oGridDS, oGridDS.Tables(0).TableName)
+            For Each sCol As String In New String() {"JID", "JBillID"}
+                If flgGrid.Cols.Contains(sCol) Then flgGrid.Cols(sCol).Visible = False
+            Next
+        End If
+        tbbPSave.Visible = Not bReadOnly
+        tbbPAdding.Visible = sGridTableName <> "" AndAlso Not bReadOnly
+        tbbPDeleteLine.Visible = tbbPAdding.Visible
+    End Sub
+
+    ''' <summary>标题与表头、明细表名。</summary>
+    Protected Sub PSetTables(ByVal sTitle As String, ByVal sHeadTable As String, ByVal sGridTable As String)
+        Text = sTitle
+        sVTableName = sHeadTable
+        sGridTableName = sGridTable
+    End Sub
+
+    ''' <summary>表头每个字段一个标签加文本框，绑定到表的第一行。</summary>
+    Private Sub PBindHead(ByVal oTable As DataTable)
+        pnlHead.SuspendLayout()
+        pnlHead.Controls.Clear()
+        For Each oCol As DataColumn In oTable.Columns
+            If oCol.ColumnName = "JID" OrElse oNewValues.ContainsKey(oCol.ColumnName) Then Continue For
+            Dim lblField As New Label With {.Text = oCol.Caption, .Width = 100, .TextAlign = ContentAlignment.MiddleRight}
+            Dim txtField As New TextBox With {.Width = 140, .Name = "txt" & oCol.ColumnName}
+            txtField.ReadOnly = bReadOnly OrElse oCol.ColumnName = "JBillCode" OrElse oCol.ColumnName = "JBillType"
+            Dim oBinding As New Binding("Text", oTable, oCol.ColumnName, True, DataSourceUpdateMode.OnPropertyChanged, "")
+            If oCol.DataType Is GetType(String) Then oBinding.DataSourceNullValue = ""
+            txtField.DataBindings.Add(oBinding)
+            Dim pnlField As New Panel With {.Size = New Size(250, 24)}
+            txtField.Left = 104
+            pnlField.Controls.Add(lblField)
+            pnlField.Controls.Add(txtField)
+            pnlHead.Controls.Add(pnlField)
+        Next
+        pnlHead.ResumeLayout()
+    End Sub
+
+    ''' <summary>新单号：TBillInfo.JCode + 3 位部门 + 年月（yyMM）+ "-" + 6 位流水（TBillNumber.JBillLastNO + 1）。</summary>
+    Protected Function PNewBillCode(ByVal dDate As Date, ByVal iDeptID As Integer) As String
+        Dim sCode As String = ""
+        Dim iNO As Integer = 0
+        Dim oDS As DataSet = objClientData.PSelectByFields("TBillInfo", "JCode", " where JID = " & iFunctionID)
+        If oDS IsNot Nothing AndAlso oDS.Tables(0).Rows.Count > 0 Then sCode = oDS.Tables(0).Rows(0)("JCode").ToString
+        oDS = objClientData.PSelectByFields("TBillNumber", "JBillLastNO", " where JDeptID = " & iDeptID & " and JBillInfoID = " & iFunctionID & _
+                                            " and JMonthNO = " & dDate.Month & " and JYear = " & dDate.Year)
+        If oDS IsNot Nothing AndAlso oDS.Tables(0).Rows.Count > 0 Then iNO = CInt(oDS.Tables(0).Rows(0)(0))
+        Return sCode & Format(iDeptID, "000") & Format(dDate, "yyMM") & "-" & Format(iNO + 1, "000000")
+    End Function
+
+    ''' <summary>保存表头与明细。</summary>
+    Protected Overridable Function PSave() As Boolean
+        BindingContext(objDataSet.Tables(0)).EndCurrentEdit()
+        Dim bSaved As Boolean
+        If Not bBill Then
+            bSaved = objClientData.PUpdate(objDataSet)
+        ElseIf sGridTableName = "" Then
+            bSaved = objClientData.PUpdateOnlyBill(objDataSet)
+        ElseIf objDataSet.Tables(0).Columns.Contains("JBillCode") Then
+            bSaved = objClientData.PUpdateBill(objDataSet, oGridDS, False, iOperationID)
+        Else
+            bSaved = objClientData.PUpdate2(objDataSet, oGridDS)
+        End If
+        Return bSaved
+    End Function
+
+    Protected Overrides Sub tlbUISupport_ButtonClick(ByVal sender As Object, ByVal e As ToolBarButtonClickEventArgs)
+        Select Case CStr(e.Button.Tag)
+            Case "PSave"
+                If objDataSet Is Nothing OrElse Not PSave() Then Exit Sub
+                objMsg.PMsgIDFromXml(60020)
+                If Modal Then
+                    Close()
+                Else
+                    PClearToNew()
+                End If
+            Case "PClear"
+                PClearToNew()
+            Case "PAdding"
+                If oGridDS Is Nothing OrElse sGridTableName = "" Then Exit Sub
+                Dim oRow As DataRow = oGridDS.Tables(0).NewRow
+                BasicGridForm.PFillNewRow(oRow, New Hashtable)
+                oGridDS.Tables(0).Rows.Add(oRow)
+            Case "PDeleteLine"
+                Dim oRow As DataRow = BasicGridForm.PCurrentRow(flgGrid)
+                If oRow IsNot Nothing Then oRow.Delete()
+            Case Else
+                MyBase.tlbUISupport_ButtonClick(sender, e)
+        End Select
+    End Sub
+
+    ''' <summary>清成一张新单。</summary>
+    Protected Sub PClearToNew()
+        iOperationID = 35010
+        iRecJID = 0
+        iJVID = 0
+        PLoadRecord()
+    End Sub
+
+    Private Sub BillEditForm_Closed(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Closed
+        If IsNumeric(Name) Then DelInstance(CInt(Name))
+    End Sub
+
+End Class
+
+''' <summary>基础资料的一条记录（货品、往来单位、职员……）：不取单号，经 PUpdate 保存。</summary>
+Public Class RecordEditForm
+    Inherits BillEditForm
+
+    Public Sub New()
+        MyBase.New()
+        bBill = False
+        BasicGridForm.PShowButtons(tlbUISupport, "PSave", "PClear", "PExit")
+    End Sub
+
+End Class

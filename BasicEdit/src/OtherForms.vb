@@ -1,0 +1,250 @@
+''' <summary>
+''' 基础分类（30100 部门、30101 二级部门、30200 仓库，其余如 30600 货品分类在 TBasicSort 中按 JFunctionID 区分）。
+''' </summary>
+Public Class BasicSortForm
+    Inherits BasicGridForm
+
+    Protected Overrides Sub PLoadData()
+        Select Case iFunctionID
+            Case 30100, 80057
+                PSetTable("部门", "TDepartment")
+            Case 30101
+                PSetTable("二级部门", "TSecondDepartment")
+            Case 30200
+                PSetTable("仓库", "TStock")
+            Case Else
+                PSetTable("基础分类", "TBasicSort", " where JFunctionID = " & iFunctionID)
+                oNewValues("JFunctionID") = iFunctionID
+        End Select
+        MyBase.PLoadData()
+    End Sub
+
+End Class
+
+''' <summary>积分规则：30050 按期间、30060 特殊规则、30150 积分货品。</summary>
+Public Class SetIntegralRuleForm
+    Inherits BasicGridForm
+
+    Protected Overrides Sub PLoadData()
+        Select Case iFunctionID
+            Case 30060
+                PSetTable("特殊积分规则", "TSpecialIntegralRule")
+            Case 30150
+                PSetTable("积分货品", "TIntegralGoods")
+            Case Else
+                PSetTable("积分规则", "TPeriodIntegralRule")
+        End Select
+        MyBase.PLoadData()
+    End Sub
+
+End Class
+
+''' <summary>期初：33100 库存、33400 银行、33501 往来、33601 费用。</summary>
+Public Class AccIniForm
+    Inherits BasicGridForm
+
+    Protected Overrides Sub PLoadData()
+        Select Case iFunctionID
+            Case 33400
+                PSetTable("银行期初", "TBankAcc")
+            Case 33501
+                PSetTable("往来期初", "TPayCollectAcc")
+            Case 33601
+                PSetTable("费用期初", "TInOneAcc")
+            Case Else
+                PSetTable("库存期初", "TStockAcc")
+        End Select
+        MyBase.PLoadData()
+    End Sub
+
+End Class
+
+''' <summary>会员积分调整：主窗体只登记功能号并显示，故窗体名在此按功能号给出，关闭时注销。</summary>
+Public Class MemberIntegralChangeForm
+    Inherits BasicGridForm
+
+    Public Sub New()
+        MyBase.New()
+        PSetTable("会员积分调整", "TMemberCard")
+        PShowButtons(tlbUISupport, "PSave", "PSeek", "PExcel", "PExit")
+    End Sub
+
+    Private Sub MemberIntegralChangeForm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+        If Name = "" Then Name = CStr(iFunctionID)
+    End Sub
+
+End Class
+
+''' <summary>过期未执行的订单（1302 预警）：只读。</summary>
+Public Class WarningBillForm
+    Inherits BasicGridForm
+
+    Public Sub New()
+        MyBase.New()
+        PSetTable("过期订单", "TOrderBill", " where JBillType = 1302 and JUseID = 0 and JDeliveryDate < getdate()")
+        flgBasic.AllowEditing = False
+        PShowButtons(tlbUISupport, "PSeek", "PExcel", "PExit")
+    End Sub
+
+End Class
+
+''' <summary>到期的合同（1309、1311、1312 预警）：只读。</summary>
+Public Class WarnContractBill
+    Inherits BasicGridForm
+
+    Public Sub New()
+        MyBase.New()
+        PSetTable("到期合同", "TContractBill", " where JBillType in (1309, 1311, 1312) and JUseID >= 0 and JEndDate < getdate()")
+        flgBasic.AllowEditing = False
+        PShowButtons(tlbUISupport, "PSeek", "PExcel", "PExit")
+    End Sub
+
+End Class
+
+''' <summary>短信账户设置（80113）：系统参数。</summary>
+Public Class SMAccount
+    Inherits BasicGridForm
+
+    Public Sub New()
+        MyBase.New()
+        PSetTable("短信账户", "TSystemPara")
+    End Sub
+
+End Class
+
+''' <summary>群发短信（80114）：列出有手机号的会员。</summary>
+Public Class SMSend
+    Inherits BasicGridForm
+
+    Public Sub New()
+        MyBase.New()
+        PSetTable("群发短信", "TMemberCard", " where JMobileNumber <> ''")
+        flgBasic.AllowEditing = False
+        PShowButtons(tlbUISupport, "PSeek", "PExcel", "PExit")
+    End Sub
+
+End Class
+
+''' <summary>
+''' 桌面设置：当前用户（iUserID）的某类桌面项目（iCustomType 1 菜单、2 资料、3 报表）。
+''' 保存后令打开它的窗体（oBackForm 或 oMDIForm3）的 iSaved 为 1，以便其重读。
+''' </summary>
+Public Class SetDeskTopVisibleForm
+    Inherits BasicGridForm
+
+    Public iUserID As Integer
+    Public iCustomType As Integer
+    Public iVersionID As Integer
+    Public oBackForm As Object
+    Public oMDIForm3 As Object
+    Public oPopedomForm As Object
+
+    Protected Overrides Sub PLoadData()
+        sVTableName = "TCustomDesksTop"
+        sVSelectCondition = " where JUserID = " & iUserID & " and JCustomType = " & iCustomType & " order by JOrderID"
+        oNewValues("JUserID") = iUserID
+        oNewValues("JCustomType") = iCustomType
+        MyBase.PLoadData()
+    End Sub
+
+    Protected Overrides Function PSave() As Boolean
+        If Not MyBase.PSave() Then Return False
+        If oBackForm IsNot Nothing Then oBackForm.iSaved = 1
+        If oMDIForm3 IsNot Nothing Then oMDIForm3.iSaved = 1
+        Return True
+    End Function
+
+End Class
+
+''' <summary>按时间自动生成采购订单（30094）：待生单的补货明细按部门生成采购订单（PToPurchOrderBill）。</summary>
+Public Class AutoPurchOrderForm
+    Inherits BasicGridForm
+
+    Public Sub New()
+        MyBase.New()
+        PSetTable("自动采购订单", "VBuildPurchOrderGridBrow")
+        PShowButtons(tlbUISupport, "PDelete", "PAutoGen", "PSeek", "PExcel", "PExit")
+    End Sub
+
+    Protected Overrides Sub tlbUISupport_ButtonClick(ByVal sender As Object, ByVal e As ToolBarButtonClickEventArgs)
+        If CStr(e.Button.Tag) <> "PAutoGen" Then
+            MyBase.tlbUISupport_ButtonClick(sender, e)
+        ElseIf objDataSet IsNot Nothing AndAlso objDataSet.Tables(0).Select().Length > 0 Then
+            objDataSet.AcceptChanges()
+            Dim iSupClientID As Integer = CInt(objDataSet.Tables(0).Rows(0)("JSupClientID"))
+            If objClientData.PToPurchOrderBill(Today.ToString("yyyy-MM-dd"), objDataSet, iSupClientID) Then
+                objMsg.PMsgIDFromXml(60020)
+                PLoadData()
+            End If
+        End If
+    End Sub
+
+End Class
+
+''' <summary>条码打印（20040）：列出货品条码，经 ClientShare.PrintPreview 预览打印。</summary>
+Public Class BarCodePrintForm
+    Inherits BasicGridForm
+
+    Public Sub New()
+        MyBase.New()
+        PSetTable("条码打印", "TGoods")
+        flgBasic.AllowEditing = False
+        PShowButtons(tlbUISupport, "PPrint", "PSeek", "PExcel", "PExit")
+    End Sub
+
+    Protected Overrides Sub tlbUISupport_ButtonClick(ByVal sender As Object, ByVal e As ToolBarButtonClickEventArgs)
+        If CStr(e.Button.Tag) = "PPrint" Then
+            Dim oPreview As New PrintPreview
+            oPreview.thisGrid = flgBasic
+            oPreview.sReportTitle = Text
+            oPreview.pnlLittleItem = New Panel
+            oPreview.Document = oPreview.oReportPrintDocument
+            oPreview.ShowDialog()
+        Else
+            MyBase.tlbUISupport_ButtonClick(sender, e)
+        End If
+    End Sub
+
+End Class
+
+''' <summary>
+''' 串码（产品编码）查询（64001…64004，及报表下钻）：按 sVSelectCondition 列出货品的串码库存；
+''' 查询按输入的串码经 PSelectGoodsByProductCode 找货品。
+''' </summary>
+Public Class ProductCodeQueryForm
+    Inherits BasicGridForm
+
+    Public Sub New()
+        MyBase.New()
+        PSetTable("串码查询", "TProductCodeStock")
+        flgBasic.AllowEditing = False
+        PShowButtons(tlbUISupport, "PSeek", "PExcel", "PExit")
+    End Sub
+
+    Protected Overrides Sub PLoadData()
+        If sVSelectCondition <> "" Then MyBase.PLoadData()
+    End Sub
+
+    Protected Overrides Sub tlbUISupport_ButtonClick(ByVal sender As Object, ByVal e As ToolBarButtonClickEventArgs)
+        If CStr(e.Button.Tag) <> "PSeek" Then
+            MyBase.tlbUISupport_ButtonClick(sender, e)
+            Exit Sub
+        End If
+        Dim sCode As String = InputBox("串码：", Text).Trim
+        If sCode = "" Then Exit Sub
+        objDataSet = objClientData.PSelectGoodsByProductCode(sCode, 0)
+        If objDataSet IsNot Nothing AndAlso objDataSet.Tables.Count > 0 Then flgBasic.SetDataBinding(objDataSet, objDataSet.Tables(0).TableName)
+    End Sub
+
+End Class
+
+''' <summary>串码校验（20020）：输入串码，列出其所属货品。</summary>
+Public Class CheckProdCodeForm
+    Inherits ProductCodeQueryForm
+
+    Public Sub New()
+        MyBase.New()
+        Text = "串码校验"
+    End Sub
+
+End Class

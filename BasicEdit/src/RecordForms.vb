@@ -1,0 +1,168 @@
+''' <summary>货品（30900、30901）；iPoolGoodsID 为货品池，oGoodsForm 为配对的货品浏览窗体。</summary>
+Public Class GoodsForm
+    Inherits RecordEditForm
+
+    Public iPoolGoodsID As Integer
+    Public oGoodsForm As Object
+
+    Public Sub New()
+        MyBase.New()
+        PSetTables("货品", "TGoods", "")
+    End Sub
+
+End Class
+
+''' <summary>供应商、客户（30700、30701、30750、30800）；oSupCliEditForm 为配对的浏览窗体。</summary>
+Public Class SuppplyForm
+    Inherits RecordEditForm
+
+    Public oSupCliEditForm As Object
+
+    Public Sub New()
+        MyBase.New()
+        PSetTables("往来单位", "TSupClient", "")
+    End Sub
+
+End Class
+
+''' <summary>职员（31200）；oEmpEditForm 为配对的浏览窗体。</summary>
+Public Class EmployeeForm
+    Inherits RecordEditForm
+
+    Public oEmpEditForm As Object
+
+    Public Sub New()
+        MyBase.New()
+        PSetTables("职员", "TEmployee", "")
+    End Sub
+
+End Class
+
+''' <summary>银行账户（30710）；oBankEditForm 为配对的浏览窗体。</summary>
+Public Class BankEditForm
+    Inherits RecordEditForm
+
+    Public oBankEditForm As Object
+
+    Public Sub New()
+        MyBase.New()
+        PSetTables("银行账户", "TBank", "")
+    End Sub
+
+End Class
+
+''' <summary>电子券（85045）；oEleTicketBrowForm 为配对的浏览窗体。</summary>
+Public Class EleTicketForm
+    Inherits RecordEditForm
+
+    Public oEleTicketBrowForm As Object
+
+    Public Sub New()
+        MyBase.New()
+        PSetTables("电子券", "TEleTicket", "")
+    End Sub
+
+End Class
+
+''' <summary>会员卡（31201）；oMerberCardForm 为配对的浏览窗体。</summary>
+Public Class MerberCardForm
+    Inherits RecordEditForm
+
+    Public oMerberCardForm As Object
+
+    Public Sub New()
+        MyBase.New()
+        PSetTables("会员卡", "TMemberCard", "")
+    End Sub
+
+End Class
+
+''' <summary>固定资产、待摊费用项目（30720、30730）；oInOneAccItemBrowFrom 为配对的浏览窗体。</summary>
+Public Class InOneAccItemForm
+    Inherits RecordEditForm
+
+    Public oInOneAccItemBrowFrom As Object
+
+    Public Sub New()
+        MyBase.New()
+        PSetTables("费用项目", "TInOneAccount", "")
+    End Sub
+
+End Class
+
+''' <summary>卖场促销方案（31202、31206）；oPromoSaleEditForm 为配对的浏览窗体。</summary>
+Public Class PromoSaleEditForm
+    Inherits RecordEditForm
+
+    Public oPromoSaleEditForm As Object
+
+    Public Sub New()
+        MyBase.New()
+        PSetTables("促销方案", "TPromoSale", "")
+    End Sub
+
+End Class
+
+''' <summary>服务项目；oServiceItem 为配对的浏览窗体。</summary>
+Public Class ServiceItem
+    Inherits RecordEditForm
+
+    Public oServiceItem As Object
+
+    Public Sub New()
+        MyBase.New()
+        PSetTables("服务项目", "TServiceGoods", "")
+    End Sub
+
+End Class
+
+''' <summary>货品组成关系（31220、30909）。</summary>
+Public Class ConstructionForm
+    Inherits RecordEditForm
+
+    Public Sub New()
+        MyBase.New()
+        PSetTables("组成关系", "TConstruction", "")
+    End Sub
+
+End Class
+
+''' <summary>固定资产、待摊费用项目浏览（30720、30730）；oInOneAccItemForm 为配对的编辑窗体。</summary>
+Public Class InOneAccItemBrowseForm
+    Inherits BrowseListForm
+
+    Public oInOneAccItemForm As Object
+
+    Public Sub New()
+        MyBase.New()
+        Text = "费用项目"
+        sVTableName = "TInOneAccount"
+    End Sub
+
+    Protected Overrides ReadOnly Property oEditForm() As Object
+        Get
+            Return oInOneAccItemForm
+        End Get
+    End Property
+
+End Class
+
+''' <summary>卖场促销方案浏览（31202、31206）；oPromoSaleBrowseForm 为配对的编辑窗体。</summary>
+Public Class PromoSaleBrowseForm
+    Inherits BrowseListForm
+
+    Public oPromoSaleBrowseForm As Object
+
+    Public Sub New()
+        MyBase.New()
+        Text = "促销方案"
+        sVTableName = "TPromoSale"
+    End Sub
+
+    Protected Overrides ReadOnly Property oEditForm() As Object
+        Get
+            Return oPromoSaleBrowseForm
+        End Get
+    End Property
+
+End Class
