@@ -549,7 +549,7 @@ Partial Public Class TSReportOutputForm
                             ofrmAuxAttGridForm.iAllowEdit = -1
                             ofrmAuxAttGridForm.ShowDialog()
                         Case 3, 9
-                            Dim ofrm订货统计 As New ProductCodeQueryForm
+                            Dim ofrm订货统计 As Object = UIBasicForm.PNewObject("BasicEdit.ProductCodeQueryForm")
                             Me.bIsbIsRowIDSubstantial = oDataAnalyse.PIsSubstantial(thisGrid.Rows(rowOpen).Item("JGoodsID"))
                             If Not Me.bIsbIsRowIDSubstantial Then
                                 Exit Try
@@ -797,7 +797,7 @@ Partial Public Class TSReportOutputForm
 
 
                 Case 61753, 61763, 61764
-                    Dim ofrm As New AccBill
+                    Dim ofrm As Object = UIBasicForm.PNewObject("AccEdit.AccBill")
                     If Not IsDBNull(thisGrid.Rows(rowOpen).Item("JID")) Then
                         ofrm.iJVID = thisGrid.Rows(rowOpen).Item("JID")
                     Else

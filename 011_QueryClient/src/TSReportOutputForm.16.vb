@@ -17,7 +17,7 @@ Partial Public Class TSReportOutputForm
         Dim drFind() As DataRow
         Dim oTmpDS As DataSet
         Dim dRetSum As Decimal
-        Dim frm As BasicEdit.BankIOBillForm
+        Dim frm As Object
         Dim dsSaveBill As DataSet
         If oReportDataSet.Tables.Count > 1 Then
             If grdList.RowSel > 0 Then
@@ -37,7 +37,7 @@ Partial Public Class TSReportOutputForm
                         dsSaveBill = objClientData.PSelect("TSaveBill", " where jid in (" & PGetSaveBillJID(drFind) & " )")
 
                         '显示转账单拷单窗体
-                        frm = New BasicEdit.BankIOBillForm
+                        frm = UIBasicForm.PNewObject("BasicEdit.BankIOBillForm")
                         frm.iFunctionID = 1505
                         frm.iOperationID = 35010
                         frm.bReportUse = True

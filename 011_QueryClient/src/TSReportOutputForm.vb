@@ -319,7 +319,6 @@ Partial Public Class TSReportOutputForm
     Private bCreatedReport As Boolean
     Private bFormLoad As Boolean
 
-    Friend WithEvents flgDetail As C1.Win.C1FlexGrid.C1FlexGrid
     Private iReportFormatID As Integer
 
 #Region "报表类别"

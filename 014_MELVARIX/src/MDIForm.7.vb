@@ -13,7 +13,6 @@ Imports Microsoft.VisualBasic
 Partial Public Class MDIForm
     Inherits SystemShare.ImeForm
 
-    Private Const SND_FILENAME As Integer = &H20000
 
 
     '判断是否添加MSG面板

@@ -308,6 +308,8 @@ Partial Public Class MDIForm3
     End Function
 
 
+    Private Const EDITION_VER_FRZX2 As Integer = 60
+
     Private Sub PShowCMenu()
         Dim myMenu As System.Windows.Forms.ContextMenuStrip
         Dim myItem As System.Windows.Forms.ToolStripItem
@@ -315,8 +317,8 @@ Partial Public Class MDIForm3
         Dim myPoint As System.Drawing.Point
         myMenu = New System.Windows.Forms.ContextMenuStrip
         ' The aggregate and merge replenishment options are left out of the EDITION_VER_FRZX2
-        ' edition.
-        If ClientPara.iVerID <> EDITION_VER_FRZX2 Then
+        ' edition (iVerID 60, the edition PShowLsvDeskTop hides gathering for).
+        If SystemPara.iVerID <> EDITION_VER_FRZX2 Then
             myMenu.Items.Add("汇总下级补货单(&U)")
             myMenu.Items.Add("合并本级补货单(&D)")
         End If

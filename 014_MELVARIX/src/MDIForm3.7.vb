@@ -17,11 +17,6 @@ Imports DevExpress.XtraBars.Docking
 Partial Public Class MDIForm3
     Inherits SystemShare.ImeForm
 
-    ''' <summary>
-    ''' This field is shared by all instances of the form. It must be assigned before any routine
-    ''' here runs, because every rights check and server call goes through it.
-    ''' </summary>
-    <System.CLSCompliant(False)> Public Shared objClientData As ClientData
 
     Private Sub PToLastMonth(ByVal iFuncID As Integer)
         If objClientData.PChkPower(iFuncID, 35010) Then

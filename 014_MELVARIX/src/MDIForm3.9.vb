@@ -262,7 +262,7 @@ Partial Public Class MDIForm3
 
 #Region "预算报表"
 
-    Private Sub pnlSele_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub pnlSele_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlSele.SizeChanged
         If pnlSele.Size.Width < 120 Then
             cmbJUserID.Visible = False
         Else

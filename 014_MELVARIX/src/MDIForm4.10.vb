@@ -6,8 +6,6 @@ Imports BasicEdit
 
 Partial Public Class MDIForm4
     Inherits ImeForm
-    Private Const SND_FILENAME As Integer = &H20000
-    Private Declare Auto Function PlaySound Lib "winmm.dll" (ByVal lpszSoundName As String, ByVal hModule As Int32, ByVal dwFlags As Int32) As Int32
 
     Private Sub PSetGoods_Show(ByVal iFuncID As Integer)
         If objClientData.PChkPower(iFuncID, 35010) = True Then

@@ -23,7 +23,7 @@ Partial Public Class MDIForm4
             oForm.Invoke(d, params)
         End If
     End Sub
-    Private Sub pnlSele_SizeChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub pnlSele_SizeChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pnlSele.SizeChanged
         ' Below 120 pixels the panel is too narrow for the combo, so it is hidden rather than
         ' squeezed.
         If pnlSele.Size.Width < 120 Then
@@ -55,7 +55,7 @@ Partial Public Class MDIForm4
         oAboutForm.iSeleID = 0
         oAboutForm.ShowDialog()
     End Sub
-    Private Sub bbtnAboutSsoft_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbtnAboutSsoft.ItemClick
+    Private Sub bbtnAboutSsoft_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbtnAboutTorrelor.ItemClick
         PAboutSoftTallaZo()
     End Sub
 

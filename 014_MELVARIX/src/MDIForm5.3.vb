@@ -10,13 +10,7 @@ Imports ClientDataManage
 
 Partial Public Class MDIForm5
     Inherits SystemShare.ImeForm
-    ''' <summary>
-    ''' Shared, so every instance of this form uses one ClientData. It must be assigned before any
-    ''' rights check here runs, because a Nothing value throws NullReferenceException.
-    ''' </summary>
-    <System.CLSCompliant(False)>
-    Public Shared objClientData As ClientDataManage.ClientData
-    Dim objmsg As SystemShare.MsgShow
+    Dim objmsg As New SystemShare.MsgShow
 
 
 #Region "联销单据处理"

@@ -20,7 +20,7 @@ Partial Public Class MDIForm5
     Private oDS As DataSet
     Private oDeskTopReportDS As DataSet
 
-    Private bFirstEnter As Boolean
+    Private bFirstEnter As Boolean = True
 
     Private oPopedomForm As PopedomControl
 
@@ -659,7 +659,7 @@ Partial Public Class MDIForm5
 #Region "Windows 窗体设计器生成的代码 "
 
 
-    Private Sub bbtnFull_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub bbtnFull_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbtnFull.ItemClick
         ' Both bars hidden means the window is full screen, so this branch restores it. Any other
         ' mix, even with only one bar hidden, goes to full screen.
         If Bar3.Visible = False And Bar2.Visible = False Then
@@ -688,7 +688,7 @@ Partial Public Class MDIForm5
     End Sub
 
 
-    Private Sub MeuSet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MeuSet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MeuSet.Click
         PSetReport()
     End Sub
 #End Region

@@ -20,7 +20,7 @@ Partial Public Class MDIForm5
     Private iVersionID As Integer
     '记录在线人员
     Private oUserDS, oUpInfoDS As DataSet
-    Private objSystemLogic As SystemShare.SystemLogic
+    Private objSystemLogic As New SystemShare.SystemLogic
     Public sText As String
     Private iTrvFunID As Integer
     Private oDeskTopMenuDS As DataSet
@@ -71,7 +71,7 @@ Partial Public Class MDIForm5
 
     End Sub
 
-    Private Sub munLoadSet_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub munLoadSet_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles munLoadSet.Click
 
         PSetInfo()
     End Sub
@@ -319,7 +319,7 @@ Partial Public Class MDIForm5
         End Try
     End Sub
 
-    Private Sub cmbJUserID_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmbJUserID_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbJUserID.SelectedIndexChanged
         If sTmp = Me.cmbJUserID.Text.Trim Then
             Exit Sub
         Else
@@ -359,12 +359,12 @@ Partial Public Class MDIForm5
         End If
     End Sub
 
-    Private Sub cmbJUserID_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmbJUserID_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbJUserID.Leave
         '这一段是判断当用户在收信人框里输入文本信息时点击发送按钮自动把最近搜索的收信人后作为收信人发信的代码
         cmbJUserID_SelectedIndexChanged(sender, e)
     End Sub
 
-    Public Sub btnPSend_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Sub btnPSend_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnPSend.Click
         PUpMsgTxt()
     End Sub
 
@@ -517,7 +517,7 @@ Partial Public Class MDIForm5
 
     End Sub
 
-    Private Sub pnlSele_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub pnlSele_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlSele.SizeChanged
         ' Below 120 pixels of width the recipient box is hidden rather than squeezed.
         If pnlSele.Size.Width < 120 Then
             cmbJUserID.Visible = False
@@ -528,12 +528,12 @@ Partial Public Class MDIForm5
 
     End Sub
 
-    Private Sub rtxDisplay_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub rtxDisplay_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rtxDisplay.TextChanged
         ' Any change to the display text hides pnlMsg.
         pnlMsg.Visible = False
     End Sub
 
-    Private Sub dopInfo_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dopInfo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles dopInfo.Click
 
         If lsvInfo.SelectedItems.Count > 0 Then
             Me.PEventInterface(CInt(lsvInfo.SelectedItems(0).Tag))
@@ -541,7 +541,7 @@ Partial Public Class MDIForm5
 
     End Sub
 
-    Private Sub bbtHelp_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub bbtHelp_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbtHelp.ItemClick
         PHelpList()
     End Sub
 
@@ -556,13 +556,13 @@ Partial Public Class MDIForm5
     End Sub
 
 
-    Private Sub bbtnAboutSsoft_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub bbtnAboutSsoft_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbtnAboutSsoft.ItemClick
 
         PAboutSoftTallaZo()
 
     End Sub
 
-    Private Sub munSetLsv_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub munSetLsv_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles munSetLsv.Click
 
         PSetTopDesk()
 
@@ -595,17 +595,17 @@ Partial Public Class MDIForm5
 
     End Sub
 
-    Private Sub lsvInfo_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lsvInfo_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lsvInfo.DoubleClick
 
         PDoubleClickByLsv(lsvInfo)
     End Sub
 
-    Private Sub lsvReport_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lsvReport_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lsvReport.DoubleClick
 
         PDoubleClickByLsv(lsvReport)
     End Sub
 
-    Private Sub munOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub munOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles munOpen.Click
         PDoubleClickByLsv(lsvDeskTop)
 
     End Sub
@@ -713,7 +713,7 @@ Lin:    Return oTableNewData
     End Function
 #End Region
 
-    Private Sub Llbl_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
+    Private Sub Llbl_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles Llbl.LinkClicked
         Dim sTargetURL As String = "http://www.tallazo.example"
         Try
             Llbl.LinkVisited = True

@@ -10,7 +10,7 @@ Partial Class MDIForm5
 
     '定义连接室的连接地址
     Dim sLinkAddress1, sLinkAddress2, sLinkAddress3, sLinkAddress4, sLinkAddress5, sLinkAddress6, sLinkAddress7 As String
-    Dim oClientLog As SystemShare.ClientLog
+    Dim oClientLog As New SystemShare.ClientLog
     Private oStartLsvForm As StartLsvForm
     ''' <summary>
     ''' 0 until the first AfterSelect has been skipped.
@@ -58,7 +58,7 @@ Partial Class MDIForm5
     End Sub
 
     '定义插入连接室的连接事件
-    Private Sub lklbl1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
+    Private Sub lklbl1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lklbl1.LinkClicked
 
         Try
             ' Open the link that has been clicked in the LinkLabel.
@@ -70,7 +70,7 @@ Partial Class MDIForm5
             MessageBox.Show("Unable to open link that was clicked.")
         End Try
     End Sub
-    Private Sub lklbl2_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
+    Private Sub lklbl2_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lklbl2.LinkClicked
 
         Try
             ' Open the link that has been clicked in the LinkLabel.
@@ -82,7 +82,7 @@ Partial Class MDIForm5
             MessageBox.Show("Unable to open link that was clicked.")
         End Try
     End Sub
-    Private Sub Lklbl3_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
+    Private Sub Lklbl3_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lklbl3.LinkClicked
         Try
             ' Open the link that has been clicked in the LinkLabel.
             lklbl3.LinkVisited = True
@@ -93,7 +93,7 @@ Partial Class MDIForm5
             MessageBox.Show("Unable to open link that was clicked.")
         End Try
     End Sub
-    Private Sub Lklbl4_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
+    Private Sub Lklbl4_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lklbl4.LinkClicked
         Try
             ' Open the link that has been clicked in the LinkLabel.
             lklbl4.LinkVisited = True
@@ -104,7 +104,7 @@ Partial Class MDIForm5
             MessageBox.Show("Unable to open link that was clicked.")
         End Try
     End Sub
-    Private Sub Lklbl5_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
+    Private Sub Lklbl5_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lklbl5.LinkClicked
         Try
             ' Open the link that has been clicked in the LinkLabel.
             lklbl5.LinkVisited = True
@@ -115,7 +115,7 @@ Partial Class MDIForm5
             MessageBox.Show("Unable to open link that was clicked.")
         End Try
     End Sub
-    Private Sub Lklbl6_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
+    Private Sub Lklbl6_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lklbl6.LinkClicked
         Try
             ' Open the link that has been clicked in the LinkLabel.
             lklbl6.LinkVisited = True
@@ -126,7 +126,7 @@ Partial Class MDIForm5
             MessageBox.Show("Unable to open link that was clicked.")
         End Try
     End Sub
-    Private Sub Lklbl7_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
+    Private Sub Lklbl7_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lklbl7.LinkClicked
 
         Try
             ' Open the link that has been clicked in the LinkLabel.
@@ -299,10 +299,10 @@ Partial Class MDIForm5
 
     End Sub
 
-    Private Sub trvSystemFun_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub trvSystemFun_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles trvSystemFun.DoubleClick
         Call Me.TrvDoubleClick(trvSystemFun.SelectedNode)
     End Sub
-    Private Sub trvSystemFun_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
+    Private Sub trvSystemFun_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles trvSystemFun.AfterSelect
 
         ' The first AfterSelect after construction is skipped and every later one refreshes the
         ' desktop. Setting iAfterselect back to 0 skips the next one again.
@@ -376,7 +376,7 @@ Partial Class MDIForm5
     ''' <summary>
     ''' Each activation minimizes every owned form.
     ''' </summary>
-    Private Sub MDIForm3_Activated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MDIForm3_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         Dim oform As System.Windows.Forms.Form
         '定制子目录中窗体最小化，主要可以点击快拣栏中的任务栏加载选择功能
         For Each oform In Me.OwnedForms
@@ -405,7 +405,7 @@ Partial Class MDIForm5
     ''' characters, the "&amp;" and one digit. For example, "&amp;2  Sales" becomes "  Sales" and
     ''' then "&amp;1  Sales", so the two spaces survive.
     ''' </summary>
-    Private Sub bsiWindowForm_LinkDeleted(ByVal sender As Object, ByVal e As DevExpress.XtraBars.LinkEventArgs)
+    Private Sub bsiWindowForm_LinkDeleted(ByVal sender As Object, ByVal e As DevExpress.XtraBars.LinkEventArgs) Handles bsiWindowForm.LinkDeleted
         Dim iLoop As Integer
         Dim sMenuText As String
         For iLoop = 4 To bsiWindowForm.ItemLinks.Count - 1
@@ -418,22 +418,22 @@ Partial Class MDIForm5
         End If
     End Sub
 
-    Private Sub bbtnFunction_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub bbtnFunction_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbtnFunction.ItemClick
         dopFunction.Visibility = DevExpress.XtraBars.Docking.DockVisibility.Visible
     End Sub
 
-    Private Sub bbtnInfoAndReport_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub bbtnInfoAndReport_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbtnInfoAndReport.ItemClick
         pctInfoAndReport.Visibility = DevExpress.XtraBars.Docking.DockVisibility.Visible
     End Sub
 
-    Private Sub bbtnMsg_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub bbtnMsg_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbtnMsg.ItemClick
         dopMsg.Visibility = DevExpress.XtraBars.Docking.DockVisibility.Visible
     End Sub
-    Private Sub lblSetInfo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lblSetInfo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblSetInfo.Click
         PSetInfo()
     End Sub
 
-    Private Sub lblSetReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lblSetReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblSetReport.Click
         PSetReport()
     End Sub
     Private Sub PSelectTreeMenuDS(ByVal oDS As System.Data.DataSet)
@@ -558,7 +558,7 @@ Partial Class MDIForm5
         iUserFuncIDArr(14) = 30901
         oPopedomForm.PDeleteMeun(iUserFuncIDArr, oDS)
     End Sub
-    Private Sub pnlLinkLabel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub pnlLinkLabel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pnlLinkLabel.Click
         Try
             If ptOpenDia1.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 ' Image.FromFile keeps its file locked, so the old logo must be disposed before
@@ -576,7 +576,7 @@ Partial Class MDIForm5
             MsgBox(Exp.Message, MsgBoxStyle.Critical, "提示")
         End Try
     End Sub
-    Private Sub bwSendMsg_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+    Private Sub bwSendMsg_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bwSendMsg.DoWork
         Dim sChkMsgResult As String = ""
         Dim iLoop As Integer
         Dim sBellFileName As String
@@ -624,11 +624,11 @@ Partial Class MDIForm5
         End If
     End Sub
 
-    Private Sub bwSendMsg_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
+    Private Sub bwSendMsg_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bwSendMsg.RunWorkerCompleted
 
     End Sub
 
-    Private Sub btnQuery_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnQuery_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnQuery.Click
         Dim oDlgQueryMsg As New ClientShare.QueryMsg
         oDlgQueryMsg.ShowDialog()
     End Sub

@@ -1327,4 +1327,78 @@ Partial Class MDIForm5
 
     End Sub
 
+    'Windows 窗体设计器所必需的
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents BarButtonItem1 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarButtonItem2 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarButtonItem3 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarButtonItem4 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarMdiChildrenListItem1 As DevExpress.XtraBars.BarMdiChildrenListItem
+    Friend WithEvents ControlContainer1 As DevExpress.XtraBars.Docking.ControlContainer
+    Friend WithEvents ControlContainer2 As DevExpress.XtraBars.Docking.ControlContainer
+    Friend WithEvents ControlContainer3 As DevExpress.XtraBars.Docking.ControlContainer
+    Friend WithEvents DockPanel1_Container As DevExpress.XtraBars.Docking.ControlContainer
+    Friend WithEvents DockPanel2_Container As DevExpress.XtraBars.Docking.ControlContainer
+    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents MeuSet As System.Windows.Forms.MenuItem
+    Friend WithEvents NotifyIcon1 As System.Windows.Forms.NotifyIcon
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents Panel5 As System.Windows.Forms.Panel
+    Friend WithEvents Panel6 As System.Windows.Forms.Panel
+    Friend WithEvents Panel7 As System.Windows.Forms.Panel
+    Friend WithEvents RichTextBox1 As System.Windows.Forms.RichTextBox
+    Friend WithEvents Splitter1 As System.Windows.Forms.Splitter
+    Friend WithEvents Splitter2 As System.Windows.Forms.Splitter
+    Friend WithEvents bTitle As DevExpress.XtraBars.Bar
+    Friend WithEvents badcStyle As DevExpress.XtraBars.BarAndDockingController
+    Friend WithEvents barDockControlBottom As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents barDockControlLeft As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents barDockControlRight As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents barDockControlTop As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents bbtHelp As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents bbtnAboutSsoft As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents bbtnExit As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents bbtnFunction As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents bbtnInfoAndReport As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents bbtnMsg As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents bbtnOldDesk As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents bbtnRePwd As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents bbtnReUser As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents bmaMDITitle As DevExpress.XtraBars.BarManager
+    Friend WithEvents bsiHelp As DevExpress.XtraBars.BarSubItem
+    Friend WithEvents bsubFile As DevExpress.XtraBars.BarSubItem
+    Friend WithEvents btiAccID As DevExpress.XtraBars.BarStaticItem
+    Friend WithEvents btiDept As DevExpress.XtraBars.BarStaticItem
+    Friend WithEvents btiStatus As DevExpress.XtraBars.BarStaticItem
+    Friend WithEvents btiUserName As DevExpress.XtraBars.BarStaticItem
+    Friend WithEvents btnQuery As System.Windows.Forms.Button
+    Friend WithEvents bwSendMsg As System.ComponentModel.BackgroundWorker
+    Friend WithEvents cmuLsvInfo As System.Windows.Forms.ContextMenu
+    Friend WithEvents cmuLsvReport As System.Windows.Forms.ContextMenu
+    Friend WithEvents dlafMDIStype As DevExpress.LookAndFeel.DefaultLookAndFeel
+    Friend WithEvents domReportAndInfo As DevExpress.XtraBars.Docking.DockManager
+    Friend WithEvents dopInfo As DevExpress.XtraBars.Docking.DockPanel
+    Friend WithEvents dopReport As DevExpress.XtraBars.Docking.DockPanel
+    Friend WithEvents hcrReport As DevExpress.XtraBars.Docking.AutoHideContainer
+    Friend WithEvents hideContainerRight As DevExpress.XtraBars.Docking.AutoHideContainer
+    Friend WithEvents imlLsvRportAndInfo As System.Windows.Forms.ImageList
+    Friend WithEvents lblEdition As System.Windows.Forms.Label
+    Friend WithEvents lblSetInfo As System.Windows.Forms.Label
+    Friend WithEvents lblSetReport As System.Windows.Forms.Label
+    Friend WithEvents munLoadSet As System.Windows.Forms.MenuItem
+    Friend WithEvents munOpen As System.Windows.Forms.MenuItem
+    Friend WithEvents munSetLsv As System.Windows.Forms.MenuItem
+    Friend WithEvents nbctrlMsg As DevExpress.XtraNavBar.NavBarControl
+    Friend WithEvents nbgMsg As DevExpress.XtraNavBar.NavBarGroup
+    Friend WithEvents nbgctrlMsg As DevExpress.XtraNavBar.NavBarGroupControlContainer
+    Friend WithEvents pnl0Basic As System.Windows.Forms.Panel
+    Friend WithEvents pnl1Fill As System.Windows.Forms.Panel
+    Friend WithEvents pnl1ToolBottom As System.Windows.Forms.Panel
+    Friend WithEvents pnlReceiveText As System.Windows.Forms.Panel
+    Friend WithEvents pnlSendText As System.Windows.Forms.Panel
+    Friend WithEvents tmeWarning As System.Windows.Forms.Timer
+
 End Class

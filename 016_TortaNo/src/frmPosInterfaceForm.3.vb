@@ -347,7 +347,7 @@ Partial Public Class frmPosInterfaceForm
         Dim ws1 As New Weather1.WeatherWebService()
         ' Each service call waits at most 5000 ms; a failure leaves str as Nothing.
         ws1.Timeout = 5000
-        ws1.Url = "http://www.webxml.com.cn/WebServices/WeatherWebService.asmx?wsdl"
+        ws1.Url = System.Configuration.ConfigurationManager.AppSettings("Weather1")
         Try
             str = ws1.getWeatherbyCityName(sCity)
         Catch ex As Exception
@@ -366,7 +366,7 @@ Partial Public Class frmPosInterfaceForm
             ' The second service is asked only when the first returned nothing or threw.
             Dim ws As New Weather2.Service()
             ws.Timeout = 5000
-            ws.Url = "http://www.ayandy.com/Service.asmx"
+            ws.Url = System.Configuration.ConfigurationManager.AppSettings("Weather2")
             Try
                 str = ws.getWeatherbyCityName(sCity, Weather2.theDayFlagEnum.Today)
             Catch ex As Exception
@@ -380,7 +380,6 @@ Partial Public Class frmPosInterfaceForm
                 sWeather(1) = st5(1).Trim
             End If
         End If
-        Me.lblWeather.Text = "天气:" & sWeather(2) & System.Environment.NewLine & "最高温度:" & sWeather(0) & System.Environment.NewLine & "最低温度:" & sWeather(1)
     End Sub
 
 #End Region

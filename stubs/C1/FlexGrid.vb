@@ -82,7 +82,7 @@ Namespace C1.Win.C1FlexGrid
             mTree = New GridTree(Me)
             mStyles = New CellStyleCollection("") With {.mGrid = Me}
             SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.UserPaint Or ControlStyles.OptimizedDoubleBuffer Or
-                     ControlStyles.ResizeRedraw Or ControlStyles.Selectable, True)
+                     ControlStyles.ResizeRedraw Or ControlStyles.Selectable Or ControlStyles.SupportsTransparentBackColor, True)
             BackColor = SystemColors.Window
             mRows.Count = 50
             mCols.Count = 10

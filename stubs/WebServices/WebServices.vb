@@ -5,6 +5,9 @@
 ' - SmsServer (any other path): a small SMS gateway without a network. UserLoginIn checks that user
 '   name and password are given and answers a user id (or -1); UserSendMessage appends the message
 '   to SmsSent.txt beside this program; UserLoginOut answers 0.
+' - The two weather services of 016 (getWeatherbyCityName, namespaces http://WebXml.com.cn/ and
+'   http://tempuri.org/): without a network there is no forecast, so every city gets the same fixed day
+'   ("晴", 20℃/10℃, "微风"), laid out as each service lays out its string array.
 Imports System.IO
 Imports System.Net
 Imports System.Text
@@ -32,7 +35,7 @@ Public Module WebServices
                 If oContext.Request.Url.AbsolutePath.IndexOf("TSStartup", StringComparison.OrdinalIgnoreCase) >= 0 Then
                     Throw New ApplicationException("registration refused")
                 End If
-                sBody = PSmsCall(sRequest)
+                sBody = If(sRequest.Contains("getWeatherbyCityName"), PWeatherCall(sRequest), PSmsCall(sRequest))
                 oContext.Response.StatusCode = 200
             Catch ex As Exception
                 sBody = "<soap:Fault><faultcode>soap:Server</faultcode><faultstring>" & SecurityElement.Escape(ex.Message) & "</faultstring></soap:Fault>"
@@ -44,6 +47,24 @@ Public Module WebServices
             oContext.Response.Close()
         Loop
     End Sub
+
+    ' getWeatherbyCityName (document/literal): WebXml.com.cn reads (5) "high/low", (6) date and weather, (7) wind;
+    ' the tempuri.org service reads (2) weather, (3) "low~high", (4) wind.
+    Private Function PWeatherCall(ByVal sRequest As String) As String
+        Dim oDoc As New XmlDocument
+        oDoc.LoadXml(sRequest)
+        Dim oCall = oDoc.SelectSingleNode("//*[local-name()='Body']/*[1]")
+        Dim sCity = oCall.SelectSingleNode("*[local-name()='theCityName']").InnerText
+        Dim arrItems() As String
+        If oCall.NamespaceURI = "http://WebXml.com.cn/" Then
+            arrItems = {"", sCity, "", "0.gif", Now.ToString("yyyy-MM-dd HH:mm:ss"), "20℃/10℃", Now.ToString("M月d日") & " 晴", "微风"}
+        Else
+            arrItems = {sCity, Now.ToString("yyyy-MM-dd"), "晴", "10℃~20", "微风"}
+        End If
+        Return "<getWeatherbyCityNameResponse xmlns=""" & oCall.NamespaceURI & """><getWeatherbyCityNameResult>" &
+               String.Concat(arrItems.Select(Function(sItem) "<string>" & SecurityElement.Escape(sItem) & "</string>")) &
+               "</getWeatherbyCityNameResult></getWeatherbyCityNameResponse>"
+    End Function
 
     ' One RPC call of urn:SmsServer_wsdl: the body's first element names the operation, its children the arguments.
     Private Function PSmsCall(ByVal sRequest As String) As String

@@ -1,0 +1,254 @@
+Imports ClientDataManage
+Imports ClientShare
+Imports C1.Win.C1FlexGrid
+
+Partial Public Class TSReportOutputForm
+    Inherits UIBrowseForm
+
+    Private isupclienttype As Integer       '往来单位类型（查询条件）
+
+    ''' <summary>金额格式（兑现金额显示用），即 sAmtFormat。</summary>
+    Private ReadOnly Property sAmtFormating() As String
+        Get
+            Return sAmtFormat
+        End Get
+    End Property
+
+#Region "取报表数据"
+    ''' <summary>
+    ''' 按报表号定报表所取的视图/表（sVTableName）。由专门过程取数的报表（科目、日记账、零售收款汇总等）
+    ''' 在过程中自定表名，这里不改。
+    ''' </summary>
+    Private Sub PGetVTableName()
+        Select Case iReportJID
+            Case 61901 '零售单据浏览：汇总为单据，明细为货品行
+                sVTableName = IIf(bIsCollect, "VPosBill", "VPosBillList")
+            Case 61301
+                sVTableName = "VPOrderCarryOutStatus"
+            Case 61302
+                sVTableName = "VSOrderCarryOutStatus"
+            Case 61303
+                sVTableName = "VRepairBillCarryOutStatus"
+            Case 61304
+                sVTableName = "VDeptOrderConfirmList"
+            Case 61307
+                sVTableName = IIf(iJPurchSaleMethod = 5002, "VInStockSaleStatus", "VLFlowSBillCarryOutStatus")
+            Case 61308
+                sVTableName = "VMoveOutCarryOutStatus"
+            Case 61309
+                sVTableName = "VLFlowStockInCarryOutStatus"
+            Case 61311
+                sVTableName = "VInSBillCarryOutStatus"
+            Case 61314
+                sVTableName = "VLFlowPurchStatus2"
+            Case 61783
+                sVTableName = "VInStockPurchStatus"
+            Case 61506 '供应商往来对账单
+                sVTableName = "VPurchaseAccCompare"
+            Case 61516 '客户往来对账单
+                sVTableName = "VSaleAccCompare"
+            Case 61705 '现金银行日记账
+                sVTableName = "VBankIOList"
+            Case 61754 '科目汇总表：凭证分录
+                If iFirstYM = iCurrentYear * 100 + iCurrentMonth Then
+                    sVTableName = "VCurVoucherList"
+                ElseIf iLastYM < iCurrentYear * 100 + iCurrentMonth Then
+                    sVTableName = "VVoucherListHist"
+                Else
+                    sVTableName = "VVoucherListGather"
+                End If
+            Case 61230 '库龄分析表
+                sVTableName = "VStockAnalyse"
+            ' 以下视图的列含报表（TBodyCol）的全部打印列
+            Case 61203 '积分兑奖浏览
+                sVTableName = "VIntegralRealizeBillBrowse"
+            Case 61323 '补货单统计表
+                sVTableName = "VOrderInList"
+            Case 61826 '变价调拨单明细表
+                sVTableName = "VLocalTranStockListBy1216"
+            Case 61910 '营业员日报表
+                sVTableName = "VPosBill"
+            Case 61919 '会员卡领用/返还统计
+                sVTableName = "VMemberCardInOut"
+            Case 61921 '充值分级提成兑现表
+                sVTableName = "VRakeoffBill"
+            Case 61926 '会员积分统计表
+                sVTableName = "VMemberCardIntegralIOList"
+            Case 61930, 61931 '货品兑奖明细表、统计表
+                sVTableName = "VGoodsIntegralList"
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' 取数线程：按报表号调用相应的取数过程，结果放在 oReportDataSet（表名为 sVTableName）；
+    ''' 完成后复位 bGettingReport，PGetReport 的等待循环随之结束。
+    ''' </summary>
+    Private Sub PThreadGetReport()
+        Try
+            Select Case iReportJID
+                Case 61751 '科目余额表
+                    oReportDataSet = PGetAccountBalanceReport()
+                Case 61754 '科目汇总表
+                    oReportDataSet = PGetAccountBalanceGroup()
+                Case 61752 '总账
+                    oReportDataSet = PGetGeneralLedger()
+                Case 61753, 61763, 61764 '明细账、日记账、多栏账
+                    oReportDataSet = PGetAccList()
+                Case 61755, 61757, 61759, 61760, 61765, 61766, 61767, 61768, 61771, 61772, 61775, 61776, 61777, 61778, 61780, 61781
+                    oReportDataSet = PGetAccAuxReport(iReportJID) '辅助核算账
+                Case 61904, 61911 '收款员日报表、零售日收款汇总表
+                    PGetPosCollectReport()
+                Case 61230
+                    PGetStockAnalyseDataSet()
+                Case 61219 '销售分级统计表
+                    PSaleLevelCountReport()
+                Case 61223
+                    oReportDataSet = PGetSaleTaxCountReport("JBillDate = CONVERT(char(10), JBillDate, 102)")
+                Case 61224
+                    oReportDataSet = PGetSaleTaxCountReport("JBillDate = CONVERT(char(10), JBillDate, 102),JMachineID,JBillCode,JGoodsCode,JGoodsName,JModel,JUnit")
+                Case 61705
+                    PGetDataBy61705(oReportDataSet, iJBankID, sJBankID)
+                Case 61804 '日收发存汇总表
+                    If iStockCostMethod = 1 Then
+                        oReportDataSet = PGetGoodsDailyGenLedgerByFirstIn(sJBillDate1, sJBillDate2, iJDeptID, iJStockID, iJClassID, iJGoodsID)
+                    Else
+                        oReportDataSet = PGetGoodsDailyGeneralLedger(sJBillDate1, sJBillDate2, iJDeptID, iJStockID, iJClassID, iJGoodsID)
+                    End If
+                Case Else
+                    If sVTableName <> "" Then oReportDataSet = objClientData.PSelect(sVTableName, sVSelectCondition)
+            End Select
+            Select Case iReportJID
+                Case 61801, 61601, 61602, 61519, 61521, 61922, 61923 '加期初行
+                    PAddOpenRow()
+                Case 61506, 61516
+                    PAddSupClientCurAmt()
+                Case 61316, 61317
+                    PAddReportRowColSum(oReportDataSet)
+                Case 61406
+                    PSetReportTop61406()
+            End Select
+        Catch ex As Exception
+            ' 主线程正以 DoEvents 等待，提示交给它显示
+            If IsHandleCreated Then Invoke(New MethodInvoker(Sub() objMsg.PShowMsgFrom("错误", ex.ToString())))
+        Finally
+            If oReportDataSet Is Nothing Then oReportDataSet = New DataSet
+            If oReportDataSet.Tables.Count = 0 Then oReportDataSet.Tables.Add(sVTableName)
+            sVTableName = oReportDataSet.Tables(0).TableName
+            bGetReportDone = True
+            bGettingReport = False
+        End Try
+    End Sub
+#End Region
+
+    ''' <summary>特定报表的两行列头（第 0 行为分组标题）：尺码报表各尺码列，库存分布表的“合计”。</summary>
+    Private Sub PChangeSpecificHeaderCaption()
+        If thisGrid.Rows.Fixed < 2 Then Exit Sub
+        If objSizeAL.Count > 0 Then PChangeHeaderCaptionForSize(iReportJID)
+        If iReportJID = 61805 Then
+            For Each sCol As String In New String() {"JPrice", "JAmt", "JPointSalePrice", "JPointSaleAmt"}
+                If thisGrid.Cols.Contains(sCol) Then thisGrid.Rows(0).Item(sCol) = "合计"
+            Next
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' 科目 iAccID 的各金额、数量字段取其下级科目之和（末级科目取自身），并记下层次 JLevelID、是否末级 JLastLevelID。
+    ''' </summary>
+    Private Sub PAccountBalance(ByVal oTable As DataTable, ByVal iAccID As Integer, ByVal arrFields() As String, ByVal iLevel As Integer, ByVal iLastLevel As Integer, Optional ByVal iRepID As Integer = 0)
+        Dim oRows() As DataRow = oTable.Select("JID = " & iAccID)
+        If oRows.Length = 0 Then Exit Sub
+        Dim oChildren() As DataRow = oTable.Select("JParentID = " & iAccID & " and JID <> " & iAccID)
+        If oTable.Columns.Contains("JLevelID") Then oRows(0)("JLevelID") = PAccLevel(oTable, iAccID)
+        If oTable.Columns.Contains("JLastLevelID") Then oRows(0)("JLastLevelID") = IIf(oChildren.Length = 0, 1, 0)
+        If oChildren.Length = 0 Then Exit Sub
+        For Each sField As String In arrFields
+            If Not oTable.Columns.Contains(sField) Then Continue For
+            Dim dSum As Decimal = 0
+            For Each oChild As DataRow In oChildren
+                PAccountBalance(oTable, CInt(oChild("JID")), New String() {sField}, iLevel + 1, iLastLevel, iRepID)
+                If Not IsDBNull(oChild(sField)) Then dSum += CDec(oChild(sField))
+            Next
+            oRows(0)(sField) = dSum
+        Next
+    End Sub
+
+    ''' <summary>科目层次，顶级为 1。</summary>
+    Private Function PAccLevel(ByVal oTable As DataTable, ByVal iAccID As Integer) As Integer
+        Dim oRows() As DataRow = oTable.Select("JID = " & iAccID)
+        Do While oRows.Length > 0 AndAlso PAccLevel < 100
+            PAccLevel += 1
+            oRows = oTable.Select("JID = " & Val(oRows(0)("JParentID").ToString) & " and JID <> " & oRows(0)("JID").ToString)
+        Loop
+    End Function
+
+    ''' <summary>
+    ''' 总账：上级科目 iAccID 在 oLedgerDS 中没有自身的行时，按年月把各下级科目的行合计成它的行（期初行 JYear 为年*10000）。
+    ''' </summary>
+    Private Sub PParentAccount(ByVal oAccTable As DataTable, ByVal iAccID As Integer, ByVal oLedgerDS As DataSet, ByVal iStartMonth As Integer, ByVal iEndMonth As Integer, ByVal oOpenDS As DataSet)
+        Dim oLedger As DataTable = oLedgerDS.Tables(0)
+        If oAccTable.Select("JParentID = " & iAccID & " and JID <> " & iAccID).Length = 0 Then Exit Sub
+        If oLedger.Select("JAccID = " & iAccID).Length > 0 Then Exit Sub
+        Dim sChildIDs As String = oTreeRelation.PTreeID(oAccTable, iAccID, 0)
+        Dim oAccRow As DataRow = oAccTable.Select("JID = " & iAccID)(0)
+        Dim oKeys As New Dictionary(Of String, DataRow)
+        For Each oRow As DataRow In oLedger.Select("JAccID in (" & sChildIDs & ") and JAccID <> " & iAccID)
+            Dim sKey As String = oRow("JYear").ToString & "/" & If(oLedger.Columns.Contains("JMonth"), oRow("JMonth").ToString, "")
+            Dim oNew As DataRow = Nothing
+            If Not oKeys.TryGetValue(sKey, oNew) Then
+                oNew = oLedger.NewRow
+                oNew.ItemArray = oRow.ItemArray
+                For Each oCol As DataColumn In oLedger.Columns
+                    If oAccTable.Columns.Contains(oCol.ColumnName) AndAlso oCol.ColumnName <> "JID" Then oNew(oCol) = oAccRow(oCol.ColumnName)
+                Next
+                oNew("JAccID") = iAccID
+                oKeys.Add(sKey, oNew)
+                oLedger.Rows.Add(oNew)
+            Else
+                For Each oCol As DataColumn In oLedger.Columns
+                    If (oCol.DataType Is GetType(Decimal) OrElse oCol.DataType Is GetType(Double)) AndAlso oCol.ColumnName <> "JYear" AndAlso Not IsDBNull(oRow(oCol)) Then
+                        oNew(oCol) = IIf(IsDBNull(oNew(oCol)), 0, oNew(oCol)) + oRow(oCol)
+                    End If
+                Next
+            End If
+        Next
+    End Sub
+
+    ''' <summary>显示货品照片（TGoods.JPhoto）。</summary>
+    Private Sub PUseDisplayPhoto(ByVal sValue As String, ByVal sField As String)
+        Dim oDS As DataSet = objClientData.PSelectByFields("TGoods", "JPhoto", " where " & sField & " = '" & Replace(sValue, "'", "''") & "'")
+        If oDS.Tables(0).Rows.Count = 0 OrElse IsDBNull(oDS.Tables(0).Rows(0)(0)) Then
+            objMsg.PMsgString("该货品没有照片。")
+            Exit Sub
+        End If
+        Dim frmPhoto As New Form
+        Dim picPhoto As New PictureBox
+        picPhoto.Dock = DockStyle.Fill
+        picPhoto.SizeMode = PictureBoxSizeMode.Zoom
+        picPhoto.Image = Image.FromStream(New IO.MemoryStream(CType(oDS.Tables(0).Rows(0)(0), Byte())))
+        frmPhoto.Text = sValue
+        frmPhoto.Controls.Add(picPhoto)
+        frmPhoto.ShowDialog(Me)
+    End Sub
+
+    ''' <summary>一行各可见列的文字，以制表符分隔（粘贴到 Excel 成一行）。</summary>
+    Private Function PGridRowText(ByVal iRow As Integer) As String
+        Dim oTexts As New List(Of String)
+        For iCol As Integer = 0 To grdList.Cols.Count - 1
+            If grdList.Cols(iCol).Visible Then oTexts.Add(If(IsDBNull(grdList(iRow, iCol)) OrElse grdList(iRow, iCol) Is Nothing, "", grdList(iRow, iCol).ToString))
+        Next
+        Return String.Join(vbTab, oTexts.ToArray)
+    End Function
+
+    Private Sub cmiCopyReport_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmiCopyReport.Click
+        Dim oLines As New List(Of String)
+        For iRow As Integer = 0 To grdList.Rows.Count - 1
+            oLines.Add(PGridRowText(iRow))
+        Next
+        If oLines.Count > 0 Then Clipboard.SetText(String.Join(vbCrLf, oLines.ToArray))
+    End Sub
+
+    Private Sub cmiCopyRow_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmiCopyRow.Click
+        If grdList.Row >= 0 Then Clipboard.SetText(PGridRowText(grdList.Row))
+    End Sub
+
+End Class

@@ -1,0 +1,86 @@
+''' <summary>
+''' 报表查询条件：日期（或年月）区间与机构，确定后 bIsCarryOut 为 True，TSReportOutputForm 取回各条件字段。
+''' sSelectCondition(0) 为报表视图的 where 条件，(1) 为机构权限条件；iJID()、sSelectCondition() 按位置存各条件。
+''' </summary>
+Public Class TSReportQueryConditionForm
+    Inherits SystemShare.ImeForm
+
+#Region "传入"
+    Public iReportJID, iStockCostMethod, iCurrentYear, iCurrentMonth, iSeleBillFunctionID As Integer
+    Public oReportConditDataSet As DataSet
+    Public sSelectConditionNew() As String
+    Public iJIDNew() As Integer
+    Public sStartCon, sOverAccCode, sStartAccCode As String
+#End Region
+
+#Region "传出"
+    Public bIsCarryOut, bIncludeNoMarkBill, bJNomoney As Boolean
+    Public iJID(99) As Integer
+    Public sSelectCondition(99) As String
+    Public sJBillDate1, sJBillDate2, sJYear1, sJMonth1, sJYear2, sJMonth2 As String
+    Public iFirstYM, iLastYM, iYear As Integer
+    Public sJBillCode, sJDeptID, sJStockID, sJHandleID, sJSupClientID, sJClassID, sJGoodsID, sJGoodsName, sJModel, sJUnit As String
+    Public sJBankID, sJSecondDeptID, sJAccID, sMemberCardCode, sJMoveInStockID, sJInputrID, sJSaleTypeName, sColorName As String
+    Public sJMachineID As String = "全部"
+    Public sPosDate, sBatchCode, sDeptScopeCon, sPosBillCon, sGroupByName, sGroupByID, sGroupByCode As String
+    Public sOpenSelectCondition, sSeleCon3, sMaxDeptCon, sMaxClassCon, sInSupGoodsCon, sMaxBankClassCon As String
+    Public sCondition93, sCondition94, sJMultiColName, sJSaveCardID, sCompetitionNumber As String
+    Public iCardType, iIsZeroStatus, iCompetition, iColorID, iClearType, iMinLevel, iMaxLevel As Integer
+    Public iJDeptID, iJStockID, iJBankID, iJAccID, iJClassID, iJGoodsID, iJSupClientID, iJCardClassID, isupclienttype As Integer
+    Public iJBrandID, iJHandleID, iPurchSaleAim, iSaleRatio, iAccClassID, iAccID, iAccLevelID As Integer
+    Public iAccMutilColID As Integer
+    Public iAccMutilColIDID As Integer = 1
+    Public iLevel1, iFixAssetID As Integer
+    Public iLadderDays(9) As Integer
+    Public oArrayAccIDs As New ArrayList
+#End Region
+
+    Private dtpJBillDate1 As New DateTimePicker With {.Format = DateTimePickerFormat.Short}
+    Private dtpJBillDate2 As New DateTimePicker With {.Format = DateTimePickerFormat.Short}
+
+    Public Sub New()
+        MyBase.New()
+        StartPosition = FormStartPosition.CenterParent
+        ClientSize = New Size(320, 110)
+        Dim lblJBillDate As New Label With {.Text = "日期：", .TextAlign = ContentAlignment.MiddleRight}
+        lblJBillDate.SetBounds(4, 16, 50, 22)
+        dtpJBillDate1.SetBounds(56, 16, 120, 22)
+        dtpJBillDate1.Value = Today.AddDays(1 - Today.Day)
+        dtpJBillDate2.SetBounds(186, 16, 120, 22)
+        Dim btnPSure As New Button With {.Text = "确定", .DialogResult = DialogResult.OK}
+        btnPSure.SetBounds(136, 70, 80, 26)
+        AddHandler btnPSure.Click, AddressOf btnPSure_Click
+        Dim btnPCancel As New Button With {.Text = "取消", .DialogResult = DialogResult.Cancel}
+        btnPCancel.SetBounds(226, 70, 80, 26)
+        Controls.AddRange(New Control() {lblJBillDate, dtpJBillDate1, dtpJBillDate2, btnPSure, btnPCancel})
+        AcceptButton = btnPSure
+        CancelButton = btnPCancel
+    End Sub
+
+    ''' <summary>按日期区间 dBegin..dEnd 定各条件（与按“确定”相同）。</summary>
+    Public Sub PSetCondition(ByVal dBegin As Date, ByVal dEnd As Date)
+        sJBillDate1 = dBegin.ToString("yyyy-MM-dd")
+        sJBillDate2 = dEnd.ToString("yyyy-MM-dd")
+        sJYear1 = dBegin.Year.ToString : sJMonth1 = dBegin.Month.ToString
+        sJYear2 = dEnd.Year.ToString : sJMonth2 = dEnd.Month.ToString
+        iYear = dEnd.Year
+        iFirstYM = dBegin.Year * 100 + dBegin.Month
+        iLastYM = dEnd.Year * 100 + dEnd.Month
+        For i As Integer = 0 To sSelectCondition.Length - 1
+            sSelectCondition(i) = ""
+        Next
+        sSelectCondition(1) = New ClientShare.UIBrowseForm().PGetMaxDeptLimCondition("JDeptID", 0)
+        If iReportJID >= 61751 AndAlso iReportJID <= 61781 Then '科目账表按会计年月
+            sSelectCondition(0) = " where JYear * 100 + JMonth between " & iFirstYM & " and " & iLastYM & sSelectCondition(1)
+        Else
+            sSelectCondition(0) = " where JBillDate >= '" & sJBillDate1 & "' and JBillDate < '" & dEnd.AddDays(1).ToString("yyyy-MM-dd") & "'" & sSelectCondition(1)
+        End If
+        sOpenSelectCondition = " where JBillDate < '" & sJBillDate1 & "'" & sSelectCondition(1)
+        bIsCarryOut = True
+    End Sub
+
+    Private Sub btnPSure_Click(ByVal sender As Object, ByVal e As EventArgs)
+        PSetCondition(dtpJBillDate1.Value.Date, dtpJBillDate2.Value.Date)
+    End Sub
+
+End Class

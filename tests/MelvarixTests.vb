@@ -1,0 +1,59 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+' 014's start (Sub Main picks the main window from AStationPara.dat) and its dispatcher
+' (PEventInterface opens the class a function ID stands for), under Xvfb. A timer notes the type of
+' every form that opens and closes it, so the log-in and the program's dialogs do not wait.
+Public Class MelvarixTests
+
+    Private Shared Function PRunClosing(ByVal fAct As Action) As List(Of Type)
+        Dim lSeen As New List(Of Type)
+        Dim lOld = Application.OpenForms.Cast(Of Form).ToList
+        Dim t As New Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub()
+                               ClientDataManage.ClientPara.iStartStep = 0 ' closing asks nothing
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).Except(lOld).ToList
+                                   lSeen.Add(f.GetType) : f.Close()
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            fAct()
+        Finally
+            t.Stop()
+        End Try
+        Return lSeen
+    End Function
+
+    <Theory>
+    <InlineData("1000012962", "", "MDIForm5")>
+    <InlineData("1000012966", "", "MDIForm4")>
+    <InlineData("1000012965", "", "MDIForm3")>
+    <InlineData("1000012965", "1", "MDIForm")>
+    Public Sub StationFilePicksMainWindow(ByVal sLine1 As String, ByVal sLine4 As String, ByVal sForm As String)
+        Dim sFile = IO.Path.Combine(Application.StartupPath, "AStationPara.dat")
+        Dim sOld = If(IO.File.Exists(sFile), IO.File.ReadAllText(sFile), Nothing)
+        IO.File.WriteAllText(sFile, sLine1 & vbCrLf & vbCrLf & vbCrLf & sLine4 & vbCrLf)
+        Try
+            Dim oMain = GetType(MELVARIX.MDIForm).Assembly.GetType("MELVARIX.SubMain").GetMethod("Main")
+            Dim lSeen = PRunClosing(Sub() oMain.Invoke(Nothing, Nothing))
+            Assert.Equal(sForm, lSeen.First(Function(x) x.Namespace = "MELVARIX").Name)
+        Finally
+            If sOld Is Nothing Then IO.File.Delete(sFile) Else IO.File.WriteAllText(sFile, sOld)
+        End Try
+    End Sub
+
+    ' 30631 is a card-integral job in MDIForm3 and the bill query in the other three windows.
+    <Theory>
+    <InlineData(GetType(MELVARIX.MDIForm3), GetType(ClientShare.ClearCardIntegral))>
+    <InlineData(GetType(MELVARIX.MDIForm4), GetType(ClientShare.TSBillQueryConditionForm))>
+    <InlineData(GetType(MELVARIX.MDIForm5), GetType(ClientShare.TSBillQueryConditionForm))>
+    <InlineData(GetType(MELVARIX.MDIForm), GetType(ClientShare.TSBillQueryConditionForm))>
+    Public Sub DispatcherOpensTheFunctionsClass(ByVal tWindow As Type, ByVal tTarget As Type)
+        Dim f As Form = Activator.CreateInstance(tWindow)
+        Dim lSeen = PRunClosing(Sub() tWindow.GetMethod("PEventInterface").Invoke(f, {30631}))
+        Assert.Equal({tTarget}, lSeen.Distinct)
+        f.Dispose()
+    End Sub
+
+End Class

@@ -1,0 +1,114 @@
+Imports System.Reflection
+Imports Xunit
+
+' 011 QueryClient: rules of the report viewer and the user-report formulas that need no server.
+Public Class QueryClientTests
+
+    Shared Sub New()
+        ClientDataManage.ClientPara.iCurYear = 2024 ' the log-in's accounting period; the viewer's fields read it
+        ClientDataManage.ClientPara.iCurMonth = 3
+    End Sub
+
+    Private Shared Function PCall(ByVal o As Object, ByVal sName As String, ByVal ParamArray args() As Object) As Object
+        Return o.GetType().GetMethod(sName, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(o, args)
+    End Function
+
+    Private Shared Sub PSet(ByVal o As Object, ByVal sName As String, ByVal oValue As Object)
+        o.GetType().GetField(sName, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(o, oValue)
+    End Sub
+
+    ' 自定义报表：单元格公式 PPLUS/PSUM 与四则运算；非公式原样显示
+    <Fact>
+    Public Sub UserReportEvaluatesCellFormulas()
+        Using f As New QueryClient.frmUserReport
+            PSet(f, "sRegexText", PCall(f, "PGetFinanceRegexText"))
+            Dim g = CType(f.GetType().GetField("_flgUserReport", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), C1.Win.C1FlexGrid.C1FlexGrid)
+            g.Rows.Count = 6 : g.Cols.Count = 5
+            g(2, 2) = "100.00" : g(2, 3) = "50.50" : g(3, 2) = "1" : g(3, 3) = "x"
+            Assert.Equal("301.00", PCall(f, "PGetCellResult", "=PPLUS(B2,C2)*2"))
+            Assert.Equal("151.50", PCall(f, "PGetCellResult", "=PSUM(B2:C3)"))
+            Assert.Equal("资产", PCall(f, "PGetCellResult", "资产"))
+            Assert.Equal("=PPLUS(B2)x", PCall(f, "PGetCellResult", "=PPLUS(B2)x"))
+        End Using
+    End Sub
+
+    ' 科目余额：上级科目取下级之和，记层次与末级
+    <Fact>
+    Public Sub AccountBalanceRollsUpToParents()
+        Dim t As New DataTable
+        t.Columns.Add("JID", GetType(Integer)) : t.Columns.Add("JParentID", GetType(Integer))
+        t.Columns.Add("JLevelID", GetType(Integer)) : t.Columns.Add("JLastLevelID", GetType(Integer))
+        t.Columns.Add("JDebitAmt", GetType(Decimal))
+        t.Rows.Add(1, 0, 0, 0, DBNull.Value) : t.Rows.Add(2, 1, 0, 0, 10D) : t.Rows.Add(3, 1, 0, 0, DBNull.Value) : t.Rows.Add(4, 3, 0, 0, 5D)
+        Using f As New QueryClient.TSReportOutputForm
+            PCall(f, "PAccountBalance", t, 1, New String() {"JDebitAmt"}, 0, 0, 61751)
+        End Using
+        Assert.Equal(15D, t.Rows(0)("JDebitAmt"))
+        Assert.Equal(5D, t.Rows(2)("JDebitAmt"))
+        Assert.Equal({1, 2, 2, 3}, t.Rows.Cast(Of DataRow).Select(Function(r) CInt(r("JLevelID"))).ToArray)
+        Assert.Equal({0, 1, 0, 1}, t.Rows.Cast(Of DataRow).Select(Function(r) CInt(r("JLastLevelID"))).ToArray)
+    End Sub
+
+End Class
+
+' A report through TSReportOutputForm's own loading (thread, view, columns, totals) against a new account
+' set (001's AccountSet restores the template into the SQL Server stand-in) with the middle layer
+' in-process. Needs PostgreSQL with role sa / password sa.
+Public Class QueryClientReportTests
+    Private Shared ReadOnly oServer As New SqlServerStandIn.TdsServer(0, "127.0.0.1:5432")
+    Private Shared ReadOnly iCreate As Integer
+    Private Shared ReadOnly sError As String = ""
+
+    Shared Sub New()
+        oServer.PStart()
+        Dim ds As New DataSet("NewDataSet")
+        Dim t = ds.Tables.Add("SAdminCon")
+        For Each s In {"JServer", "JLogUser", "JLogPw"} : t.Columns.Add(s) : Next
+        t.Columns.Add("JTallaZoPara2", GetType(Integer))
+        t.Rows.Add("127.0.0.1," & oServer.iPort, "sa", SystemShare.sysFunction.PSetPassNumber("sa"), 0)
+        Dim sXml = IO.Path.Combine(Windows.Forms.Application.StartupPath, "SAdminCon.xml")
+        ds.WriteXml(sXml & ".new", XmlWriteMode.WriteSchema)
+        If IO.File.Exists(sXml) Then IO.File.Replace(sXml & ".new", sXml, Nothing) Else IO.File.Move(sXml & ".new", sXml)
+        DataAccess.MiddleLayerPara.oServerParaDS = Nothing
+        iCreate = New DataAccess.AccountSet().CreAccSet("MELVARIX9914", IO.Path.GetDirectoryName(GetType(DataAccess.AccountSet).Assembly.Location), sError)
+        ' report 61901's columns (when the template holds none) and two retail bills, the first with two goods lines
+        Using c As New Data.SqlClient.SqlConnection("data source=127.0.0.1," & oServer.iPort & ";initial Catalog=MELVARIX9914;user id=sa;password=sa")
+            c.Open()
+            Dim sSql = If(New Data.SqlClient.SqlCommand("SELECT count(*) FROM TBodyCol WHERE JFunctionID = 61901", c).ExecuteScalar() > 0, "", "INSERT TBodyCol (JFunctionID,JNameNumber,JFieldName,JSystemName,JCustomName,JColumnWidth,JIsPrint,JIsDisp,JTextAlignID,JCoustomWith) VALUES " &
+                "(61901,'1','JBillDate','日期','日期','20',1,1,1,0),(61901,'2','JSequenceID','单号','单号','16',1,1,1,0) ") &
+                "INSERT TPosBill (JBillDate,JStockID,JCustomID,JBillAmt,JHandleID,JInputrID,JSequenceID,JMachineID,JMemo,JGridType,JCommissionRate,JSupClientID,JWithdrawID,JSaleType) VALUES " &
+                "('2024-03-05',0,0,12.5,0,0,1001,0,'',3001,0,0,0,0),('2024-03-06',0,0,7.5,0,0,1002,0,'',3001,0,0,0,0) " &
+                "INSERT TPosGrid (JBillID,JGoodsID,JGridQty,JGridAmt) VALUES (1,1,1,10),(1,2,1,2.5),(2,1,1,7.5)"
+            Using cmd As New Data.SqlClient.SqlCommand(sSql, c) : cmd.ExecuteNonQuery() : End Using
+        End Using
+        ClientDataManage.BasicClientData.objTransBasic = New DataAccess.TransBasic
+        ClientDataManage.BasicClientData.objTransData = New DataAccess.TransData
+        ClientDataManage.BasicClientData.objQueryData = New DataAccess.QueryData
+        ClientDataManage.BasicClientData.iDALPara = {9914, DataAccess.MiddleLayerPara.iClientVer, 0, 0, 0, 0}
+        ClientShare.UISupportForm.objClientData = New ClientDataManage.ClientData
+        ' the remoting proxies that New ClientData made for the other services are dropped again (other tests make their own)
+        For Each f In GetType(ClientDataManage.BasicClientData).GetFields().Where(Function(x) x.IsStatic AndAlso x.FieldType.IsInterface)
+            If Runtime.Remoting.RemotingServices.IsTransparentProxy(f.GetValue(Nothing)) Then f.SetValue(Nothing, Nothing)
+        Next
+        ClientDataManage.ClientPara.iCurYear = 2024 : ClientDataManage.ClientPara.iCurMonth = 3
+    End Sub
+
+    ' 零售单据浏览 opened from another report (bIsTransfer): goods lines, then “汇总” lists the bills
+    <Fact>
+    Public Sub RetailBillBrowseOpensWithRowsAndSummarises()
+        Assert.True(iCreate = 1, sError)
+        Using f As New QueryClient.TSReportOutputForm With {.iReportJID = 61901, .bIsTransfer = True, .bStandard = True,
+                .sVSelectCondition = " where JBillDate >= '2024-03-01' and JBillDate < '2024-04-01'", .sJBillDate1 = "2024-03-01", .sJBillDate2 = "2024-03-31"}
+            f.Show()
+            Dim g = CType(GetType(QueryClient.TSReportOutputForm).GetField("_grdList", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), C1.Win.C1FlexGrid.C1FlexGrid)
+            Assert.Equal("VPosBillList", f.sVTableName)
+            Assert.Equal(3, g.Rows.Count - g.Rows.Fixed - 1) ' goods lines and the total row
+            Dim oProduct = CType(GetType(ClientShare.UISupportForm).GetField("_tbbPProduct", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), ToolBarButton)
+            GetType(QueryClient.TSReportOutputForm).GetMethod("tlbUISupport_ButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {f, New ToolBarButtonClickEventArgs(oProduct)})
+            Assert.Equal("明细", oProduct.Text)
+            Assert.Equal("VPosBill", f.sVTableName)
+            Assert.Equal(2, g.Rows.Count - g.Rows.Fixed - 1)
+        End Using
+    End Sub
+
+End Class
