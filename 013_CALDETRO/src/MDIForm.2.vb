@@ -29,7 +29,7 @@ Partial Public Class MDIForm
 
 #Region "窗体事件"
 
-    Private Sub MDIForm_Activated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MDIForm_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         Dim frmForm As Form
 
         ' All owned windows are minimized only when the cursor is below the top of pnlLinkLabel on
@@ -43,7 +43,7 @@ Partial Public Class MDIForm
         End If
     End Sub
 
-    Private Sub MDIForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub MDIForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' Load closes the window right after a failed sign-in, so objClientData may still be
         ' Nothing here.
         If Not objClientData Is Nothing Then
@@ -51,11 +51,10 @@ Partial Public Class MDIForm
         End If
     End Sub
 
-    Private Sub MDIForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MDIForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim ex As Exception
         Dim oStartSoft As SystemShare.StartSoft
-        Dim objSystemLogic As SystemShare.SystemLogic
 
         Try
             ' A failure to register the firewall entry is ignored, and startup continues.

@@ -51,7 +51,7 @@ Partial Public Class MDIForm
 
     End Sub
 
-    Private Sub pnlSele_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub pnlSele_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlSele.SizeChanged
         ' Below 120 pixels of panel width the recipient list is hidden rather than squeezed.
         If pnlSele.Size.Width < 120 Then
             cmbJUserID.Visible = False

@@ -175,19 +175,19 @@ Partial Public Class MDIForm
     End Sub
 
 #Region "隐藏其他菜单"
-    Private Sub mnuAgency_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuAgency_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAgency.Click
         POpenBasicFormByDept(30100, 1)
     End Sub
 
-    Private Sub mnuLeagueSaler_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuLeagueSaler_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuLeagueSaler.Click
         POpenBasicFormByDept(30130, 1)
     End Sub
 
-    Private Sub mnuLeagueSupply_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuLeagueSupply_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuLeagueSupply.Click
         POpenBasicFormByDept(30135, 1)
     End Sub
 
-    Private Sub mnuDept_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuDept_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDept.Click
         POpenBasicFormByDept(30100, 2)
     End Sub
 #End Region
@@ -204,7 +204,7 @@ Partial Public Class MDIForm
         POpenBasicForm(30500)
     End Sub
 
-    Private Sub mnuExpenses_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuExpenses_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuExpenses.Click
         POpenBasicForm(30610)
     End Sub
 
@@ -351,7 +351,7 @@ Partial Public Class MDIForm
         PUseReportOutputForm(61753)
     End Sub
 
-    Private Sub mnuAccDayList_Click_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuAccDayList_Click_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAccDayList_Click.Click
         PUseReportOutputForm(61763)
     End Sub
 
@@ -439,31 +439,31 @@ Partial Public Class MDIForm
         PMax(80122)
     End Sub
 
-    Private Sub mnuAccForGoodsClass_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuAccForGoodsClass_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAccForGoodsClass.Click
         PShowAccForBillForm(306000)
     End Sub
 
-    Private Sub mnuAccForBank_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuAccForBank_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAccForBank.Click
         PShowAccForBillForm(307100)
     End Sub
 
-    Private Sub mnuAccForIncomeExpenses_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuAccForIncomeExpenses_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAccForIncomeExpenses.Click
         PShowAccForBillForm(306100)
     End Sub
 
-    Private Sub mnuAccForFixedAsset_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuAccForFixedAsset_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAccForFixedAsset.Click
         PShowAccForBillForm(307200)
     End Sub
 
-    Private Sub mnuAccForDeferredCharge_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuAccForDeferredCharge_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAccForDeferredCharge.Click
         PShowAccForBillForm(307300)
     End Sub
 
-    Private Sub mnuAccForOtherItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuAccForOtherItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAccForOtherItem.Click
         PShowAccForBillForm(217100)
     End Sub
 
-    Private Sub mnuAccForInOutType_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuAccForInOutType_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAccForInOutType.Click
         PShowAccForBillForm(301600)
     End Sub
 
@@ -487,15 +487,15 @@ Partial Public Class MDIForm
         PMax(iFuncID)
     End Sub
 
-    Private Sub mnuCreateAccForBill_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuCreateAccForBill_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCreateAccForBill.Click
         Call PShowCreateAccBillForm(80123)
     End Sub
 
-    Private Sub mnuCreateBillForCost_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuCreateBillForCost_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCreateBillForCost.Click
         Call PShowCreateAccBillForm(80124)
     End Sub
 
-    Private Sub mnuReOrderBillCode_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuReOrderBillCode_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuReOrderBillCode.Click
         If Not PShowHider(80125) Then
             If objClientData.PChkPower(80125, 35010) Then
                 If ClientShare.UISupportForm.GetInstance(80125) Then
@@ -512,12 +512,12 @@ Partial Public Class MDIForm
         PMax(80125)
     End Sub
 
-    Private Sub mnuCreateUFAcc_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuCreateUFAcc_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCreateUFAcc.Click
         Call PShowCreateAccBillForm(80126)
     End Sub
 
 #Region "新菜单 核算部分"
-    Private Sub mnuAcc_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuAcc_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAcc.Click
         PUseReportOutputForm(61755)
     End Sub
 #End Region
@@ -572,7 +572,7 @@ Partial Public Class MDIForm
     End Sub
 
     '菜单栏 即时通讯
-    Private Sub MenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
         PMsgInfrom()
     End Sub
     '判断InnerMdi窗体中是否已经打开新窗口，如果已打开则激活之
@@ -593,11 +593,11 @@ Partial Public Class MDIForm
     End Function
 
     '人员账资产负债表
-    Private Sub mnuPerson_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuPerson_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPerson.Click
         PUseReportOutputForm(61757)
     End Sub
 
-    Private Sub mnuDeptAcc_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuDeptAcc_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDeptAcc.Click
         PUseReportOutputForm(61759)
     End Sub
 
@@ -609,43 +609,43 @@ Partial Public Class MDIForm
         End If
     End Sub
 
-    Private Sub mnuCreateCostUFAcc_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuCreateCostUFAcc_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCreateCostUFAcc.Click
         PShowCreateAccBillForm(80127)
     End Sub
 
-    Private Sub AccForPosSettlement_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub AccForPosSettlement_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AccForPosSettlement.Click
         PShowAccForBillForm(120701)
     End Sub
 
-    Private Sub mnuDeptDeptAcc_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuDeptDeptAcc_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDeptDeptAcc.Click
         PUseReportOutputForm(61760)
     End Sub
 
-    Private Sub mnuClientAcc_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuClientAcc_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuClientAcc.Click
         PUseReportOutputForm(61765)
     End Sub
 
-    Private Sub mnuClientClientAcc_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuClientClientAcc_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuClientClientAcc.Click
         PUseReportOutputForm(61766)
     End Sub
 
-    Private Sub mnuSupplierAcc_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuSupplierAcc_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSupplierAcc.Click
         PUseReportOutputForm(61767)
     End Sub
 
-    Private Sub mnuSpuSuplierAcc_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuSpuSuplierAcc_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSpuSuplierAcc.Click
         PUseReportOutputForm(61768)
     End Sub
 
-    Private Sub mnuStock_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuStock_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuStock.Click
         POpenBasicForm(30200)
     End Sub
 
-    Private Sub mnuGoodsSort_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuGoodsSort_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuGoodsSort.Click
         POpenBasicForm(30600)
     End Sub
 
-    Private Sub mnuGoodsDetails_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuGoodsDetails_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuGoodsDetails.Click
         PGoodsListBrowseForm(30900)
     End Sub
 
@@ -664,8 +664,12 @@ Partial Public Class MDIForm
         PMax(iFuncID)
     End Sub
 
-    Private Sub mnuPersonDetial_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuPersonDetial_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPersonDetial.Click
         PUseReportOutputForm(61770)
+    End Sub
+
+    Private Sub mnuDeptDetial_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDeptDetial.Click
+        PUseReportOutputForm(61761)
     End Sub
 
     Private Sub PSingleVersionMenuFalse()
@@ -678,12 +682,12 @@ Partial Public Class MDIForm
         mnuSeparator4.Visible = False
     End Sub
 
-    Private Sub mnuBalanceGroup_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuBalanceGroup_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuBalanceGroup.Click
         PUseReportOutputForm(61754)
 
     End Sub
 
-    Private Sub mnuTransferDefine_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuTransferDefine_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTransferDefine.Click
         PShowTransferDefineForm()
     End Sub
 
@@ -700,7 +704,7 @@ Partial Public Class MDIForm
         PMax(30775)
     End Sub
 
-    Private Sub mnuAutoTransfer_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuAutoTransfer_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAutoTransfer.Click
         If (objClientData.PChkPower(80128, 35010)) Then
             ' Here permission is checked first, so even an already open form is brought forward
             ' only for a permitted user.
@@ -719,7 +723,7 @@ Partial Public Class MDIForm
 
     End Sub
 
-    Private Sub LinkLabel1_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
+    Private Sub LinkLabel1_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
         Try
             LinkLabel1.LinkVisited = True
             System.Diagnostics.Process.Start("http://www.vendor.example")
@@ -728,11 +732,11 @@ Partial Public Class MDIForm
         End Try
     End Sub
 
-    Private Sub cmbJUserID_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmbJUserID_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbJUserID.Leave
         cmbJUserID_SelectedIndexChanged(sender, e)
     End Sub
 
-    Private Sub cmbJUserID_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmbJUserID_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbJUserID.SelectedIndexChanged
         ' The trimmed text is remembered in sTmp so that a Leave after a selection, or the same
         ' text entered again, does not repeat the lookup.
         If sTmp <> cmbJUserID.Text.Trim Then
@@ -773,22 +777,22 @@ Partial Public Class MDIForm
         End If
     End Sub
 
-    Private Sub btnPSend_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnPSend_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnPSend.Click
         PUpMsgTxt()
     End Sub
 
-    Private Sub rtxDisplay_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub rtxDisplay_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rtxDisplay.TextChanged
         pnlMsg.Visible = False
     End Sub
 
-    Private Sub btnQuery_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnQuery_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnQuery.Click
 
         Dim oUI As ClientShare.QueryMsg = New ClientShare.QueryMsg()
         oUI.ShowDialog()
 
     End Sub
 
-    Private Sub lsvBill_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lsvBill_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lsvBill.DoubleClick
         PDoubleClickByLsv(lsvBill)
     End Sub
 
@@ -808,7 +812,7 @@ Partial Public Class MDIForm
     End Sub
 
 
-    Private Sub bwSendMes_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+    Private Sub bwSendMes_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bwSendMes.DoWork
         Dim sTerm As String = ""
         ' Polling only runs once a user is logged in; with iUserID at zero or below the worker
         ' does nothing.

@@ -8,7 +8,7 @@ Imports BasicEdit
 Partial Public Class MDIForm
     Inherits ImeForm
 
-    Private Sub mnuMuiltColAcc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuMuiltColAcc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMuiltColAcc.Click
         ' A new form is built only when PShowHider returns False for this ID.
         If PShowHider(61764) = False Then
             If UISupportForm.GetInstance(61764) Then
@@ -23,39 +23,39 @@ Partial Public Class MDIForm
         End If
     End Sub
 
-    Private Sub MnuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MnuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuItem.Click
         POpenBasicForm(30210)
     End Sub
 
-    Private Sub mnuItemAcc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuItemAcc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuItemAcc.Click
         PUseReportOutputForm(61771)
     End Sub
 
-    Private Sub mnuItemItemAcc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuItemItemAcc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuItemItemAcc.Click
         PUseReportOutputForm(61772)
     End Sub
 
-    Private Sub mnuAccClass_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuAccClass_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAccClass.Click
         POpenBasicForm(30222)
     End Sub
 
-    Private Sub mnuAssetsClass_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuAssetsClass_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAssetsClass.Click
         POpenBasicForm(30165)
     End Sub
 
-    Private Sub mnuAssetsAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuAssetsAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAssetsAdd.Click
         POpenBasicForm(30166)
     End Sub
 
-    Private Sub mnuAssetSub_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuAssetSub_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAssetSub.Click
         POpenBasicForm(30167)
     End Sub
 
-    Private Sub mnuAssetStatus_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuAssetStatus_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAssetStatus.Click
         POpenBasicForm(30168)
     End Sub
 
-    Private Sub mnuAssetAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuAssetAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAssetAdd.Click
         ' The instance check runs before the permission check, so a refused instance shows no
         ' permission message.
         If UISupportForm.GetInstance(30773) Then
@@ -76,7 +76,7 @@ Partial Public Class MDIForm
 
     End Sub
 
-    Private Sub mnuAssetSubtract_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuAssetSubtract_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAssetSubtract.Click
         ' A denied permission shows message 60091 and leaves any already-open window
         ' untouched.
         If objClientData.PChkPower(1703, 35010) Then
@@ -98,7 +98,7 @@ Partial Public Class MDIForm
         End If
     End Sub
 
-    Private Sub mnuAssetTrans_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuAssetTrans_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAssetTrans.Click
         If objClientData.PChkPower(1702, 35010) Then
             For Each dForm As Form In Me.OwnedForms
                 If dForm.Name = "FixAssetChangeBill" Then
@@ -114,7 +114,7 @@ Partial Public Class MDIForm
         End If
     End Sub
 
-    Private Sub mnuDepreInput_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuDepreInput_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDepreInput.Click
         If objClientData.PChkPower(1704, 35010) Then
             For Each dForm As Form In Me.OwnedForms
                 If dForm.Name = "FixAssetWorkload" Then
@@ -150,7 +150,7 @@ Partial Public Class MDIForm
         End If
     End Sub
 
-    Private Sub mnuAssetDepreciation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuAssetDepreciation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuUsedDepre.Click
         If objClientData.PChkPower(1705, 35010) Then
             For Each dForm As Form In Me.OwnedForms
                 If dForm.Name = "AssetDepreciation" Then
@@ -168,19 +168,19 @@ Partial Public Class MDIForm
         End If
     End Sub
 
-    Private Sub mnuInnerClientAcc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuInnerClientAcc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuInnerClientAcc.Click
         PUseReportOutputForm(61775)
     End Sub
 
-    Private Sub mnuInnerClientClientAcc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuInnerClientClientAcc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuInnerClientClientAcc.Click
         PUseReportOutputForm(61776)
     End Sub
 
-    Private Sub mnuInnerSupClientAcc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuInnerSupClientAcc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuInnerSupClientAcc.Click
         PUseReportOutputForm(61777)
     End Sub
 
-    Private Sub mnuInnerSupClientSupClientAcc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuInnerSupClientSupClientAcc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuInnerSupClientSupClientAcc.Click
         PUseReportOutputForm(61778)
     End Sub
 
@@ -214,7 +214,7 @@ Partial Public Class MDIForm
         GC.Collect()
     End Sub
 
-    Private Sub MenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem5.Click
         Using bgWorker As System.ComponentModel.BackgroundWorker = New ComponentModel.BackgroundWorker
             Using mForm As New StatusForm
                 AddHandler bgWorker.DoWork, AddressOf Me.PGetErrLog
@@ -236,15 +236,15 @@ Partial Public Class MDIForm
         GC.Collect()
     End Sub
 
-    Private Sub xtmmMDIForm_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub xtmmMDIForm_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles xtmmMDIForm.MouseDown
         Me.bClick = True
     End Sub
 
-    Private Sub xtmmMDIForm_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub xtmmMDIForm_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles xtmmMDIForm.MouseUp
         Me.bClick = False
     End Sub
 
-    Private Sub xtmmMDIForm_SelectedPageChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub xtmmMDIForm_SelectedPageChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles xtmmMDIForm.SelectedPageChanged
         If Me.bClick Then
             ' Only a selection made between MouseDown and MouseUp on the tabs updates the
             ' remembered index. Any other page change is switched back to the page the user
@@ -256,7 +256,7 @@ Partial Public Class MDIForm
         Me.xtmmMDIForm.SelectedPage = Me.xtmmMDIForm.Pages(iTabFormIndex)
     End Sub
 
-    Private Sub mnuAssetChangeBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuAssetChangeBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAssetChangeBrowse.Click
         ' Same function 1702 as the change bill entry, checked here for the browse operation
         ' 35060.
         If objClientData.PChkPower(1702, 35060) Then
@@ -274,25 +274,25 @@ Partial Public Class MDIForm
         End If
     End Sub
 
-    Private Sub mnuAssetReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuAssetReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAssetReport.Click
         PUseReportOutputForm(61846)
     End Sub
 
-    Private Sub mnuAssetAccReportDetail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuAssetAccReportDetail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAssetAccReportDetail.Click
         PUseReportOutputForm(61847)
     End Sub
 
-    Private Sub MumoffsetChk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MumoffsetChk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MumoffsetChk.Click
         ' Check and browse use the same function 1720 with different operation IDs, 35040 and
         ' 35060.
         PShowAccBillBrowseFrom(1720, 35040)
     End Sub
 
-    Private Sub MumoffsetBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MumoffsetBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MumoffsetBrowse.Click
         PShowAccBillBrowseFrom(1720, 35060)
     End Sub
 
-    Private Sub mnuGroupReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuGroupReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuGroupReport.Click
         Dim mForm As New QueryClient.AccReportForm
         If mForm IsNot Nothing Then
             mForm.Activate()
@@ -301,19 +301,19 @@ Partial Public Class MDIForm
         PShowChildForm(mForm, 0)
     End Sub
 
-    Private Sub MumoffAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MumoffAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MumoffAdd.Click
         PShowAccBillForm(1720, 35010)
     End Sub
 
-    Private Sub mnuIOIOAcc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuIOIOAcc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuIOIOAcc.Click
         PUseReportOutputForm(61781)
     End Sub
 
-    Private Sub mnuIOAcc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuIOAcc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuIOAcc.Click
         PUseReportOutputForm(61780)
     End Sub
 
-    Private Sub mnuCheckIn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuCheckIn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCheckIn.Click
         If PShowHider(20047) = False Then
             If objClientData.PChkPower(20047, 35010) Then
                 If ClientShare.UISupportForm.GetInstance(20047) Then
@@ -333,39 +333,39 @@ Partial Public Class MDIForm
 
     End Sub
 
-    Private Sub mnuCountType_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuCountType_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCountType.Click
         POpenBasicForm(30650)
     End Sub
 
-    Private Sub mnuBankCount_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuBankCount_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBankCount.Click
         PEventInterface(30710, Nothing)
     End Sub
 
-    Private Sub mnuMoneyDaylist_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuMoneyDaylist_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMoneyDaylist.Click
         PEventInterface(11787, Nothing)
     End Sub
 
-    Private Sub mnuBankBill_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuBankBill_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBankBill.Click
         PEventInterface(11789, Nothing)
     End Sub
 
-    Private Sub mnuBankSettleAmt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuBankSettleAmt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBankSettleAmt.Click
         PEventInterface(11792, Nothing)
     End Sub
 
-    Private Sub mnuBankcomparison_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuBankcomparison_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBankcomparison.Click
         PEventInterface(11790, Nothing)
     End Sub
 
-    Private Sub mnuBankBanlce_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuBankBanlce_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBankBanlce.Click
         PEventInterface(11786, Nothing)
     End Sub
 
-    Private Sub mnuBankBalanceAcc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuBankBalanceAcc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBankBalanceAcc.Click
         PEventInterface(11791, Nothing)
     End Sub
 
-    Private Sub mnuCasherAcc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuCasherAcc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCasherAcc.Click
         PEventInterface(11794, Nothing)
     End Sub
 

@@ -1,6 +1,11 @@
 Partial Class MDIForm
     Inherits SystemShare.ImeForm
 
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.

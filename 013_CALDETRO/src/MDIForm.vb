@@ -74,7 +74,7 @@ Partial Public Class MDIForm
     Private objClientData As ClientDataManage.ClientData
     Private oAccData As ClientDataManage.AccData
     Private ClientPara As ClientDataManage.ClientPara
-    Private objmsg As SystemShare.MsgShow
+    Private objmsg As New SystemShare.MsgShow
     Private bChangeUser As Boolean
     Private bStartChkMsg As Boolean
     Private oBackForm As BackForm
@@ -107,7 +107,7 @@ Partial Public Class MDIForm
     Private oDS As System.Data.DataSet
     Private iCount As Integer
     Private sErrLog As String
-    Private oClientLog As SystemShare.ClientLog
+    Private oClientLog As New SystemShare.ClientLog
     Private oUserDS As System.Data.DataSet
     Private oUpInfoDS As System.Data.DataSet
     Private objSystemLogic As SystemShare.SystemLogic

@@ -8,6 +8,7 @@ Public Class AccBrowse
     Public Sub New()
         MyBase.New()
         sVTableName = "TAccount"
+        iFunctionID = 30770
     End Sub
 
     Protected Overrides ReadOnly Property oEditForm() As Object

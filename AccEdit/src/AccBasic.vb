@@ -1,0 +1,211 @@
+''' <summary>凭证类别（33520）：TAccBillClass。</summary>
+Public Class AccBillClass
+    Inherits AccGridForm
+
+    Protected Overrides Sub PInit()
+        Text = "凭证类别"
+        sVTableName = "TAccBillClass"
+    End Sub
+
+    Protected Overrides Sub PSetCols()
+        PSetTextMap("JNoPresenID", "0=无限制", "1=借方必有", "2=贷方必有")
+    End Sub
+
+End Class
+
+''' <summary>摘要内容（31120）：TAccMemo。</summary>
+Public Class AccMemoForm
+    Inherits AccGridForm
+
+    Protected Overrides Sub PInit()
+        Text = "摘要内容"
+        sVTableName = "TAccMemo"
+    End Sub
+
+End Class
+
+''' <summary>
+''' 单据转凭证对应科目（iFunctionID：306000 货品分类、307100 现金银行、306100 收支项目、301600 出入库类型、
+''' 120701 零售收款方式；其余如固定资产 307200、待摊费用 307300、其他项目 217100 直接编辑 TAccForBillTrans）。
+''' 对应视图列出本机构的项目及已设科目，保存时写入 TAccForBillTrans。
+''' </summary>
+Public Class AccForBillFrom
+    Inherits AccGridForm
+
+    Protected Overrides Sub PInit()
+        Text = "单据转凭证对应科目设置"
+        sButtons = New String() {"PSave", "PSeek", "PExcel", "PExit"}
+        Select Case iFunctionID
+            Case 306000 : sVTableName = "VAccForGoodsClass"
+            Case 307100 : sVTableName = "VAccForBank"
+            Case 306100 : sVTableName = "VAccForIncomeExpenses"
+            Case 301600 : sVTableName = "VAccForInOutType"
+            Case 120701 : sVTableName = "VAccForPosSettlement"
+            Case Else
+                sVTableName = "TAccForBillTrans"
+                oNewValues("JFunctionID") = iFunctionID
+                oNewValues("JDeptID") = ClientPara.iDeptID
+                sButtons = New String() {"PAdding", "PDeleteLine", "PSave", "PSeek", "PExcel", "PExit"}
+        End Select
+        sVSelectCondition = " where JDeptID = " & ClientPara.iDeptID
+        If sVTableName = "TAccForBillTrans" Then sVSelectCondition &= " and JFunctionID = " & iFunctionID
+    End Sub
+
+    Protected Overrides Sub PSetCols()
+        For Each sCol As String In New String() {"JAccID", "JAccID2", "JAccID3", "JAccID4", "JAccID5", "JAccID6"}
+            PSetMap(sCol, "VAccount", " where JDeptID in (0," & ClientPara.iDeptID & ") order by JAccCode", "JAccName")
+        Next
+        PHideCols("JDeptID", "JFunctionID", "JItemID")
+    End Sub
+
+    Protected Overrides Function PSave() As Boolean
+        If sVTableName = "TAccForBillTrans" Then Return MyBase.PSave()
+        ' 视图中改过的行写入 TAccForBillTrans（按机构、功能号、项目找原有的行）
+        Dim oTransDS As DataSet = objClientData.PSelect("TAccForBillTrans", " where JDeptID = " & ClientPara.iDeptID)
+        If oTransDS Is Nothing Then Return False
+        For Each oRow As DataRow In objDataSet.Tables(0).Select("", "", DataViewRowState.ModifiedCurrent)
+            Dim oTrans() As DataRow = oTransDS.Tables(0).Select("JFunctionID = " & oRow("JFunctionID") & " and JItemID = " & oRow("JItemID"))
+            Dim oNew As DataRow = IIf(oTrans.Length > 0, oTrans(0), Nothing)
+            If oNew Is Nothing Then
+                oNew = oTransDS.Tables(0).NewRow
+                oNew("JDeptID") = ClientPara.iDeptID
+                oNew("JFunctionID") = oRow("JFunctionID")
+                oNew("JItemID") = oRow("JItemID")
+                oNew("JItemName") = oRow("JItemName")
+                oTransDS.Tables(0).Rows.Add(oNew)
+            End If
+            For Each oCol As DataColumn In objDataSet.Tables(0).Columns
+                If oCol.ColumnName.StartsWith("JAccID") AndAlso oNew.Table.Columns.Contains(oCol.ColumnName) Then oNew(oCol.ColumnName) = oRow(oCol)
+            Next
+        Next
+        If oTransDS.GetChanges Is Nothing OrElse Not objClientData.PUpdate(oTransDS) Then Return False
+        objMsg.PMsgIDFromXml(60020)
+        Return True
+    End Function
+
+End Class
+
+''' <summary>
+''' 会计科目编辑：配对的科目浏览 accbrowse（ClientShare.AccBrowse）以 iOperationID 35010 新增、35020 修改 iRecJID 打开。
+''' </summary>
+Public Class Account
+    Inherits AccGridForm
+
+    Public accbrowse As Object
+
+    Public Sub New()
+        MyBase.New()
+        Text = "会计科目"
+        sButtons = New String() {"PSave", "PExit"}
+    End Sub
+
+    Protected Overrides Sub PLoadData()
+        sVTableName = "TAccount"
+        If iOperationID = 35010 Then iRecJID = 0
+        sVSelectCondition = " where JID = " & iRecJID
+        MyBase.PLoadData()
+        If objDataSet Is Nothing Then Exit Sub
+        If iOperationID = 35010 Then
+            oNewValues("JDeptID") = accbrowse.iDeptID
+            PAddRow()
+        End If
+        PHideCols("JDeptID", "JAncestralID")
+        PSetMap("JParentID", "TAccount", " where JDeptID in (0," & ClientPara.iDeptID & ") order by JAccCode", "JAccName")
+        PSetTextMap("JDCID", "1=借", "-1=贷")
+        PSetTextMap("JClassID", "1=资产", "2=负债", "3=权益", "4=成本", "5=损益")
+    End Sub
+
+    Protected Overrides Function PSave() As Boolean
+        If Not MyBase.PSave() Then Return False
+        Close()
+        Return True
+    End Function
+
+    ' 由科目浏览打开，未登记
+    Protected Overrides Function PInstanceID() As Integer
+        Return 0
+    End Function
+
+End Class
+
+''' <summary>期初金额（33510）：本机构当前期间的科目期初 TAccountAcc。</summary>
+Public Class AccountAcc
+    Inherits AccGridForm
+
+    Protected Overrides Sub PInit()
+        Text = "期初金额"
+        sVTableName = "TAccountAcc"
+        sVSelectCondition = " where JDeptID = " & ClientPara.iDeptID & " and JYear = " & ClientPara.iCurYear & " and JMonth = " & ClientPara.iCurMonth
+        oNewValues("JDeptID") = ClientPara.iDeptID
+        oNewValues("JYear") = ClientPara.iCurYear
+        oNewValues("JMonth") = ClientPara.iCurMonth
+    End Sub
+
+    Protected Overrides Sub PSetCols()
+        PSetMap("JAccID", "VAccount", " where JDeptID in (0," & ClientPara.iDeptID & ") order by JAccCode", "JAccName")
+    End Sub
+
+End Class
+
+''' <summary>公共参数设置（80120）：TFinancePara 的参数值。</summary>
+Public Class FinancePara
+    Inherits AccGridForm
+
+    Protected Overrides Sub PInit()
+        Text = "公共参数设置"
+        sButtons = New String() {"PSave", "PExit"}
+        sVTableName = "TFinancePara"
+        sVSelectCondition = " order by JID"
+    End Sub
+
+    Protected Overrides Sub PSetCols()
+        flgAcc.Cols("JParaText").AllowEditing = False
+    End Sub
+
+End Class
+
+''' <summary>自动转账定义（30775）：TAutoAccBillDefine，同一 JCode 的各行组成一张转账凭证。</summary>
+Public Class TransferDefine
+    Inherits AccGridForm
+
+    Protected Overrides Sub PInit()
+        Text = "自动转账定义"
+        sVTableName = "TAutoAccBillDefine"
+        sVSelectCondition = " order by JCode, JID"
+    End Sub
+
+    Protected Overrides Sub PSetCols()
+        PSetMap("JBillType", "TAccBillClass", "", "JClassName")
+        PSetMap("JAccID", "VAccount", " where JDeptID in (0," & ClientPara.iDeptID & ") order by JAccCode", "JAccName")
+        PSetTextMap("JDCID", "1=借", "-1=贷")
+    End Sub
+
+End Class
+
+''' <summary>多栏式明细账（61764）：定义 TAccMultiColBill；“明细”以 PEventSeek 交主窗体打开该账簿。</summary>
+Public Class AccMultiCol
+    Inherits AccGridForm
+
+    Public Event PEventSeek(ByVal iRepJID As Integer)
+
+    Protected Overrides Sub PInit()
+        Text = "多栏式明细账"
+        sButtons = New String() {"PAdding", "PDeleteLine", "PSave", "PProduct", "PExcel", "PExit"}
+        sVTableName = "TAccMultiColBill"
+        sVSelectCondition = " where JDeptID = " & ClientPara.iDeptID
+        oNewValues("JDeptID") = ClientPara.iDeptID
+    End Sub
+
+    Protected Overrides Sub PSetCols()
+        PSetMap("JAccID", "VAccount", " where JDeptID in (0," & ClientPara.iDeptID & ") order by JAccCode", "JAccName")
+    End Sub
+
+    Protected Overrides Sub tlbUISupport_ButtonClick(ByVal sender As Object, ByVal e As ToolBarButtonClickEventArgs)
+        If CStr(e.Button.Tag) = "PProduct" Then
+            RaiseEvent PEventSeek(iFunctionID)
+        Else
+            MyBase.tlbUISupport_ButtonClick(sender, e)
+        End If
+    End Sub
+
+End Class
