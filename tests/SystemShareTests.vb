@@ -76,4 +76,15 @@ Public Class SystemShareTests
         Assert.Equal(10D, o.PSingleColumnSum(t, "JSaleQty"))
     End Sub
 
+    <Fact>
+    Public Sub SmsLogInAndSendGoThroughNativeDll()
+        Dim o As New SendMessage, h As IntPtr
+        Assert.Equal(60346, o.PMessage(o.PHttpLogin("127.0.0.1", 80, "", "pw", "", h)))
+        Assert.Equal(0, o.PHttpLogin("127.0.0.1", 80, "shop", "pw", "", h))
+        IO.File.Delete("JL_ISP_Sent.txt")
+        Assert.Equal(0, o.PSendMsg(h, "10086", "13800000000", "goods arrived", ""))
+        Assert.Contains("13800000000", IO.File.ReadAllText("JL_ISP_Sent.txt"))
+        Assert.Equal(60349, o.PMessage(o.PSendMsg(h, "10086", "", "x", "")))
+    End Sub
+
 End Class
