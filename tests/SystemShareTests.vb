@@ -85,6 +85,7 @@ Public Class SystemShareTests
         Assert.Equal(0, o.PSendMsg(h, "10086", "13800000000", "goods arrived", ""))
         Assert.Contains("13800000000", IO.File.ReadAllText("JL_ISP_Sent.txt"))
         Assert.Equal(60349, o.PMessage(o.PSendMsg(h, "10086", "", "x", "")))
+        IO.File.Delete("JL_ISP_Sent.txt")
     End Sub
 
 End Class
