@@ -12,11 +12,13 @@ done
 # The SQL Server stand-in's tests need PostgreSQL (Debian's package) with the login sa/sa.
 bash stubs/SqlServer/pg-start.sh
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
+summary=$(mktemp)
 set +e
-xvfb-run -a mono "$runner" tests/bin/Tests.dll -noshadow -parallel none | tee /tmp/xunit-summary.txt
+xvfb-run -a mono "$runner" tests/bin/Tests.dll -noshadow -parallel none | tee "$summary"
 rc=${PIPESTATUS[0]}
 set -e
-line=$(grep "Tests  Total:" /tmp/xunit-summary.txt | tail -1)
+line=$(grep -a "Tests  Total:" "$summary" | tail -1)
+rm -f "$summary"
 total=$(sed -E 's/.*Total: ([0-9]+).*/\1/' <<<"$line")
 failed=$(sed -E 's/.*Failed: ([0-9]+).*/\1/' <<<"$line")
 errors=$(sed -E 's/.*Errors: ([0-9]+).*/\1/' <<<"$line")

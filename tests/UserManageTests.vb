@@ -93,4 +93,61 @@ Public Class UserManageTests
         End Try
     End Sub
 
+    ' The server's own hosting code in a domain of its own, after what a trial log-in leaves (as RalraRixTests).
+    Private Shared Sub PHostServer()
+        AboutSoftWare.iUserRegCode = 1000012965
+        ServerMangBasic.iUserCount = 3
+        DataAccess.MiddleLayerPara.iClientVer = New SystemLogic().PRightStrToInt("2011.03.20110316") ' as ServerManagerForm_Load
+        RalraRix.ServerManagerForm.PStartService(CInt(AppDomain.CurrentDomain.GetData("port")))
+    End Sub
+
+    <Fact>
+    Public Sub LogInToNewAccountSetWithRightAndWrongPassword()
+        Dim sDir = Windows.Forms.Application.StartupPath, iAcc = 9800000 + Process.GetCurrentProcess().Id Mod 100000
+        ' The SQL Server stand-in, named by SAdminCon.xml as the server manager writes it (sa coded by sysFunction).
+        Dim oSql As New SqlServerStandIn.TdsServer(0, "127.0.0.1:5432")
+        oSql.PStart()
+        Dim ds As New DataSet("NewDataSet"), t = ds.Tables.Add("SAdminCon")
+        For Each s In {"JServer", "JLogUser", "JLogPw"} : t.Columns.Add(s) : Next
+        t.Columns.Add("JTallaZoPara2", GetType(Integer))
+        t.Rows.Add("127.0.0.1," & oSql.iPort, "sa", sysFunction.PSetPassNumber("sa"), 0)
+        Dim sXml = IO.Path.Combine(sDir, "SAdminCon.xml")
+        ds.WriteXml(sXml & ".new", XmlWriteMode.WriteSchema)
+        If IO.File.Exists(sXml) Then IO.File.Replace(sXml & ".new", sXml, Nothing) Else IO.File.Move(sXml & ".new", sXml)
+        DataAccess.MiddleLayerPara.oServerParaDS = Nothing
+        ' The account set, made by the server's AccountSet from the template and listed in SAccUnitSet.xml.
+        Dim sBin = IO.Path.GetDirectoryName(GetType(DataAccess.AccountSet).Assembly.Location), sError = ""
+        Dim sList = IO.Path.Combine(sDir, "SAccUnitSet.xml"), sOldList = If(IO.File.Exists(sList), IO.File.ReadAllText(sList), Nothing)
+        Assert.Equal(1, New DataAccess.AccountSet().CreAccSet("MELVARIX" & iAcc, sBin, sError))
+        Dim oList As New DataSet : oList.ReadXml(If(sOldList Is Nothing, IO.Path.Combine(sBin, "SAccUnitSet.xml"), sList))
+        oList.Tables(0).Rows.Add(iAcc, "Test", "MELVARIX" & iAcc, 0)
+        oList.WriteXml(sList, XmlWriteMode.WriteSchema)
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        l.Start() : Dim iPort = CType(l.LocalEndpoint, Net.IPEndPoint).Port : l.Stop()
+        Dim d = AppDomain.CreateDomain("UserManageServer", Nothing, AppDomain.CurrentDomain.SetupInformation)
+        d.SetData("port", iPort)
+        d.DoCallBack(AddressOf PHostServer)
+        Dim aProxies = GetType(BasicClientData).GetFields().Where(Function(x) x.IsStatic AndAlso x.FieldType.IsInterface).ToArray
+        Dim aOld = aProxies.Select(Function(x) x.GetValue(Nothing)).ToArray
+        Try
+            ' The station's fixed server address, as LocalRegForm writes it: "(port)address" coded by sysFunction.
+            WithStation("1000012965|" & sysFunction.PSetPassNumber("(" & iPort & ")127.0.0.1"),
+                Sub()
+                    For Each x In aProxies : x.SetValue(Nothing, Nothing) : Next
+                    Dim o As New LoginSoftWare
+                    Assert.Equal(1, o.PLoginConnectServer(0))
+                    Assert.Equal(-25230, o.PGetDataByFunctinID(0, iAcc, "admin", "wrong"))
+                    Assert.Equal(1, o.PGetDataByFunctinID(0, iAcc, "admin", ""))
+                    Assert.Equal("admin", ClientPara.sUserCode)
+                    ' the client's list of required columns (syscolumns.isnullable), read at its start
+                    Assert.NotEqual(0, BasicClientData.objQueryData.PIniSchDataSet(BasicClientData.iDALPara).Tables(0).Rows.Count)
+                End Sub)
+        Finally
+            For i = 0 To aProxies.Length - 1 : aProxies(i).SetValue(Nothing, aOld(i)) : Next
+            AppDomain.Unload(d)
+            If sOldList Is Nothing Then IO.File.Delete(sList) Else IO.File.WriteAllText(sList, sOldList)
+            Call New DataAccess.AccountSet().PDropDataBase("MELVARIX" & iAcc)
+        End Try
+    End Sub
+
 End Class

@@ -35,6 +35,14 @@ CREATE OR REPLACE FUNCTION tds.datepart(text, timestamp) RETURNS int LANGUAGE sq
 CREATE OR REPLACE FUNCTION tds.year(timestamp) RETURNS int LANGUAGE sql IMMUTABLE AS 'SELECT extract(year FROM $1)::int';
 CREATE OR REPLACE FUNCTION tds.month(timestamp) RETURNS int LANGUAGE sql IMMUTABLE AS 'SELECT extract(month FROM $1)::int';
 CREATE OR REPLACE FUNCTION tds.day(timestamp) RETURNS int LANGUAGE sql IMMUTABLE AS 'SELECT extract(day FROM $1)::int';
+-- SQL Server converts a date held as text, and a number, where these take a date or text.
+CREATE OR REPLACE FUNCTION tds.year(text) RETURNS int LANGUAGE sql IMMUTABLE AS 'SELECT extract(year FROM $1::timestamp)::int';
+CREATE OR REPLACE FUNCTION tds.month(text) RETURNS int LANGUAGE sql IMMUTABLE AS 'SELECT extract(month FROM $1::timestamp)::int';
+CREATE OR REPLACE FUNCTION tds.day(text) RETURNS int LANGUAGE sql IMMUTABLE AS 'SELECT extract(day FROM $1::timestamp)::int';
+CREATE OR REPLACE FUNCTION tds.len(numeric) RETURNS int LANGUAGE sql IMMUTABLE AS 'SELECT length(rtrim($1::text))';
+CREATE OR REPLACE FUNCTION tds.isnull(numeric, numeric) RETURNS numeric LANGUAGE sql IMMUTABLE AS 'SELECT coalesce($1, $2)';
+CREATE OR REPLACE FUNCTION tds.isnull(text, text) RETURNS text LANGUAGE sql IMMUTABLE AS 'SELECT coalesce($1, $2)';
+CREATE OR REPLACE FUNCTION tds.isnull(timestamp, timestamp) RETURNS timestamp LANGUAGE sql IMMUTABLE AS 'SELECT coalesce($1, $2)';
 CREATE OR REPLACE FUNCTION tds.dateadd(text, float8, timestamp) RETURNS timestamp LANGUAGE sql IMMUTABLE AS $$
  SELECT CASE tds.dpart($1) WHEN 'year' THEN $3 + make_interval(years => $2::int) WHEN 'quarter' THEN $3 + make_interval(months => 3 * $2::int)
   WHEN 'month' THEN $3 + make_interval(months => $2::int) WHEN 'week' THEN $3 + make_interval(days => 7 * $2::int)
@@ -77,7 +85,8 @@ CREATE OR REPLACE FUNCTION tds.objectproperty(int, text) RETURNS int LANGUAGE sq
  SELECT CASE lower($2) WHEN 'isusertable' THEN (xtype = 'U')::int WHEN 'isview' THEN (xtype = 'V')::int
   WHEN 'isprocedure' THEN (xtype = 'P')::int ELSE 0 END FROM tds.sysobjects WHERE id = $1 $$;
 CREATE OR REPLACE VIEW tds.syscolumns AS
- SELECT coalesce(n.name, a.attname)::tds.citext AS name, a.attrelid::int AS id, a.attnum::smallint AS colid
+ SELECT coalesce(n.name, a.attname)::tds.citext AS name, a.attrelid::int AS id, a.attnum::smallint AS colid,
+  (NOT a.attnotnull)::int AS isnullable
  FROM pg_attribute a JOIN pg_class c ON c.oid = a.attrelid JOIN pg_namespace s ON s.oid = c.relnamespace
   LEFT JOIN tds.names n ON n.lname = a.attname
  WHERE a.attnum > 0 AND NOT a.attisdropped AND (s.nspname = 'public' OR s.oid = pg_my_temp_schema());

@@ -15,6 +15,8 @@ Namespace SqlServerStandIn
         Public sPath As String, sPassword As String = ""
         Public bNoCount As Boolean, bFmtOnly As Boolean, bBrowse As Boolean
         Public oNames As New List(Of String)
+        ' INSERT INTO T SELECT/VALUES without a column list: T, and where its columns go in sText.
+        Public sInsert As String, iInsertAt As Integer
     End Class
 
     Friend Class Tok
@@ -198,16 +200,8 @@ Namespace SqlServerStandIn
                 End Select
                 If st.sKind Is Nothing AndAlso sFirst = "if" Then
                     ' IF cond statement: a PostgreSQL DO block.
-                    Dim d = 0, k = 1
-                    While k < a.Count AndAlso Not (d = 0 AndAlso a(k).k = "i"c AndAlso oStarts.Contains(a(k).t))
-                        If a(k).t = "(" Then d += 1
-                        If a(k).t = ")" Then d -= 1
-                        k += 1
-                    End While
-                    Dim oCond = a.GetRange(1, k - 1), oStmt = a.GetRange(k, a.Count - k)
-                    PRewrite(oCond, bInTran) : PRewrite(oStmt, bInTran)
                     st.sKind = "dml"
-                    st.sText = "DO $tds$BEGIN IF " & PText(oCond) & " THEN " & PText(oStmt) & "; END IF; END$tds$"
+                    st.sText = "DO $tds$BEGIN " & PIf(a, bInTran) & "; END$tds$"
                 End If
                 If st.sKind Is Nothing Then
                     For Each t In a
@@ -225,10 +219,25 @@ Namespace SqlServerStandIn
                     End If
                     If st.sKind <> "ddl" Then st.oNames.Clear()
                     st.sText = PText(a)
+                    If a(0).PIs("insert") AndAlso a.Count > 3 AndAlso a(3).PIs("select", "values") Then st.sInsert = a(2).t : st.iInsertAt = PText(a.GetRange(0, 3)).Length
                 End If
                 oBatch.oStatements.Add(st)
             Next
             Return oBatch
+        End Function
+
+        ' IF cond statement, where the statement may be an IF again.
+        Private Function PIf(ByVal a As List(Of Tok), ByVal bInTran As Boolean) As String
+            If Not a(0).PIs("if") Then PRewrite(a, bInTran) : Return PText(a)
+            Dim d = 0, k = 1
+            While k < a.Count AndAlso Not (d = 0 AndAlso a(k).k = "i"c AndAlso oStarts.Contains(a(k).t))
+                If a(k).t = "(" Then d += 1
+                If a(k).t = ")" Then d -= 1
+                k += 1
+            End While
+            Dim oCond = a.GetRange(1, k - 1)
+            PRewrite(oCond, bInTran)
+            Return "IF " & PText(oCond) & " THEN " & PIf(a.GetRange(k, a.Count - k), bInTran) & "; END IF"
         End Function
 
         Private Function PUnquote(ByVal s As String) As String
@@ -260,7 +269,7 @@ Namespace SqlServerStandIn
                     End Select
                     If sHead = "begin" AndAlso cur.Count = 1 Then bNew = True
                     ' IF condition statement: the statement belongs to the IF.
-                    If bNew AndAlso bIf Then bNew = False : bIf = False : sHead = t.t.ToLower() : bSet = False
+                    If bNew AndAlso bIf Then bNew = False : bIf = t.PIs("if") : sHead = t.t.ToLower() : bSet = False
                 End If
                 If bNew Then
                     cur = New List(Of Tok) : r.Add(cur) : bSet = False : sHead = t.t.ToLower() : bIf = t.PIs("if")
@@ -411,6 +420,7 @@ Namespace SqlServerStandIn
             Dim e = PClose(a, i + 1)
             Dim r As New List(Of Tok)
             Dim sType = PText(args(0)).ToLower()
+            PRewrite(args(1), False)
             Dim sExpr = PText(args(1))
             If args.Count > 2 AndAlso (sType.Contains("char") OrElse sType.Contains("text")) Then
                 Dim sFmt As String

@@ -97,6 +97,7 @@ Namespace SqlServerStandIn
 
         Public Sub New(ByVal oTcp As TcpClient)
             oClient = oTcp
+            oTcp.NoDelay = True ' each reply goes at once (header and data are written apart)
             oStream = oTcp.GetStream()
         End Sub
 
@@ -338,11 +339,11 @@ Namespace SqlServerStandIn
                     If "begin commit rollback use backup restore createdb dropdb".Contains(oStmt.sKind) Then PDone(bDoneToken, 1, 0)
                 Catch ex As Exception
                     Dim oPgEx = TryCast(ex, PostgresException)
+                    If bTrace Then Console.WriteLine(ex.ToString())
                     If oPgEx IsNot Nothing Then
                         PError(PErrorNumber(oPgEx.SqlState), oPgEx.MessageText)
                     Else
                         PError(50000, ex.Message)
-                        If bTrace Then Console.WriteLine(ex.ToString())
                     End If
                     PDone(bDoneToken, 2, 0)
                     If Not bInProc Then PLastDone()
@@ -370,6 +371,15 @@ Namespace SqlServerStandIn
 
         Private Sub PExecute(ByVal oStmt As TSqlStatement, ByVal oParams As Dictionary(Of String, String), ByVal oTrans2 As TSqlToPg.TSqlBatch, ByVal bDoneToken As Byte)
             Dim sText = oStmt.sText
+            ' SQL Server leaves a table's identity column out of an INSERT that names no columns.
+            If oStmt.sInsert IsNot Nothing Then
+                Using oCmd As New NpgsqlCommand("SELECT string_agg(quote_ident(attname), ',' ORDER BY attnum) FILTER (WHERE attidentity = '') FROM pg_attribute " &
+                    "WHERE attrelid = to_regclass(@t) AND attnum > 0 AND NOT attisdropped HAVING bool_or(attidentity <> '')", oPg, oTrans)
+                    oCmd.Parameters.AddWithValue("t", oStmt.sInsert)
+                    Dim sCols = oCmd.ExecuteScalar()
+                    If sCols IsNot Nothing Then sText = sText.Insert(oStmt.iInsertAt, " (" & CStr(sCols) & ")")
+                End Using
+            End If
             If oParams IsNot Nothing Then sText = TSqlToPg.PBindParams(sText, oParams)
             If oStmt.sKind = "ddl" Then TSqlToPg.PRecordNames(oPg, oStmt, sDatabase, oTrans)
             Using oCmd As New NpgsqlCommand(sText, oPg, oTrans)

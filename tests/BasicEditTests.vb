@@ -1,0 +1,103 @@
+Imports System.Reflection
+Imports Xunit
+Imports ClientDataManage
+
+' BasicEdit's forms, through their own load and save code, against a new account set (001's AccountSet
+' restores the template into the SQL Server stand-in) with the middle layer in-process. Needs PostgreSQL
+' with role sa / password sa.
+Public Class BasicEditTests
+    Private Shared ReadOnly oServer As New SqlServerStandIn.TdsServer(0, "127.0.0.1:5432")
+    Private Shared ReadOnly iCreate As Integer
+    Private Shared ReadOnly sError As String = ""
+
+    Shared Sub New()
+        oServer.PStart()
+        Dim ds As New DataSet("NewDataSet")
+        Dim t = ds.Tables.Add("SAdminCon")
+        For Each s In {"JServer", "JLogUser", "JLogPw"} : t.Columns.Add(s) : Next
+        t.Columns.Add("JTallaZoPara2", GetType(Integer))
+        t.Rows.Add("127.0.0.1," & oServer.iPort, "sa", SystemShare.sysFunction.PSetPassNumber("sa"), 0)
+        Dim sXml = IO.Path.Combine(Windows.Forms.Application.StartupPath, "SAdminCon.xml")
+        ds.WriteXml(sXml & ".new", XmlWriteMode.WriteSchema)
+        If IO.File.Exists(sXml) Then IO.File.Replace(sXml & ".new", sXml, Nothing) Else IO.File.Move(sXml & ".new", sXml)
+        DataAccess.MiddleLayerPara.oServerParaDS = Nothing
+        Dim sPath = IO.Path.GetDirectoryName(GetType(DataAccess.AccountSet).Assembly.Location)
+        iCreate = New DataAccess.AccountSet().CreAccSet("MELVARIX9912", sPath, sError)
+        ' The client's remoting proxies replaced by the middle layer's own objects.
+        BasicClientData.objTransBasic = New DataAccess.TransBasic
+        BasicClientData.objTransData = New DataAccess.TransData
+        BasicClientData.objTransBill = New DataAccess.TransBill
+        BasicClientData.objTransOnlyBill = New DataAccess.TransOnlyBill
+        BasicClientData.objQueryData = New DataAccess.QueryData
+        ' The server in its trial mode (ServerLog: 3 users); this client is station 1.
+        SystemShare.ServerMangBasic.iUserCount = 3
+        BasicClientData.iDALPara = {9912, DataAccess.MiddleLayerPara.iClientVer, 1, 0, 0, 0}
+        ClientShare.UISupportForm.objClientData = New ClientData
+    End Sub
+
+    ' A message box (a refused save) would wait for a click: it is closed, so that the test fails instead.
+    Private Shared Function PCloseMessages() As IDisposable
+        Dim oTimer As New Windows.Forms.Timer With {.Interval = 3000}
+        AddHandler oTimer.Tick, Sub()
+                                    For Each f In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(x) x.Modal).ToArray : f.Close() : Next
+                                End Sub
+        oTimer.Start()
+        Return oTimer
+    End Function
+
+    ' The form's own (protected) load or save step.
+    Private Shared Function PRun(ByVal oForm As Object, ByVal sMethod As String) As Object
+        Return GetType(BasicEdit.BillEditForm).GetMethod(sMethod, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oForm, Nothing)
+    End Function
+
+    Private Shared Function PData(ByVal oForm As Object, ByVal sField As String) As DataTable
+        Dim oType As Type = If(sField = "objDataSet", GetType(ClientShare.UISupportForm), GetType(BasicEdit.BillEditForm))
+        Return CType(oType.GetField(sField, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oForm), DataSet).Tables(0)
+    End Function
+
+    Private Shared Function PSelect(ByVal sTable As String, ByVal sCondition As String) As DataTable
+        Return ClientShare.UISupportForm.objClientData.PSelect(sTable, sCondition).Tables(0)
+    End Function
+
+    <Fact>
+    Public Sub GoodsEnteredSavedAndReadBack()
+        Assert.True(iCreate = 1, sError)
+        Using PCloseMessages()
+            Dim f As New BasicEdit.GoodsForm With {.iPoolGoodsID = 30900, .iOperationID = 35010}
+            PRun(f, "PLoadRecord")
+            Dim r = PData(f, "objDataSet").Rows(0)
+            r("JGoodsCode") = "BE-01" : r("JGoodsName") = "测试货品" : r("JPointSalePrice") = 12.5D
+            Assert.True(CBool(PRun(f, "PSave")))
+            Dim t = PSelect("TGoods", " where JGoodsCode = 'BE-01'")
+            Assert.Equal("测试货品", t.Rows(0)("JGoodsName"))
+            ' Opened again from the goods list for modify (35020): the saved record.
+            f = New BasicEdit.GoodsForm With {.iOperationID = 35020, .iRecJID = CInt(t.Rows(0)("JID"))}
+            PRun(f, "PLoadRecord")
+            Assert.Equal(12.5D, CDec(PData(f, "objDataSet").Rows(0)("JPointSalePrice")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PurchaseBillEnteredSavedAndReadBack()
+        Assert.True(iCreate = 1, sError)
+        Using PCloseMessages()
+            Dim f As New BasicEdit.PurchSaleBillForm With {.iFunctionID = 1101, .iOperationID = 35010}
+            PRun(f, "PLoadRecord")
+            Dim sCode = CStr(PData(f, "objDataSet").Rows(0)("JBillCode"))
+            Assert.EndsWith("-000001", sCode)
+            Dim g = PData(f, "oGridDS")
+            g.Rows.Add(g.NewRow)
+            g.Rows(0)("JGoodsID") = 7 : g.Rows(0)("JGridQty") = 3D : g.Rows(0)("JGridPrice") = 2D : g.Rows(0)("JGridAmt") = 6D
+            Assert.True(CBool(PRun(f, "PSave")))
+            Dim h = PSelect("TStockIOBill", " where JBillType = 1101")
+            Assert.Equal(sCode, h.Rows(0)("JBillCode"))
+            Dim l = PSelect("TStockIOGrid", " where JBillID = " & CInt(h.Rows(0)("JID")))
+            Assert.Equal(3D, CDec(l.Rows(0)("JGridQty")))
+            ' The bill list of 1101 (110199) opens it again through UseBillEditClass's form.
+            Dim oBill = BasicEdit.UseBillEditClass.PNewBillForm(1101)
+            oBill.iOperationID = 35020 : oBill.iRecJID = CInt(h.Rows(0)("JID"))
+            PRun(oBill, "PLoadRecord")
+            Assert.Equal(6D, CDec(PData(oBill, "oGridDS").Rows(0)("JGridAmt")))
+        End Using
+    End Sub
+End Class
