@@ -5,10 +5,12 @@ Imports Xunit
 
 Public Class ClientDataManageTests
 
+    Private Shared iPort As Integer
+
     ' The middle layer's TransXml served in-process at tcp://127.0.0.1:<free port>/TSDAL_TransXml.
     Shared Sub New()
         Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        l.Start() : Dim iPort = CType(l.LocalEndpoint, Net.IPEndPoint).Port : l.Stop()
+        l.Start() : iPort = CType(l.LocalEndpoint, Net.IPEndPoint).Port : l.Stop()
         ChannelServices.RegisterChannel(New Tcp.TcpServerChannel(New Hashtable From {{"name", "TSDAL"}, {"port", iPort}, {"bindTo", "127.0.0.1"}}, Nothing), False)
         RemotingConfiguration.RegisterWellKnownServiceType(GetType(DataAccess.TransXml), "TSDAL_TransXml", WellKnownObjectMode.Singleton)
         BasicClientData.sHttpAdress = "127.0.0.1"
@@ -55,6 +57,8 @@ Public Class ClientDataManageTests
         t.Columns.Add("JAccountSetID", GetType(Integer)) : t.Columns.Add("JMachineID", GetType(Integer))
         t.Rows.Add(1, 7)
         DataAccess.MiddleLayerPara.oPmtAccStation = t.DataSet
+        BasicClientData.sHttpAdress = "127.0.0.1" : BasicClientData.sHttpPort = iPort
+        BasicClientData.objTransXml = Nothing ' another test may have pointed the shared proxy elsewhere
         Dim o As New ClientData
         BasicClientData.iDALPara(2) = 7
         Assert.True(o.PReadClientAccVer(1))
