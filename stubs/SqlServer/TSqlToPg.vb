@@ -160,6 +160,8 @@ Namespace SqlServerStandIn
         Public Function PTranslate(ByVal sSql As String, ByVal sDatabase As String, ByVal bInTran As Boolean) As TSqlBatch
             Dim oBatch As New TSqlBatch
             Dim aAll = PTokens(sSql)
+            ' A batch that starts with a procedure's name is a call of it, as on SQL Server.
+            If aAll.Count > 0 AndAlso aAll(0).k = "i"c AndAlso Not oStarts.Contains(aAll(0).t) Then aAll.Insert(0, New Tok("i"c, "exec"))
             For Each t In aAll
                 If t.k = "i"c AndAlso t.t.ToLower() <> t.t AndAlso Not t.t.StartsWith("""") Then oBatch.oLocal(t.t.ToLower()) = t.t
             Next
