@@ -9,7 +9,7 @@ Public Class BasicSortForm
             Case 30100, 80057
                 PSetTable("部门", "TDepartment")
             Case 30101
-                PSetTable("二级部门", "TSecondDepartment")
+                PSetTable("二级部门", "TDepartment")
             Case 30200
                 PSetTable("仓库", "TStock")
             Case Else

@@ -111,7 +111,7 @@ Public Class ServiceItem
 
     Public Sub New()
         MyBase.New()
-        PSetTables("服务项目", "TServiceGoods", "")
+        PSetTables("服务项目", "TGoods", "")
     End Sub
 
 End Class
