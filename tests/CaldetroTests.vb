@@ -6,6 +6,8 @@ Imports ClientDataManage
 ' AccountSet restores the template into the SQL Server stand-in) with the middle layer in-process.
 ' Needs PostgreSQL with role sa / password sa.
 Public Class CaldetroTests
+    Implements IDisposable
+    Private oBoxTimer As Windows.Forms.Timer
     Private Shared ReadOnly oServer As New SqlServerStandIn.TdsServer(0, "127.0.0.1:5432")
     Private Shared ReadOnly iCreate As Integer
     Private Shared ReadOnly sError As String = ""
@@ -39,10 +41,14 @@ Public Class CaldetroTests
     End Sub
 
     ' Answers the program's message boxes and dialogs so that its save and refusal paths run through.
-    Private Shared Sub PAnswerBoxes()
-        Dim t As New Windows.Forms.Timer With {.Interval = 200}
-        AddHandler t.Tick, AddressOf PCloseBoxes
-        t.Start()
+    Private Sub PAnswerBoxes()
+        oBoxTimer = New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler oBoxTimer.Tick, AddressOf PCloseBoxes
+        oBoxTimer.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If oBoxTimer IsNot Nothing Then oBoxTimer.Stop() ' other test classes' dialogs stay open
     End Sub
 
     Private Shared Sub PCloseBoxes(ByVal sender As Object, ByVal e As EventArgs)
