@@ -70,10 +70,13 @@ Public Class BasicEditTests
             Assert.True(CBool(PRun(f, "PSave")))
             Dim t = PSelect("TGoods", " where JGoodsCode = 'BE-01'")
             Assert.Equal("测试货品", t.Rows(0)("JGoodsName"))
-            ' Opened again from the goods list for modify (35020): the saved record.
+            ' Opened again from the goods list for modify (35020): the saved record, changed and saved again.
             f = New BasicEdit.GoodsForm With {.iOperationID = 35020, .iRecJID = CInt(t.Rows(0)("JID"))}
             PRun(f, "PLoadRecord")
             Assert.Equal(12.5D, CDec(PData(f, "objDataSet").Rows(0)("JPointSalePrice")))
+            PData(f, "objDataSet").Rows(0)("JPointSalePrice") = 13.5D
+            Assert.True(CBool(PRun(f, "PSave")))
+            Assert.Equal(13.5D, CDec(PSelect("TGoods", " where JGoodsCode = 'BE-01'").Rows(0)("JPointSalePrice")))
         End Using
     End Sub
 

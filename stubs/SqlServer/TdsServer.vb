@@ -695,13 +695,18 @@ Namespace SqlServerStandIn
                 Case &H6A, &H6C : i += 2 : bScale = a(i) : i += 1
                 Case &HE7, &HA7, &HEF, &HAF : iMax = BitConverter.ToUInt16(a, i) : i += 7
                 Case &HA5, &HAD : iMax = BitConverter.ToUInt16(a, i) : i += 2
+                Case &H63, &H23, &H22 : iMax = -1 : i += If(bType = &H22, 4, 9) ' text, ntext, image: length, collation
                 Case &H28
                 Case &H29, &H2A, &H2B : bScale = a(i) : i += 1
                 Case Else : Throw New NotSupportedException("parameter type 0x" & Hex(bType))
             End Select
             Dim d As Byte()
-            If bType = &HE7 OrElse bType = &HA7 OrElse bType = &HEF OrElse bType = &HAF OrElse bType = &HA5 OrElse bType = &HAD Then
-                If iMax = &HFFFF Then
+            If iMax = -1 OrElse bType = &HE7 OrElse bType = &HA7 OrElse bType = &HEF OrElse bType = &HAF OrElse bType = &HA5 OrElse bType = &HAD Then
+                If iMax = -1 Then
+                    Dim n = BitConverter.ToInt32(a, i) : i += 4
+                    If n = -1 Then Return "NULL"
+                    d = New Byte(n - 1) {} : Array.Copy(a, i, d, 0, n) : i += n
+                ElseIf iMax = &HFFFF Then
                     Dim lTotal = BitConverter.ToInt64(a, i) : i += 8
                     If lTotal = -1 Then Return "NULL"
                     Dim ms As New MemoryStream
@@ -723,9 +728,9 @@ Namespace SqlServerStandIn
             End If
             Dim s As String
             Select Case bType
-                Case &HE7, &HEF : s = Encoding.Unicode.GetString(d)
-                Case &HA7, &HAF : s = Encoding.Default.GetString(d)
-                Case &HA5, &HAD : s = "\x" & BitConverter.ToString(d).Replace("-", "")
+                Case &HE7, &HEF, &H63 : s = Encoding.Unicode.GetString(d)
+                Case &HA7, &HAF, &H23 : s = Encoding.Default.GetString(d)
+                Case &HA5, &HAD, &H22 : s = "\x" & BitConverter.ToString(d).Replace("-", "")
                 Case &H26
                     s = If(d.Length = 1, d(0).ToString(), If(d.Length = 2, BitConverter.ToInt16(d, 0).ToString(), If(d.Length = 4, BitConverter.ToInt32(d, 0).ToString(), BitConverter.ToInt64(d, 0).ToString())))
                 Case &H68 : s = If(d(0) <> 0, "1", "0")
