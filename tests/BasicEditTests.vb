@@ -6,23 +6,12 @@ Imports ClientDataManage
 ' restores the template into the SQL Server stand-in) with the middle layer in-process. Needs PostgreSQL
 ' with role sa / password sa.
 Public Class BasicEditTests
-    Private Shared ReadOnly oServer As New SqlServerStandIn.TdsServer(0, "127.0.0.1:5432")
+    Private Shared ReadOnly oServer As SqlServerStandIn.TdsServer = TestServer.PStartStandIn()
     Private Shared ReadOnly iCreate As Integer
     Private Shared ReadOnly sError As String = ""
 
     Shared Sub New()
-        oServer.PStart()
-        Dim ds As New DataSet("NewDataSet")
-        Dim t = ds.Tables.Add("SAdminCon")
-        For Each s In {"JServer", "JLogUser", "JLogPw"} : t.Columns.Add(s) : Next
-        t.Columns.Add("JTallaZoPara2", GetType(Integer))
-        t.Rows.Add("127.0.0.1," & oServer.iPort, "sa", SystemShare.sysFunction.PSetPassNumber("sa"), 0)
-        Dim sXml = IO.Path.Combine(Windows.Forms.Application.StartupPath, "SAdminCon.xml")
-        ds.WriteXml(sXml & ".new", XmlWriteMode.WriteSchema)
-        If IO.File.Exists(sXml) Then IO.File.Replace(sXml & ".new", sXml, Nothing) Else IO.File.Move(sXml & ".new", sXml)
-        DataAccess.MiddleLayerPara.oServerParaDS = Nothing
-        Dim sPath = IO.Path.GetDirectoryName(GetType(DataAccess.AccountSet).Assembly.Location)
-        iCreate = New DataAccess.AccountSet().CreAccSet("MELVARIX9912", sPath, sError)
+        iCreate = TestServer.PCreateAccountSet("MELVARIX9912", sError)
         ' The client's remoting proxies replaced by the middle layer's own objects.
         BasicClientData.objTransBasic = New DataAccess.TransBasic
         BasicClientData.objTransData = New DataAccess.TransData

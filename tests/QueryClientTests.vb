@@ -55,22 +55,12 @@ End Class
 ' set (001's AccountSet restores the template into the SQL Server stand-in) with the middle layer
 ' in-process. Needs PostgreSQL with role sa / password sa.
 Public Class QueryClientReportTests
-    Private Shared ReadOnly oServer As New SqlServerStandIn.TdsServer(0, "127.0.0.1:5432")
+    Private Shared ReadOnly oServer As SqlServerStandIn.TdsServer = TestServer.PStartStandIn()
     Private Shared ReadOnly iCreate As Integer
     Private Shared ReadOnly sError As String = ""
 
     Shared Sub New()
-        oServer.PStart()
-        Dim ds As New DataSet("NewDataSet")
-        Dim t = ds.Tables.Add("SAdminCon")
-        For Each s In {"JServer", "JLogUser", "JLogPw"} : t.Columns.Add(s) : Next
-        t.Columns.Add("JTallaZoPara2", GetType(Integer))
-        t.Rows.Add("127.0.0.1," & oServer.iPort, "sa", SystemShare.sysFunction.PSetPassNumber("sa"), 0)
-        Dim sXml = IO.Path.Combine(Windows.Forms.Application.StartupPath, "SAdminCon.xml")
-        ds.WriteXml(sXml & ".new", XmlWriteMode.WriteSchema)
-        If IO.File.Exists(sXml) Then IO.File.Replace(sXml & ".new", sXml, Nothing) Else IO.File.Move(sXml & ".new", sXml)
-        DataAccess.MiddleLayerPara.oServerParaDS = Nothing
-        iCreate = New DataAccess.AccountSet().CreAccSet("MELVARIX9914", IO.Path.GetDirectoryName(GetType(DataAccess.AccountSet).Assembly.Location), sError)
+        iCreate = TestServer.PCreateAccountSet("MELVARIX9914", sError)
         ' report 61901's columns (when the template holds none) and two retail bills, the first with two goods lines
         Using c As New Data.SqlClient.SqlConnection("data source=127.0.0.1," & oServer.iPort & ";initial Catalog=MELVARIX9914;user id=sa;password=sa")
             c.Open()

@@ -4,7 +4,7 @@ Imports Xunit
 ' SQL Server stand-in, and the log-in's reads against it. Needs PostgreSQL with role sa / password sa.
 Public Class SchemaTests
     Implements IClassFixture(Of SchemaTests.AccountSetOne)
-    Private Shared ReadOnly oServer As New SqlServerStandIn.TdsServer(0, "127.0.0.1:5432")
+    Private Shared ReadOnly oServer As SqlServerStandIn.TdsServer = TestServer.PStartStandIn()
     Private Shared ReadOnly iCreate As Integer
     Private Shared ReadOnly sError As String = ""
     ' An account set of this run's own, so that runs side by side do not restore over each other.
@@ -19,20 +19,8 @@ Public Class SchemaTests
     End Class
 
     Shared Sub New()
-        oServer.PStart()
-        ' SAdminCon.xml as the server manager writes it, put in place whole: other classes read it too.
-        Dim ds As New DataSet("NewDataSet")
-        Dim t = ds.Tables.Add("SAdminCon")
-        For Each s In {"JServer", "JLogUser", "JLogPw"} : t.Columns.Add(s) : Next
-        t.Columns.Add("JTallaZoPara2", GetType(Integer))
-        t.Rows.Add("127.0.0.1," & oServer.iPort, "sa", SystemShare.sysFunction.PSetPassNumber("sa"), 0)
-        Dim sXml = IO.Path.Combine(Windows.Forms.Application.StartupPath, "SAdminCon.xml")
-        ds.WriteXml(sXml & ".new", XmlWriteMode.WriteSchema)
-        If IO.File.Exists(sXml) Then IO.File.Replace(sXml & ".new", sXml, Nothing) Else IO.File.Move(sXml & ".new", sXml)
-        DataAccess.MiddleLayerPara.oServerParaDS = Nothing
         ' The server passes its own folder, where the build puts MELVARIXNew.TS.
-        Dim sPath = IO.Path.GetDirectoryName(GetType(DataAccess.AccountSet).Assembly.Location)
-        iCreate = New DataAccess.AccountSet().CreAccSet("MELVARIX" & iAccID, sPath, sError)
+        iCreate = TestServer.PCreateAccountSet("MELVARIX" & iAccID, sError)
     End Sub
 
     Private Shared Function PSelect(ByVal sTable As String, ByVal sCondition As String) As DataSet

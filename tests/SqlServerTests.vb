@@ -4,7 +4,7 @@ Imports Xunit
 ' The SQL Server stand-in (stubs/SqlServer) on PostgreSQL, reached through the middle layer's own code.
 ' Needs PostgreSQL running with role sa / password sa (the README's start command).
 Public Class SqlServerTests
-    Private Shared ReadOnly oServer As New SqlServerStandIn.TdsServer(0, "127.0.0.1:5432")
+    Private Shared ReadOnly oServer As SqlServerStandIn.TdsServer = TestServer.PStartStandIn()
 
     ' iDALPara: account set, client version (as the middle layer expects), machine, call, unit, month.
     Private Shared Function iDalPara(Optional ByVal iAccID As Integer = 9901) As Integer()
@@ -12,15 +12,6 @@ Public Class SqlServerTests
     End Function
 
     Shared Sub New()
-        oServer.PStart()
-        ' SAdminCon.xml as the server manager writes it; JLogPw holds "sa" coded by sysFunction.
-        Dim ds As New DataSet("NewDataSet")
-        Dim t = ds.Tables.Add("SAdminCon")
-        For Each s In {"JServer", "JLogUser", "JLogPw"} : t.Columns.Add(s) : Next
-        t.Columns.Add("JTallaZoPara2", GetType(Integer))
-        t.Rows.Add("127.0.0.1," & oServer.iPort, "sa", SystemShare.sysFunction.PSetPassNumber("sa"), 0)
-        ds.WriteXml(IO.Path.Combine(Windows.Forms.Application.StartupPath, "SAdminCon.xml"), XmlWriteMode.WriteSchema)
-        DataAccess.MiddleLayerPara.oServerParaDS = Nothing
         ' Account set 9901 with the TSystemPara rows that every call reads by position.
         Using c As New SqlConnection("data source=127.0.0.1," & oServer.iPort & ";initial Catalog=Master;user id=sa;password=sa")
             c.Open()

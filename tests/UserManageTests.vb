@@ -105,20 +105,11 @@ Public Class UserManageTests
     Public Sub LogInToNewAccountSetWithRightAndWrongPassword()
         Dim sDir = Windows.Forms.Application.StartupPath, iAcc = 9800000 + Process.GetCurrentProcess().Id Mod 100000
         ' The SQL Server stand-in, named by SAdminCon.xml as the server manager writes it (sa coded by sysFunction).
-        Dim oSql As New SqlServerStandIn.TdsServer(0, "127.0.0.1:5432")
-        oSql.PStart()
-        Dim ds As New DataSet("NewDataSet"), t = ds.Tables.Add("SAdminCon")
-        For Each s In {"JServer", "JLogUser", "JLogPw"} : t.Columns.Add(s) : Next
-        t.Columns.Add("JTallaZoPara2", GetType(Integer))
-        t.Rows.Add("127.0.0.1," & oSql.iPort, "sa", sysFunction.PSetPassNumber("sa"), 0)
-        Dim sXml = IO.Path.Combine(sDir, "SAdminCon.xml")
-        ds.WriteXml(sXml & ".new", XmlWriteMode.WriteSchema)
-        If IO.File.Exists(sXml) Then IO.File.Replace(sXml & ".new", sXml, Nothing) Else IO.File.Move(sXml & ".new", sXml)
-        DataAccess.MiddleLayerPara.oServerParaDS = Nothing
+        Dim oSql = TestServer.PStartStandIn()
         ' The account set, made by the server's AccountSet from the template and listed in SAccUnitSet.xml.
         Dim sBin = IO.Path.GetDirectoryName(GetType(DataAccess.AccountSet).Assembly.Location), sError = ""
         Dim sList = IO.Path.Combine(sDir, "SAccUnitSet.xml"), sOldList = If(IO.File.Exists(sList), IO.File.ReadAllText(sList), Nothing)
-        Assert.Equal(1, New DataAccess.AccountSet().CreAccSet("MELVARIX" & iAcc, sBin, sError))
+        Assert.Equal(1, TestServer.PCreateAccountSet("MELVARIX" & iAcc, sError))
         Dim oList As New DataSet : oList.ReadXml(If(sOldList Is Nothing, IO.Path.Combine(sBin, "SAccUnitSet.xml"), sList))
         oList.Tables(0).Rows.Add(iAcc, "Test", "MELVARIX" & iAcc, 0)
         oList.WriteXml(sList, XmlWriteMode.WriteSchema)

@@ -1,0 +1,26 @@
+' The SQL Server stand-in on a free port, named by SAdminCon.xml in the folder the middle layer reads it
+' from, as the server manager writes it (JLogPw holds "sa" coded by sysFunction); put in place whole,
+' since other test classes read it too. Needs PostgreSQL with role sa / password sa.
+Friend Module TestServer
+
+    Friend Function PStartStandIn() As SqlServerStandIn.TdsServer
+        Dim oServer As New SqlServerStandIn.TdsServer(0, "127.0.0.1:5432")
+        oServer.PStart()
+        Dim ds As New DataSet("NewDataSet")
+        Dim t = ds.Tables.Add("SAdminCon")
+        For Each s In {"JServer", "JLogUser", "JLogPw"} : t.Columns.Add(s) : Next
+        t.Columns.Add("JTallaZoPara2", GetType(Integer))
+        t.Rows.Add("127.0.0.1," & oServer.iPort, "sa", SystemShare.sysFunction.PSetPassNumber("sa"), 0)
+        Dim sXml = IO.Path.Combine(Windows.Forms.Application.StartupPath, "SAdminCon.xml")
+        ds.WriteXml(sXml & ".new", XmlWriteMode.WriteSchema)
+        If IO.File.Exists(sXml) Then IO.File.Replace(sXml & ".new", sXml, Nothing) Else IO.File.Move(sXml & ".new", sXml)
+        DataAccess.MiddleLayerPara.oServerParaDS = Nothing
+        Return oServer
+    End Function
+
+    ' An account set made by the server's own AccountSet from the template, which the build puts beside it.
+    Friend Function PCreateAccountSet(ByVal sDBName As String, ByRef sError As String) As Integer
+        Return New DataAccess.AccountSet().CreAccSet(sDBName, IO.Path.GetDirectoryName(GetType(DataAccess.AccountSet).Assembly.Location), sError)
+    End Function
+
+End Module
