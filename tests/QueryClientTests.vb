@@ -68,7 +68,10 @@ Public Class QueryClientReportTests
                 "(61901,'1','JBillDate','日期','日期','20',1,1,1,0),(61901,'2','JSequenceID','单号','单号','16',1,1,1,0) ") &
                 "INSERT TPosBill (JBillDate,JStockID,JCustomID,JBillAmt,JHandleID,JInputrID,JSequenceID,JMachineID,JMemo,JGridType,JCommissionRate,JSupClientID,JWithdrawID,JSaleType) VALUES " &
                 "('2024-03-05',0,0,12.5,0,0,1001,0,'',3001,0,0,0,0),('2024-03-06',0,0,7.5,0,0,1002,0,'',3001,0,0,0,0) " &
-                "INSERT TPosGrid (JBillID,JGoodsID,JGridQty,JGridAmt) VALUES (1,1,1,10),(1,2,1,2.5),(2,1,1,7.5)"
+                "INSERT TPosGrid (JBillID,JGoodsID,JGridQty,JGridAmt) VALUES (1,1,1,10),(1,2,1,2.5),(2,1,1,7.5) " &
+                "INSERT TGoods (JGoodsCode,JGoodsName) VALUES ('G01','笔'),('G02','纸') " & ' and a sales bill (1201): two lines of G01, one of G02
+                "INSERT TStockIOBill (JBillDate,JBillType,JBillCode,JDeptID,JUseID) VALUES ('2024-03-07',1201,'XS01',0,0) " &
+                "INSERT TStockIOGrid (JBillID,JGoodsID,JGridQty,JGridPrice,JGridAmt,JTaxRate) VALUES (1,1,2,5,10,0),(1,1,1,5,5,0),(1,2,1,3,3,0)"
             Using cmd As New Data.SqlClient.SqlCommand(sSql, c) : cmd.ExecuteNonQuery() : End Using
         End Using
         ClientDataManage.BasicClientData.objTransBasic = New DataAccess.TransBasic
@@ -98,6 +101,21 @@ Public Class QueryClientReportTests
             Assert.Equal("明细", oProduct.Text)
             Assert.Equal("VPosBill", f.sVTableName)
             Assert.Equal(2, g.Rows.Count - g.Rows.Fixed - 1)
+        End Using
+    End Sub
+
+    ' 含税销售统计表：销售单行按货品（缺省分组）合计
+    <Fact>
+    Public Sub SaleStatisticsGroupsByGoods()
+        Assert.True(iCreate = 1, sError)
+        Using f As New QueryClient.TSReportOutputForm With {.iReportJID = 61227, .bIsTransfer = True, .bStandard = True,
+                .sVSelectCondition = " where JBillDate >= '2024-03-01' and JBillDate < '2024-04-01'", .sJBillDate1 = "2024-03-01", .sJBillDate2 = "2024-03-31"}
+            f.Show()
+            Dim t = CType(GetType(QueryClient.TSReportOutputForm).GetField("oReportDataSet", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), DataSet).Tables(0)
+            Assert.Equal("VSaleAnalyse", f.sVTableName)
+            Assert.Equal({"G01", "G02"}, t.Rows.Cast(Of DataRow).Take(2).Select(Function(r) r("JCode").ToString).ToArray)
+            Assert.Equal(3D, CDec(t.Rows(0)("JSaleQty")))
+            Assert.Equal(15D, CDec(t.Rows(0)("JGridAmt")))
         End Using
     End Sub
 

@@ -76,7 +76,24 @@ Partial Public Class TSReportOutputForm
                 sVTableName = "VMemberCardIntegralIOList"
             Case 61930, 61931 '货品兑奖明细表、统计表
                 sVTableName = "VGoodsIntegralList"
+            Case 61983 '会员消费排行榜：会员卡（JCardType 0）或储值卡（1），两视图与本表列同一升级步骤所建
+                sVTableName = IIf(iCardType = 1, "VSaveConsumeDesc", "VMemConsumeDesc")
+            Case 61324 '补货单明细表：补货单统计表（61323）带其条件打开
+                sVTableName = "VOrderInList"
+            Case 61825 '变价调拨单统计表：其明细表（61826）带其条件
+                sVTableName = "VLocalTranStockListBy1216"
+            Case 61922, 61927 '会员储值额明细账、会员储值统计表（61927 按 JCardCode 打开 61922）
+                sVTableName = "VMemberCardValueIOList"
+            Case 61923 '会员积分明细账（会员积分统计表 61926 按 JCardCode 打开）
+                sVTableName = "VMemberCardIntegralIOList"
+            Case 61208 '销售明细表（销售日报表 61206 打开）
+                sVTableName = "VSaleStatus"
+            Case 61204, 61227, 61209 '销售统计表、含税销售统计表按 sGroupByID 分组；其明细销售毛利明细表 61209（带 JSupplierID、JSupplyType）
+                sVTableName = "VSaleAnalyse"
+            Case 61103, 61228, 61104 '采购统计表、含税采购统计表；其明细采购明细表 61104
+                sVTableName = "VPurchaseStatus"
         End Select
+        If iReportJID = 61506 Or iReportJID = 61516 Then sVOpenTableName = "VPayCollectGather" '往来期初（PAddSupClientCurAmt 亦按 sOpenSelectCondition 读它）
     End Sub
 
     ''' <summary>
@@ -108,6 +125,8 @@ Partial Public Class TSReportOutputForm
                     oReportDataSet = PGetSaleTaxCountReport("JBillDate = CONVERT(char(10), JBillDate, 102),JMachineID,JBillCode,JGoodsCode,JGoodsName,JModel,JUnit")
                 Case 61705
                     PGetDataBy61705(oReportDataSet, iJBankID, sJBankID)
+                Case 61103, 61204, 61227, 61228 '统计表：按所选分组合计
+                    oReportDataSet = PGetGroupReport()
                 Case 61804 '日收发存汇总表
                     If iStockCostMethod = 1 Then
                         oReportDataSet = PGetGoodsDailyGenLedgerByFirstIn(sJBillDate1, sJBillDate2, iJDeptID, iJStockID, iJClassID, iJGoodsID)
@@ -120,7 +139,8 @@ Partial Public Class TSReportOutputForm
             Select Case iReportJID
                 Case 61801, 61601, 61602, 61519, 61521, 61922, 61923 '加期初行
                     PAddOpenRow()
-                Case 61506, 61516
+                Case 61506, 61516 '期初行，再加期初日前的本期发生
+                    PAddOpenRow()
                     PAddSupClientCurAmt()
                 Case 61316, 61317
                     PAddReportRowColSum(oReportDataSet)
@@ -138,6 +158,33 @@ Partial Public Class TSReportOutputForm
             bGettingReport = False
         End Try
     End Sub
+
+    ''' <summary>
+    ''' 统计表（61103、61204、61227、61228）：视图 sVTableName 按 sGroupByID（查询所选，缺省为货品 JGoodsID）分组，
+    ''' 合计报表列（TBodyCol）中视图所有的数量、金额列；分组的编码、名称另列为 JCode、JName，单价、毛利率由合计求得。
+    ''' </summary>
+    Private Function PGetGroupReport() As DataSet
+        If sGroupByID = "" Then sGroupByID = "JGoodsID"
+        Dim sPrefix As String = Mid(sGroupByID, 1, Len(sGroupByID) - 2)
+        Dim sGroup As String = sGroupByID & "," & sPrefix & "Code," & sPrefix & "Name" & IIf(sGroupByID = "JGoodsID", ",JModel,JUnit", "")
+        Dim oViewCols As DataColumnCollection = objClientData.PSelect(sVTableName, " where 1 = 0").Tables(0).Columns
+        Dim sSelectFields As String = sGroup & "," & sPrefix & "Code as JCode," & sPrefix & "Name as JName"
+        For Each oRow As DataRow In objClientData.PSelect("TBodyCol", " where JFunctionID = " & iReportJID).Tables(0).Rows
+            Dim sCol As String = oRow("JFieldName").ToString
+            If (sCol Like "*Qty" OrElse sCol Like "*Amt") AndAlso oViewCols.Contains(sCol) AndAlso Not sSelectFields.EndsWith(" as " & sCol) AndAlso Not sSelectFields.Contains(" as " & sCol & ",") Then sSelectFields &= ",sum(" & sCol & ") as " & sCol
+        Next
+        PGetGroupReport = objClientData.PSelectByFields(sVTableName, sSelectFields, sVSelectCondition & " group by " & sGroup & " order by " & sPrefix & "Code")
+        Dim oTable As DataTable = PGetGroupReport.Tables(0)
+        oTable.TableName = sVTableName
+        If oTable.Columns.Contains("JPurchaseAmt") AndAlso oTable.Columns.Contains("JPurchaseQty") Then
+            oTable.Columns.Add("JPurchasePrice", GetType(Decimal))
+            oRowColumn.PGetPrice(oTable, "JPurchaseQty", "JPurchaseAmt", "JPurchasePrice")
+        End If
+        If oTable.Columns.Contains("JGPAmt") AndAlso oTable.Columns.Contains("JSaleAmt") Then
+            oTable.Columns.Add("JSingleGPPercent", GetType(Decimal))
+            oRowColumn.PGetRowPercent(PGetGroupReport, "JGPAmt", "JSaleAmt", "JSingleGPPercent")
+        End If
+    End Function
 #End Region
 
     ''' <summary>特定报表的两行列头（第 0 行为分组标题）：尺码报表各尺码列，库存分布表的“合计”。</summary>

@@ -75,7 +75,11 @@ Public Class TSReportQueryConditionForm
         Else
             sSelectCondition(0) = " where JBillDate >= '" & sJBillDate1 & "' and JBillDate < '" & dEnd.AddDays(1).ToString("yyyy-MM-dd") & "'" & sSelectCondition(1)
         End If
-        sOpenSelectCondition = " where JBillDate < '" & sJBillDate1 & "'" & sSelectCondition(1)
+        If iReportJID = 61506 Or iReportJID = 61516 Then '往来期初读 VPayCollectGather（按年月）
+            sOpenSelectCondition = " where JYear * 100 + JMonth = " & iFirstYM & sSelectCondition(1)
+        Else
+            sOpenSelectCondition = " where JBillDate < '" & sJBillDate1 & "'" & sSelectCondition(1)
+        End If
         bIsCarryOut = True
     End Sub
 
