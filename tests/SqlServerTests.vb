@@ -55,4 +55,21 @@ Public Class SqlServerTests
         Assert.Equal(1, o.PDropDataBase("MELVARIX9902"))
         Assert.Equal(iCount, o.PChkDBCountByTry())
     End Sub
+
+    <Fact>
+    Public Sub ProcedureWithCallersFieldsReturnsThem()
+        ' CGoodsStock2's columns come from @sFields: stock of one goods in a store, opening 5, sold 2 at the POS today.
+        Dim sError = ""
+        Assert.True(TestServer.PCreateAccountSet("MELVARIX9915", sError) = 1, sError)
+        Dim o As New DataAccess.TransBasic
+        o.PRunSelectCmdNoReturn("INSERT TGoods (JGoodsCode, JGoodsName) VALUES ('SS-01', 'stock') INSERT TStock (JClassCode, JClassName) VALUES ('SS', 'store') " &
+            "INSERT TStockAcc (JGoodsID, JStockID, JOpenQty) SELECT max(g.JID), max(s.JID), 5 FROM TGoods g, TStock s " &
+            "INSERT TPosBill (JBillCode, JBillDate, JStockID) SELECT 'SS1', getdate(), max(JID) FROM TStock " &
+            "INSERT TPosGrid (JBillID, JGoodsID, JGridQty) SELECT max(b.JID), max(g.JID), 2 FROM TPosBill b, TGoods g", iDalPara(9915))
+        Dim oRow = o.PRunSelectCmd("SELECT max(JGoodsID) AS JGoodsID, max(JStockID) AS JStockID FROM TStockAcc", iDalPara(9915)).Tables(0).Rows(0)
+        Dim ds = New DataAccess.TransData().PImportGoodsBySort(" where JGoodsID = " & oRow("JGoodsID"), 0, 1403, 0, "2100-01-01", iDalPara(9915), oRow("JStockID"), False)
+        Assert.Equal(1, ds.Tables(0).Rows.Count)
+        Assert.Equal("JMultiUnitText", ds.Tables(0).Columns("jmultiunittext").ColumnName)
+        Assert.Equal(3D, CDec(ds.Tables(0).Rows(0)("JStockQty")))
+    End Sub
 End Class

@@ -10411,3 +10411,485 @@ INSERT INTO TUserFunc (JUserID, JFunctionID, JOperationID) SELECT 1, a.JFunction
 INSERT INTO TUserGroupFunc (JUserGroupID, JFunctionID, JOperationID) SELECT 1, a.JFunctionID, a.JOperationID FROM tmpAdminRights a
  WHERE NOT EXISTS (SELECT 1 FROM TUserGroupFunc g WHERE g.JUserGroupID = 1 AND g.JFunctionID = a.JFunctionID AND g.JOperationID = a.JOperationID);
 DROP TABLE tmpAdminRights;
+
+-- Procedures whose result columns come from their arguments (@sFields, @sCon): SQL Server's EXEC(@SQL) of a
+-- statement built from them. Each returns that statement, in T-SQL as the step builds it, as column tds_exec,
+-- which the SQL Server stand-in runs in the caller's session and returns as the procedure's result.
+-- CGoodsStock2 (AccountSet.105, 2011_01; TransData.PImportGoodsBySort): each goods' stock in one store up to
+-- @sEndDate (opening, the open and next month's bills, POS sales, held orders and unsent contracts), TGoods'
+-- columns beside it; the temporary table tmpGoodsStock of the step is a derived table here.
+CREATE FUNCTION CGoodsStock2(sEndDate varchar DEFAULT '2007-12-31', sFields varchar DEFAULT '* ', sCon varchar DEFAULT '', iStockID int DEFAULT 0)
+RETURNS TABLE (tds_exec text) LANGUAGE plpgsql AS $$
+BEGIN
+  RETURN QUERY SELECT 'select' || sFields || ' ' || 'from (select tmpGoodsStock.JDeptID,tmpGoodsStock.JStockID,TGoods.JClassID,JColorName=isnull(TGoods.JGoodsAttribute,''''),
+  tmpGoodsStock.JGoodsID,TGoods.JBarCode,TGoods.JGoodsCode,TGoods.JGoodsName,TGoods.JModel,TGoods.JUnit,
+  tmpGoodsStock.JStockQty,tmpGoodsStock.JNowQty,tmpGoodsStock.JEnsendQty,TGoods.JNoUse ,JMainProductsMark from (' || replace(replace($t$ select
+  JDeptID,JStockID,JGoodsID,JCurOutQty=sum(JCurOutQty),JStockQty=sum(JStockQty), JNowQty=sum(JNowQty),JKeepQty=sum(JKeepQty),JEnsendQty=sum(JEnsendQty)
+  from ( select JDeptID,JStockID,JGoodsID,JCurOutQty=0.0,JStockQty=JOpenQty,JNowQty=JOpenQty, JKeepQty=0.0,JEnsendQty=JOpenQty from TStockAcc where
+  JStockID=@iStockID union all select TStockIOBill.JDeptID,TStockIOBill.JStockID,TStockIOGrid.JGoodsID, JCurOutQty=case
+  year(JBillDate)*100+month(JBillDate) when (select JPara from TSystemPara where JID=41006)*100+(select JPara from TSystemPara where JID=41007) then
+  case when TStockIOBill.JBillType in (1101,1102,1103,1104,1299,1106,1108) then 0.0 else case when JMultiunitID >0 then TStockIOGrid.JGridQty*JTransRate
+  else tStockIOGrid.JGridQty end end else 0.0 end, JStockQty=case year(JBillDate)*100+month(JBillDate) when (select JPara from TSystemPara where
+  JID=41006)*100+(select JPara from TSystemPara where JID=41007) then case when TStockIOBill.JBillType in (1101,1102,1103,1104,1299,1106,1108) then case
+  when JMultiunitID >0 then TStockIOGrid.JGridQty*JTransRate else tStockIOGrid.JGridQty end else -case when JMultiunitID >0 then
+  TStockIOGrid.JGridQty*JTransRate else tStockIOGrid.JGridQty end end else 0.0 end, JNowQty=case when TStockIOBill.JBillType in
+  (1101,1102,1103,1104,1299,1106,1108) then case when JMultiunitID >0 then TStockIOGrid.JGridQty*JTransRate else tStockIOGrid.JGridQty end else -case
+  when JMultiunitID >0 then TStockIOGrid.JGridQty*JTransRate else tStockIOGrid.JGridQty end end, JKeepQty=0.0, JEnsendQty=case when
+  TStockIOBill.JBillType in (1101,1102,1103,1104,1299,1106,1108) then case when JMultiunitID >0 then TStockIOGrid.JGridQty*JTransRate else
+  tStockIOGrid.JGridQty end else -case when JMultiunitID >0 then TStockIOGrid.JGridQty*JTransRate else tStockIOGrid.JGridQty end end from TStockIOBill
+  left outer join TStockIOGrid on TStockIOGrid.JBillID=TStockIOBill.JID where TStockIOBill.JUseID>=0 and (TStockIOBill.JBillType in
+  (1102,1103,1104,1106,1108,1202,1203,1204,1205,1216,1206,1208) or (TStockIOBill.JBillType in (1101,1199,1201,1299) and TStockIOBill.JDeptID in (select
+  JDeptID from TDeptPara where JParaID=7007 and JPara=0))) and year(TStockIOBill.JBillDate)*100+month(TStockIOBill.JBillDate) in ((select JPara from
+  TSystemPara where JID=41006)*100 +(select JPara from TSystemPara where JID=41007), (select JPara from TSystemPara where JID=41006)*100 +(select JPara
+  from TSystemPara where JID=41007)+1) and TStockIOBill.JPurchSaleMethod not in (4002,5002) and TStockIOBill.JBillDate<@sEndDate and JStockID=@iStockID
+  union all select JDeptID=TStockIOBill.JSecondDeptID,JStockID=TStockIOBill.JMoveInStockID, TStockIOGrid.JGoodsID,JCurOutQty=0.0, JStockQty=case
+  year(JBillDate)*100+month(JBillDate) when (select JPara from TSystemPara where JID=41006)*100 +(select JPara from TSystemPara where JID=41007) then
+  case when JMultiunitID >0 then TStockIOGrid.JGridQty*JTransRate else tStockIOGrid.JGridQty end else 0.0 end, JNowQty=case when JMultiunitID >0 then
+  TStockIOGrid.JGridQty*JTransRate else tStockIOGrid.JGridQty end, JKeepQty=0.0,JEnsendQty=case when JMultiunitID >0 then
+  TStockIOGrid.JGridQty*JTransRate else tStockIOGrid.JGridQty end from TStockIOBill left outer join TStockIOGrid on
+  TStockIOGrid.JBillID=TStockIOBill.JID where TStockIOBill.JBillType in (1205,1216) and TStockIOBill.JUseID>=0 and
+  year(TStockIOBill.JBillDate)*100+month(TStockIOBill.JBillDate) in ((select JPara from TSystemPara where JID=41006)*100 +(select JPara from TSystemPara
+  where JID=41007), (select JPara from TSystemPara where JID=41006)*100 +(select JPara from TSystemPara where JID=41007)+1) and
+  TStockIOBill.JBillDate<@sEndDate and JMoveInStockID=@iStockID union all select
+  TConstructionBill.JDeptID,TConstructionBill.JStockID,TConstructionBill.JGoodsID, JCurOutQty=case year(JBillDate)*100+month(JBillDate) when (select
+  JPara from TSystemPara where JID=41006)*100+(select JPara from TSystemPara where JID=41007) then case when TConstructionBill.JBillType in (1110) then
+  0.0 else TConstructionBill.JStrucQty end else 0.0 end, JStockQty=case year(JBillDate)*100+month(JBillDate) when (select JPara from TSystemPara where
+  JID=41006)*100+(select JPara from TSystemPara where JID=41007) then case when TConstructionBill.JBillType in (1110) then TConstructionBill.JStrucQty
+  else -TConstructionBill.JStrucQty end else 0.0 end, JNowQty=case when TConstructionBill.JBillType in (1110) then TConstructionBill.JStrucQty else
+  -TConstructionBill.JStrucQty end, JKeepQty=0.0, JEnsendQty=case when TConstructionBill.JBillType in (1110) then TConstructionBill.JStrucQty else
+  -TConstructionBill.JStrucQty end from TConstructionBill where TConstructionBill.JUseID>=0 and TConstructionBill.JBillType in (1110,1210) and
+  year(TConstructionBill.JBillDate)*100+month(TConstructionBill.JBillDate) in ((select JPara from TSystemPara where JID=41006)*100 +(select JPara from
+  TSystemPara where JID=41007), (select JPara from TSystemPara where JID=41006)*100 +(select JPara from TSystemPara where JID=41007)+1) and
+  TConstructionBill.JBillDate<@sEndDate and JStockID=@iStockID union all select TStock.JDeptID,TConstructionGrid.JStockID,TConstructionGrid.JGoodsID,
+  JCurOutQty=case year(JBillDate)*100+month(JBillDate) when (select JPara from TSystemPara where JID=41006)*100+(select JPara from TSystemPara where
+  JID=41007) then case when TConstructionBill.JBillType in (1210) then 0.0 else TConstructionGrid.JGridQty end else 0.0 end, JStockQty=case
+  year(JBillDate)*100+month(JBillDate) when (select JPara from TSystemPara where JID=41006)*100+(select JPara from TSystemPara where JID=41007) then
+  case when TConstructionBill.JBillType in (1210) then TConstructionGrid.JGridQty else -TConstructionGrid.JGridQty end else 0.0 end, JNowQty=case when
+  TConstructionBill.JBillType in (1210) then TConstructionGrid.JGridQty else -TConstructionGrid.JGridQty end, JKeepQty=0.0, JEnsendQty=case when
+  TConstructionBill.JBillType in (1210) then TConstructionGrid.JGridQty else -TConstructionGrid.JGridQty end from TConstructionGrid left outer join
+  TConstructionBill on TConstructionBill.JID=TConstructionGrid.JBillID left outer join TStock on TStock.JID=TConstructionGrid.JStockID where
+  TConstructionBill.JUseID>=0 and TConstructionBill.JBillType in (1110,1210) and
+  year(TConstructionBill.JBillDate)*100+month(TConstructionBill.JBillDate) in ((select JPara from TSystemPara where JID=41006)*100 +(select JPara from
+  TSystemPara where JID=41007), (select JPara from TSystemPara where JID=41006)*100 +(select JPara from TSystemPara where JID=41007)+1) and
+  TConstructionBill.JBillDate<@sEndDate and TConstructionGrid.JStockID=@iStockID union all select
+  TStockIOBill.JDeptID,TStockIOBill.JStockID,TStockIOGrid.JGoodsID, JCurOutQty=0.0,JStockQty=0.0,JNowQty=0.0,JKeepQty=0.0, JEnsendQty=-case when case
+  when JMultiunitID >0 then TStockIOGrid.JGridQty*JTransRate else tStockIOGrid.JGridQty end-isnull(VStockOutBill.JGridQty,0)<0 then 0 else case when
+  JMultiunitID >0 then TStockIOGrid.JGridQty*JTransRate else tStockIOGrid.JGridQty end-isnull(VStockOutBill.JGridQty,0) end from TStockIOBill left outer
+  join TStockIOGrid on TStockIOGrid.JBillID=TStockIOBill.JID left outer join (select TStockIOBill.JUseID,TStockIOGrid.JGoodsID, JGridQty=sum(case when
+  JMultiunitID >0 then TStockIOGrid.JGridQty*JTransRate else tStockIOGrid.JGridQty end) from TStockIOBill left outer join TStockIOGrid on
+  TStockIOGrid.JBillID=TStockIOBill.JID group by TStockIOBill.JUseID,TStockIOGrid.JGoodsID,TStockIOBill.JBillType Having TStockIOBill.JBillType=1202) as
+  VStockOutBill on VStockOutBill.JUseID=TStockIOBill.JID and VStockOutBill.JGoodsID=TStockIOGrid.JGoodsID where TStockIOBill.JBillType in (1201) and
+  TStockIOBill.JUseID>=0 and TStockIOBill.JDeptID in (select JDeptID from TDeptPara where JParaID=7007 and JPara=1) and TStockIOBill.JBillDate<@sEndDate
+  and JStockID=@iStockID union all select TStock.JDeptID,TPosBill.JStockID,TPosGrid.JGoodsID, JCurOutQty=case year(JBillDate)*100+month(JBillDate) when
+  (select JPara from TSystemPara where JID=41006)*100+(select JPara from TSystemPara where JID=41007) then case TPosGrid.JMultiUnitID when 0 then
+  TPosGrid.JGridQty else TPosGrid.JGridQty*TPosGrid.JTransRate end else 0.0 end, JStockQty=case year(JBillDate)*100+month(JBillDate) when (select JPara
+  from TSystemPara where JID=41006)*100+(select JPara from TSystemPara where JID=41007) then case TPosGrid.JMultiUnitID when 0 then -TPosGrid.JGridQty
+  else -TPosGrid.JGridQty*TPosGrid.JTransRate end else 0.0 end, JNowQty=case TPosGrid.JMultiUnitID when 0 then -TPosGrid.JGridQty else
+  -TPosGrid.JGridQty*TPosGrid.JTransRate end, JKeepQty=0.0, JEnsendQty=case TPosGrid.JMultiUnitID when 0 then -TPosGrid.JGridQty else
+  -TPosGrid.JGridQty*TPosGrid.JTransRate end from TPosBill left outer join TPosGrid on TPosGrid.JBillID=TPosBill.JID left outer join TStock on
+  TPosBill.JStockID=TStock.JID where year(TPosBill.JBillDate)*100+month(TPosBill.JBillDate) >=(select JPara from TSystemPara where JID=41006)*100
+  +(select JPara from TSystemPara where JID=41007) and TPosBill.JBillDate<@sEndDate and JStockID=@iStockID union all select
+  TStock.JDeptID,TPosBillHist.JStockID,TPosGridHist.JGoodsID, JCurOutQty=case year(JBillDate)*100+month(JBillDate) when (select JPara from TSystemPara
+  where JID=41006)*100+(select JPara from TSystemPara where JID=41007) then case TPosGridHist.JMultiUnitID when 0 then TPosGridHist.JGridQty else
+  TPosGridHist.JGridQty*TPosGridHist.JTransRate end else 0.0 end, JStockQty=case year(JBillDate)*100+month(JBillDate) when (select JPara from
+  TSystemPara where JID=41006)*100+(select JPara from TSystemPara where JID=41007) then case TPosGridHist.JMultiUnitID when 0 then
+  -TPosGridHist.JGridQty else -TPosGridHist.JGridQty*TPosGridHist.JTransRate end else 0.0 end, JNowQty=case TPosGridHist.JMultiUnitID when 0 then
+  -TPosGridHist.JGridQty else -TPosGridHist.JGridQty*TPosGridHist.JTransRate end, JKeepQty=0.0, JEnsendQty=case TPosGridHist.JMultiUnitID when 0 then
+  -TPosGridHist.JGridQty else -TPosGridHist.JGridQty*TPosGridHist.JTransRate end from TPosBillHist left outer join TPosGridHist on
+  TPosGridHist.JBillID=TPosBillHist.JBillID left outer join TStock on TPosBillHist.JStockID=TStock.JID where
+  year(TPosBillHist.JBillDate)*100+month(TPosBillHist.JBillDate) >=(select JPara from TSystemPara where JID=41006)*100 +(select JPara from TSystemPara
+  where JID=41007) and TPosBillHist.JBillDate<@sEndDate and JStockID=@iStockID union all select
+  TOrderBill.JDeptID,TOrderBill.JStockID,TOrderGrid.JGoodsID,JCurOutQty=0.0, JStockQty=0.0,JNowQty=0.0,JKeepQty=case when JMultiunitID >0 then
+  TOrderGrid.JGridQty*JTransRate else TOrderGrid.JGridQty end, JEnsendQty=-case when JMultiunitID >0 then TOrderGrid.JGridQty*JTransRate else
+  TOrderGrid.JGridQty end from TOrderBill left outer join TOrderGrid on TOrderGrid.JBillID=TOrderBill.JID where TOrderBill.JUseID>=0 and
+  TOrderBill.JBillType=1310 and TOrderBill.JKeepID=1 and TOrderBill.JBillDate<@sEndDate and JStockID=@iStockID union all select
+  VSaleContractBill.JDeptID,JStockID=0,VSaleContractBill.JGoodsID, JCurOutQty=0.0,JStockQty=0.0,JNowQty=0.0,JKeepQty=0.0, JEnsendQty=case when
+  VSaleContractBill.JGridQty<isnull(VSaleBill.JGridQty,0.0) then 0.0 else -(VSaleContractBill.JGridQty-isnull(VSaleBill.JGridQty,0.0)) end from (select
+  TContractBill.JID,TContractBill.JBillType,TContractBill.JDeptID, TContractGrid.JGoodsID,JGridQty=sum(case when JMultiunitID >0 then
+  TContractGrid.JGridQty*JTransRate else TContractGrid.JGridQty end) from TContractBill left outer join TContractGrid on
+  TContractGrid.JBillID=TContractBill.JID where TContractBill.JBillType=1309 and TContractBill.JUseID>=0 and TContractBill.JChkrID>0 and
+  TContractBill.JBillDate<@sEndDate group by TContractBill.JID,TContractBill.JBillType,TContractBill.JDeptID,TContractGrid.JGoodsID) as
+  VSaleContractBill left outer join (select TStockIOBill.JUseBillType,TStockIOBill.JUseID,TStockIOGrid.JGoodsID, JGridQty=sum(case when JMultiunitID >0
+  then TStockIOGrid.JGridQty*JTransRate else TStockIOGrid.JGridQty end) from TStockIOBill left outer join TStockIOGrid on
+  TStockIOGrid.JBillID=TStockIOBill.JID where TStockIOBill.JBillType = 1201 and TStockIOBill.JUseBillType=1309 and TStockIOBill.JUseID>0 group by
+  TStockIOBill.JUseBillType,TStockIOBill.JUseID,TStockIOGrid.JGoodsID) as VSaleBill on VSaleBill.JUseID=VSaleContractBill.JID and
+  VSaleBill.JUseBillType=VSaleContractBill.JBillType and VSaleBill.JGoodsID=VSaleContractBill.JGoodsID ) as TGoodsStock group by
+  JDeptID,JStockID,JGoodsID $t$, '@sEndDate', quote_literal(sEndDate)), '@iStockID', iStockID::text) || ') AS tmpGoodsStock left outer join TGoods on
+  tmpGoodsStock.JGoodsID=TGoods.JID left outer join (select * from tgoodsauxatt where jfunctionid=30020) b on TGoods.JColorID=b.JID) as A ' || sCon;
+END $$;
+INSERT INTO tds.names (lname, name) VALUES ('cgoodsstock2', 'CGoodsStock2') ON CONFLICT DO NOTHING;
+-- CGoodsIOQueue (AccountSet.38; PRunProc, the month-end's cost queue, the goods ledgers): each goods line in and out
+-- (stock bills, transfers, construction bills, POS sales) with its summary text, @sCon applied to each part.
+CREATE FUNCTION CGoodsIOQueue(sFields varchar DEFAULT '*', sCon varchar DEFAULT 'where JBillDate>=''1990-01-01''')
+RETURNS TABLE (tds_exec text) LANGUAGE plpgsql AS $$
+BEGIN
+  RETURN QUERY SELECT 'select ' || sFields || ' from (select VGoodsIOQueue.JID,VGoodsIOQueue.JGridID,
+    VGoodsIOQueue.JBillDate,VGoodsIOQueue.JBillCode,VGoodsIOQueue.JBillType,VGoodsIOQueue.JDeptID,
+    VGoodsIOQueue.JStockID,VGoodsIOQueue.JSecondStockID,VGoodsIOQueue.JUseID, VGoodsIOQueue.JInputrID,VGoodsIOQueue.JClassID,VGoodsIOQueue.JGoodsID,
+    VGoodsIOQueue.JCurrentInQty,VGoodsIOQueue.JCurrentInPrice,VGoodsIOQueue.JCurrentInAmt,
+    VGoodsIOQueue.JCurrentOutQty,VGoodsIOQueue.JCurrentOutPrice,VGoodsIOQueue.JCurrentOutAmt,JQueueID, JSummary=''[''+case VGoodsIOQueue.JBillType when
+    1207 then ''零售单据'' when 1107 then ''转仓单'' when 1116 then ''变价调拨单'' when 1111 then ''拆卸单'' when 1211 then ''组装单'' else TBillInfo.JName end+'']'' +case
+    when VGoodsIOQueue.JBillType in (1101,1102,1299,1108,1201,1202,1199,1208) then case VGoodsIOQueue.JSupClientID when 0 then '''' else
+    ''[''+TSupClient.JSupClientName+'']'' end when VGoodsIOQueue.JBillType in (1106,1206) then case VGoodsIOQueue.JSupClientID when 0 then '''' else
+    ''[''+TDepartment.JClassName+'']'' end when VGoodsIOQueue.JBillType = 1103 then case VGoodsIOQueue.JSecondDeptID when 0 then '''' else
+    ''[从''+TSecondDept.JClassName+''调入]'' end when VGoodsIOQueue.JBillType = 1203 then case VGoodsIOQueue.JSecondDeptID when 0 then '''' else
+    ''[调出到''+TSecondDept.JClassName+'']'' end when VGoodsIOQueue.JBillType in (1107,1116) then
+    ''[从''+TSecondStock.JClassName+''转入''+TStock.JClassName+'']'' when VGoodsIOQueue.JBillType = 1205 then
+    ''[从''+TStock.JClassName+''转入''+TSecondStock.JClassName+'']'' else '''' end+case VGoodsIOQueue.JHandleID when 0 then '''' else
+    ''[''+TEmployee.JEmpName+'']'' end +VGoodsIOQueue.JMemo from (select
+    TStockIOBill.JID,JGridID=TStockIOGrid.JID,TStockIOBill.JBillDate,TStockIOBill.JBillCode,TStockIOBill.JBillType,
+    TStockIOBill.JDeptID,TStockIOBill.JStockID,TStockIOBill.JSecondDeptID,
+    JSecondStockID=TStockIOBill.JMoveInStockID,TStockIOBill.JUseID,TGoods.JClassID,TStockIOGrid.JGoodsID, JCurrentInQty=case when TStockIOBill.JBillType
+    in (1102,1104,1108,1101,1299,1106,1103,1401) then TStockIOGrid.JGridQty else 0.0 end, JCurrentInPrice=case when TStockIOBill.JBillType in
+    (1102,1104,1108,1101,1106,1103) and TStockIOGrid.JGridQty>0 then
+    TStockIOGrid.JGridPrice/(1+TStockIOGrid.JTaxRate)*TStockIOGrid.JDiscRate+TStockIOGrid.JSharedFeeAmt/TStockIOGrid.JGridQty when TStockIOBill.JBillType
+    = 1401 then TStockIOGrid.JGridPrice - TStockIOGrid.JOldPrice else 0.0 end, JCurrentInAmt=case when TStockIOBill.JBillType in
+    (1102,1104,1108,1101,1106,1401,1103) then round(TStockIOGrid.JGridAmt/(1+TStockIOGrid.JTaxRate),2)+TStockIOGrid.JSharedFeeAmt else 0.0 end,
+    JCurrentOutQty=case when TStockIOBill.JBillType in (1202,1203,1204,1205,1208,1199,1201,1206,1216) then TStockIOGrid.JGridQty else 0.0 end,
+    JCurrentOutPrice=case when TStockIOBill.JBillType in (1202,1203,1204,1205,1208,1199,1201,1206,1216) and TStockIOGrid.JGridQty<0 then (select
+    JRefCostPrice from TGoods where JID=TStockIOGrid.JGoodsID) else 0.0 end, JCurrentOutAmt=round((case when TStockIOBill.JBillType in
+    (1202,1203,1204,1205,1208,1199,1201,1206,1216) then TStockIOGrid.JGridQty else 0.0 end)*(case when TStockIOBill.JBillType in
+    (1202,1203,1204,1205,1208,1199,1201,1206,1216) and TStockIOGrid.JGridQty<0 then (select JRefCostPrice from TGoods where JID=TStockIOGrid.JGoodsID)
+    else 0.0 end),2), JQueueID=case when ((TStockIOBill.JBillType in (1102,1104,1108,1101,1106,1103,1203,1205,1216) and TStockIOGrid.JGridQty>0) or
+    (TStockIOBill.JBillType in (1202,1204,1208,1199,1201,1206) and TStockIOGrid.JGridQty<0) or (TStockIOBill.JBillType=1401 and TStockIOGrid.JGridAmt>0))
+    then 1 else 2 end, TStockIOBill.JInputrID,TStockIOBill.JChkrID, JSupClientID=case when TStockIOBill.JBillType in (1106,1206) then
+    TStockIOBill.JSecondDeptID else TStockIOBill.JSupClientID end,TStockIOBill.JHandleID,TStockIOBill.JMemo from TStockIOBill left outer join (select JID,
+    JBillID, JGoodsID, JGridQty=case when JMultiUnitID>0 then JGridQty*JTransRate else JGridQty end, JGridAmt, JGridPrice=case when JMultiUnitID>0 and
+    JTransRate>0 then JGridPrice/JTransRate else JGridPrice end , JOldPrice, JCostPrice, JTaxRate, JDiscRate, JUseID, JUseBillType, JMemo, JClrPrice,
+    JOrderID, JBatchCode, JProductiveDaten, JExpirationDaten, JSharedFeeAmt, JStockOutQty, JIsPresent, JSetID, JExchangeRate, JFCurrencyPrice,
+    JFCurrencyAmt, JPointSalePrice, JMultiUnitID, JMultiUnitText, JTransRate from TStockIOGrid) as TStockIOGrid on TStockIOGrid.JBillID=TStockIOBill.JID
+    left outer join TGoods on TGoods.JID=TStockIOGrid.JGoodsID ' || sCon || ' and (TGoods.JMainProductsMark between 0 and 9) and TStockIOBill.JUseID>=0
+    and (TStockIOBill.JBillType in (1102,1104,1106,1401,1108,1103,1202,1203,1204,1205,1206,1208,1216) or (TStockIOBill.JBillType in (1101,1299,1199,1201)
+    and TStockIOBill.JDeptID in (select JDeptID from TDeptPara where JParaID=7007 and JPara=0))) and TStockIOBill.JPurchSaleMethod not in (4002,5002)
+    union all select TStockIOBill.JID,JGridID=TStockIOGrid.JID,TStockIOBill.JBillDate,TStockIOBill.JBillCode, JBillType=case TStockIOBill.JBillType when
+    1205 then 1107 when 1216 then 1116 else TStockIOBill.JBillType end, TStockIOBill.JDeptID,TStockIOBill.JStockID,TStockIOBill.JSecondDeptID,
+    TStockIOBill.JSecondStockID,TStockIOBill.JUseID,TGoods.JClassID,TStockIOGrid.JGoodsID,JCurrentInQty=TStockIOGrid.JGridQty,
+    JCurrentInPrice=TStockIOGrid.JGridPrice,JCurrentInAmt=TStockIOGrid.JGridAmt,JCurrentOutQty=0.0,
+    JCurrentOutPrice=0.0,JCurrentOutAmt=0.0,JQueueID=1,TStockIOBill.JInputrID,TStockIOBill.JChkrID,
+    TStockIOBill.JSupClientID,TStockIOBill.JHandleID,TStockIOBill.JMemo from (select JID,JBillDate,JBillCode,JBillType,JDeptID=JSecondDeptID,
+    JStockID=JMoveInStockID,JSecondDeptID=JDeptID,JSecondStockID=JStockID,JUseID, JInputrID,JChkrID,JSupClientID,JHandleID,JMemo from TStockIOBill) as
+    TStockIOBill left outer join (select JID, JBillID, JGoodsID, JGridQty=case when JMultiUnitID>0 then JGridQty*JTransRate else JGridQty end, JGridAmt,
+    JGridPrice=case when JMultiUnitID>0 and JTransRate>0 then JGridPrice/JTransRate else JGridPrice end , JOldPrice, JCostPrice, JTaxRate, JDiscRate,
+    JUseID, JUseBillType, JMemo, JClrPrice, JOrderID, JBatchCode, JProductiveDaten, JExpirationDaten, JSharedFeeAmt, JStockOutQty, JIsPresent, JSetID,
+    JExchangeRate, JFCurrencyPrice, JFCurrencyAmt, JPointSalePrice, JMultiUnitID, JMultiUnitText, JTransRate from TStockIOGrid) as TStockIOGrid on
+    TStockIOGrid.JBillID=TStockIOBill.JID left outer join TGoods on TGoods.JID=TStockIOGrid.JGoodsID ' || sCon || ' and (TGoods.JMainProductsMark between
+    0 and 9) and TStockIOBill.JUseID>=0 and TStockIOBill.JBillType in (1205,1216) union all select
+    TConstructionBill.JID,JGridID=0,TConstructionBill.JBillDate, TConstructionBill.JBillCode,TConstructionBill.JBillType,TConstructionBill.JDeptID,
+    TConstructionBill.JStockID,JSecondDeptID=0,JSecondStockID=0,TConstructionBill.JUseID, TGoods.JClassID,TConstructionBill.JGoodsID, JCurrentInQty=case
+    TConstructionBill.JBillType when 1110 then TConstructionBill.JStrucQty else 0.0 end, JCurrentInPrice=case TConstructionBill.JBillType when 1110 then
+    case when TConstructionBill.JStrucQty<>0 then TConstructionBill.JBillAmt/TConstructionBill.JStrucQty else 0.0 end else 0.0 end, JCurrentInAmt=case
+    TConstructionBill.JBillType when 1110 then TConstructionBill.JBillAmt else 0.0 end, JCurrentOutQty=case TConstructionBill.JBillType when 1210 then
+    TConstructionBill.JStrucQty else 0.0 end, JCurrentOutPrice=case TConstructionBill.JBillType when 1210 then case when TConstructionBill.JStrucQty<>0
+    then TConstructionBill.JBillAmt/TConstructionBill.JStrucQty else 0.0 end else 0.0 end, JCurrentOutAmt=case TConstructionBill.JBillType when 1210 then
+    TConstructionBill.JBillAmt else 0.0 end, JQueueID=case TConstructionBill.JBillType when 1110 then 1 else 2 end,
+    TConstructionBill.JInputrID,TConstructionBill.JChkrID,JSupClientID=0, TConstructionBill.JHandleID,TConstructionBill.JMemo from TConstructionBill left
+    outer join TGoods on TGoods.JID=TConstructionBill.JGoodsID ' || sCon || ' and (TGoods.JMainProductsMark between 0 and 9) and
+    TConstructionBill.JUseID>=0 and TConstructionBill.JBillType in (1110,1210) union all select * from (select
+    TConstructionBill.JID,JGridID=TConstructionGrid.JID,TConstructionBill.JBillDate,TConstructionBill.JBillCode, JBillType=case
+    TConstructionBill.JBillType when 1110 then 1211 when 1210 then 1111 end,
+    TStock.JDeptID,TConstructionGrid.JStockID,JSecondDeptID=0,JSecondStockID=0,TConstructionBill.JUseID, TGoods.JClassID,TConstructionGrid.JGoodsID,
+    JCurrentInQty=case TConstructionBill.JBillType when 1210 then TConstructionGrid.JGridQty else 0.0 end, JCurrentInPrice=case
+    TConstructionBill.JBillType when 1210 then TConstructionGrid.JGridPrice else 0.0 end, JCurrentInAmt=case TConstructionBill.JBillType when 1210 then
+    TConstructionGrid.JGridAmt else 0.0 end, JCurrentOutQty=case TConstructionBill.JBillType when 1110 then TConstructionGrid.JGridQty else 0.0 end,
+    JCurrentOutPrice=case TConstructionBill.JBillType when 1110 then TConstructionGrid.JGridPrice else 0.0 end, JCurrentOutAmt=case
+    TConstructionBill.JBillType when 1110 then TConstructionGrid.JGridAmt else 0.0 end, JQueueID=case TConstructionBill.JBillType when 1210 then 1 else 2
+    end, TConstructionBill.JInputrID,TConstructionBill.JChkrID,JSupClientID=0, TConstructionBill.JHandleID,TConstructionGrid.JMemo from TConstructionGrid
+    left outer join TConstructionBill on TConstructionGrid.JBillID=TConstructionBill.JID left outer join TStock on TStock.JID=TConstructionGrid.JStockID
+    left outer join TGoods on TGoods.JID=TConstructionGrid.JGoodsID where (TGoods.JMainProductsMark between 0 and 9) and TConstructionBill.JUseID>=0 and
+    TConstructionBill.JBillType in (1110,1210)) as TConsGrid ' || sCon || ' union all select * from (select
+    VPosBillListQueue.JID,JGridID=0,VPosBillListQueue.JBillDate,JBillCode='''',
+    JBillType=1207,VPosBillListQueue.JDeptID,VPosBillListQueue.JStockID,JSecondDeptID=0,JSecondStockID=0,JUseID=0,TGoods.JClassID,
+    VPosBillListQueue.JGoodsID,JCurrentInQty=0.0,JCurrentInPrice=0.0,JCurrentInAmt=0.0,JCurrentOutQty=sum(VPosBillListQueue.JGridQty),
+    JCurrentOutPrice=case when sum(VPosBillListQueue.JGridQty)<0 then (select JRefCostPrice from TGoods where JID = VPosBillListQueue.JGoodsID) else 0.0
+    end, JCurrentOutAmt=round(sum(VPosBillListQueue.JGridQty)*(case when sum(VPosBillListQueue.JGridQty)<0 then (select JRefCostPrice from TGoods where
+    JID = VPosBillListQueue.JGoodsID) else 0.0 end),2), JQueueID=case when sum(VPosBillListQueue.JGridQty)<0 then 1 else 2 end,
+    JInputrID=0,JChkrID=0,JSupClientID=0,JHandleID=0,JMemo='''' from VPosBillListQueue left outer join TGoods on TGoods.JID=VPosBillListQueue.JGoodsID
+    where (TGoods.JMainProductsMark between 0 and 9) group by VPosBillListQueue.JID,VPosBillListQueue.JBillDate,
+    VPosBillListQueue.JDeptID,VPosBillListQueue.JStockID,TGoods.JClassID,VPosBillListQueue.JGoodsID ) as TemVPosBillList ' || sCon || ' union all select
+    TAdjBill.JID,JGridID=TAdjGrid.JID,TAdjBill.JBillDate,TAdjBill.JBillCode,TAdjBill.JBillType,TAdjBill.JDeptID,TAdjBill.JStockID,
+    JSecondDeptID=0,JSecondStockID=0,TAdjBill.JUseID,TGoods.JClassID,TAdjGrid.JGoodsID,JCurrentInQty=TAdjGrid.JGridQty,
+    JCurrentInPrice=TAdjGrid.JGridPrice-TAdjGrid.JOldPrice,JCurrentInAmt=TAdjGrid.JGridAmt, JCurrentOutQty=0.0,JCurrentOutPrice=0.0,JCurrentOutAmt=0.0,
+    JQueueID=case when TAdjGrid.JGridAmt>0 then 1 else 2 end, TAdjBill.JInputrID,TAdjBill.JChkrID,TAdjBill.JSupClientID,TAdjBill.JHandleID,TAdjBill.JMemo
+    from TAdjBill left outer join (select JID, JBillID, JGoodsID, JSaleQty, JGridQty=case when JMultiUnitID>0 then JGridQty*JTransRate else JGridQty end,
+    JGridAmt, JGridPrice=case when JMultiUnitID>0 and JTransRate>0 then JGridPrice/JTransRate else JGridPrice end , JOldPrice, JUseID,
+    JOrderID,JMultiUnitID, JMultiUnitText, JTransRate from TAdjGrid) as TAdjGrid on TAdjGrid.JBillID=TAdjBill.JID left outer join TGoods on
+    TGoods.JID=TAdjGrid.JGoodsID ' || sCon || ' and (TGoods.JMainProductsMark between 0 and 9) and TAdjBill.JUseID>=0 and TAdjBill.JBillType = 1404 and
+    TAdjBill.JInventType=1) as VGoodsIOQueue left outer join TBillInfo on VGoodsIOQueue.JBillType=TBillInfo.JID left outer join TSupClient on
+    TSupClient.JID=VGoodsIOQueue.JSupClientID left outer join TDepartment on TDepartment.JID=VGoodsIOQueue.JSupClientID left outer join TEmployee on
+    TEmployee.JID=VGoodsIOQueue.JHandleID left outer join TDepartment as TSecondDept on TSecondDept.JID=VGoodsIOQueue.JSecondDeptID left outer join TStock
+    on TStock.JID=VGoodsIOQueue.JStockID left outer join TStock as TSecondStock on TSecondStock.JID=VGoodsIOQueue.JSecondStockID) as VGoodsIOSQueue order
+    by convert(char(10),JBillDate,102),JQueueID,JBillDate,JID,JGridID';
+END $$;
+INSERT INTO tds.names (lname, name) VALUES ('cgoodsioqueue', 'CGoodsIOQueue') ON CONFLICT DO NOTHING;
+-- CSaleStatus (AccountSet.110, 2011_03; QueryData's sales reports): the sales lines of VSaleStatus with the goods'
+-- multiple unit; with @iNeedCost (and @iCostMethod 0) their average cost (CCostPriceForAvg's tmp<machine>CostPrice)
+-- and gross profit, and for @iGroupID 6 the lines' auxiliary quantities. The step's temporary tables #SaleStatus and
+-- #VSaleStatus are derived tables here.
+CREATE FUNCTION CSaleStatus(sMachineCode varchar DEFAULT '1', iGroupID int DEFAULT 1, sFields varchar DEFAULT '*',
+  sCon varchar DEFAULT ' where JStockID=1', sOrderCon varchar DEFAULT '', iNeedCost int DEFAULT 1, iCostMethod int DEFAULT 0,
+  sDeptID varchar DEFAULT '', sGoodsID varchar DEFAULT '', sBeginYM int DEFAULT 0, sEndYM int DEFAULT 0)
+RETURNS TABLE (tds_exec text) LANGUAGE plpgsql AS $$
+DECLARE
+  sAuxField text := ''; sAuxTable text := ''; sCostPriceTable text := 'tmp' || sMachineCode || 'CostPrice';
+BEGIN
+  IF iCostMethod <> 0 OR iNeedCost = 0 THEN
+    RETURN QUERY SELECT 'select ' || sFields || ' from (SELECT VSaleStatus.*, TAuxMultiUnit.JMultiUnit FROM VSaleStatus LEFT OUTER JOIN TAuxMultiUnit ON TAuxMultiUnit.JGoodsID = VSaleStatus.JGoodsID) AS a ' || sCon || sOrderCon;
+    RETURN;
+  END IF;
+  PERFORM CCostPriceForAvg(sMachineCode, sDeptID, sGoodsID, '', sBeginYM, sEndYM);
+  IF iGroupID = 6 THEN
+    sAuxField := 'JAuxQty=isnull(JAuxQty,JSaleQty), JAuxSaleAmt=(case s.JSaleQty when 0 then 0 else s.JSaleAmt/s.JSaleQty end)* isnull(JAuxQty,JSaleQty) ,
+      JAuxGridAmt=isnull(JAuxQty,JSaleQty)*s.JSalePrice, JAuxTaxAmt=(case s.JSaleQty when 0 then 0 else s.JSaleTax/s.JSaleQty
+      end)*isnull(JAuxQty,JSaleQty), JAuxCostAmt=round(case s.JPurchSaleMethod when 5002 then s.JCostPrice else isnull(' || sCostPriceTable ||
+      '.JCostPrice,0.0) end * isnull(JAuxQty,JSaleQty),2), JAuxGPAmt=(case s.JSaleQty when 0 then 0 else s.JSaleAmt/s.JSaleQty end)*
+      isnull(JAuxQty,JSaleQty) -round(case s.JPurchSaleMethod when 5002 then s.JCostPrice else isnull(' || sCostPriceTable || '.JCostPrice,0.0)
+      end * isnull(JAuxQty,JSaleQty),2), JAuxAttID1=isnull(JAuxAttID1,0),
+      JAuxAttID2=isnull(JAuxAttID2,0),JClassName1=isnull(JClassName1,''''),JClassName2=isnull(JClassName2,''''),
+      JClassCode1=isnull(JClassCode1,''''),JClassCode2=isnull(JClassCode2,''''), ';
+    sAuxTable := ' left outer join vstockiogridaux on vstockiogridaux.jbillid=s.jid and vstockiogridaux.jgoodsid=s.jgoodsid and
+      vstockiogridaux.JGridOrderID=s.JOrderID ';
+  END IF;
+  RETURN QUERY SELECT 'select ' || sFields || ' from ( select s.JID,s.JBillDate,s.JBillCode, s.JBillType, s.JRedkey,s.JDeptID, s.JStockID, s.JStockCode,
+    s.JStockName, s.JDeptCode, s.JDeptName, s.JSecondDeptID, s.JSecondDeptCode,s.JSecondDeptName, s.JHandleID,s.JHandleCode,s.JHandleName,
+    s.JAreaID, s.JAreaCode,s.JAreaName, s.JSupClientClassID,s.JSupClientID, s.JSupClientCode,s.JSupClientName, s.JSecondDeptType, s.JMemo,
+    s.JClassID,s.JClassCode,s.JClassName, s.JGoodsID,s.JGoodsCode,s.JGoodsName, s.JColorID,s.JColorName,s.JPurchSaleMethod, s.JModel,
+    s.JUnit,s.JGoodsAttribute,s.JSeasonID, s.JBrandID,s.JBrandCode,s.JBrandName,s.JSex, s.JPlace, ' || sAuxField || '
+    s.JSaleQty,JSaleQuantityPercent=0.0, s.JSaleAmt, s.JSaleTax, JSaleAmountPercent=0.0, s.JGridAmt, s.JClrAmt, JCostPrice=case
+    s.JPurchSaleMethod when 5002 then s.JCostPrice else isnull(' || sCostPriceTable || '.JCostPrice,0.0) end, JCostAmt=round(case
+    s.JPurchSaleMethod when 5002 then s.JCostPrice else isnull(' || sCostPriceTable || '.JCostPrice,0.0) end * s.JSaleQty,2),
+    JGPAmt=s.JSaleAmt-round(case s.JPurchSaleMethod when 5002 then s.JCostPrice else isnull(' || sCostPriceTable || '.JCostPrice,0.0) end *
+    s.JSaleQty,2), JGPPercent=0.0,JSingleGPPercent=0.0,s.JSupplierID,s.JSupplyType, s.JSupplierCode,s.JSupplierName,s.JGridType,JMultiUnit from
+    VSaleStatus s left outer join TAuxMultiUnit on TAuxMultiUnit.JGoodsID=s.JGoodsID left outer join ' || sCostPriceTable || ' on
+    year(s.JBillDate) =' || sCostPriceTable || '.JYear and month(s.JBillDate) =' || sCostPriceTable || '.JMonth and s.jdeptid =' ||
+    sCostPriceTable || '.jdeptid and s.jgoodsid =' || sCostPriceTable || '.jgoodsid ' || sAuxTable || ' ) as a ' || sCon || sOrderCon;
+END $$;
+INSERT INTO tds.names (lname, name) VALUES ('csalestatus', 'CSaleStatus') ON CONFLICT DO NOTHING;
+-- Columns the POS bill report (CPosBillListCount) reads on the POS bills, as the POS front end fills them (the take-away
+-- method chosen in frmPosInterfaceForm's cmbJTakeMethod) and as the other bills carry their voucher (JAccBillID).
+ALTER TABLE TPosBill ADD COLUMN IF NOT EXISTS JTakeMethod int DEFAULT 0, ADD COLUMN IF NOT EXISTS JAccBillID int DEFAULT 0;
+ALTER TABLE TPosBillHist ADD COLUMN IF NOT EXISTS JTakeMethod int DEFAULT 0;
+INSERT INTO tds.names (lname, name) VALUES ('jtakemethod', 'JTakeMethod') ON CONFLICT DO NOTHING;
+-- CPosBillListCount (AccountSet.107, 2011_01; 011's POS sales report): the POS lines (open and closed bills, @DateCon) into
+-- tmp<machine>CorePosBill, with goods, store, member, seller and supplier (and with @iNeedCost their average cost,
+-- CCostPriceForAvg) into tmp<machine>PosBillCount, then @Fields grouped by @GroupFields; by department with the collection
+-- discounts, or with each bill's average (@iGroupID 1). The statements run in one batch after the cost prices are made.
+-- @iDispColor 1 (a column per colour, read back from the core table) is passed by no caller and is left out.
+CREATE FUNCTION CPosBillListCount(sMachineCode varchar DEFAULT 'a1', Fields varchar DEFAULT ' * ', GroupFields varchar DEFAULT '',
+  Con varchar DEFAULT '', OrderByCon varchar DEFAULT '', DateCon varchar DEFAULT '', iNeedCost int DEFAULT 0, sDeptID varchar DEFAULT '',
+  sGoodsID varchar DEFAULT '', iDispColor int DEFAULT 0, sBeginYM int DEFAULT 0, sEndYM int DEFAULT 0, iGroupID int DEFAULT 0)
+RETURNS TABLE (tds_exec text) LANGUAGE plpgsql AS $$
+DECLARE
+  sql text; AddSql text := ''; sIntoTable text := 'tmp' || sMachineCode || 'PosBillCount'; sCorePosTable text := 'tmp' || sMachineCode || 'CorePosBill';
+  sExtandFields text := ''; sLeftOuterStr text := ''; sCostTableName text; sDepartPosTable text;
+BEGIN
+  sql := 'if exists(select * from sysobjects where name =''' || sIntoTable || ''') drop table ' || sIntoTable
+    || ' ' || 'if exists(select * from sysobjects where name =''' || sCorePosTable || ''') drop table ' || sCorePosTable;
+  IF iNeedCost <> 0 THEN
+    sCostTableName := 'tmp' || sMachineCode || 'CostPrice';
+    sExtandFields := 'JCostPrice=isnull(' || sCostTableName || '.JCostPrice,0), JCostAmt=isnull(round(' || sCostTableName || '.JCostPrice*a.JGridQty2,2),0),
+    JGPAmt=round(case a.JGridQty when 0 then 0.0 else a.JGridAmt end/(1+a.JTaxRate),2)- isnull(round(' || sCostTableName ||
+    '.JCostPrice*a.JGridQty2,2),0),JSingleGPPercent=0.0,';
+    sLeftOuterStr := ' left outer join ' || sCostTableName || ' on TStock.JDeptID =' || sCostTableName || '.JDeptID and year(a.jbilldate) =' || sCostTableName ||
+    '.Jyear and month(a.jbilldate) =' || sCostTableName || '.JMonth and a.JGoodsID =' || sCostTableName || '.JGoodsID ';
+    PERFORM CCostPriceForAvg(sMachineCode, sDeptID, sGoodsID, '', sBeginYM, sEndYM);
+  END IF;
+  sql := sql || ' ' || 'select * into ' || sCorePosTable || ' from (SELECT b.JID,JMachineID,JStockID,JInputrID,JSequenceID,JBillDate,JCustomID,JBillAmt, case when
+    g.JHandleID > 0 then g.JHandleID else b.JHandleID end as JHandleID, JMemo,JGridType,JTeamCode,JCommissionRate,b.JSupClientID,
+    JWithdrawID,JClientName,JClientAddress,JTakeMethod, JAccBillID,JSaleType,JWeather,JHighestTemp,JLowestTemp,JGoodsID,JGridQty, JGridQty2 =
+    case g.JMultiUnitID when 0 then g.JGridQty else g.JGridQty*g.JTransRate end, JGridAmt,JPointSalePrice,
+    JPointSaleAmt=round(JGridQty*JPointSalePrice,2), JAuxAttID1,JAuxAttID2,JMultiUnitID,
+    JTaxRate,JCRCID,JProductCode,JSettlementID,JSaveCardID,JCreditCardNO, JPriceAttID,JTransRate,g.JSupClientID as JGridSupClientID from
+    TPosBill b left outer join TPosGrid g on b.JID=g.JBillID ' || DateCon || ' union all SELECT b.JBillID as
+    JID,JMachineID,JStockID,JInputrID,JSequenceID,JBillDate,JCustomID,JBillAmt,case when g.JHandleID > 0 then g.JHandleID else b.JHandleID end
+    as JHandleID, JMemo,JGridType,JTeamCode,JCommissionRate,b.JSupClientID, JWithdrawID,JClientName,JClientAddress,JTakeMethod,
+    JAccBillID,JSaleType,JWeather,JHighestTemp,JLowestTemp,JGoodsID,JGridQty, JGridQty2 = case g.JMultiUnitID when 0 then g.JGridQty else
+    g.JGridQty*g.JTransRate end, JGridAmt,JPointSalePrice, JPointSaleAmt=round(JGridQty*JPointSalePrice,2), JAuxAttID1,JAuxAttID2,JMultiUnitID,
+    JTaxRate,JCRCID,JProductCode,JSettlementID,JSaveCardID,JCreditCardNO, JPriceAttID,JTransRate,g.JSupClientID as JGridSupClientID from
+    TPosBillHist b left outer join TPosGridHist g on b.JBillID=g.JBillID' || DateCon || ') as a'
+    || ' ' || 'select a.JID,JBillDate,JBillCode = JSequenceID,TStock.JDeptID,JDeptCode=TDepartment.JClassCode,
+    JDeptName=TDepartment.JClassName,JStockID,JStockCode=TStock.JClassCode,JStockName=TStock.JClassName, JMachineID, g.JClassID, JClassCode =
+    isnull(TBasicSort.JClassCode, ''''), JClassName = isnull(TBasicSort.JClassName, ''''), a.JGoodsID,g.JGoodsCode, g.JGoodsName, g.JModel,
+    g.JUnit, g.JSeasonID, g.JBrandID, JBrandCode = isnull(TBrand.JClassCode, ''''), JBrandName = isnull(TBrand.JClassName, ''''), g.JSex,
+    g.JPlace, JAuxAttID1 = isnull(JAuxAttID1, 0), JAuxAttCode1=case JAuxAttID1 when 0 then '''' else TGoodsAuxAtt1.JClassCode end,
+    jAuxAttName1=case JAuxAttID1 when 0 then '''' else TGoodsAuxAtt1.JClassName end, JAuxAttID2=isnull(a.JAuxAttID2,0), JAuxAttCode2=case
+    JAuxAttID2 when 0 then '''' else TGoodsAuxAtt2.JClassCode end, jAuxAttName2=case JAuxAttID2 when 0 then '''' else TGoodsAuxAtt2.JClassName
+    end, JPointSalePrice=case a.JTransRate when 0 then a.JPointSalePrice else a.JPointSalePrice/a.JTransRate end, JGridQty=case a.JTransRate
+    when 0 then a.JGridQty else a.JGridQty*a.JTransRate end, JGridPrice = case case a.JTransRate when 0 then a.JGridQty else
+    a.JGridQty*a.JTransRate end when 0 then 0.0 else round(a.JGridAmt/case a.JTransRate when 0 then a.JGridQty else a.JGridQty*a.JTransRate
+    end,2) end, a.JTaxRate, JNoTaxAmt=round(case a.JGridQty when 0 then 0.0 else a.JGridAmt end/(1+a.JTaxRate),2), JTaxAmt=case a.JGridQty when
+    0 then 0.0 else a.JGridAmt end- round(case a.JGridQty when 0 then 0.0 else a.JGridAmt end/(1+a.JTaxRate),2), JGridAmt=case a.JGridQty when 0
+    then 0.0 else a.JGridAmt end, JPointSaleAmt, JPosDescAmt=0.0, ' || sExtandFields || ' a.JInputrID, JUserCode, JUserName, a.JCustomID,
+    JCustomCode= ISNULL(TMemberCard.JEmpCode, ''''), JCustomName= ISNULL(TMemberCard.JEmpName, ''''), a.JHandleID,
+    JHandleCode=ISNULL(TEmployee.JEmpCode, ''''), JHandleName=ISNULL(TEmployee.JEmpName, ''''), JTeamCode,a.JMemo,JSaleType, a.JGridSupClientID
+    as JSupClientID, JSupClientCode = isnull(TSupClient2.JSupClientCode,''''), JSupClientName = isnull(TSupClient2.JSupClientName,''''),
+    g.JSupplyType, JSupplierID=g.JSupClientID, JSupplierCode=case g.JSupplyType when 0 then isnull(TSupClient.JSupClientCode,'''') else
+    isnull(TmpSupplier.JClassCode,'''') end, JSupplierName=case g.JSupplyType when 0 then isnull(TSupClient.JSupClientName,'''') else
+    isnull(TmpSupplier.JClassName,'''') end, JWithdrawID, a.JPriceAttID into ' || sIntoTable || ' from ' || sCorePosTable || ' as a left outer
+    join TStock on a.JStockID =TStock.JID left outer join TDepartment on TDepartment.JID =TStock.JDeptID left outer join TGoods g on
+    g.JID=a.JGoodsID left outer join TBasicSort on TBasicSort.JID=g.JClassID left outer join TBrand on TBrand.JID=g.JBrandID left outer join
+    TUser on TUser.JID=a.JInputrID left outer join TMemberCard on TMemberCard.JID=a.JCustomID left outer join TEmployee on
+    TEmployee.JID=a.JHandleID LEFT OUTER JOIN TGoodsAuxAtt AS TGoodsAuxAtt1 ON TGoodsAuxAtt1.JID = a.JAuxAttID1 LEFT OUTER JOIN TGoodsAuxAtt AS
+    TGoodsAuxAtt2 ON TGoodsAuxAtt2.JID = a.JAuxAttID2 left outer join TSupClient on TSupClient.JID=g.JSupClientID left outer join TSupClient as
+    TSupClient2 on TSupClient2.JID=a.JGridSupClientID left outer join TDepartment as TmpSupplier on TmpSupplier.JID=g.JSupClientID ' ||
+    sLeftOuterStr;
+  IF strpos(lower(GroupFields), 'jdeptcode') > 0 AND iNeedCost > 0 THEN
+    sDepartPosTable := 'tmp' || sMachineCode || 'DepartPosBill';
+    sql := sql || ' if exists(select * from sysobjects where name =''' || sDepartPosTable || ''') drop table ' || sDepartPosTable
+      || ' ' || 'Select ' || Fields || ',JDeptID,JCollectDiscAmt=convert(decimal(18,4),0),
+    JCollectDiscGPAmt=convert(decimal(18,4),0),JCollectDiscGPPercent=convert(decimal(18,4),0) ' || AddSql || ' into ' || sDepartPosTable || '
+    from ' || sIntoTable || ' ' || Con || ' ' || GroupFields || ',JDeptID ' || OrderByCon
+      || ' ' || 'update ' || sDepartPosTable || ' set JCollectDiscAmt=isnull(b.JCollectDiscAmt,0), JCollectDiscGPAmt=JGPAmt-isnull(b.JCollectDiscAmt,0) from
+    ' || sDepartPosTable || ' left outer join (select JDeptID,sum(JCollectDiscAmt) as JCollectDiscAmt from (select
+    b.JID,JStockID,JCollectAmt,JCollectDiscAmt=convert(decimal(18,4),JCollectAmt*JFillDisc) from TPosCollectGrid g left outer join TPosBill b on
+    b.JID=g.JBillID where JFillDisc <>0 and b.JID in (select JID from ' || sIntoTable || ') union all select b.JBillID as
+    JID,JStockID,JCollectAmt,JCollectDiscAmt=convert(decimal(18,4),JCollectAmt*JFillDisc) from TPosCollectGridHist g left outer join
+    TPosBillHist b on b.JBillID=g.JBillID where JFillDisc <>0 and b.JID in (select JID from ' || sIntoTable || ') ) as a left outer join TStock
+    on a.JStockID =TStock.JID group by JDeptID) as b on ' || sDepartPosTable || '.JDeptID = b.JDeptID'
+      || ' ' || 'select * from ' || sDepartPosTable;
+  ELSIF iGroupID = 1 THEN
+    sql := sql || ' ' || 'Select ' || Fields || AddSql || ' ,JGridAVGAmt=sum(JGridAmt) /case when count(*) =0 then 1 else count(*) end from (Select JID, ' || Fields
+    || AddSql || ' from ' || sIntoTable || ' ' || Con || ' ' || GroupFields || ',JID ) as a ' || GroupFields || ' ' || OrderByCon
+      || ' if exists(select * from sysobjects where name =''' || sCorePosTable || ''') drop table ' || sCorePosTable || ' if exists(select * from sysobjects where name =''' || sIntoTable || ''') drop table ' || sIntoTable;
+  ELSE
+    sql := sql || ' ' || 'Select ' || Fields || AddSql || ' from ' || sIntoTable || ' ' || Con || ' ' || GroupFields || ' ' || OrderByCon
+      || ' if exists(select * from sysobjects where name =''' || sCorePosTable || ''') drop table ' || sCorePosTable || ' if exists(select * from sysobjects where name =''' || sIntoTable || ''') drop table ' || sIntoTable;
+  END IF;
+  RETURN QUERY SELECT sql;
+END $$;
+INSERT INTO tds.names (lname, name) VALUES ('cposbilllistcount', 'CPosBillListCount') ON CONFLICT DO NOTHING;
+-- CAuxGoodsStock2 (AccountSet.111, 2011_03; TransData.PImportGoodsBySort for the clothing versions): as CGoodsStock2, per
+-- goods, colour and size (TStockAuxAcc, TStockIOGridAux ...) in every store; tmpAuxGoodsStock is a derived table here.
+CREATE FUNCTION CAuxGoodsStock2(sEndDate varchar DEFAULT '2007-12-31', sFields varchar DEFAULT '* ', sCon varchar DEFAULT '')
+RETURNS TABLE (tds_exec text) LANGUAGE plpgsql AS $$
+BEGIN
+  RETURN QUERY SELECT 'select' || sFields || ' from (select tmpAuxGoodsStock.JDeptID, tmpAuxGoodsStock.JStockID, tmpAuxGoodsStock.JClassID, tmpAuxGoodsStock.JGoodsID,
+    TGoods.JBarCode, TGoods.JGoodsCode, TGoods.JGoodsName, TGoods.JModel, TGoods.JUnit, tmpAuxGoodsStock.JAuxAttID1,
+    JAuxAttCode1=isnull(TGoodsAuxAtt1.JClassCode,''''), JAuxAttName1=isnull(TGoodsAuxAtt1.JClassName,''''), tmpAuxGoodsStock.JAuxAttID2,
+    JAuxAttCode2=isnull(TGoodsAuxAtt2.JClassCode,''''), JAuxAttName2=isnull(TGoodsAuxAtt2.JClassName,''''), tmpAuxGoodsStock.JStockQty,
+    tmpAuxGoodsStock.JNowQty, tmpAuxGoodsStock.JEnsendQty, tmpAuxGoodsStock.JNoUse, JAttOrderID=isnull(VAuxRelation2.JOrderID,0), TGoods.JMainProductsMark
+    from (' || replace($t$ select TAuxGoodsStock.JDeptID,TAuxGoodsStock.JStockID,TGoods.JClassID,TAuxGoodsStock.JGoodsID,
+    TAuxGoodsStock.JAuxAttID1,TAuxGoodsStock.JAuxAttID2,JStockQty=sum(TAuxGoodsStock.JStockQty),
+    JNowQty=sum(TAuxGoodsStock.JNowQty),JEnsendQty=sum(TAuxGoodsStock.JEnsendQty),TGoods.JNoUse from ( select
+    TStockAcc.JDeptID,TStockAcc.JStockID,TStockAcc.JGoodsID, JAuxAttID1=isnull(TStockAuxAcc.JAuxAttID1,0),JAuxAttID2=isnull(TStockAuxAcc.JAuxAttID2,0),
+    JStockQty=case isnull(TStockAuxAcc.JGoodsID,0) when 0 then TStockAcc.JOpenQty else TStockAuxAcc.JOpenQty end, JNowQty=case
+    isnull(TStockAuxAcc.JGoodsID,0) when 0 then TStockAcc.JOpenQty else TStockAuxAcc.JOpenQty end, JEnsendQty=case isnull(TStockAuxAcc.JGoodsID,0) when 0
+    then TStockAcc.JOpenQty else TStockAuxAcc.JOpenQty end from TStockAcc left outer join TStockAuxAcc on TStockAuxAcc.JStockID=TStockAcc.JStockID and
+    TStockAuxAcc.JGoodsID=TStockAcc.JGoodsID and TStockAuxAcc.JStockID=TStockAcc.JStockID union all select
+    TStockIOBill.JDeptID,TStockIOBill.JStockID,TStockIOGrid.JGoodsID,
+    JAuxAttID1=isnull(TStockIOGridAux.JAuxAttID1,0),JAuxAttID2=isnull(TStockIOGridAux.JAuxAttID2,0), JStockQty=case year(JBillDate)*100+month(JBillDate)
+    when (select JPara from TSystemPara where JID=41006)*100+(select JPara from TSystemPara where JID=41007) then case when TStockIOBill.JBillType in
+    (1101,1102,1103,1104,1299,1106,1108) then case isnull(TStockIOGridAux.JGoodsID,0) when 0 then TStockIOGrid.JGridQty else
+    isnull(TStockIOGridAux.JAuxQty,0) end else case isnull(TStockIOGridAux.JGoodsID,0) when 0 then -TStockIOGrid.JGridQty else
+    -isnull(TStockIOGridAux.JAuxQty,0) end end else 0.0 end, JNowQty=case when TStockIOBill.JBillType in (1101,1102,1103,1104,1299,1106,1108) then case
+    isnull(TStockIOGridAux.JGoodsID,0) when 0 then TStockIOGrid.JGridQty else isnull(TStockIOGridAux.JAuxQty,0) end else case
+    isnull(TStockIOGridAux.JGoodsID,0) when 0 then -TStockIOGrid.JGridQty else -isnull(TStockIOGridAux.JAuxQty,0) end end, JEnSendQty=case when
+    TStockIOBill.JBillType in (1101,1102,1103,1104,1299,1106,1108) then case isnull(TStockIOGridAux.JGoodsID,0) when 0 then TStockIOGrid.JGridQty else
+    isnull(TStockIOGridAux.JAuxQty,0) end else case isnull(TStockIOGridAux.JGoodsID,0) when 0 then -TStockIOGrid.JGridQty else
+    -isnull(TStockIOGridAux.JAuxQty,0) end end from TStockIOBill left outer join TStockIOGrid on TStockIOGrid.JBillID=TStockIOBill.JID left outer join
+    TStockIOGridAux on TStockIOGrid.JBillID=TStockIOGridAux.JBillID and TStockIOGridAux.JGridOrderID=TStockIOGrid.JOrderID and
+    TStockIOGridAux.JGoodsID=TStockIOGrid.JGoodsID where TStockIOBill.JUseID>=0 AND JPurchSaleMethod NOT IN (4002,5002) and (TStockIOBill.JBillType in
+    (1102,1103,1104,1106,1108,1202,1203,1204,1205,1216,1206,1208) or (TStockIOBill.JBillType in (1101,1199,1201,1299) and TStockIOBill.JDeptID in (select
+    JDeptID from TDeptPara where JParaID=7007 and JPara=0))) and year(TStockIOBill.JBillDate)*100+month(TStockIOBill.JBillDate) in ((select JPara from
+    TSystemPara where JID=41006)*100 +(select JPara from TSystemPara where JID=41007), (select JPara from TSystemPara where JID=41006)*100 +(select JPara
+    from TSystemPara where JID=41007)+1) and TStockIOBill.JBillDate<@sEndDate union all select
+    JDeptID=TStockIOBill.JSecondDeptID,JStockID=TStockIOBill.JMoveInStockID, TStockIOGrid.JGoodsID,JAuxAttID1=isnull(TStockIOGridAux.JAuxAttID1,0),
+    JAuxAttID2=isnull(TStockIOGridAux.JAuxAttID2,0), JStockQty=case year(TStockIOBill.JBillDate)*100+month(TStockIOBill.JBillDate) when (select JPara from
+    TSystemPara where JID=41006)*100 +(select JPara from TSystemPara where JID=41007) then case isnull(TStockIOGridAux.JGoodsID,0) when 0 then
+    TStockIOGrid.JGridQty else isnull(TStockIOGridAux.JAuxQty,0) end else 0.0 end, JNowQty=case isnull(TStockIOGridAux.JGoodsID,0) when 0 then
+    TStockIOGrid.JGridQty else isnull(TStockIOGridAux.JAuxQty,0) end, JEnSendQty=case isnull(TStockIOGridAux.JGoodsID,0) when 0 then TStockIOGrid.JGridQty
+    else isnull(TStockIOGridAux.JAuxQty,0) end from TStockIOBill left outer join TStockIOGrid on TStockIOGrid.JBillID=TStockIOBill.JID left outer join
+    TStockIOGridAux on TStockIOGrid.JBillID=TStockIOGridAux.JBillID and TStockIOGridAux.JGridOrderID=TStockIOGrid.JOrderID and
+    TStockIOGridAux.JGoodsID=TStockIOGrid.JGoodsID where TStockIOBill.JBillType in (1205,1216) and TStockIOBill.JUseID>=0 and
+    year(TStockIOBill.JBillDate)*100+month(TStockIOBill.JBillDate) in ((select JPara from TSystemPara where JID=41006)*100 +(select JPara from TSystemPara
+    where JID=41007), (select JPara from TSystemPara where JID=41006)*100 +(select JPara from TSystemPara where JID=41007)+1) and
+    TStockIOBill.JBillDate<@sEndDate union all select TStockIOBill.JDeptID,TStockIOBill.JStockID,TStockIOGrid.JGoodsID,
+    JAuxAttID1=isnull(TStockIOGridAux.JAuxAttID1,0),JAuxAttID2=isnull(TStockIOGridAux.JAuxAttID2,0), JStockQty=0.0,JNowQty=0.0, JEnsendQty=-(case when
+    case TStockIOGridAux.JGoodsID when 0 then isnull(TStockIOGrid.JGridQty,0) else isnull(TStockIOGridAux.JAuxQty,0)
+    end-isnull(VStockOutBill.JGridQty,0)<0 then 0 else case TStockIOGridAux.JGoodsID when 0 then isnull(TStockIOGrid.JGridQty,0) else
+    isnull(TStockIOGridAux.JAuxQty,0) end-isnull(VStockOutBill.JGridQty,0) end) from TStockIOBill left outer join TStockIOGrid on
+    TStockIOGrid.JBillID=TStockIOBill.JID left outer join TStockIOGridAux on TStockIOGrid.JBillID=TStockIOGridAux.JBillID and
+    TStockIOGridAux.JGridOrderID=TStockIOGrid.JOrderID and TStockIOGridAux.JGoodsID=TStockIOGrid.JGoodsID left outer join (select
+    TStockIOBill.JUseID,TStockIOGrid.JGoodsID, JAuxAttID1=isnull(TStockIOGridAux.JAuxAttID1,0),JAuxAttID2=isnull(TStockIOGridAux.JAuxAttID2,0),
+    JGridQty=sum(case TStockIOGridAux.JGoodsID when 0 then TStockIOGrid.JGridQty else TStockIOGridAux.JAuxQty end) from TStockIOBill left outer join
+    TStockIOGrid on TStockIOGrid.JBillID=TStockIOBill.JID left outer join TStockIOGridAux on TStockIOGridAux.JBillID=TStockIOBill.JID and
+    TStockIOGridAux.JGoodsID=TStockIOGrid.JGoodsID group by TStockIOBill.JUseID,TStockIOGrid.JGoodsID,TStockIOGridAux.JAuxAttID1,
+    TStockIOGridAux.JAuxAttID2,TStockIOBill.JBillType Having TStockIOBill.JBillType=1202) as VStockOutBill on VStockOutBill.JUseID=TStockIOBill.JID and
+    VStockOutBill.JGoodsID=TStockIOGrid.JGoodsID and VStockOutBill.JAuxAttID1=TStockIOGridAux.JAuxAttID1 and
+    VStockOutBill.JAuxAttID2=TStockIOGridAux.JAuxAttID2 where TStockIOBill.JBillType in (1201,1206) AND JPurchSaleMethod NOT IN (4002,5002) and
+    TStockIOBill.JUseID>=0 and TStockIOBill.JDeptID in (select JDeptID from TDeptPara where JParaID=7007 and JPara=1) and TStockIOBill.JBillDate<@sEndDate
+    union all select TStock.JDeptID,TPosBill.JStockID,TPosGrid.JGoodsID,
+    JAuxAttID1=isnull(TPosGrid.JAuxAttID1,0),JAuxAttID2=isnull(TPosGrid.JAuxAttID2,0), JStockQty=case year(JBillDate)*100+month(JBillDate) when (select
+    JPara from TSystemPara where JID=41006)*100+(select JPara from TSystemPara where JID=41007) then -TPosGrid.JGridQty else 0.0 end,
+    JNowQty=-TPosGrid.JGridQty,JEnsendQty=-TPosGrid.JGridQty from TPosBill left outer join TPosGrid on TPosGrid.JBillID=TPosBill.JID left outer join
+    TStock on TPosBill.JStockID=TStock.JID where year(TPosBill.JBillDate)*100+month(TPosBill.JBillDate) >=(select JPara from TSystemPara where
+    JID=41006)*100 +(select JPara from TSystemPara where JID=41007) and TPosBill.JBillDate<@sEndDate union all select
+    TStock.JDeptID,TPosBillHist.JStockID,TPosGridHist.JGoodsID, JAuxAttID1=isnull(TPosGridHist.JAuxAttID1,0),JAuxAttID2=isnull(TPosGridHist.JAuxAttID2,0),
+    JStockQty=case year(JBillDate)*100+month(JBillDate) when (select JPara from TSystemPara where JID=41006)*100+(select JPara from TSystemPara where
+    JID=41007) then -TPosGridHist.JGridQty else 0.0 end, JNowQty=-TPosGridHist.JGridQty,JEnsendQty=-TPosGridHist.JGridQty from TPosBillHist left outer
+    join TPosGridHist on TPosGridHist.JBillID=TPosBillHist.JBillID left outer join TStock on TPosBillHist.JStockID=TStock.JID where
+    year(TPosBillHist.JBillDate)*100+month(TPosBillHist.JBillDate) >=(select JPara from TSystemPara where JID=41006)*100 +(select JPara from TSystemPara
+    where JID=41007) and TPosBillHist.JBillDate<@sEndDate ) as TAuxGoodsStock left outer join TGoods on TGoods.JID=TAuxGoodsStock.JGoodsID group by
+    TAuxGoodsStock.JDeptID,TAuxGoodsStock.JStockID,TGoods.JClassID,
+    TAuxGoodsStock.JGoodsID,TAuxGoodsStock.JAuxAttID1,TAuxGoodsStock.JAuxAttID2,TGoods.JNoUse   $t$, '@sEndDate', quote_literal(sEndDate)) || ') AS
+    tmpAuxGoodsStock left outer join TGoods on tmpAuxGoodsStock.JGoodsID=TGoods.JID left outer join TGoodsAuxAtt as TGoodsAuxAtt1 on
+    TGoodsAuxAtt1.JID=tmpAuxGoodsStock.JAuxAttID1 left outer join TGoodsAuxAtt as TGoodsAuxAtt2 on TGoodsAuxAtt2.JID=tmpAuxGoodsStock.JAuxAttID2 left
+    outer join VAuxRelation as VAuxRelation2 on TGoods.JAuxClassID2=VAuxRelation2.JClassID and tmpAuxGoodsStock.JAuxAttID2=VAuxRelation2.JAuxAttID ) as A
+    ' || sCon;
+END $$;
+INSERT INTO tds.names (lname, name) VALUES ('cauxgoodsstock2', 'CAuxGoodsStock2') ON CONFLICT DO NOTHING;
+-- CPClientBillAnalyse (AccountSet.48; 011's department sales meeting report): each POS bill (open and closed) with its
+-- department, its share of the amount and of the bill count, and the average price over all; the step's #tmp and
+-- its variables are a derived table and window sums here.
+CREATE FUNCTION CPClientBillAnalyse(sConditioin varchar DEFAULT '')
+RETURNS TABLE (tds_exec text) LANGUAGE plpgsql AS $$
+BEGIN
+  RETURN QUERY SELECT 'select JID, JDeptName, JBillDate, JBillAmt, JBillAmtPercent=case sum(JBillAmt) over () when 0 then 0 else'
+    || ' round(cast(JBillAmt/sum(JBillAmt) over () as decimal(6,5)),4) end, JBillQty=1, JBillQtyPercent=case count(*) over () when 0 then 0'
+    || ' else round(cast(1/count(*) over () as decimal(6,5)),4) end, JAvgPrice=case isnull(sum(JGridQty) over (),0) when 0 then 0'
+    || ' else round(isnull(sum(JBillAmt) over (),0)/sum(JGridQty) over (),4) end'
+    || ' from (select tmp.JID,JDeptName=TDepartment.JClassName,tmp.JBillDate,JDeptID=TDepartment.JID, tmp.JInputrID,tmp.JMachineID,'
+    || ' tmp.JBillAmt,tmp.JGridQty from ( select TPosBill.JID,TPosBill.JBillDate, JStockID,TPosBill.JInputrID, TPosBill.JMachineID,'
+    || ' TPosBill.JBillAmt,TPosGrid.JGridQty from TPosBill left outer join (select JBillID,sum(JGridQty)as JGridQty from TPosGrid group by JBillID)'
+    || ' as TPosGrid on TPosGrid.JBillID=TPosBill.JID union all select JID=TPosBillHist.JBillID,TPosBillHist.JBillDate, JStockID,'
+    || ' TPosBillHist.JInputrID, TPosBillHist.JMachineID, TPosBillHist.JBillAmt,TPosGridHist.JGridQty from TPosBillHist left outer join'
+    || ' (select JBillID,sum(JGridQty)as JGridQty from TPosGridHist group by JBillID) as TPosGridHist on TPosGridHist.JBillID=TPosBillHist.JBillID'
+    || ' ) as tmp left outer join TStock on TStock.JID=tmp.JStockID left outer join TDepartment on TDepartment.JID=TStock.JDeptID '
+    || sConditioin || ') as tmp order by JDeptName, JBillDate';
+END $$;
+INSERT INTO tds.names (lname, name) VALUES ('cpclientbillanalyse', 'CPClientBillAnalyse') ON CONFLICT DO NOTHING;
+-- CBankAccGather (AccountSet.91, 2010_7; 011's bank journal and cash reports): per bank account the balance before
+-- @sBeginDate (the month's opening from TBankAcc or TBankAccHist plus that month's moves before the day) and the moves
+-- from @sBeginDate to @sEndDate, of the accounts, classes and departments asked for; the step's table
+-- tmp<machine>BankAccGather is a derived table here, named where TBank has a JBankID too. @sMachineCode comes as a number.
+CREATE FUNCTION CBankAccGather(sMachineCode int DEFAULT 1, sDeptID varchar DEFAULT '', sBankID varchar DEFAULT '',
+  sBankClassID varchar DEFAULT '', sBeginDate timestamp DEFAULT NULL, sEndDate timestamp DEFAULT NULL)
+RETURNS TABLE (tds_exec text) LANGUAGE plpgsql AS $$
+DECLARE
+  iCurYear int := (SELECT JPara FROM TSystemPara WHERE JID = 41006);
+  iCurMonth int := (SELECT JPara FROM TSystemPara WHERE JID = 41007);
+  bOpen boolean := year(sBeginDate) * 100 + month(sBeginDate) >= iCurYear * 100 + iCurMonth;
+  sParameterCon text := ''; sPeriodCon text; sFirstCon text; sFirstDay timestamp; sql text;
+BEGIN
+  IF sBankID <> '0' AND length(sBankID) <> 0 THEN sParameterCon := ' and JBankID in (' || sBankID || ')'; END IF;
+  sFirstDay := CASE WHEN year(sBeginDate) * 100 + month(sBeginDate) > iCurYear * 100 + iCurMonth THEN make_date(iCurYear, iCurMonth, 1)
+    ELSE date_trunc('month', sBeginDate) END;
+  sPeriodCon := ' Where ' || substr(sParameterCon || ' and JBillDate >=' || quote_literal(sFirstDay::date::text)
+    || ' and JBillDate <' || quote_literal(sBeginDate::text), 6);
+  sFirstCon := ' Where ' || substr(sParameterCon || ' and JYear=' || CASE WHEN bOpen THEN iCurYear ELSE year(sBeginDate) END
+    || ' and JMonth =' || CASE WHEN bOpen THEN iCurMonth ELSE month(sBeginDate) END, 6);
+  sql := '(select JBankID,JOpenAmt = convert(decimal(18,4),JOpenAmt+JCurrentInAmt-JCurrentOutAmt), JCurrentInAmt=convert(decimal(18,4),0.0),'
+    || ' JCurrentOutAmt=convert(decimal(18,4),0.0) from (select JBankID,JOpenAmt,JCurrentInAmt=0.0,JCurrentOutAmt=0.0 from '
+    || CASE WHEN bOpen THEN 'TBankAcc' ELSE 'TBankAccHist' END || sFirstCon
+    || ' union all select JBankID,JOpenAmt=0.0,sum(JDebAmt) as JCurrentInAmt,sum(JCreAmt) as JCurrentOutAmt from VBankIOList ' || sPeriodCon
+    || ' Group by JBankID) as a union all select JBankID,JOpenAmt=convert(decimal(18,4),0.0),JDebAmt,JCreAmt from VBankIOList Where '
+    || substr(sParameterCon || ' and JBillDate >=' || quote_literal(sBeginDate::text) || ' and JBillDate <'
+    || quote_literal((sEndDate + interval '1 day')::date::text), 6) || ') as tmpBankAccGather';
+  sPeriodCon := '';
+  IF sBankClassID <> '0' AND length(sBankClassID) <> 0 THEN sPeriodCon := ' and JClassID in (' || sBankClassID || ')'; END IF;
+  IF sDeptID <> '0' AND length(sDeptID) <> 0 THEN sPeriodCon := sPeriodCon || ' and TBank.JDeptID in (' || sDeptID || ')'; END IF;
+  IF sPeriodCon <> '' THEN sPeriodCon := ' Where ' || substr(sPeriodCon, 6); END IF;
+  RETURN QUERY SELECT ' select tmpBankAccGather.JBankID,JBankCode,JBankName,sum(JOpenAmt) as JOpenAmt,sum(JCurrentInAmt) as JCurrentInAmt,'
+    || ' sum(JCurrentOutAmt) as JCurrentOutAmt, JEndAmt= sum(JOpenAmt)+sum(JCurrentInAmt)-sum(JCurrentOutAmt),JBankType from ' || sql
+    || ' left outer join TBank on TBank.JID=tmpBankAccGather.JBankID ' || sPeriodCon || ' Group by tmpBankAccGather.JBankID,JBankCode,JBankName,JBankType order by JBankType ';
+END $$;
+INSERT INTO tds.names (lname, name) VALUES ('cbankaccgather', 'CBankAccGather') ON CONFLICT DO NOTHING;

@@ -438,7 +438,7 @@ Namespace SqlServerStandIn
                 sExpr = "CASE WHEN pg_typeof(" & sExpr & ")::text LIKE 'timestamp%' OR pg_typeof(" & sExpr & ")::text = 'date' THEN to_char((" & sExpr & ")::text::timestamp, '" & sFmt & "') ELSE (" & sExpr & ")::text END"
             End If
             Dim oType = PTokens(sType)
-            PRewrite(oType, False)
+            If Not oType(0).PIs("char") Then PRewrite(oType, False)
             a.RemoveRange(i, e - i)
             a.Insert(i, New Tok("i"c, "CAST(" & sExpr & " AS " & PText(oType) & ")"))
         End Sub
@@ -476,7 +476,14 @@ Namespace SqlServerStandIn
             Dim j = iAfter
             While a(j).PIs("inner", "left", "outer") : j += 1 : End While
             If Not a(j).PIs("join") Then Return
-            Dim iOn = a.FindIndex(j, Function(x) x.PIs("on"))
+            ' the join's own ON, after a joined subquery's
+            Dim iOn = j + 1
+            d = 0
+            While iOn < a.Count AndAlso Not (d = 0 AndAlso a(iOn).PIs("on"))
+                If a(iOn).t = "(" Then d += 1
+                If a(iOn).t = ")" Then d -= 1
+                iOn += 1
+            End While
             d = 0
             Dim iEnd = iOn + 1
             While iEnd < a.Count

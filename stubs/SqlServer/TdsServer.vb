@@ -382,6 +382,7 @@ Namespace SqlServerStandIn
             End If
             If oParams IsNot Nothing Then sText = TSqlToPg.PBindParams(sText, oParams)
             If oStmt.sKind = "ddl" Then TSqlToPg.PRecordNames(oPg, oStmt, sDatabase, oTrans)
+            If bTrace Then Console.WriteLine("pg> " & sText)
             Using oCmd As New NpgsqlCommand(sText, oPg, oTrans)
                 Dim oRows As New List(Of Object())
                 Dim aCols As TdsColumn() = Nothing
@@ -409,6 +410,16 @@ Namespace SqlServerStandIn
                     Throw
                 End Try
                 If oTrans IsNot Nothing Then PRunPg("RELEASE SAVEPOINT tds_stmt")
+                ' A procedure whose result columns come from its arguments (@sFields ...) returns the T-SQL it
+                ' would EXEC(...) as column tds_exec: run here, its results being the procedure's.
+                If aCols IsNot Nothing AndAlso aCols.Length = 1 AndAlso aCols(0).sName = "tds_exec" Then
+                    For Each v In oRows
+                        Dim oBatch = TSqlToPg.PTranslate(CStr(v(0)), sDatabase, oTrans IsNot Nothing)
+                        For Each st In oBatch.oStatements : PExecute(st, Nothing, oBatch, bDoneToken) : Next
+                    Next
+                    If oRows.Count = 0 Then PDone(bDoneToken, 0, 0)
+                    Return
+                End If
                 If aCols IsNot Nothing AndAlso oStmt.sKind <> "nores" Then
                     If oStmt.bBrowse Then PKeyInfo(aCols)
                     PWriteResult(aCols, oRows, oStmt.bBrowse)
