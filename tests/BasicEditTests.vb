@@ -36,7 +36,7 @@ Public Class BasicEditTests
 
     ' The form's own (protected) load or save step.
     Private Shared Function PRun(ByVal oForm As Object, ByVal sMethod As String) As Object
-        Return GetType(BasicEdit.BillEditForm).GetMethod(sMethod, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oForm, Nothing)
+        Return oForm.GetType().GetMethod(sMethod, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oForm, Nothing)
     End Function
 
     Private Shared Function PData(ByVal oForm As Object, ByVal sField As String) As DataTable
@@ -90,6 +90,56 @@ Public Class BasicEditTests
             oBill.iOperationID = 35020 : oBill.iRecJID = CInt(h.Rows(0)("JID"))
             PRun(oBill, "PLoadRecord")
             Assert.Equal(6D, CDec(PData(oBill, "oGridDS").Rows(0)("JGridAmt")))
+        End Using
+    End Sub
+
+    ' Departments (30100): a department added below 总部 in the grid is inserted; the middle layer saves one per call.
+    <Fact>
+    Public Sub DepartmentAddedInGridIsSaved()
+        Assert.True(iCreate = 1, sError)
+        Using PCloseMessages()
+            Dim f As New BasicEdit.BasicSortForm With {.iFunctionID = 30100}
+            PRun(f, "PLoadData")
+            Dim t = PData(f, "objDataSet")
+            t.Rows.Add(t.NewRow)
+            t.Rows(t.Rows.Count - 1).ItemArray = t.Rows(0).ItemArray
+            Dim r = t.Rows(t.Rows.Count - 1)
+            r("JID") = DBNull.Value : r("JClassCode") = "0199" : r("JClassName") = "测试门店" : r("JParentID") = 1 : r("JDeptType") = 0
+            Assert.True(CBool(PRun(f, "PSave")))
+            Assert.Equal(1, PSelect("TDepartment", " where JClassName = '测试门店'").Rows.Count)
+        End Using
+    End Sub
+
+    ' A supplier (30800) is listed by the suppliers' browse form only, not by the customers' (30700).
+    <Fact>
+    Public Sub SupplierListedAmongSuppliersOnly()
+        Assert.True(iCreate = 1, sError)
+        Using PCloseMessages()
+            Dim f As New BasicEdit.SuppplyForm With {.iFunctionID = 30800, .iOperationID = 35010}
+            PRun(f, "PLoadRecord")
+            Dim r = PData(f, "objDataSet").Rows(0)
+            r("JSupClientCode") = "S-01" : r("JSupClientName") = "测试供应商"
+            Assert.True(CBool(PRun(f, "PSave")))
+            For Each iFun In {30700, 30800}
+                Dim b As New ClientShare.SupClientBrowseForm With {.iFunctionID = iFun}
+                b.PFlashListBox()
+                Assert.Equal(iFun = 30800, PData(b, "objDataSet").Select("JSupClientCode = 'S-01'").Length = 1)
+            Next
+        End Using
+    End Sub
+
+    ' The shift-clearing bill (opened without a function ID) is bill type 1509; a half-typed date doesn't throw, the whole one is taken.
+    <Fact>
+    Public Sub ShiftClearingBillIs1509()
+        Assert.True(iCreate = 1, sError)
+        Using oTimer = PCloseMessages(), f As New BasicEdit.ClrShiftForm With {.iOperationID = 35010}
+            f.Show()
+            Assert.Equal(1509, CInt(PData(f, "objDataSet").Rows(0)("JBillType")))
+            Dim txtDate = f.Controls.Find("txtJBillDate", True)(0)
+            txtDate.Text = "19"
+            txtDate.Text = "2026-12-01"
+            Assert.True(f.ValidateChildren())
+            Assert.Equal(#12/1/2026#, CDate(PData(f, "objDataSet").Rows(0)("JBillDate")))
         End Using
     End Sub
 End Class

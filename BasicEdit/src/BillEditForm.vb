@@ -105,7 +105,8 @@ Public Class BillEditForm
             Dim lblField As New Label With {.Text = oCol.Caption, .Width = 100, .TextAlign = ContentAlignment.MiddleRight}
             Dim txtField As New TextBox With {.Width = 140, .Name = "txt" & oCol.ColumnName}
             txtField.ReadOnly = bReadOnly OrElse oCol.ColumnName = "JBillCode" OrElse oCol.ColumnName = "JBillType"
-            Dim oBinding As New Binding("Text", oTable, oCol.ColumnName, True, DataSourceUpdateMode.OnPropertyChanged, "")
+            ' 日期字段在离开（校验）时才写回：打了一半的日期转换不了
+            Dim oBinding As New Binding("Text", oTable, oCol.ColumnName, True, IIf(oCol.DataType Is GetType(Date), DataSourceUpdateMode.OnValidation, DataSourceUpdateMode.OnPropertyChanged), "")
             If oCol.DataType Is GetType(String) Then oBinding.DataSourceNullValue = ""
             txtField.DataBindings.Add(oBinding)
             Dim pnlField As New Panel With {.Size = New Size(250, 24)}
@@ -131,6 +132,7 @@ Public Class BillEditForm
 
     ''' <summary>保存表头与明细。</summary>
     Protected Overridable Function PSave() As Boolean
+        If Not ValidateChildren() Then Return False
         BindingContext(objDataSet.Tables(0)).EndCurrentEdit()
         Dim bSaved As Boolean
         If Not bBill Then

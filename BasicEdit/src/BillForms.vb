@@ -280,6 +280,7 @@ Public Class ClrShiftForm
     Public Sub New()
         MyBase.New()
         PSetTables("交班结算", "TShiftClrBill", "")
+        iFunctionID = 1509
     End Sub
 
 End Class

@@ -19,6 +19,17 @@ Public Class BasicSortForm
         MyBase.PLoadData()
     End Sub
 
+    ''' <summary>部门、仓库：中间层 PUpdate 每次存一条记录（第一行），新增、改过的行逐行保存。</summary>
+    Protected Overrides Function PSave() As Boolean
+        If sVTableName = "TBasicSort" OrElse objDataSet Is Nothing Then Return MyBase.PSave()
+        For Each oRow As DataRow In objDataSet.Tables(0).Select("", "", DataViewRowState.Added Or DataViewRowState.ModifiedCurrent)
+            Dim oDS As DataSet = objDataSet.Clone
+            oDS.Tables(0).ImportRow(oRow)
+            If Not objClientData.PUpdate(oDS) Then Return False
+        Next
+        Return True
+    End Function
+
 End Class
 
 ''' <summary>积分规则：30050 按期间、30060 特殊规则、30150 积分货品。</summary>

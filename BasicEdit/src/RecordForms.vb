@@ -23,6 +23,12 @@ Public Class SuppplyForm
         PSetTables("往来单位", "TSupClient", "")
     End Sub
 
+    ''' <summary>新记录的 JFunctionID 为功能号（30700 客户、30800 供应商），浏览窗体按它分开列出。</summary>
+    Protected Overrides Sub PLoadRecord()
+        oNewValues("JFunctionID") = iFunctionID
+        MyBase.PLoadRecord()
+    End Sub
+
 End Class
 
 ''' <summary>职员（31200）；oEmpEditForm 为配对的浏览窗体。</summary>

@@ -9,6 +9,12 @@ Public Class SupClientBrowseForm
         sVTableName = "TSupClient"
     End Sub
 
+    ''' <summary>只列出本功能号（30700 客户、30800 供应商）的往来单位。</summary>
+    Public Overrides Sub PFlashListBox()
+        sVSelectCondition = " where JFunctionID = " & iFunctionID
+        MyBase.PFlashListBox()
+    End Sub
+
     Protected Overrides ReadOnly Property oEditForm() As Object
         Get
             Return oSupClientForm
