@@ -23,9 +23,6 @@ Public Class CaldetroTests
         BasicClientData.iDALPara = {9913, DataAccess.MiddleLayerPara.iClientVer, 1, 0, 0, 0}
         SystemShare.ServerMangBasic.iUserCount = 3
         ClientShare.UISupportForm.objClientData = New ClientData
-        ' the client's cache of required columns (the stand-in's syscolumns has no isnullable to fill it)
-        ClientPara.oAllSchDS = New DataSet
-        ClientPara.oAllSchDS.Tables.Add("AllTable").Columns.Add("tablename")
         ClientPara.iUserID = 1 : ClientPara.iDeptID = 0 : ClientPara.iCurYear = Today.Year : ClientPara.iCurMonth = Today.Month
     End Sub
 
