@@ -128,7 +128,8 @@ Public Class BasicEditTests
         End Using
     End Sub
 
-    ' The shift-clearing bill (opened without a function ID) is bill type 1509; a half-typed date doesn't throw, the whole one is taken.
+    ' The shift-clearing bill (opened without a function ID) is bill type 1509; a half-typed date doesn't throw, the whole one is
+    ' taken, and the bill (its other date left empty) is saved and read back.
     <Fact>
     Public Sub ShiftClearingBillIs1509()
         Assert.True(iCreate = 1, sError)
@@ -140,6 +141,8 @@ Public Class BasicEditTests
             txtDate.Text = "2026-12-01"
             Assert.True(f.ValidateChildren())
             Assert.Equal(#12/1/2026#, CDate(PData(f, "objDataSet").Rows(0)("JBillDate")))
+            Assert.True(CBool(PRun(f, "PSave")))
+            Assert.Equal(#12/1/2026#, CDate(PSelect("TShiftClrBill", " where JBillType = 1509").Rows(0)("JBillDate")))
         End Using
     End Sub
 End Class

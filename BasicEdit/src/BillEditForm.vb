@@ -108,6 +108,8 @@ Public Class BillEditForm
             ' 日期字段在离开（校验）时才写回：打了一半的日期转换不了
             Dim oBinding As New Binding("Text", oTable, oCol.ColumnName, True, IIf(oCol.DataType Is GetType(Date), DataSourceUpdateMode.OnValidation, DataSourceUpdateMode.OnPropertyChanged), "")
             If oCol.DataType Is GetType(String) Then oBinding.DataSourceNullValue = ""
+            ' 空的日期框写回 DBNull（Mono 的绑定把空文本转换为 0001-01-01）
+            If oCol.DataType Is GetType(Date) Then AddHandler oBinding.Parse, Sub(s As Object, e As ConvertEventArgs) If "".Equals(e.Value) Then e.Value = DBNull.Value
             txtField.DataBindings.Add(oBinding)
             Dim pnlField As New Panel With {.Size = New Size(250, 24)}
             txtField.Left = 104
