@@ -3,7 +3,7 @@
 ''' sSelectCondition(0) 为报表视图的 where 条件，(1) 为机构权限条件；iJID()、sSelectCondition() 按位置存各条件。
 ''' </summary>
 Public Class TSReportQueryConditionForm
-    Inherits SystemShare.ImeForm
+    Inherits ClientShare.DateRangeForm
 
 #Region "传入"
     Public iReportJID, iStockCostMethod, iCurrentYear, iCurrentMonth, iSeleBillFunctionID As Integer
@@ -35,28 +35,6 @@ Public Class TSReportQueryConditionForm
     Public oArrayAccIDs As New ArrayList
 #End Region
 
-    Private dtpJBillDate1 As New DateTimePicker With {.Format = DateTimePickerFormat.Short}
-    Private dtpJBillDate2 As New DateTimePicker With {.Format = DateTimePickerFormat.Short}
-
-    Public Sub New()
-        MyBase.New()
-        StartPosition = FormStartPosition.CenterParent
-        ClientSize = New Size(320, 110)
-        Dim lblJBillDate As New Label With {.Text = "日期：", .TextAlign = ContentAlignment.MiddleRight}
-        lblJBillDate.SetBounds(4, 16, 50, 22)
-        dtpJBillDate1.SetBounds(56, 16, 120, 22)
-        dtpJBillDate1.Value = Today.AddDays(1 - Today.Day)
-        dtpJBillDate2.SetBounds(186, 16, 120, 22)
-        Dim btnPSure As New Button With {.Text = "确定", .DialogResult = DialogResult.OK}
-        btnPSure.SetBounds(136, 70, 80, 26)
-        AddHandler btnPSure.Click, AddressOf btnPSure_Click
-        Dim btnPCancel As New Button With {.Text = "取消", .DialogResult = DialogResult.Cancel}
-        btnPCancel.SetBounds(226, 70, 80, 26)
-        Controls.AddRange(New Control() {lblJBillDate, dtpJBillDate1, dtpJBillDate2, btnPSure, btnPCancel})
-        AcceptButton = btnPSure
-        CancelButton = btnPCancel
-    End Sub
-
     ''' <summary>按日期区间 dBegin..dEnd 定各条件（与按“确定”相同）。</summary>
     Public Sub PSetCondition(ByVal dBegin As Date, ByVal dEnd As Date)
         sJBillDate1 = dBegin.ToString("yyyy-MM-dd")
@@ -83,7 +61,7 @@ Public Class TSReportQueryConditionForm
         bIsCarryOut = True
     End Sub
 
-    Private Sub btnPSure_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Protected Overrides Sub PSure()
         PSetCondition(dtpJBillDate1.Value.Date, dtpJBillDate2.Value.Date)
     End Sub
 
