@@ -11,10 +11,11 @@ done
 [ "${1:-}" = "--no-test" ] && exit 0
 # The SQL Server stand-in's tests need PostgreSQL (Debian's package) with the login sa/sa.
 bash stubs/SqlServer/pg-start.sh
-runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
+# The runner runs from tests/bin, so that Application.StartupPath is the folder the build fills with the data files.
+cp ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/* tests/bin/
 summary=$(mktemp)
 set +e
-xvfb-run -a mono "$runner" tests/bin/Tests.dll -noshadow -parallel none | tee "$summary"
+xvfb-run -a mono tests/bin/xunit.console.exe tests/bin/Tests.dll -noshadow -parallel none | tee "$summary"
 rc=${PIPESTATUS[0]}
 set -e
 line=$(grep -a "Tests  Total:" "$summary" | tail -1)

@@ -28,10 +28,6 @@ Public Class CFixInfoTests
 
     <Fact>
     Public Sub RightsTreeOfEachClientOffersOperations()
-        Dim sBin = IO.Path.GetDirectoryName(GetType(CFixInfoTests).Assembly.Location)
-        For Each s In {"CFixInfo.xml", "AStationPara.dat"}
-            IO.File.Copy(IO.Path.Combine(sBin, s), IO.Path.Combine(Application.StartupPath, s), True)
-        Next
         Dim oOld = BasicClientData.objTransBasic
         AboutSoftWare.iUserRegCode = "1000012965"
         ClientShare.UISupportForm.objClientData = New ClientData

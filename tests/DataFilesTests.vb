@@ -2,19 +2,12 @@ Imports SystemShare
 Imports Xunit
 
 ' The data files 012 ships beside the programs (AMsgList.xml, AStationPara.dat), read by 012's own code from the
-' program folder, where each test puts the copy the build placed beside the tests.
+' program folder, which the build fills and the runner runs from.
 <Collection("AStationPara.dat")>
 Public Class DataFilesTests
 
-    Private Shared Function PShipped(ByVal sFile As String) As String
-        Dim sTo = IO.Path.Combine(Application.StartupPath, sFile)
-        IO.File.Copy(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(DataFilesTests).Assembly.Location), sFile), sTo, True)
-        Return sTo
-    End Function
-
     <Fact>
     Public Sub MessageTextsByID()
-        PShipped("AMsgList.xml")
         Dim o As New MsgShow
         Assert.Equal("系统提示", o.PReadMsgXml(60267)) ' every dialog's caption
         Assert.Equal("请输入用户号！", o.PReadMsgXml(60148))
@@ -25,7 +18,7 @@ Public Class DataFilesTests
 
     <Fact>
     Public Sub StationFilePointsAtThisMachine()
-        Dim sStation = PShipped("AStationPara.dat")
+        Dim sStation = IO.Path.Combine(Application.StartupPath, "AStationPara.dat")
         Dim o As New RegLogic
         o.PChkLocalReg()
         Assert.True(RegLogic.bLocalReg)
