@@ -219,7 +219,7 @@ Public Class DataAccess
         xmlPath = "SAdminCon.xml"
         dsSQLUserInfo.ReadXml(Application.StartupPath & "\" & xmlPath)
         If dsSQLUserInfo.Tables(0).Rows(0)("JTallaZoPara2") = 0 Then
-            sReturn = "data source=" & dsSQLUserInfo.Tables(0).Rows(0)("JServer") & ";initial Catalog=" & sDBName & ";user id=" & dsSQLUserInfo.Tables(0).Rows(0)("JLogUser") & ";password=" & dsSQLUserInfo.Tables(0).Rows(0)("JLogPw")
+            sReturn = "data source=" & dsSQLUserInfo.Tables(0).Rows(0)("JServer") & ";initial Catalog=" & sDBName & ";user id=" & dsSQLUserInfo.Tables(0).Rows(0)("JLogUser") & ";password=" & SystemShare.sysFunction.PGetPassNumber(dsSQLUserInfo.Tables(0).Rows(0)("JLogPw"))
         Else
             sReturn = "data source=" & dsSQLUserInfo.Tables(0).Rows(0)("JServer") & ";integrated security=SSPI" & ";Initial Catalog=" & sDBName
         End If

@@ -9,7 +9,7 @@ Public Class frmTestSQL
     Dim oDataAcces As New DataAccess()
     Dim objDataset As New DataSet
     Dim objrow As DataRow
-    Dim sFilePath As String = Application.StartupPath & "\SAdminCon.XML"
+    Dim sFilePath As String = Application.StartupPath & "\SAdminCon.xml"
     Public iLangeuage As Integer
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -19,7 +19,7 @@ Public Class frmTestSQL
         If objrow("JTallaZoPara2") = 0 Then
             rdbSQL.Checked = True
             txtJLogUser.Text = objrow("JLogUser")
-            txtJLogPw.Text = objrow("JLogPw")
+            txtJLogPw.Text = SystemShare.sysFunction.PGetPassNumber(objrow("JLogPw"))
         Else
             rdbWindows.Checked = True
             txtJLogUser.Text = ""
@@ -80,7 +80,7 @@ Public Class frmTestSQL
     Private Sub btnPSure_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPSure.Click
         objrow("JServer") = txtJServer.Text
         objrow("JLogUser") = txtJLogUser.Text
-        objrow("JLogPw") = txtJLogPw.Text
+        objrow("JLogPw") = SystemShare.sysFunction.PSetPassNumber(txtJLogPw.Text)
         objDataset.WriteXml(sFilePath, XmlWriteMode.WriteSchema)
         If oDataAcces.PTestConnection("Master") = True Then
             Dim strResult As String = ""

@@ -36,7 +36,7 @@ Public Class AdminPasswordForm
             Me.txtOldPw.Focus()
         Else
             ' Only this change mode loads listDataset, which the save below depends on.
-            listDataset = oServerData.PReadXML("SAdminCon.XML")
+            listDataset = oServerData.PReadXML("SAdminCon.xml")
         End If
     End Sub
 
@@ -64,7 +64,7 @@ Public Class AdminPasswordForm
                 ' least one row.
                 listDataset.Tables(0).Rows(0)("JAdminPw") = sNewPw
                 listDataset.AcceptChanges()
-                oServerData.PWriteXML("SAdminCon.XML", listDataset)
+                oServerData.PWriteXML("SAdminCon.xml", listDataset)
                 c.PMsgIDFromXml(60086)
                 Me.Close()
             Else

@@ -16,8 +16,7 @@ Public Class BackUpAutos
     Private row As DataRow
 
     Private Sub BackUpAutos_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Both this read and the save below use the same settings file; Windows ignores the
-        ' case difference in its name.
+        ' Both this read and the save below use the same settings file.
         Me.oDS.ReadXml(Application.StartupPath + "\SAdminCon.xml", XmlReadMode.ReadSchema)
         If Not Me.oDS Is Nothing Then
             If Me.oDS.Tables(0).Rows.Count > 0 Then
@@ -32,8 +31,8 @@ Public Class BackUpAutos
                 ' A blank stored password leaves both password boxes empty, which means
                 ' backups are not encrypted.
                 If row("JBackupPassword") <> "" Then
-                    txtPassword.Text = row("JBackupPassword")
-                    txtPassword2.Text = row("JBackupPassword")
+                    txtPassword.Text = sysFunction.PGetPassNumber(row("JBackupPassword"))
+                    txtPassword2.Text = txtPassword.Text
                 End If
             End If
         End If
@@ -76,7 +75,7 @@ Public Class BackUpAutos
         Me.row("JLastBackUpTime") = Now
         ' Only the first box is stored; txtPassword2_Leave checks that the two boxes match.
         Me.row("JBackupPassword") = sysFunction.PSetPassNumber(Me.txtPassword.Text.Trim)
-        Me.oDS.WriteXml(Application.StartupPath + "\sadmincon.xml", XmlWriteMode.WriteSchema)
+        Me.oDS.WriteXml(Application.StartupPath + "\SAdminCon.xml", XmlWriteMode.WriteSchema)
         Me.Close()
     End Sub
 

@@ -129,7 +129,7 @@ Public Class BackupAccountForm
 
             Cursor.Current = Cursors.Default
 
-            dsAdmin.WriteXml(Application.StartupPath & "\sadmincon.xml", XmlWriteMode.WriteSchema)
+            dsAdmin.WriteXml(Application.StartupPath & "\SAdminCon.xml", XmlWriteMode.WriteSchema)
 
         ElseIf iOperationID = 1 Then '账套恢复
 
@@ -144,15 +144,15 @@ Public Class BackupAccountForm
                 iReturnID = oServerData.PReStoreDataBase(sTargetDBName, sSourceDBName, sFilePathName, Application.StartupPath, sSuperPass)
                 If iReturnID > 0 Then
 
-                    ' A set restored from the demo set gets JStateID reset to 0 in SAccUnitSet.XML
+                    ' A set restored from the demo set gets JStateID reset to 0 in SAccUnitSet.xml
                     ' for the target database.
                     If sSourceDBName = "示范账套" Then
                         Dim dsAcc As DataSet
-                        dsAcc = oServerData.PReadXML("SAccUnitSet.XML")
+                        dsAcc = oServerData.PReadXML("SAccUnitSet.xml")
                         If Not dsAcc Is Nothing Then
                             Dim drset() As DataRow = dsAcc.Tables(0).Select("JDBName = '" & sTargetDBName & "'")
                             drset(0)("JStateID") = 0
-                            oServerData.PWriteXML("SAccUnitSet.XML", dsAcc)
+                            oServerData.PWriteXML("SAccUnitSet.xml", dsAcc)
                         End If
 
                     End If
@@ -163,9 +163,9 @@ Public Class BackupAccountForm
             End If
 
         ElseIf iOperationID = 3 Or iOperationID = 2 Or iOperationID = 4 Then '清除数据
-            ' The account-set number is the integer after the first five characters of the
-            ' database name. Zero or less skips clearing and just closes the form.
-            Dim iAccountSetNum As Integer = sTargetDBName.Substring(5)
+            ' The account-set number is the integer after "MELVARIX", the first eight characters of
+            ' the database name. Zero or less skips clearing and just closes the form.
+            Dim iAccountSetNum As Integer = sTargetDBName.Substring(8)
 
             If iAccountSetNum > 0 Then
 
@@ -318,7 +318,7 @@ Public Class BackupAccountForm
             Dim drPath As DataRow
 
             oReadPathDS = New DataSet("ReadPath")
-            oReadPathDS.ReadXml(Application.StartupPath & "\sadmincon.xml", XmlReadMode.ReadSchema)
+            oReadPathDS.ReadXml(Application.StartupPath & "\SAdminCon.xml", XmlReadMode.ReadSchema)
             drPath = oReadPathDS.Tables(0).Rows(0)
 
             With Me.ofdPath

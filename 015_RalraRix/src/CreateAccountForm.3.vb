@@ -19,7 +19,7 @@ Partial Public Class CreateAccountForm
     ''' 账套结构参数不可改。oDBDS 为服务器上已有的账套数据库。
     ''' </summary>
     Private Sub CreateAccountForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        objDataset = oServerData.PReadXML("SAccUnitSet.XML")
+        objDataset = oServerData.PReadXML("SAccUnitSet.xml")
         oDBDS = oServerData.PSelectIntoDSByAcc("sysdatabases", " where name like 'MELVARIX%'", 0)
         If iOperationID = 35010 Then
             Me.Text = "新建账套"

@@ -63,7 +63,7 @@ Public Class ServerData
     End Function
 
     ''' <summary>
-    ''' 保存账套参数(TSystemPara)，并把账套名称写入账套列表 SAccUnitSet.XML。
+    ''' 保存账套参数(TSystemPara)，并把账套名称写入账套列表 SAccUnitSet.xml。
     ''' 新建账套或启用年月可改时，启用年月同时作为账务的账套年月(TFinancePara 41009/41010)。
     ''' </summary>
     Public Function PUpdateAccPara(ByVal oParaDS As DataSet, ByVal oAccListDS As DataSet, ByVal sAccName As String, ByVal iAccountID As Integer, _
@@ -84,7 +84,7 @@ Public Class ServerData
         For Each oRow As DataRow In oAccListDS.Tables(0).Select("JAccountSetID = " & iAccountID)
             oRow("JAccountSetName") = sAccName
         Next
-        PWriteXML("SAccUnitSet.XML", oAccListDS)
+        PWriteXML("SAccUnitSet.xml", oAccListDS)
         Return iResult
     End Function
 

@@ -91,7 +91,7 @@ Public Class ServerManagerForm
     End Sub
 
     Private Sub PFillAccList()
-        oAccListDS = oServerData.PReadXML("SAccUnitSet.XML")
+        oAccListDS = oServerData.PReadXML("SAccUnitSet.xml")
         lvwAccountSet.Items.Clear()
         If oAccListDS Is Nothing Then Exit Sub
         For Each oRow As DataRow In oAccListDS.Tables(0).Rows

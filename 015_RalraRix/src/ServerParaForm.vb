@@ -5,7 +5,7 @@ Public Class ServerParaForm
 
 #Region "窗口初始化"
     Private Sub ServerParaForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        objDataset = oServerData.PReadXML("SAdminCon.XML")
+        objDataset = oServerData.PReadXML("SAdminCon.xml")
         objRow = objDataset.Tables(0).Rows(0)
         objRow("JLogPw") = sysFunction.PGetPassNumber(CStr(objRow("JLogPw")))
         PAutoBind(Me.pnlUIServer, objDataset)
@@ -38,9 +38,11 @@ Public Class ServerParaForm
         objRow("JLogPw") = sysFunction.PSetPassNumber(Me.txtJLogPw.Text)
         ' Settings are written before the connection test, so a failed test still leaves them
         ' saved.
-        oServerData.PWriteXML("SAdminCon.XML", objDataset)
+        oServerData.PWriteXML("SAdminCon.xml", objDataset)
         If oServerData.PTestConnection("Master") Then
-            oServerData.PGetSerParaDS(objDataset)
+            ' The middle layer takes the settings as saved (password coded), as at start: the bound row
+            ' gets the typed password back from its box.
+            oServerData.PGetSerParaDS(oServerData.PReadXML("SAdminCon.xml"))
             oRalraRixClass.PMsgIDFromXml(60157)
             Me.Close()
         Else

@@ -16,7 +16,7 @@ Public Class TallaZoParaForm
 
         ' oServerData comes from UISer's Load handler, which runs first; objRow is kept so OK
         ' writes this same row back.
-        objDataset = oServerData.PReadXML("SAdminCon.XML")
+        objDataset = oServerData.PReadXML("SAdminCon.xml")
         objRow = objDataset.Tables(0).Rows(0)
         nudTimeHandOver.Value = objRow("JTallaZoPara1")
     End Sub
@@ -24,7 +24,7 @@ Public Class TallaZoParaForm
         objRow("JTallaZoPara1") = nudTimeHandOver.Value
         iHandOverID = CInt(nudTimeHandOver.Value)
 
-        Call oServerData.PWriteXML("SAdminCon.XML", objDataset)
+        Call oServerData.PWriteXML("SAdminCon.xml", objDataset)
         ' Callers read bOk and iHandOverID after the dialog closes; 0 minutes means no submission.
         bOk = True
         Me.Close()

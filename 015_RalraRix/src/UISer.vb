@@ -121,7 +121,7 @@ Public Class UISer
     Protected Function PChkOldPw(ByVal password As String) As Boolean
         Dim sPasswordinXML As String
         PChkOldPw = False
-        objDataset = oServerData.PReadXML("SAdminCon.XML")
+        objDataset = oServerData.PReadXML("SAdminCon.xml")
         ' With no row the check fails without showing a message.
         If objDataset.Tables(0).Rows.Count > 0 Then
             ' The stored value is converted by PGetPassNumber before it is compared with the typed
