@@ -80,9 +80,9 @@ Public Class ServerSettingsTests
         Assert.Equal(1, New RalraRix.ServerData().PRunSelectCmd("select name from sysdatabases where name = 'master'", 0).Tables(0).Rows.Count)
     End Sub
 
-    ' 财务数据清除, partly: vouchers before the month chosen go, the later ones stay.
+    ' 财务数据清除, partly: vouchers before the month chosen go, the later ones stay; 分销数据清除 in full.
     <Fact>
-    Public Sub PartialFinancialClearKeepsFromTheMonth()
+    Public Sub ClearsRemoveTheirRows()
         Dim sDB = "MELVARIX9930", sError = "", o As New RalraRix.ServerData
         Call New DataAccess.AccountSet().PDropDataBase(sDB)
         Assert.Equal(1, TestServer.PCreateAccountSet(sDB, sError))
@@ -97,6 +97,14 @@ Public Class ServerSettingsTests
             PClick(f, "btnPSure")
             Dim oDS = o.PRunSelectCmd("select JBillDate from TAccBill", 9930)
             Assert.Equal({#6/1/2025#}, oDS.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CDate(r(0))).ToArray())
+            ' 分销数据清除, all of it: every table it names is there, so the bills go
+            o.PRunCmd("insert into TStockIOBill (JBillDate) values ('2025-06-01')", 9930)
+            f = New RalraRix.BackupAccountForm With {.iOperationID = 3, .oListDS = oList}
+            f.Show()
+            PClick(f, "btnPSure")
+            Assert.Equal(0, CInt(o.PRunSelectCmd("select count(*) from TStockIOBill", 9930).Tables(0).Rows(0)(0)))
+            ' an account set whose database is gone: the clear's own error (25026), not one thrown at the window
+            Assert.Equal(25026, o.PClearDBData(9939, 2, 0, "", False, "", ""))
         Finally
             Call New DataAccess.AccountSet().PDropDataBase(sDB)
         End Try

@@ -299,7 +299,8 @@ Partial Public Class AccountSet
             ' nothing is, and 25026 is returned.
             objTrans.Commit()
         Catch ey As Exception
-            objTrans.Rollback()
+            ' Only a transaction begun here and not yet ended is rolled back (the connection may have failed to open).
+            If Not objTrans Is Nothing AndAlso Not objTrans.Connection Is Nothing Then objTrans.Rollback()
             objSystemLogic.PWriteErrorString(ey.ToString)
             iResult = 25026
             'TS 数据库清空账套失败,数据回滚
