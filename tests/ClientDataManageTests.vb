@@ -67,4 +67,23 @@ Public Class ClientDataManageTests
         Assert.True(o.PReadClientAccVer(2))
     End Sub
 
+    ' A trial server (3 users) is full after three stations; a client that closes (PDescUser) frees its place.
+    <Fact>
+    Public Sub ClosedClientFreesItsStation()
+        SystemShare.ServerMangBasic.iUserCount = 3 : SystemShare.SystemPara.bNetUse = False
+        Array.Clear(DataAccess.TransXml.iStationID, 0, DataAccess.TransXml.iStationID.Length)
+        Dim oServer As New DataAccess.TransXml
+        For Each i In {1, 2, 3} : Assert.True(oServer.PCheckArray({0, 0, i, 0, 0, 0})) : Next
+        Assert.False(oServer.PCheckArray({0, 0, 4, 0, 0, 0}))
+        BasicClientData.objTransXml = oServer
+        Dim iOld = BasicClientData.iDALPara
+        BasicClientData.iDALPara = {0, 0, 2, 0, 0, 0}
+        Try
+            Call New ClientData().PDescUser()
+        Finally
+            BasicClientData.iDALPara = iOld : BasicClientData.objTransXml = Nothing
+        End Try
+        Assert.True(oServer.PCheckArray({0, 0, 4, 0, 0, 0}))
+    End Sub
+
 End Class

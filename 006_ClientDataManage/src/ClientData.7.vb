@@ -168,7 +168,10 @@ Partial Public Class ClientData
 #End Region
 #Region "2010-12-11"
     Public Sub PDescUser()
-
+        Try
+            objTransXml.PDecUser(iDALPara)
+        Catch exp As Exception
+        End Try
     End Sub
 #End Region
 #Region "2011-06-27 报表 Excel导出"
