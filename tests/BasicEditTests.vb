@@ -34,20 +34,6 @@ Public Class BasicEditTests
         Return oTimer
     End Function
 
-    ' The form's own (protected) load or save step.
-    Private Shared Function PRun(ByVal oForm As Object, ByVal sMethod As String) As Object
-        Return oForm.GetType().GetMethod(sMethod, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oForm, Nothing)
-    End Function
-
-    Private Shared Function PData(ByVal oForm As Object, ByVal sField As String) As DataTable
-        Dim oType As Type = If(sField = "objDataSet", GetType(ClientShare.UISupportForm), GetType(BasicEdit.BillEditForm))
-        Return CType(oType.GetField(sField, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oForm), DataSet).Tables(0)
-    End Function
-
-    Private Shared Function PSelect(ByVal sTable As String, ByVal sCondition As String) As DataTable
-        Return ClientShare.UISupportForm.objClientData.PSelect(sTable, sCondition).Tables(0)
-    End Function
-
     <Fact>
     Public Sub GoodsEnteredSavedAndReadBack()
         Assert.True(iCreate = 1, sError)

@@ -23,4 +23,18 @@ Friend Module TestServer
         Return New DataAccess.AccountSet().CreAccSet(sDBName, IO.Path.GetDirectoryName(GetType(DataAccess.AccountSet).Assembly.Location), sError)
     End Function
 
+    ' The form's own (protected) load or save step.
+    Friend Function PRun(ByVal oForm As Object, ByVal sMethod As String) As Object
+        Return oForm.GetType().GetMethod(sMethod, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oForm, Nothing)
+    End Function
+
+    Friend Function PData(ByVal oForm As Object, ByVal sField As String) As DataTable
+        Dim oType As Type = If(sField = "objDataSet", GetType(ClientShare.UISupportForm), GetType(BasicEdit.BillEditForm))
+        Return CType(oType.GetField(sField, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oForm), DataSet).Tables(0)
+    End Function
+
+    Friend Function PSelect(ByVal sTable As String, ByVal sCondition As String) As DataTable
+        Return ClientShare.UISupportForm.objClientData.PSelect(sTable, sCondition).Tables(0)
+    End Function
+
 End Module

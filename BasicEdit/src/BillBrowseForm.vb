@@ -40,6 +40,11 @@ Public Class BillBrowseForm
         MyBase.PFlashListBox()
     End Sub
 
+    ' 选单时的"修改"只是取回当前行，不需修改权限
+    Protected Overrides Function PChkOperation(ByVal sTag As String) As Boolean
+        Return (iDoubleClickID = 1 AndAlso sTag = "PModify") OrElse MyBase.PChkOperation(sTag)
+    End Function
+
     Protected Overrides Sub tlbUISupport_ButtonClick(ByVal sender As Object, ByVal e As ToolBarButtonClickEventArgs)
         Select Case CStr(e.Button.Tag)
             Case "PModify"

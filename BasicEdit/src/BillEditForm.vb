@@ -80,6 +80,7 @@ Public Class BillEditForm
             oGridDS = objClientData.PSelect(sGridTableName, " where JBillID = " & iID)
             If oGridDS Is Nothing Then Exit Sub
             flgGrid.SetDataBinding(oGridDS, oGridDS.Tables(0).TableName)
+            AddHandler oGridDS.Tables(0).ColumnChanged, AddressOf PGridColumnChanged
             For Each sCol As String In New String() {"JID", "JBillID"}
                 If flgGrid.Cols.Contains(sCol) Then flgGrid.Cols(sCol).Visible = False
             Next
@@ -132,9 +133,35 @@ Public Class BillEditForm
         Return sCode & Format(iDeptID, "000") & Format(dDate, "yyMM") & "-" & Format(iNO + 1, "000000")
     End Function
 
+    ''' <summary>录入数量、单价时按中间层的规则算出金额 JGridAmt = 数量 × 单价（价格小数位），单据金额 JBillAmt 为明细金额之和。</summary>
+    Private Sub PGridColumnChanged(ByVal sender As Object, ByVal e As DataColumnChangeEventArgs)
+        If e.Column.ColumnName <> "JGridQty" AndAlso e.Column.ColumnName <> "JGridPrice" Then Exit Sub
+        PCalcAmt(e.Row)
+        PCalcBillAmt()
+    End Sub
+
+    Private Sub PCalcAmt(ByVal oRow As DataRow)
+        If oRow.RowState = DataRowState.Deleted OrElse Not oRow.Table.Columns.Contains("JGridAmt") Then Exit Sub
+        If Not oRow.Table.Columns.Contains("JGridQty") OrElse Not oRow.Table.Columns.Contains("JGridPrice") Then Exit Sub
+        If IsDBNull(oRow("JGridQty")) OrElse IsDBNull(oRow("JGridPrice")) Then Exit Sub
+        oRow("JGridAmt") = Format(oRow("JGridQty") * oRow("JGridPrice"), ClientPara.sPriceDecBit)
+    End Sub
+
+    Private Sub PCalcBillAmt()
+        If oGridDS Is Nothing OrElse objDataSet Is Nothing OrElse objDataSet.Tables(0).Rows.Count = 0 Then Exit Sub
+        If Not objDataSet.Tables(0).Columns.Contains("JBillAmt") OrElse Not oGridDS.Tables(0).Columns.Contains("JGridAmt") Then Exit Sub
+        objDataSet.Tables(0).Rows(0)("JBillAmt") = objSystemLogic.PSum(oGridDS.Tables(0).DefaultView, "JGridAmt")
+    End Sub
+
     ''' <summary>保存表头与明细。</summary>
     Protected Overridable Function PSave() As Boolean
         If Not ValidateChildren() Then Return False
+        If oGridDS IsNot Nothing AndAlso sGridTableName <> "" Then
+            For Each oRow As DataRow In oGridDS.Tables(0).Rows
+                PCalcAmt(oRow)
+            Next
+            PCalcBillAmt()
+        End If
         BindingContext(objDataSet.Tables(0)).EndCurrentEdit()
         Dim bSaved As Boolean
         If Not bBill Then
@@ -169,6 +196,7 @@ Public Class BillEditForm
             Case "PDeleteLine"
                 Dim oRow As DataRow = BasicGridForm.PCurrentRow(flgGrid)
                 If oRow IsNot Nothing Then oRow.Delete()
+                PCalcBillAmt()
             Case Else
                 MyBase.tlbUISupport_ButtonClick(sender, e)
         End Select
@@ -181,6 +209,13 @@ Public Class BillEditForm
         iJVID = 0
         PLoadRecord()
     End Sub
+
+    ' 增行属于正在录入的单据；保存按打开时的操作（35010 新增、35020 修改）检查权限
+    Protected Overrides Function PChkOperation(ByVal sTag As String) As Boolean
+        If sTag = "PAdding" Then Return True
+        If sTag = "PSave" Then Return MyBase.PChkOperation(IIf(iOperationID = 35020, "PModify", "PAdding"))
+        Return MyBase.PChkOperation(sTag)
+    End Function
 
     Private Sub BillEditForm_Closed(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Closed
         If IsNumeric(Name) Then DelInstance(CInt(Name))

@@ -47,10 +47,6 @@ Public Class BrowseListForm
             Case "PAdding", "PModify"
                 Dim iOperID As Integer = IIf(CStr(e.Button.Tag) = "PAdding", 35010, 35020)
                 If oEditForm Is Nothing OrElse (iOperID = 35020 AndAlso PCurrentID() = 0) Then Exit Sub
-                If Not objClientData.PChkPower(iFunctionID, iOperID) Then
-                    objMsg.PMsgIDFromXml(60091)
-                    Exit Sub
-                End If
                 oEditForm.iFunctionID = iFunctionID
                 oEditForm.iOperationID = iOperID
                 If iOperID = 35020 Then oEditForm.iRecJID = PCurrentID()
@@ -71,7 +67,7 @@ Public Class BrowseListForm
     End Sub
 
     Private Sub flgBrowse_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles flgBrowse.DoubleClick
-        If tbbPModify.Visible Then tlbUISupport_ButtonClick(tlbUISupport, New ToolBarButtonClickEventArgs(tbbPModify))
+        If tbbPModify.Visible AndAlso PChkOperation("PModify") Then tlbUISupport_ButtonClick(tlbUISupport, New ToolBarButtonClickEventArgs(tbbPModify))
     End Sub
 
 End Class

@@ -52,8 +52,26 @@ Public Class UISupportForm
 #End Region
 
     Private Sub tlbUISupport_Click(ByVal sender As Object, ByVal e As ToolBarButtonClickEventArgs) Handles tlbUISupport.ButtonClick
+        If Not PChkOperation(CStr(e.Button.Tag)) Then Exit Sub
         tlbUISupport_ButtonClick(sender, e)
     End Sub
+
+    ''' <summary>新增 35010、修改 35020、删除\作废 35030、审核 35040、打印\预览\导出 35050 前按本窗体的功能号检查操作权限，无权时提示 60091。</summary>
+    Protected Overridable Function PChkOperation(ByVal sTag As String) As Boolean
+        Dim iOperID As Integer
+        Select Case sTag
+            Case "PAdding" : iOperID = 35010
+            Case "PModify" : iOperID = 35020
+            Case "PDelete", "PCancel" : iOperID = 35030
+            Case "PChkBill" : iOperID = 35040
+            Case "PPrint", "PPreview", "PExcel" : iOperID = 35050
+            Case Else : Return True
+        End Select
+        ' 未指定功能号的窗体（如报表输出窗体自行按报表号检查）不在此检查；单据浏览功能号（如 110199）按单据类型（1101）检查
+        If iFunctionID = 0 OrElse objClientData.PChkPower(IIf(iFunctionID > 9999 AndAlso iFunctionID Mod 100 = 99, iFunctionID \ 100, iFunctionID), iOperID) Then Return True
+        objMsg.PMsgIDFromXml(60091)
+        Return False
+    End Function
 
     ''' <summary>默认：保存 objDataSet，输出窗体上第一个表格到 Excel，退出。</summary>
     Protected Overridable Sub tlbUISupport_ButtonClick(ByVal sender As Object, ByVal e As ToolBarButtonClickEventArgs)
