@@ -45,13 +45,13 @@ Public Class BasesTests
         GetType(ClientShare.UISupportForm).GetMethod("tlbUISupport_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oForm, {oForm, New ToolBarButtonClickEventArgs(oButton)})
     End Sub
 
-    ' A purchase bill of one line, quantity 3 at 12.5, entered as a user enters it: the amounts are the form's.
-    Private Shared Function PSavePurchaseBill(ByVal iBillType As Integer) As Integer
+    ' A bill of one line (quantity at 12.5, goods 7 unless named), entered as a user enters it: the amounts are the form's.
+    Private Shared Function PSavePurchaseBill(ByVal iBillType As Integer, Optional ByVal dQty As Decimal = 3D, Optional ByVal iGoodsID As Integer = 7) As Integer
         Dim f As New BasicEdit.PurchSaleBillForm With {.iFunctionID = iBillType, .iOperationID = 35010}
         PRun(f, "PLoadRecord")
         Dim g = PData(f, "oGridDS")
         g.Rows.Add(g.NewRow)
-        g.Rows(0)("JGoodsID") = 7 : g.Rows(0)("JGridQty") = 3D : g.Rows(0)("JGridPrice") = 12.5D
+        g.Rows(0)("JGoodsID") = iGoodsID : g.Rows(0)("JGridQty") = dQty : g.Rows(0)("JGridPrice") = 12.5D
         Assert.True(CBool(PRun(f, "PSave")))
         Return CInt(PSelect("TStockIOBill", " where JBillCode = '" & CStr(PData(f, "objDataSet").Rows(0)("JBillCode")) & "'").Rows(0)("JID"))
     End Function
@@ -106,6 +106,92 @@ Public Class BasesTests
         Assert.True(ClientShare.UISupportForm.objClientData.PUpdate(ds))
         Dim r = PSelect("TUser", " where JID = 1").Rows(0)
         Assert.True(r("JQtyAmtManage") = True)
+    End Sub
+
+    ' A department added in the department form (30100) holds the parameters of the department the user is in (01's,
+    ' from the template): the middle layer gets them with the department.
+    <Fact>
+    Public Sub DepartmentAddedGetsItsParameters()
+        Assert.True(iCreate = 1, sError)
+        Assert.Equal(50, PSelect("TDeptPara", " where JDeptID = 1").Rows.Count)
+        ClientPara.iDeptID = 1
+        Using PCloseMessages()
+            Dim f As New BasicEdit.BasicSortForm With {.iFunctionID = 30100}
+            PRun(f, "PLoadData")
+            Dim t = PData(f, "objDataSet")
+            t.Rows.Add(t.NewRow)
+            Dim r = t.Rows(t.Rows.Count - 1)
+            r("JClassCode") = "0120" : r("JClassName") = "参数门店" : r("JParentID") = 1 : r("JDeptType") = 1
+            Assert.True(CBool(PRun(f, "PSave")))
+        End Using
+        Dim iDept = CInt(PSelect("TDepartment", " where JClassCode = '0120'").Rows(0)("JID"))
+        Dim p = PSelect("TDeptPara", " where JDeptID = " & iDept)
+        Assert.Equal(50, p.Rows.Count)
+        Assert.Equal(1, CInt(p.Select("JParaID = 7027")(0)("JPara")))
+    End Sub
+
+    ' A purchase (1101) and a sale (1201) of department 01 move the goods' stock in and out.
+    <Fact>
+    Public Sub PurchaseAndSaleMoveTheStock()
+        Assert.True(iCreate = 1, sError)
+        ClientPara.iDeptID = 1
+        Dim iGoods As Integer
+        Using PCloseMessages()
+            Dim g As New BasicEdit.GoodsForm With {.iPoolGoodsID = 30900, .iOperationID = 35010}
+            PRun(g, "PLoadRecord")
+            Dim r = PData(g, "objDataSet").Rows(0)
+            r("JGoodsCode") = "ST-01" : r("JGoodsName") = "库存货品"
+            Assert.True(CBool(PRun(g, "PSave")))
+            iGoods = CInt(PSelect("TGoods", " where JGoodsCode = 'ST-01'").Rows(0)("JID"))
+            PSavePurchaseBill(1101, 5D, iGoods)
+            PSavePurchaseBill(1201, 2D, iGoods)
+        End Using
+        Dim t = PSelect("VGoodsIOSList", " where JGoodsID = " & iGoods)
+        Assert.Equal(5D, t.Rows.Cast(Of DataRow).Sum(Function(x) CDec(x("JCurrentInQty"))))
+        Assert.Equal(2D, t.Rows.Cast(Of DataRow).Sum(Function(x) CDec(x("JCurrentOutQty"))))
+    End Sub
+
+    ' A letter in a typed head field (JStockID, Int32) is refused with 60125 and not written back; a number is taken.
+    <Fact>
+    Public Sub LetterInNumberFieldRefused()
+        Assert.True(iCreate = 1, sError)
+        Dim lTexts As New List(Of String)
+        Using oTimer = PCloseMessages(lTexts), f As New BasicEdit.PurchSaleBillForm With {.iFunctionID = 1101, .iOperationID = 35010}
+            f.Show()
+            Dim txt = f.Controls.Find("txtJStockID", True)(0)
+            Dim txtNext = f.Controls.Find("txtJMemo", True)(0)
+            f.Activate() : Application.DoEvents()
+            Assert.True(txt.Focus())
+            txt.Text = "abc"
+            txtNext.Focus() ' leaving the field, as Tab does
+            Application.DoEvents() : Threading.Thread.Sleep(700) : Application.DoEvents()
+            Assert.Contains(lTexts, Function(x) x.Contains("数据类型不能转换"))
+            Assert.True(txt.Focused)
+            Assert.Equal(0, CInt(PData(f, "objDataSet").Rows(0)("JStockID")))
+            txt.Text = "3"
+            txtNext.Focus()
+            Assert.True(txtNext.Focused)
+            Assert.Equal(3, CInt(PData(f, "objDataSet").Rows(0)("JStockID")))
+        End Using
+    End Sub
+
+    ' An account gets the parent its code implies (0 at the top), so that the carry-over finds the leaf accounts.
+    <Fact>
+    Public Sub AccountGetsParentFromItsCode()
+        Assert.True(iCreate = 1, sError)
+        Using PCloseMessages()
+            For Each sCode In {"9901", "990101"}
+                Dim f As New AccEdit.Account With {.accbrowse = New ClientShare.AccBrowse, .iOperationID = 35010}
+                PRun(f, "PLoadData")
+                Dim r = PData(f, "objDataSet").Rows(0)
+                r("JAccCode") = sCode : r("JAccName") = "科目" & sCode : r("JDCID") = 1 : r("JClassID") = 5
+                Assert.True(CBool(PRun(f, "PSave")))
+            Next
+        End Using
+        Dim oTop = PSelect("TAccount", " where JAccCode = '9901'").Rows(0)
+        Dim oLeaf = PSelect("TAccount", " where JAccCode = '990101'").Rows(0)
+        Assert.Equal(0, CInt(oTop("JParentID")))
+        Assert.Equal(CInt(oTop("JID")), CInt(oLeaf("JParentID")))
     End Sub
 
 End Class

@@ -10893,3 +10893,9 @@ BEGIN
     || ' left outer join TBank on TBank.JID=tmpBankAccGather.JBankID ' || sPeriodCon || ' Group by tmpBankAccGather.JBankID,JBankCode,JBankName,JBankType order by JBankType ';
 END $$;
 INSERT INTO tds.names (lname, name) VALUES ('cbankaccgather', 'CBankAccGather') ON CONFLICT DO NOTHING;
+-- ==== Issue 27: department 01's parameters ====
+-- Every department holds one TDeptPara row per parameter the code reads (7001-7035 in 006 ClientData's
+-- parameter list, 7003/7004/7007/7022/7023/7028/7029 in 001) or the upgrade steps add (7019-7025, 7027, 7028,
+-- 7029-7050), with the value the steps give (7027: 1) and 0 otherwise.
+INSERT INTO TDeptPara (JDeptID, JParaID, JParaText, JPara)
+SELECT 1, g, '', CASE g WHEN 7027 THEN 1 ELSE 0 END FROM generate_series(7001, 7050) AS g;

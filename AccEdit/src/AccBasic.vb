@@ -116,10 +116,29 @@ Public Class Account
     End Sub
 
     Protected Overrides Function PSave() As Boolean
+        If objDataSet IsNot Nothing AndAlso objDataSet.Tables(0).Rows.Count > 0 Then PSetParent(objDataSet.Tables(0).Rows(0))
         If Not MyBase.PSave() Then Return False
         Close()
         Return True
     End Function
+
+    ' 未指定上级的科目取编码所示的上级：同机构（或公共）科目中编码为本科目编码前缀的最长者，顶层为 0
+    Private Sub PSetParent(ByVal oRow As DataRow)
+        If Val(oRow("JParentID").ToString) > 0 Then Exit Sub
+        Dim sCode As String = oRow("JAccCode").ToString
+        Dim iParentID As Integer = 0
+        Dim iLen As Integer = 0
+        Dim oAccDS As DataSet = objClientData.PSelectByFields("TAccount", "JID,JAccCode", " where JDeptID in (0," & Val(oRow("JDeptID").ToString) & ") and JID <> " & Val(oRow("JID").ToString))
+        If oAccDS IsNot Nothing Then
+            For Each oAcc As DataRow In oAccDS.Tables(0).Rows
+                Dim sParent As String = oAcc("JAccCode").ToString
+                If sParent <> "" AndAlso sParent.Length < sCode.Length AndAlso sParent.Length > iLen AndAlso sCode.StartsWith(sParent) Then
+                    iParentID = oAcc("JID") : iLen = sParent.Length
+                End If
+            Next
+        End If
+        oRow("JParentID") = iParentID
+    End Sub
 
     ' 由科目浏览打开，未登记
     Protected Overrides Function PInstanceID() As Integer

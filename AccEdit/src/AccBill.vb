@@ -77,6 +77,7 @@ Public Class AccBill
         Dim oRow As DataRow
         If oBillDS.Tables(0).Rows.Count = 0 Then
             oRow = oBillDS.Tables(0).NewRow
+            objSystemLogic.PClearRows(oRow, 0)
             oRow("JDeptID") = ClientPara.iDeptID
             oRow("JMakerID") = ClientPara.iUserID
             oRow("JInputrID") = ClientPara.iUserID

@@ -143,6 +143,7 @@ Public Class AccGridForm
     Protected Overridable Sub PAddRow()
         If objDataSet Is Nothing Then Exit Sub
         Dim oRow As DataRow = objDataSet.Tables(0).NewRow
+        objSystemLogic.PClearRows(oRow, 0)
         For Each sKey As String In oNewValues.Keys
             If oRow.Table.Columns.Contains(sKey) Then oRow(sKey) = oNewValues(sKey)
         Next

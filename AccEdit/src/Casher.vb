@@ -184,6 +184,7 @@ Public Class CasherAcc
     Protected Overrides Sub PRun(ByVal sTag As String)
         If objDataSet Is Nothing OrElse iBankID = 0 Then Exit Sub
         Dim oRow As DataRow = objDataSet.Tables(0).NewRow
+        objSystemLogic.PClearRows(oRow, 0)
         oRow("JDeptID") = ClientPara.iDeptID
         oRow("JBankID") = iBankID
         oRow("JInitID") = 0

@@ -39,10 +39,13 @@ Public Class AssetForm
             If PCurrentRow() Is Nothing OrElse IsDBNull(PCurrentRow("JID")) Then Exit Sub
             iJID = PCurrentRow("JID")
         End If
-        If oAccData.PAutoAccBillByFixAsset(ClientPara.iDeptID, iBuildType, cmbClass.SelectedValue, Today, iJID, ClientPara.iUserID, ClientPara.iCurrYearMonth) > 0 Then
-            objMsg.PMsgIDFromXml(60414)
-            PLoadData()
-        End If
+        ' 凭证号大于 0 为已生成（借贷不平衡等中间层的提示已由 AccData 显示），0 为没有可生成的分录，负数为消息号
+        Dim iRes As Integer = oAccData.PAutoAccBillByFixAsset(ClientPara.iDeptID, iBuildType, cmbClass.SelectedValue, Today, iJID, ClientPara.iUserID, ClientPara.iCurrYearMonth)
+        Select Case iRes
+            Case Is > 0 : PLoadData()
+            Case 0 : objMsg.PMsgIDFromXml(60332)
+            Case Else : objMsg.PMsgIDFromXml(iRes)
+        End Select
     End Sub
 
 End Class
@@ -169,6 +172,7 @@ Public Class AssetDepreciation
             If dAmt = 0 AndAlso oAsset("JUseableMonth") > 0 Then dAmt = Math.Round((oAsset("JOpenAmt") - oAsset("JSalvageValue")) / oAsset("JUseableMonth"), 2)
             If dAmt = 0 OrElse objDataSet.Tables(0).Select("JFixAssetID = " & oAsset("JID")).Length > 0 Then Continue For
             Dim oRow As DataRow = objDataSet.Tables(0).NewRow
+            objSystemLogic.PClearRows(oRow, 0)
             oRow("JYear") = ClientPara.iCurYear
             oRow("JMonth") = ClientPara.iCurMonth
             oRow("JDeptID") = ClientPara.iDeptID

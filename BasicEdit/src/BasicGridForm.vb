@@ -94,8 +94,9 @@ Public Class BasicGridForm
         Return oView(i).Row
     End Function
 
-    ''' <summary>新行：数值字段为 0，字符字段为空串，oValues 中的字段取其值。</summary>
+    ''' <summary>新行：先经 SystemLogic.PClearRows（如原有窗体），其余数值字段为 0，字符字段为空串，oValues 中的字段取其值。</summary>
     Friend Shared Sub PFillNewRow(ByVal oRow As DataRow, ByVal oValues As Hashtable)
+        Call New SystemLogic().PClearRows(oRow, 0)
         For Each oCol As DataColumn In oRow.Table.Columns
             If oCol.ColumnName <> "JID" AndAlso oRow(oCol) Is DBNull.Value Then
                 Select Case Type.GetTypeCode(oCol.DataType)

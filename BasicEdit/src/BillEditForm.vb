@@ -106,13 +106,18 @@ Public Class BillEditForm
             Dim lblField As New Label With {.Text = oCol.Caption, .Width = 100, .TextAlign = ContentAlignment.MiddleRight}
             Dim txtField As New TextBox With {.Width = 140, .Name = "txt" & oCol.ColumnName}
             txtField.ReadOnly = bReadOnly OrElse oCol.ColumnName = "JBillCode" OrElse oCol.ColumnName = "JBillType"
-            ' 日期字段在离开（校验）时才写回：打了一半的日期转换不了
-            Dim oBinding As New Binding("Text", oTable, oCol.ColumnName, True, IIf(oCol.DataType Is GetType(Date), DataSourceUpdateMode.OnValidation, DataSourceUpdateMode.OnPropertyChanged), "")
+            ' 非字符字段（数值、日期）在离开（校验）时才写回：打了一半的值转换不了；转换不了的值提示 60125 并留在该字段
+            Dim bTyped As Boolean = oCol.DataType IsNot GetType(String)
+            If bTyped Then AddHandler txtField.Validating, AddressOf PCheckTyped
+            Dim oBinding As New Binding("Text", oTable, oCol.ColumnName, True, IIf(bTyped, DataSourceUpdateMode.OnValidation, DataSourceUpdateMode.OnPropertyChanged), "")
             If oCol.DataType Is GetType(String) Then oBinding.DataSourceNullValue = ""
+            If bTyped Then AddHandler oBinding.Parse, AddressOf PParseTyped
             ' 空的日期框写回 DBNull（Mono 的绑定把空文本转换为 0001-01-01）
             If oCol.DataType Is GetType(Date) Then AddHandler oBinding.Parse, Sub(s As Object, e As ConvertEventArgs) If "".Equals(e.Value) Then e.Value = DBNull.Value
             txtField.DataBindings.Add(oBinding)
-            Dim pnlField As New Panel With {.Size = New Size(250, 24)}
+            ' Tab 键按显示顺序走过各字段
+            Dim pnlField As New Panel With {.Size = New Size(250, 24), .TabIndex = pnlHead.Controls.Count}
+            lblField.TabStop = False
             txtField.Left = 104
             pnlField.Controls.Add(lblField)
             pnlField.Controls.Add(txtField)
@@ -120,6 +125,32 @@ Public Class BillEditForm
         Next
         pnlHead.ResumeLayout()
     End Sub
+
+    ''' <summary>数值、日期字段的文本转换不了字段类型时提示 60125（数据类型不能转换），焦点留在该字段。</summary>
+    Private Sub PCheckTyped(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+        Dim txtField As TextBox = sender
+        If PConvertible(txtField.Text, txtField.DataBindings(0)) Then Exit Sub
+        objMsg.PMsgIDFromXml(60125)
+        e.Cancel = True
+        ' 消息框关闭后焦点回到该字段（Mono 在消息框关闭后把焦点交给要去的控件）
+        BeginInvoke(New MethodInvoker(Sub() txtField.Focus()))
+    End Sub
+
+    ' 转换不了的文本不写回（字段保持原值），不抛出异常
+    Private Sub PParseTyped(ByVal sender As Object, ByVal e As ConvertEventArgs)
+        Dim oBinding As Binding = sender
+        If Not PConvertible(CStr(e.Value), oBinding) Then e.Value = objDataSet.Tables(0).Rows(0)(oBinding.BindingMemberInfo.BindingField)
+    End Sub
+
+    Private Function PConvertible(ByVal sText As String, ByVal oBinding As Binding) As Boolean
+        If sText = "" Then Return True
+        Try
+            Convert.ChangeType(sText, objDataSet.Tables(0).Columns(oBinding.BindingMemberInfo.BindingField).DataType)
+            Return True
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
 
     ''' <summary>新单号：TBillInfo.JCode + 3 位部门 + 年月（yyMM）+ "-" + 6 位流水（TBillNumber.JBillLastNO + 1）。</summary>
     Protected Function PNewBillCode(ByVal dDate As Date, ByVal iDeptID As Integer) As String

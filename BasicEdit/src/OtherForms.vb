@@ -25,10 +25,30 @@ Public Class BasicSortForm
         For Each oRow As DataRow In objDataSet.Tables(0).Select("", "", DataViewRowState.Added Or DataViewRowState.ModifiedCurrent)
             Dim oDS As DataSet = objDataSet.Clone
             oDS.Tables(0).ImportRow(oRow)
+            If sVTableName = "TDepartment" AndAlso oRow.RowState = DataRowState.Added Then PAddDeptPara(oDS)
             If Not objClientData.PUpdate(oDS) Then Return False
         Next
         Return True
     End Function
+
+    ''' <summary>
+    ''' 新部门带上每个部门参数（TDeptPara，参数与值取自当前登录部门）：作为第二个表交给中间层，
+    ''' 中间层（PUpdateDeptPara）把 JDeptID 为空的行记到新部门下。
+    ''' </summary>
+    Private Sub PAddDeptPara(ByVal oDS As DataSet)
+        Dim oParaDS As DataSet = objClientData.PSelect("TDeptPara", " where JDeptID = " & ClientPara.iDeptID)
+        If oParaDS Is Nothing Then Exit Sub
+        Dim oPara As DataTable = oParaDS.Tables(0).Clone
+        oPara.TableName = "TDeptPara"
+        For Each oRow As DataRow In oParaDS.Tables(0).Rows
+            Dim oNew As DataRow = oPara.NewRow
+            oNew.ItemArray = oRow.ItemArray
+            oNew("JID") = DBNull.Value
+            oNew("JDeptID") = DBNull.Value
+            oPara.Rows.Add(oNew)
+        Next
+        oDS.Tables.Add(oPara)
+    End Sub
 
 End Class
 

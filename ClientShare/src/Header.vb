@@ -18,12 +18,17 @@ Public Class Header
     End Sub
 
     ''' <summary>
-    ''' 表格列头由英文字段名换成数据列的中文标题并居中；iLevel 为报表的表头层数，表格只有一行列头时不用。
+    ''' 表格列头由英文字段名换成数据列的中文标题并居中；iLevel 为报表的表头层数：表格留出 iLevel 行列头，
+    ''' 每行先写上列标题，调用者再在下面的行写分项（如 PChangeAccFormat 在第 1 行写"数量"、"金额"）。
     ''' </summary>
     Public Sub PHeaderCenterEtoC(ByVal oGrid As C1FlexGrid, ByVal iLevel As Integer, ByVal iColCount As Integer)
         Dim oTable As DataTable = TryCast(PGetTable(oGrid.DataSource), DataTable)
+        If iLevel > 0 Then oGrid.Rows.Fixed = iLevel
         For i As Integer = oGrid.Cols.Fixed To Math.Min(oGrid.Cols.Count - 1, iColCount + oGrid.Cols.Fixed - 1)
             If oTable IsNot Nothing AndAlso oTable.Columns.Contains(oGrid.Cols(i).Name) Then oGrid.Cols(i).Caption = oTable.Columns(oGrid.Cols(i).Name).Caption
+            For r As Integer = 1 To oGrid.Rows.Fixed - 1
+                oGrid(r, i) = oGrid.Cols(i).Caption
+            Next
             oGrid.Cols(i).TextAlignFixed = TextAlignEnum.CenterCenter
         Next
     End Sub
