@@ -194,4 +194,39 @@ Public Class BasesTests
         Assert.Equal(CInt(oTop("JID")), CInt(oLeaf("JParentID")))
     End Sub
 
+    ' 总账 (61752) of the current period shows a saved voucher's amounts (the balance view gives JParentID), and the
+    ' voucher list answers 科目汇总表's period condition (JYear, JMonth).
+    <Fact>
+    Public Sub GeneralLedgerShowsTheVoucher()
+        Assert.True(iCreate = 1, sError)
+        ClientPara.iUserID = 1 : ClientPara.iDeptID = 0 : ClientPara.iCurYear = Today.Year : ClientPara.iCurMonth = Today.Month
+        BasicClientData.objTransAccBill = New DataAccess.TransAccBill
+        Dim iCash, iIncome As Integer
+        Using PCloseMessages()
+            For Each a In {New Object() {"1001", 1, 1}, New Object() {"6001", -1, 5}}
+                Dim fAcc As New AccEdit.Account With {.accbrowse = New ClientShare.AccBrowse, .iOperationID = 35010}
+                PRun(fAcc, "PLoadData")
+                Dim r = PData(fAcc, "objDataSet").Rows(0)
+                r("JAccCode") = a(0) : r("JAccName") = "科目" & a(0) : r("JDCID") = a(1) : r("JClassID") = a(2)
+                Assert.True(CBool(PRun(fAcc, "PSave")))
+            Next
+            iCash = CInt(PSelect("TAccount", " where JAccCode = '1001'").Rows(0)("JID"))
+            iIncome = CInt(PSelect("TAccount", " where JAccCode = '6001'").Rows(0)("JID"))
+            Dim f As New AccEdit.AccBill With {.iFuncID = 1701, .iOperationID = 35010}
+            f.Show()
+            Dim g = PData(f, "objDataSet")
+            g.Rows.Add(g.NewRow) : g.Rows.Add(g.NewRow)
+            g.Rows(0)("JMemo") = "收现" : g.Rows(0)("JAccID") = iCash : g.Rows(0)("JDebitAmt") = 300D
+            g.Rows(1)("JMemo") = "收现" : g.Rows(1)("JAccID") = iIncome : g.Rows(1)("JCreditAmt") = 300D
+            Assert.True(CBool(PRun(f, "PSave")))
+            f.Close()
+        End Using
+        Assert.Equal(600D, PSelect("VCurVoucherList", " where JYear = " & Today.Year & " and JMonth = " & Today.Month).Rows.Cast(Of DataRow).Sum(Function(x) CDec(x("JDebitAmt")) + CDec(x("JCreditAmt"))))
+        Using f As New QueryClient.TSReportOutputForm With {.iReportJID = 61752, .sJYear1 = Today.Year, .sJYear2 = Today.Year, .sJMonth1 = Today.Month, .sJMonth2 = Today.Month, .iCurrentYear = Today.Year, .iCurrentMonth = Today.Month}
+            GetType(QueryClient.TSReportOutputForm).GetField("bIncludeNoMarkBill", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, True)
+            Dim t = CType(GetType(QueryClient.TSReportOutputForm).GetMethod("PGetGeneralLedger", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing), DataSet).Tables(0)
+            Assert.Contains(t.Rows.Cast(Of DataRow), Function(x) x("JAccID").ToString = iCash.ToString AndAlso Val(x("JDebitAmt").ToString) = 300)
+        End Using
+    End Sub
+
 End Class
