@@ -21,6 +21,7 @@ Public Class BasesTests
         SystemShare.ServerMangBasic.iUserCount = 3
         BasicClientData.iDALPara = {9920, DataAccess.MiddleLayerPara.iClientVer, 1, 0, 0, 0}
         ClientShare.UISupportForm.objClientData = New ClientData
+        ClientPara.iCurYear = Today.Year : ClientPara.iCurMonth = Today.Month ' the log-in's period, which the report forms read
     End Sub
 
     Private Shared bAnswerYes As Boolean
@@ -199,7 +200,7 @@ Public Class BasesTests
     <Fact>
     Public Sub GeneralLedgerShowsTheVoucher()
         Assert.True(iCreate = 1, sError)
-        ClientPara.iUserID = 1 : ClientPara.iDeptID = 0 : ClientPara.iCurYear = Today.Year : ClientPara.iCurMonth = Today.Month
+        ClientPara.iUserID = 1 : ClientPara.iDeptID = 0
         BasicClientData.objTransAccBill = New DataAccess.TransAccBill
         Dim iCash, iIncome As Integer
         Using PCloseMessages()
@@ -226,6 +227,29 @@ Public Class BasesTests
             GetType(QueryClient.TSReportOutputForm).GetField("bIncludeNoMarkBill", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, True)
             Dim t = CType(GetType(QueryClient.TSReportOutputForm).GetMethod("PGetGeneralLedger", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing), DataSet).Tables(0)
             Assert.Contains(t.Rows.Cast(Of DataRow), Function(x) x("JAccID").ToString = iCash.ToString AndAlso Val(x("JDebitAmt").ToString) = 300)
+        End Using
+    End Sub
+
+    ' 科目余额表 (61751) laid out 两层 (format 2): the header code gives the grid the two header rows that 011's PChangeAccFormat
+    ' writes 数量/金额 into, so the data rows keep their numbers.
+    <Fact>
+    Public Sub BalanceReportWritesIntoItsHeaderRows()
+        Assert.True(iCreate = 1, sError)
+        Dim t As New DataTable
+        For Each sCol In {"JAccCode", "JAccName", "JDCName"} : t.Columns.Add(sCol) : Next
+        For Each sCol In {"JOpenQty", "JOpenAmt", "JDebitQty", "JDebitAmt", "JCreditQty", "JCreditAmt", "JEndQty", "JEndAmt", "JOpenDebitAmt", "JOpenCreditAmt",
+                          "JEndDebitAmt", "JEndCreditAmt", "JYearDebitQty", "JYearDebitAmt", "JYearCreditQty", "JYearCreditAmt"}
+            t.Columns.Add(sCol, GetType(Decimal))
+        Next
+        t.Rows.Add("1001", "现金", "借", 0D, 50.5D, 0D, 300D, 0D, 0D, 0D, 350.5D, 50.5D, 0D, 350.5D, 0D, 0D, 300D, 0D, 0D)
+        Using f As New QueryClient.TSReportOutputForm With {.iReportJID = 61751}
+            Dim g = CType(GetType(QueryClient.TSReportOutputForm).GetField("_grdList", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), C1.Win.C1FlexGrid.C1FlexGrid)
+            GetType(QueryClient.TSReportOutputForm).GetField("thisGrid", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, g)
+            g.DataSource = t
+            Call New ClientShare.Header().PHeaderCenterEtoC(g, 2, t.Columns.Count)
+            GetType(QueryClient.TSReportOutputForm).GetMethod("PChangeAccFormat", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {2})
+            Assert.Equal("数量", g(1, g.Cols("JOpenQty").Index))
+            Assert.Equal(350.5D, CDec(g(g.Rows.Fixed, g.Cols("JEndAmt").Index)))
         End Using
     End Sub
 

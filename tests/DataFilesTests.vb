@@ -14,6 +14,10 @@ Public Class DataFilesTests
         ' the middle layer's negative return codes are shown by their absolute value
         Assert.Equal("客户端与服务器的版本不一致，请升级客户端程序！", o.PReadMsgXml(-25224))
         Assert.Equal("抛出消息失败！ 12345", o.PReadMsgXml(12345))
+        ' IDs the code picks through IIf or variables: 记账/反记账 (006 AccData.PChargeAccount), the log-in's station refusals (001 TransXml)
+        For Each iID In {60407, 6083, 60470, 60471}
+            Assert.DoesNotContain("抛出消息失败", o.PReadMsgXml(iID))
+        Next
     End Sub
 
     <Fact>
