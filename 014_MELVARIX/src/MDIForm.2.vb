@@ -373,6 +373,8 @@ ReStart:
             ' Catch, and the Nothing check below skips PDescUser. If the write throws,
             ' Application.Exit is skipped.
             objClientData.PWriteDailyBook(2, ClientPara.iDeptID, ClientPara.iUserID)
+            ' Application.Exit raises this Closing again: below step 100 it closes without asking
+            ClientPara.iStartStep = 0
             Application.Exit()
         Catch ex As Exception
 

@@ -55,6 +55,8 @@ Partial Public Class MDIForm3
             ' Entry type 2 records the exit; PWriteDaily writes type 1 at load. A failure here is
             ' swallowed, and PDescUser below still runs.
             objClientData.PWriteDailyBook(2, ClientPara.iDeptID, ClientPara.iUserID)
+            ' Application.Exit raises this Closing again: below step 100 it closes without asking
+            ClientPara.iStartStep = 0
             Application.Exit()
         Catch ex As Exception
         End Try

@@ -113,6 +113,8 @@ Partial Public Class MDIForm4
                     ' Type 2 is the sign-out entry, paired with type 1 in PWriteDaily. Errors are
                     ' swallowed so closing still proceeds.
                     objClientData.PWriteDailyBook(2, ClientDataManage.ClientPara.iDeptID, ClientDataManage.ClientPara.iUserID)
+                    ' Application.Exit raises this Closing again: below step 100 it closes without asking
+                    ClientDataManage.ClientPara.iStartStep = 0
                     Application.Exit()
                 Catch ex As Exception
 
