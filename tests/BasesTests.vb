@@ -253,4 +253,28 @@ Public Class BasesTests
         End Using
     End Sub
 
+    ' 固定资产增加: a card entered without accounts starts from cleared values, so 生成 finds no voucher lines and says so
+    ' (60332) instead of failing in the middle layer on NULL accounts.
+    <Fact>
+    Public Sub AssetCardWithoutAccountsHasNoVoucherToMake()
+        Assert.True(iCreate = 1, sError)
+        ClientPara.iUserID = 1 : ClientPara.iDeptID = 0
+        BasicClientData.objTransAccBill = New DataAccess.TransAccBill
+        Dim lTexts As New List(Of String)
+        Using oTimer = PCloseMessages(lTexts), f As New AccEdit.FixedAsset With {.AssetInputStatus = 1, .iFunctionID = 30773, .iOperationID = 35010}
+            f.Show()
+            PRun(f, "PAddRow")
+            Dim t = PData(f, "objDataSet")
+            t.Rows(0)("JAssetName") = "电脑" : t.Rows(0)("JOpenAmt") = 12000D
+            Assert.True(CBool(PRun(f, "PSave")))
+            PRun(f, "PLoadData")
+            Dim g = CType(GetType(AccEdit.AccGridForm).GetProperty("flgAcc", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), C1.Win.C1FlexGrid.C1FlexGrid)
+            g.Row = g.Rows.Fixed
+            f.GetType().GetMethod("PRun", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {"PAutoGen"})
+            Application.DoEvents() : Threading.Thread.Sleep(700) : Application.DoEvents()
+        End Using
+        Assert.Contains(lTexts, Function(x) x.Contains("没有需要生成的凭证"))
+        Assert.DoesNotContain(lTexts, Function(x) x.Contains("Exception"))
+    End Sub
+
 End Class
