@@ -195,16 +195,16 @@ Public Class BasesTests
         Assert.Equal(CInt(oTop("JID")), CInt(oLeaf("JParentID")))
     End Sub
 
-    ' 总账 (61752) of the current period shows a saved voucher's amounts (the balance view gives JParentID), and the
-    ' voucher list answers 科目汇总表's period condition (JYear, JMonth).
+    ' 总账 (61752) of the current period shows a saved voucher's amounts (the balance view gives JParentID), the voucher
+    ' list answers 科目汇总表's period condition (JYear, JMonth), and 期间损益结转 carries the income over, balanced.
     <Fact>
-    Public Sub GeneralLedgerShowsTheVoucher()
+    Public Sub GeneralLedgerAndCarryOverOfAVoucher()
         Assert.True(iCreate = 1, sError)
-        ClientPara.iUserID = 1 : ClientPara.iDeptID = 0
+        ClientPara.iUserID = 1 : ClientPara.iDeptID = 1 ' 总部, whose voucher numbers the template holds
         BasicClientData.objTransAccBill = New DataAccess.TransAccBill
         Dim iCash, iIncome As Integer
         Using PCloseMessages()
-            For Each a In {New Object() {"1001", 1, 1}, New Object() {"6001", -1, 5}}
+            For Each a In {New Object() {"1001", 1, 1}, New Object() {"6001", -1, 5}, New Object() {"4103", -1, 3}}
                 Dim fAcc As New AccEdit.Account With {.accbrowse = New ClientShare.AccBrowse, .iOperationID = 35010}
                 PRun(fAcc, "PLoadData")
                 Dim r = PData(fAcc, "objDataSet").Rows(0)
@@ -228,6 +228,22 @@ Public Class BasesTests
             Dim t = CType(GetType(QueryClient.TSReportOutputForm).GetMethod("PGetGeneralLedger", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing), DataSet).Tables(0)
             Assert.Contains(t.Rows.Cast(Of DataRow), Function(x) x("JAccID").ToString = iCash.ToString AndAlso Val(x("JDebitAmt").ToString) = 300)
         End Using
+        ' 期间损益结转 (80121) finds the leaf profit-and-loss account and makes a balanced carry-over voucher
+        Dim iProfit = CInt(PSelect("TAccount", " where JAccCode = '4103'").Rows(0)("JID"))
+        Using oTimer = PCloseMessages(), f As New AccEdit.AccCarryLoss With {.iFunctionID = 80121}
+            f.Show()
+            Dim pnl = CType(GetType(AccEdit.AccGridForm).GetField("pnlPara", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), Control)
+            pnl.Controls.OfType(Of ComboBox).Last.SelectedValue = iProfit
+            bAnswerYes = True
+            Try
+                f.GetType().GetMethod("PRun", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {"PAutoGen"})
+            Finally
+                bAnswerYes = False
+            End Try
+        End Using
+        Dim oGrid = PSelect("TAccGrid", " where JAccID in (" & iIncome & "," & iProfit & ")")
+        Assert.Equal(300D, oGrid.Rows.Cast(Of DataRow).Where(Function(x) CInt(x("JAccID")) = iIncome).Sum(Function(x) Val(x("JDebitAmt").ToString)))
+        Assert.Equal(300D, oGrid.Rows.Cast(Of DataRow).Where(Function(x) CInt(x("JAccID")) = iProfit).Sum(Function(x) Val(x("JCreditAmt").ToString)))
     End Sub
 
     ' 科目余额表 (61751) laid out 两层 (format 2): the header code gives the grid the two header rows that 011's PChangeAccFormat
