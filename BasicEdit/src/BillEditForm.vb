@@ -80,6 +80,7 @@ Public Class BillEditForm
             oGridDS = objClientData.PSelect(sGridTableName, " where JBillID = " & iID)
             If oGridDS Is Nothing Then Exit Sub
             flgGrid.SetDataBinding(oGridDS, oGridDS.Tables(0).TableName)
+            AddHandler oGridDS.Tables(0).ColumnChanged, AddressOf PGridColumnChanged
             For Each sCol As String In New String() {"JID", "JBillID"}
                 If flgGrid.Cols.Contains(sCol) Then flgGrid.Cols(sCol).Visible = False
             Next
@@ -105,13 +106,18 @@ Public Class BillEditForm
             Dim lblField As New Label With {.Text = oCol.Caption, .Width = 100, .TextAlign = ContentAlignment.MiddleRight}
             Dim txtField As New TextBox With {.Width = 140, .Name = "txt" & oCol.ColumnName}
             txtField.ReadOnly = bReadOnly OrElse oCol.ColumnName = "JBillCode" OrElse oCol.ColumnName = "JBillType"
-            ' 日期字段在离开（校验）时才写回：打了一半的日期转换不了
-            Dim oBinding As New Binding("Text", oTable, oCol.ColumnName, True, IIf(oCol.DataType Is GetType(Date), DataSourceUpdateMode.OnValidation, DataSourceUpdateMode.OnPropertyChanged), "")
+            ' 非字符字段（数值、日期）在离开（校验）时才写回：打了一半的值转换不了；转换不了的值提示 60125 并留在该字段
+            Dim bTyped As Boolean = oCol.DataType IsNot GetType(String)
+            If bTyped Then AddHandler txtField.Validating, AddressOf PCheckTyped
+            Dim oBinding As New Binding("Text", oTable, oCol.ColumnName, True, IIf(bTyped, DataSourceUpdateMode.OnValidation, DataSourceUpdateMode.OnPropertyChanged), "")
             If oCol.DataType Is GetType(String) Then oBinding.DataSourceNullValue = ""
+            If bTyped Then AddHandler oBinding.Parse, AddressOf PParseTyped
             ' 空的日期框写回 DBNull（Mono 的绑定把空文本转换为 0001-01-01）
             If oCol.DataType Is GetType(Date) Then AddHandler oBinding.Parse, Sub(s As Object, e As ConvertEventArgs) If "".Equals(e.Value) Then e.Value = DBNull.Value
             txtField.DataBindings.Add(oBinding)
-            Dim pnlField As New Panel With {.Size = New Size(250, 24)}
+            ' Tab 键按显示顺序走过各字段
+            Dim pnlField As New Panel With {.Size = New Size(250, 24), .TabIndex = pnlHead.Controls.Count}
+            lblField.TabStop = False
             txtField.Left = 104
             pnlField.Controls.Add(lblField)
             pnlField.Controls.Add(txtField)
@@ -119,6 +125,32 @@ Public Class BillEditForm
         Next
         pnlHead.ResumeLayout()
     End Sub
+
+    ''' <summary>数值、日期字段的文本转换不了字段类型时提示 60125（数据类型不能转换），焦点留在该字段。</summary>
+    Private Sub PCheckTyped(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+        Dim txtField As TextBox = sender
+        If PConvertible(txtField.Text, txtField.DataBindings(0)) Then Exit Sub
+        objMsg.PMsgIDFromXml(60125)
+        e.Cancel = True
+        ' 消息框关闭后焦点回到该字段（Mono 在消息框关闭后把焦点交给要去的控件）
+        BeginInvoke(New MethodInvoker(Sub() txtField.Focus()))
+    End Sub
+
+    ' 转换不了的文本不写回（字段保持原值），不抛出异常
+    Private Sub PParseTyped(ByVal sender As Object, ByVal e As ConvertEventArgs)
+        Dim oBinding As Binding = sender
+        If Not PConvertible(CStr(e.Value), oBinding) Then e.Value = objDataSet.Tables(0).Rows(0)(oBinding.BindingMemberInfo.BindingField)
+    End Sub
+
+    Private Function PConvertible(ByVal sText As String, ByVal oBinding As Binding) As Boolean
+        If sText = "" Then Return True
+        Try
+            Convert.ChangeType(sText, objDataSet.Tables(0).Columns(oBinding.BindingMemberInfo.BindingField).DataType)
+            Return True
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
 
     ''' <summary>新单号：TBillInfo.JCode + 3 位部门 + 年月（yyMM）+ "-" + 6 位流水（TBillNumber.JBillLastNO + 1）。</summary>
     Protected Function PNewBillCode(ByVal dDate As Date, ByVal iDeptID As Integer) As String
@@ -132,9 +164,35 @@ Public Class BillEditForm
         Return sCode & Format(iDeptID, "000") & Format(dDate, "yyMM") & "-" & Format(iNO + 1, "000000")
     End Function
 
+    ''' <summary>录入数量、单价时按中间层的规则算出金额 JGridAmt = 数量 × 单价（价格小数位），单据金额 JBillAmt 为明细金额之和。</summary>
+    Private Sub PGridColumnChanged(ByVal sender As Object, ByVal e As DataColumnChangeEventArgs)
+        If e.Column.ColumnName <> "JGridQty" AndAlso e.Column.ColumnName <> "JGridPrice" Then Exit Sub
+        PCalcAmt(e.Row)
+        PCalcBillAmt()
+    End Sub
+
+    Private Sub PCalcAmt(ByVal oRow As DataRow)
+        If oRow.RowState = DataRowState.Deleted OrElse Not oRow.Table.Columns.Contains("JGridAmt") Then Exit Sub
+        If Not oRow.Table.Columns.Contains("JGridQty") OrElse Not oRow.Table.Columns.Contains("JGridPrice") Then Exit Sub
+        If IsDBNull(oRow("JGridQty")) OrElse IsDBNull(oRow("JGridPrice")) Then Exit Sub
+        oRow("JGridAmt") = Format(oRow("JGridQty") * oRow("JGridPrice"), ClientPara.sPriceDecBit)
+    End Sub
+
+    Private Sub PCalcBillAmt()
+        If oGridDS Is Nothing OrElse objDataSet Is Nothing OrElse objDataSet.Tables(0).Rows.Count = 0 Then Exit Sub
+        If Not objDataSet.Tables(0).Columns.Contains("JBillAmt") OrElse Not oGridDS.Tables(0).Columns.Contains("JGridAmt") Then Exit Sub
+        objDataSet.Tables(0).Rows(0)("JBillAmt") = objSystemLogic.PSum(oGridDS.Tables(0).DefaultView, "JGridAmt")
+    End Sub
+
     ''' <summary>保存表头与明细。</summary>
     Protected Overridable Function PSave() As Boolean
         If Not ValidateChildren() Then Return False
+        If oGridDS IsNot Nothing AndAlso sGridTableName <> "" Then
+            For Each oRow As DataRow In oGridDS.Tables(0).Rows
+                PCalcAmt(oRow)
+            Next
+            PCalcBillAmt()
+        End If
         BindingContext(objDataSet.Tables(0)).EndCurrentEdit()
         Dim bSaved As Boolean
         If Not bBill Then
@@ -169,6 +227,7 @@ Public Class BillEditForm
             Case "PDeleteLine"
                 Dim oRow As DataRow = BasicGridForm.PCurrentRow(flgGrid)
                 If oRow IsNot Nothing Then oRow.Delete()
+                PCalcBillAmt()
             Case Else
                 MyBase.tlbUISupport_ButtonClick(sender, e)
         End Select
@@ -181,6 +240,13 @@ Public Class BillEditForm
         iJVID = 0
         PLoadRecord()
     End Sub
+
+    ' 增行属于正在录入的单据；保存按打开时的操作（35010 新增、35020 修改）检查权限
+    Protected Overrides Function PChkOperation(ByVal sTag As String) As Boolean
+        If sTag = "PAdding" Then Return True
+        If sTag = "PSave" Then Return MyBase.PChkOperation(IIf(iOperationID = 35020, "PModify", "PAdding"))
+        Return MyBase.PChkOperation(sTag)
+    End Function
 
     Private Sub BillEditForm_Closed(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Closed
         If IsNumeric(Name) Then DelInstance(CInt(Name))
