@@ -3,13 +3,7 @@ Imports System.Data.OleDb
 Imports System.Windows.Forms
 Imports SystemShare.CSystem.CSysInfo
 Public Class AccessOperate
-    Dim objCon As OleDbConnection
-    Private ReadOnly Property objConnection As OleDbConnection '用到时才建立连接(未装Jet/OleDb时,建立PosClientData不出错)
-        Get
-            If objCon Is Nothing Then objCon = New OleDbConnection
-            Return objCon
-        End Get
-    End Property
+    Dim objConnection As New OleDbConnection
     Dim objDataAdapter As New OleDbDataAdapter
     Dim objTrans As OleDbTransaction
     Dim objBuilder As OleDbCommandBuilder
