@@ -10893,3 +10893,5 @@ BEGIN
     || ' left outer join TBank on TBank.JID=tmpBankAccGather.JBankID ' || sPeriodCon || ' Group by tmpBankAccGather.JBankID,JBankCode,JBankName,JBankType order by JBankType ';
 END $$;
 INSERT INTO tds.names (lname, name) VALUES ('cbankaccgather', 'CBankAccGather') ON CONFLICT DO NOTHING;
+-- ==== Issue 30: the POS's basic data (SingleInstance.PGetAllDataForPOS reads the till department's staff in use) ====
+ALTER TABLE TEmployee ADD COLUMN JNoUse int DEFAULT 0;
