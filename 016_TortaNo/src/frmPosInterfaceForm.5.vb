@@ -198,6 +198,11 @@ Partial Public Class frmPosInterfaceForm
         ptbLogo.Image = System.Drawing.Image.FromFile(Application.StartupPath & "\poslogo.bmp")
     End Sub
 
+    ''' <summary>F10 其他：在按钮下弹出其他功能菜单（上传单据、当班/交班、充值卡操作、数据查询……）。</summary>
+    Private Sub btnF10_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnF10.Click
+        cmuOtherMenu.Show(btnF10, New Point(0, btnF10.Height))
+    End Sub
+
     Private Sub mnuUploadPosBill_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuUploadPosBill.Click
         objPosClientData.PSavePosRecordToNetAndDeleLocal(True)
     End Sub
