@@ -1,0 +1,85 @@
+Imports System.Reflection
+Imports Xunit
+Imports ClientDataManage
+
+' 016 TortaNo's jobs on its local store PosDB.mdb (the Jet stand-in stubs/OleDb) with the server: Load's
+' check of the store and of the shift, 交班 (the shift uploaded and removed locally) and 上传单据 (offline
+' bills reach the server's tables and leave the store). Account set 9960, with the middle layer in-process
+' (as BasicEditTests). Needs PostgreSQL with role sa / password sa.
+Public Class PosTests
+    Implements IDisposable
+
+    Private Const iAcc As Integer = 9960
+    Private Shared ReadOnly oServer As SqlServerStandIn.TdsServer = TestServer.PStartStandIn()
+    Private Shared ReadOnly iCreate As Integer
+    Private Shared ReadOnly sError As String = ""
+    Private ReadOnly oLocal As New AccessOperate
+
+    Shared Sub New()
+        iCreate = TestServer.PCreateAccountSet("MELVARIX" & iAcc, sError)
+        BasicClientData.objTransBasic = New DataAccess.TransBasic
+        BasicClientData.objTransData = New DataAccess.TransData
+        BasicClientData.objQueryData = New DataAccess.QueryData
+        SystemShare.ServerMangBasic.iUserCount = 3
+    End Sub
+
+    Public Sub New()
+        oLocal.PRunSqlCmdByTrans({"delete from TShiftRecordBill", "delete from TPosBill", "delete from TPosGrid", "delete from TPosCollectGrid"})
+        BasicClientData.iDALPara = {iAcc, DataAccess.MiddleLayerPara.iClientVer, 1, 0, 0, 0}
+        TortaNo.frmEventSupport.objPosClientData = New PosClientData
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        oLocal.PRunSqlCmdByTrans({"delete from TShiftRecordBill", "delete from TPosBill", "delete from TPosGrid", "delete from TPosCollectGrid"})
+    End Sub
+
+    Private Function PRunSql(ByVal sSql As String) As DataTable
+        Using c As New Data.SqlClient.SqlConnection("data source=127.0.0.1," & oServer.iPort & ";initial Catalog=MELVARIX" & iAcc & ";user id=sa;password=sa")
+            Dim t As New DataTable
+            c.Open()
+            Call New Data.SqlClient.SqlDataAdapter(sSql, c).Fill(t)
+            Return t
+        End Using
+    End Function
+
+    Private Function PLocalRows(ByVal sTable As String) As Integer
+        Return oLocal.PSelectIntoDS(sTable, "*", "").Tables(0).Rows.Count
+    End Function
+
+    Private Shared Function PRun(ByVal o As Object, ByVal sName As String, ParamArray args As Object()) As Object
+        Return o.GetType().GetMethod(sName, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(o, args)
+    End Function
+
+    <Fact>
+    Public Sub StoreAndShiftFoundAndTheShiftHandedOver()
+        Assert.True(iCreate = 1, sError)
+        Dim ds = oLocal.PSelectIntoDS("TShiftRecordBill", "*", " where JID=-1")
+        ds.Tables(0).Rows.Add(DBNull.Value, 2, 1, "pos-202612150800", Now, DBNull.Value, 1, 0, 0)
+        Assert.True(oLocal.PUpdate(ds, "TShiftRecordBill"))
+        Using oPos As New TortaNo.frmPosInterfaceForm With {.iLoginMachineID = 1, .iUserID = 2}
+            Assert.True(CBool(PRun(oPos, "PGetAccessDB"))) ' Load's check of PosDB.mdb
+            PRun(oPos, "PIsStillOnDuty")
+            Assert.Equal(1, oPos.GetType().GetField("iIsOnDuty", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(oPos)) ' this cashier's shift
+            PRun(oPos, "mnuOutDuty_Click", Nothing, EventArgs.Empty) ' 交班
+        End Using
+        Assert.Equal(0, PLocalRows("TShiftRecordBill"))
+        Assert.Equal(1, PRunSql("select * from TShiftRecordBill where JShiftCode = 'pos-202612150800' and JShiftStateID = 2").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub OfflineBillsAreUploadedAndLeaveTheStore()
+        Assert.True(iCreate = 1, sError)
+        Assert.True(oLocal.PRunSqlCmdByTrans({
+            "insert into TPosBill (JID, JBillDate, JStockID, JBillAmt, JInputrID, JSequenceID, JMachineID, JBillCode) values (1, '" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "', 1, 12.5, 2, 1, 1, 'PT-0001')",
+            "insert into TPosGrid (JID, JBillID, JGoodsID, JGridQty, JPointSalePrice, JGridAmt) values (1, 1, 1, 1, 12.5, 12.5)",
+            "insert into TPosCollectGrid (JID, JBillID, JSettlementID, JCollectAmt) values (1, 1, 1, 12.5)"}))
+        Using oPos As New TortaNo.frmPosInterfaceForm
+            PRun(oPos, "mnuUploadPosBill_Click", Nothing, EventArgs.Empty) ' 其他 → 上传单据
+        End Using
+        Assert.Equal(0, PLocalRows("TPosBill") + PLocalRows("TPosGrid") + PLocalRows("TPosCollectGrid"))
+        Dim t = PRunSql("select JID, JBillAmt from TPosBill where JBillCode = 'PT-0001'")
+        Assert.Equal(12.5D, CDec(t.Rows(0)("JBillAmt")))
+        Assert.Equal(1, PRunSql("select * from TPosCollectGrid where JBillID = " & t.Rows(0)("JID").ToString).Rows.Count)
+    End Sub
+
+End Class
