@@ -45,9 +45,9 @@ Public Class RalraRixTests
         ' iDALPara as a client sends it: 2 = machine code, 4 = unit; the answer is the version the client must run
         Assert.Equal("2011.03.20110316", o.PReadClientVer2({0, 20110316, 12345678, 0, 1000012965, 0}, iMsg))
         Assert.Equal(0, iMsg)
-        ' the other names answer too (TransAccess opens OleDb, which Mono lacks)
+        ' the other names answer too (TransAccess through the Jet stand-in)
         For Each sName In {"TransData", "QueryData", "TransBill", "TransAccount", "TransAccBill", "TransOnlyBill",
-                           "TransPosAccount", "DeleLogic", "SingleInstance", "TransBasic"}
+                           "TransPosAccount", "DeleLogic", "SingleInstance", "TransBasic", "TransAccess"}
             Assert.NotNull(CType(Activator.GetObject(GetType(MarshalByRefObject), sUrl & sName), MarshalByRefObject).ToString())
         Next
     End Sub
