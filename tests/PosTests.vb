@@ -24,13 +24,13 @@ Public Class PosTests
     End Sub
 
     Public Sub New()
-        oLocal.PRunSqlCmdByTrans({"delete from TShiftRecordBill", "delete from TPosBill", "delete from TPosGrid", "delete from TPosCollectGrid"})
+        oLocal.PRunSqlCmdByTrans({"delete from TShiftRecordBill", "delete from TPosBill", "delete from TPosGrid", "delete from TPosCollectGrid", "delete from TeamCode"})
         BasicClientData.iDALPara = {iAcc, DataAccess.MiddleLayerPara.iClientVer, 1, 0, 0, 0}
         TortaNo.frmEventSupport.objPosClientData = New PosClientData
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        oLocal.PRunSqlCmdByTrans({"delete from TShiftRecordBill", "delete from TPosBill", "delete from TPosGrid", "delete from TPosCollectGrid"})
+        oLocal.PRunSqlCmdByTrans({"delete from TShiftRecordBill", "delete from TPosBill", "delete from TPosGrid", "delete from TPosCollectGrid", "delete from TeamCode"})
     End Sub
 
     Private Function PRunSql(ByVal sSql As String) As DataTable
@@ -80,6 +80,20 @@ Public Class PosTests
         Dim t = PRunSql("select JID, JBillAmt from TPosBill where JBillCode = 'PT-0001'")
         Assert.Equal(12.5D, CDec(t.Rows(0)("JBillAmt")))
         Assert.Equal(1, PRunSql("select * from TPosCollectGrid where JBillID = " & t.Rows(0)("JID").ToString).Rows.Count)
+    End Sub
+
+    ' The Jet SQL that Load's team-code clearing and the card payment's balance send to the store.
+    <Fact>
+    Public Sub TeamCodesOfOtherDaysClearedAndLocalCardPaymentsSummed()
+        Dim o = TortaNo.frmEventSupport.objPosClientData
+        Assert.True(oLocal.PRunSqlCmdByTrans({"insert into TeamCode (JTeamCode, JBillDate) values ('old', '2026-12-01 10:00:00.5')",
+            "insert into TeamCode (JTeamCode, JBillDate) values ('today', '" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "')"}))
+        o.PClearTeamCode()
+        Assert.Equal("today", oLocal.PSelectIntoDS("TeamCode", "*", "").Tables(0).Rows(0)("JTeamCode")) : Assert.Equal(1, PLocalRows("TeamCode"))
+        Dim sSum = "IIF(isnull(sum(JCollectAmt)),0,sum(JCollectAmt)) as JLocalAmt", sCon = " where JSettlementID=5 and JSaveCardID=7"
+        Assert.Equal(0D, CDec(o.PSelectIntoDS("TPosCollectGrid", sSum, sCon).Tables(0).Rows(0)("JLocalAmt")))
+        oLocal.PRunSqlCmd("insert into TPosCollectGrid (JBillID, JSettlementID, JCollectAmt, JSaveCardID) values (1, 5, 20, 7), (2, 5, 5.5, 7), (3, 1, 9, 7)")
+        Assert.Equal(25.5D, CDec(o.PSelectIntoDS("TPosCollectGrid", sSum, sCon).Tables(0).Rows(0)("JLocalAmt")))
     End Sub
 
 End Class
