@@ -96,4 +96,34 @@ Public Class PosTests
         Assert.Equal(25.5D, CDec(o.PSelectIntoDS("TPosCollectGrid", sSum, sCon).Tables(0).Rows(0)("JLocalAmt")))
     End Sub
 
+    ' 其他 → 数据查询 → 未上传单据收款查询: the local bills by settlement, in 011's frmPosReportOutPut (whose
+    ' captions written into the grid's header rows fail on the grid stand-in, message 60114).
+    <Fact>
+    Public Sub LocalCollectQueryShowsTheOfflineBills()
+        ClientPara.iUserID = 2 : ClientPara.sUserName = "收款员"
+        ClientPara.oPosDataDS = New DataSet
+        Dim t = ClientPara.oPosDataDS.Tables.Add("TPosSettlement")
+        t.Columns.Add("JID", GetType(Integer)) : t.Columns.Add("JClassCode") : t.Columns.Add("JClassName")
+        t.Rows.Add(1, "01", "现金") : t.Rows.Add(2, "02", "储值卡")
+        Assert.True(oLocal.PRunSqlCmdByTrans({
+            "insert into TPosBill (JID, JBillDate, JBillAmt, JInputrID, JMachineID, JBillCode) values (1, '2026-12-15 09:30:00', 30, 2, 1, 'PT-0002')",
+            "insert into TPosCollectGrid (JBillID, JSettlementID, JCollectAmt) values (1, 2, 20)"}))
+        Dim oTimer As New Windows.Forms.Timer With {.Interval = 500}
+        Dim oSeen As DataTable = Nothing
+        AddHandler oTimer.Tick, Sub()
+                                    For Each f In Windows.Forms.Application.OpenForms.OfType(Of QueryClient.frmPosReportOutPut).ToArray
+                                        oSeen = CType(f.GetType().GetField("oReportDataSet", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), DataSet).Tables(0)
+                                        f.Close()
+                                    Next
+                                    For Each f In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(x) x.Modal AndAlso Not TypeOf x Is QueryClient.frmPosReportOutPut).ToArray : f.Close() : Next
+                                End Sub
+        oTimer.Start()
+        Using oPos As New TortaNo.frmPosInterfaceForm
+            PRun(oPos, "mnuLocalCollect_Click", Nothing, EventArgs.Empty)
+        End Using
+        oTimer.Stop()
+        ' the bill's card payment and the cash remainder, then the day's subtotal and the total
+        Assert.Equal({"收款员=10", "收款员=20", "小计=30", "合计=30"}, oSeen.Rows.Cast(Of DataRow).Select(Function(r) r("JInputrName") & "=" & CDec(r("JBillAmt")).ToString("0")))
+    End Sub
+
 End Class

@@ -316,6 +316,21 @@ Partial Public Class frmPosInterfaceForm
         PShowReport(61901)
     End Sub
 
+    ''' <summary>本机库的查询（frmPosReportOutPut）：未上传单据收款查询 61909、库存查询 61820。</summary>
+    Private Sub PShowLocalReport(ByVal iReportJID As Integer)
+        oPosReportOutputForm = New QueryClient.frmPosReportOutPut
+        oPosReportOutputForm.iReportJID = iReportJID
+        oPosReportOutputForm.ShowDialog(Me)
+    End Sub
+
+    Private Sub mnuLocalCollect_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuLocalCollect.Click
+        PShowLocalReport(61909)
+    End Sub
+
+    Private Sub mnuGoodsStock_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuGoodsStock.Click
+        PShowLocalReport(61820)
+    End Sub
+
     Private Sub mnuGetTeamAmt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuGetTeamAmt.Click
         PShowReport(61918)
     End Sub
