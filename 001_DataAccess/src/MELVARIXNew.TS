@@ -10909,3 +10909,5 @@ INSERT INTO tds.names (lname, name) VALUES ('tloanpaybill', 'TLoanPayBill') ON C
 -- 7029-7050), with the value the steps give (7027: 1) and 0 otherwise.
 INSERT INTO TDeptPara (JDeptID, JParaID, JParaText, JPara)
 SELECT 1, g, '', CASE g WHEN 7027 THEN 1 ELSE 0 END FROM generate_series(7001, 7050) AS g;
+-- ==== Issue 30: the POS's basic data (SingleInstance.PGetAllDataForPOS reads the till department's staff in use) ====
+ALTER TABLE TEmployee ADD COLUMN JNoUse int DEFAULT 0;

@@ -198,6 +198,11 @@ Partial Public Class frmPosInterfaceForm
         ptbLogo.Image = System.Drawing.Image.FromFile(Application.StartupPath & "\poslogo.bmp")
     End Sub
 
+    ''' <summary>F10 其他：在按钮下弹出其他功能菜单（上传单据、当班/交班、充值卡操作、数据查询……）。</summary>
+    Private Sub btnF10_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnF10.Click
+        cmuOtherMenu.Show(btnF10, New Point(0, btnF10.Height))
+    End Sub
+
     Private Sub mnuUploadPosBill_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuUploadPosBill.Click
         objPosClientData.PSavePosRecordToNetAndDeleLocal(True)
     End Sub
@@ -309,6 +314,21 @@ Partial Public Class frmPosInterfaceForm
 
     Private Sub mnuPosBillList_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPosBillList.Click
         PShowReport(61901)
+    End Sub
+
+    ''' <summary>本机库的查询（frmPosReportOutPut）：未上传单据收款查询 61909、库存查询 61820。</summary>
+    Private Sub PShowLocalReport(ByVal iReportJID As Integer)
+        oPosReportOutputForm = New QueryClient.frmPosReportOutPut
+        oPosReportOutputForm.iReportJID = iReportJID
+        oPosReportOutputForm.ShowDialog(Me)
+    End Sub
+
+    Private Sub mnuLocalCollect_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuLocalCollect.Click
+        PShowLocalReport(61909)
+    End Sub
+
+    Private Sub mnuGoodsStock_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuGoodsStock.Click
+        PShowLocalReport(61820)
     End Sub
 
     Private Sub mnuGetTeamAmt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuGetTeamAmt.Click
