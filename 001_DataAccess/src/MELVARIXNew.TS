@@ -2104,7 +2104,7 @@ CREATE TABLE TPosGrid (
 );
 CREATE TABLE TSystemPara (
   JID int NOT NULL,
-  JParaText varchar(100) DEFAULT '' NOT NULL,
+  JParaText varchar(100) DEFAULT '',
   JPara int DEFAULT 0,
   jmovetype int DEFAULT 0,
   PRIMARY KEY (JID)
@@ -10893,3 +10893,29 @@ BEGIN
     || ' left outer join TBank on TBank.JID=tmpBankAccGather.JBankID ' || sPeriodCon || ' Group by tmpBankAccGather.JBankID,JBankCode,JBankName,JBankType order by JBankType ';
 END $$;
 INSERT INTO tds.names (lname, name) VALUES ('cbankaccgather', 'CBankAccGather') ON CONFLICT DO NOTHING;
+-- ==== Issue 29: messages, SMS account, page setup, goods photos ====
+-- TInformText.JReadID: the receiving check (TransData.PClientChkMsg) hands back the rows with JReadID 0 and sets
+-- them to 1; the senders (MsgExchangeForm, TransBasic's business notices) write the rest.
+ALTER TABLE TInformtext ADD JReadID int DEFAULT 0;
+-- TGoods.JPhoto: the goods photo (TransData.PSaveShopPhoto, the report viewer's 图片 button).
+ALTER TABLE TGoods ADD JPhoto bytea;
+-- The SMS account that 群发短信 (BasicEdit.SMSend) logs in with through SendMessage.PHttpLogin, kept by 80113
+-- (BasicEdit.SMAccount): 41101 host (JParaText) and port (JPara), 41102 user, 41103 password, 41104 registration code.
+INSERT INTO TSystemPara (JID, JParaText, JPara) VALUES (41101, '', 0), (41102, '', 0), (41103, '', 0), (41104, '', 0);
+-- A page-setup row (A4, portrait, as the rows above) for each report the clients open in the report viewer
+-- (TSReportOutputForm.PGetPrintPreviewValue reads TPageSetup.Rows(0) to print or preview) that has none.
+INSERT INTO TPageSetup (JID, JReportID, JPaperName, JLandscape, JMarginLeft, JMarginRight, JMarginTop, JMarginBottom)
+SELECT (SELECT max(JID) FROM TPageSetup) + row_number() OVER (ORDER BY r), r, 'A4', 0, 150, 150, 200, 200
+FROM unnest(ARRAY[
+ 60185, 61103, 61104, 61105, 61204, 61205, 61206, 61207, 61208, 61209, 61210, 61211, 61212, 61213, 61214,
+ 61215, 61216, 61217, 61219, 61220, 61221, 61222, 61223, 61224, 61229, 61230, 61301, 61302, 61303, 61304,
+ 61305, 61306, 61307, 61308, 61309, 61310, 61311, 61312, 61313, 61401, 61402, 61403, 61404, 61501, 61502,
+ 61503, 61504, 61505, 61506, 61507, 61508, 61509, 61510, 61511, 61512, 61515, 61516, 61517, 61518, 61519,
+ 61520, 61521, 61522, 61523, 61524, 61601, 61602, 61607, 61609, 61701, 61702, 61703, 61704, 61705, 61706,
+ 61707, 61708, 61761, 61770, 61780, 61781, 61783, 61801, 61802, 61803, 61805, 61806, 61807, 61809, 61810,
+ 61811, 61812, 61813, 61814, 61815, 61816, 61817, 61818, 61819, 61821, 61822, 61823, 61844, 61845, 61851,
+ 61901, 61902, 61903, 61904, 61905, 61906, 61907, 61908, 61909, 61910, 61911, 61912, 61913, 61914, 61915,
+ 61916, 61926, 61927, 61990, 61991, 62000
+]) AS r WHERE NOT EXISTS (SELECT 1 FROM TPageSetup WHERE JReportID = r);
+SELECT setval(pg_get_serial_sequence('tpagesetup', 'jid'), (SELECT max(JID) FROM TPageSetup));
+INSERT INTO tds.names (lname, name) VALUES ('jreadid', 'JReadID'), ('jphoto', 'JPhoto') ON CONFLICT DO NOTHING;

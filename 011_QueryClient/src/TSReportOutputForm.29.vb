@@ -263,7 +263,7 @@ Partial Public Class TSReportOutputForm
     ''' <summary>显示货品照片（TGoods.JPhoto）。</summary>
     Private Sub PUseDisplayPhoto(ByVal sValue As String, ByVal sField As String)
         Dim oDS As DataSet = objClientData.PSelectByFields("TGoods", "JPhoto", " where " & sField & " = '" & Replace(sValue, "'", "''") & "'")
-        If oDS.Tables(0).Rows.Count = 0 OrElse IsDBNull(oDS.Tables(0).Rows(0)(0)) Then
+        If oDS Is Nothing OrElse oDS.Tables(0).Rows.Count = 0 OrElse IsDBNull(oDS.Tables(0).Rows(0)(0)) Then
             objMsg.PMsgString("该货品没有照片。")
             Exit Sub
         End If

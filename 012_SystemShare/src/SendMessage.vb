@@ -2,15 +2,16 @@ Imports System.Runtime.InteropServices
 Imports System.Data.SqlClient
 
 Public Class SendMessage
-    Public Declare Function JL_HTTPLogin Lib "JL_ISP.dll" (ByVal strHost As String, ByVal nPort As Integer, _
-                                        ByVal strUserId As String, ByVal strPassword As String, _
-                                        ByVal strRegCode As String, ByRef pHandle As IntPtr) As Int32
+    ' 字符串按值传入（LPStr）：Declare 默认的 VBByRefStr 在 Mono 上把中文短信按原字符数读回时出错
+    Public Declare Function JL_HTTPLogin Lib "JL_ISP.dll" (<MarshalAs(UnmanagedType.LPStr)> ByVal strHost As String, ByVal nPort As Integer, _
+                                        <MarshalAs(UnmanagedType.LPStr)> ByVal strUserId As String, <MarshalAs(UnmanagedType.LPStr)> ByVal strPassword As String, _
+                                        <MarshalAs(UnmanagedType.LPStr)> ByVal strRegCode As String, ByRef pHandle As IntPtr) As Int32
 
-    Public Declare Function JL_ModifyPassword Lib "JL_ISP.dll" (ByVal pHandle As IntPtr, ByVal strNewPassword As String) As Int32
+    Public Declare Function JL_ModifyPassword Lib "JL_ISP.dll" (ByVal pHandle As IntPtr, <MarshalAs(UnmanagedType.LPStr)> ByVal strNewPassword As String) As Int32
 
-    Public Declare Function JL_SendMsg Lib "JL_ISP.dll" (ByVal pHandle As IntPtr, ByVal strFromPhone As String, _
-                                      ByVal strToPhone As String, ByVal strContent As String, _
-                                      ByVal strSendTime As String) As Int32
+    Public Declare Function JL_SendMsg Lib "JL_ISP.dll" (ByVal pHandle As IntPtr, <MarshalAs(UnmanagedType.LPStr)> ByVal strFromPhone As String, _
+                                      <MarshalAs(UnmanagedType.LPStr)> ByVal strToPhone As String, <MarshalAs(UnmanagedType.LPStr)> ByVal strContent As String, _
+                                      <MarshalAs(UnmanagedType.LPStr)> ByVal strSendTime As String) As Int32
 
 
     Private iRet As Integer

@@ -112,26 +112,79 @@ Public Class WarnContractBill
 
 End Class
 
-''' <summary>短信账户设置（80113）：系统参数。</summary>
+''' <summary>短信账户设置（80113）：群发短信登录短信服务器用的账户，系统参数 41101 主机（JParaText）与端口（JPara）、41102 账号、41103 密码、41104 注册码。</summary>
 Public Class SMAccount
     Inherits BasicGridForm
 
+    Private Shared ReadOnly sParaNames() As String = {"主机、端口", "账号", "密码", "注册码"}
+
     Public Sub New()
         MyBase.New()
-        PSetTable("短信账户", "TSystemPara")
+        PSetTable("短信账户", "TSystemPara", " where JID between 41101 and 41104")
+        PShowButtons(tlbUISupport, "PSave", "PSeek", "PExit")
+    End Sub
+
+    ''' <summary>各行在行头标明是哪一项。</summary>
+    Protected Overrides Sub PLoadData()
+        MyBase.PLoadData()
+        If objDataSet Is Nothing Then Exit Sub
+        Dim oView As DataView = objDataSet.Tables(0).DefaultView
+        For i As Integer = 0 To oView.Count - 1
+            flgBasic(flgBasic.Rows.Fixed + i, 0) = sParaNames(CInt(oView(i)("JID")) - 41101)
+        Next
     End Sub
 
 End Class
 
-''' <summary>群发短信（80114）：列出有手机号的会员。</summary>
+''' <summary>群发短信（80114）：列出有手机号的会员，把输入的文字经 SendMessage 发给表格中选中的会员（账户见 SMAccount）。</summary>
 Public Class SMSend
     Inherits BasicGridForm
+
+    Protected WithEvents txtPText As New TextBox
+    Protected WithEvents btnPSend As New Button
+    Private objSendMessage As New SendMessage
 
     Public Sub New()
         MyBase.New()
         PSetTable("群发短信", "TMemberCard", " where JMobileNumber <> ''")
         flgBasic.AllowEditing = False
+        flgBasic.SelectionMode = SelectionModeEnum.RowRange
         PShowButtons(tlbUISupport, "PSeek", "PExcel", "PExit")
+        Dim pnlSend As New Panel With {.Dock = DockStyle.Bottom, .Height = 60}
+        txtPText.Multiline = True
+        txtPText.Dock = DockStyle.Fill
+        btnPSend.Text = "发送"
+        btnPSend.Dock = DockStyle.Right
+        pnlSend.Controls.AddRange(New Control() {txtPText, btnPSend})
+        Controls.Add(pnlSend)
+        Controls.SetChildIndex(pnlSend, Controls.GetChildIndex(flgBasic) + 1)
+    End Sub
+
+    ''' <summary>以短信账户登录，把文字发到选中各行的手机号；出错时显示 PMessage 的提示。</summary>
+    Private Sub btnPSend_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnPSend.Click
+        If objDataSet Is Nothing Then Exit Sub
+        Dim oView As DataView = objDataSet.Tables(0).DefaultView
+        Dim oPara As DataSet = objClientData.PSelect("TSystemPara", " where JID between 41101 and 41104")
+        If oPara Is Nothing Then Exit Sub
+        Dim sPara(3) As String
+        Dim iPort As Integer
+        For Each oRow As DataRow In oPara.Tables(0).Rows
+            sPara(CInt(oRow("JID")) - 41101) = oRow("JParaText").ToString
+            If CInt(oRow("JID")) = 41101 AndAlso Not IsDBNull(oRow("JPara")) Then iPort = CInt(oRow("JPara"))
+        Next
+        Dim pHandle As IntPtr
+        Dim iSent As Integer
+        Dim iRet As Integer = objSendMessage.PHttpLogin(sPara(0), iPort, sPara(1), sPara(2), sPara(3), pHandle)
+        For r As Integer = Math.Max(flgBasic.Selection.r1, flgBasic.Rows.Fixed) To flgBasic.Selection.r2
+            If iRet < 0 OrElse r - flgBasic.Rows.Fixed >= oView.Count Then Exit For
+            iRet = objSendMessage.PSendMsg(pHandle, "", oView(r - flgBasic.Rows.Fixed)("JMobileNumber").ToString, txtPText.Text, "")
+            If iRet >= 0 Then iSent += 1
+        Next
+        If iRet < 0 Then
+            objMsg.PMsgIDFromXml(objSendMessage.PMessage(iRet))
+        Else
+            objMsg.PMsgString("已发送 " & iSent & " 条短信。")
+        End If
     End Sub
 
 End Class

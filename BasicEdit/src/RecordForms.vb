@@ -4,10 +4,43 @@ Public Class GoodsForm
 
     Public iPoolGoodsID As Integer
     Public oGoodsForm As Object
+    ' 货品照片（TGoods.JPhoto）：右边的图片框显示，“图片”按钮选图片文件读入
+    Protected WithEvents picJPhoto As New PictureBox
+    Protected WithEvents btnPPhoto As New Button
 
     Public Sub New()
         MyBase.New()
         PSetTables("货品", "TGoods", "")
+        ' 照片不列在字段中（新记录为空）
+        oNewValues("JPhoto") = DBNull.Value
+        Dim pnlPhoto As New Panel With {.Dock = DockStyle.Right, .Width = 170}
+        picJPhoto.Dock = DockStyle.Fill
+        picJPhoto.SizeMode = PictureBoxSizeMode.Zoom
+        btnPPhoto.Text = "图片..."
+        btnPPhoto.Dock = DockStyle.Bottom
+        pnlPhoto.Controls.AddRange(New Control() {picJPhoto, btnPPhoto})
+        Controls.Add(pnlPhoto)
+        Controls.SetChildIndex(pnlPhoto, Controls.GetChildIndex(pnlHead) + 1)
+    End Sub
+
+    Protected Overrides Sub PLoadRecord()
+        MyBase.PLoadRecord()
+        picJPhoto.Image = Nothing
+        If objDataSet Is Nothing OrElse Not objDataSet.Tables(0).Columns.Contains("JPhoto") Then Exit Sub
+        If Not IsDBNull(objDataSet.Tables(0).Rows(0)("JPhoto")) Then picJPhoto.Image = Image.FromStream(New IO.MemoryStream(CType(objDataSet.Tables(0).Rows(0)("JPhoto"), Byte())))
+    End Sub
+
+    Private Sub btnPPhoto_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnPPhoto.Click
+        If objDataSet Is Nothing OrElse Not objDataSet.Tables(0).Columns.Contains("JPhoto") Then Exit Sub
+        Using oDialog As New OpenFileDialog With {.Filter = "图片文件|*.jpg;*.jpeg;*.png;*.bmp;*.gif"}
+            If oDialog.ShowDialog(Me) = DialogResult.OK Then PLoadPhoto(oDialog.FileName)
+        End Using
+    End Sub
+
+    ''' <summary>图片文件读入 JPhoto 并显示。</summary>
+    Private Sub PLoadPhoto(ByVal sFile As String)
+        objDataSet.Tables(0).Rows(0)("JPhoto") = IO.File.ReadAllBytes(sFile)
+        picJPhoto.Image = Image.FromStream(New IO.MemoryStream(CType(objDataSet.Tables(0).Rows(0)("JPhoto"), Byte())))
     End Sub
 
 End Class

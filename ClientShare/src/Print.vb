@@ -10,6 +10,7 @@ Public Class Print
 
     ''' <summary>选用名称为 sPaperName 的纸张（打印机没有此纸张时不变）。</summary>
     Public Sub PChoosePaperSize(ByVal oDocument As PrintDocument, ByVal sPaperName As String)
+        If Not oDocument.PrinterSettings.IsValid Then Exit Sub ' 没有打印机：没有此纸张
         For Each oPaper As PaperSize In oDocument.PrinterSettings.PaperSizes
             If String.Equals(oPaper.PaperName, sPaperName, StringComparison.OrdinalIgnoreCase) OrElse oPaper.Kind.ToString = sPaperName Then
                 oDocument.DefaultPageSettings.PaperSize = oPaper
@@ -98,6 +99,8 @@ Public Class Print
         For Each oValue As Object In oValues
             oWriter.WriteStartElement("Cell", sNs)
             oWriter.WriteStartElement("Data", sNs)
+            ' 是否字段（bit）写成 1/0，同数据库
+            If TypeOf oValue Is Boolean Then oValue = IIf(CBool(oValue), 1, 0)
             If oValue IsNot Nothing AndAlso Not IsDBNull(oValue) AndAlso Not TypeOf oValue Is String AndAlso IsNumeric(oValue) Then
                 oWriter.WriteAttributeString("ss", "Type", sNs, "Number")
                 oWriter.WriteString(Convert.ToString(oValue, Globalization.CultureInfo.InvariantCulture))
