@@ -120,3 +120,113 @@ Public Class QueryClientReportTests
     End Sub
 
 End Class
+
+' One report of each family through TSReportOutputForm's own loading, with the condition the query dialog
+' (TSReportQueryConditionForm) builds for the report and hands over as its 查询 button does: a purchase bill
+' before and one in the period, a sale bill, a stock move, an overage bill, a retail bill and a payment, all
+' of department 01 (whose TDeptPara 7007 row the views read) and seen by the administrator.
+Public Class QueryClientFamilyTests
+    Implements IDisposable
+    Private Shared ReadOnly oServer As SqlServerStandIn.TdsServer = TestServer.PStartStandIn()
+    Private Shared ReadOnly iCreate As Integer
+    Private Shared ReadOnly sError As String = ""
+    Private ReadOnly iUserID As Integer = ClientDataManage.ClientPara.iUserID
+
+    Shared Sub New()
+        iCreate = TestServer.PCreateAccountSet("MELVARIX9940", sError)
+        Using c As New Data.SqlClient.SqlConnection("data source=127.0.0.1," & oServer.iPort & ";initial Catalog=MELVARIX9940;user id=sa;password=sa")
+            c.Open()
+            Using cmd As New Data.SqlClient.SqlCommand("INSERT TGoods (JGoodsCode,JGoodsName) VALUES ('G01','笔'),('G02','纸') " &
+                    "INSERT TSupClient (JSupClientCode,JSupClientName) VALUES ('S01','文具厂') INSERT TStock (JClassCode,JClassName,JDeptID) VALUES ('01','仓库',1) " &
+                    "INSERT TDeptPara (JDeptID,JParaID,JPara) VALUES (1,7007,0) " &
+                    "INSERT TStockIOBill (JBillDate,JBillType,JBillCode,JDeptID,JStockID,JSupClientID,JBillAmt,JUseID) VALUES " &
+                    "('2024-03-02',1101,'CG01',1,1,1,20,0),('2024-03-10',1101,'CG02',1,1,1,30,0),('2024-03-12',1201,'XS01',1,1,1,15,0),('2024-03-15',1203,'DB01',1,1,0,0,0),('2024-03-16',1104,'PY01',1,1,0,3,0) " &
+                    "INSERT TStockIOGrid (JBillID,JGoodsID,JGridQty,JGridPrice,JGridAmt,JTaxRate,JDiscRate) VALUES (1,1,2,10,20,0,1),(2,1,3,10,30,0,1),(3,1,1,15,15,0,1),(4,1,1,10,10,0,1),(5,2,1,3,3,0,1) " &
+                    "INSERT TPosBill (JBillDate,JStockID,JCustomID,JBillAmt,JHandleID,JInputrID,JSequenceID,JMachineID,JMemo,JGridType,JCommissionRate,JSupClientID,JWithdrawID,JSaleType) VALUES ('2024-03-18',1,0,5,0,0,1001,0,'',3001,0,0,0,0) " &
+                    "INSERT TPosGrid (JBillID,JGoodsID,JGridQty,JGridAmt) VALUES (1,2,2,5) " &
+                    "INSERT TPayCollectBill (JBillDate,JBillType,JBillCode,JDeptID,JSupClientID,JBillAmt,JUseID) VALUES ('2024-03-20',1501,'FK01',1,1,25,0)", c)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    Public Sub New()
+        ClientDataManage.BasicClientData.objTransBasic = New DataAccess.TransBasic
+        ClientDataManage.BasicClientData.objTransData = New DataAccess.TransData
+        ClientDataManage.BasicClientData.objQueryData = New DataAccess.QueryData
+        ClientDataManage.BasicClientData.iDALPara = {9940, DataAccess.MiddleLayerPara.iClientVer, 0, 0, 0, 0}
+        ClientShare.UISupportForm.objClientData = New ClientDataManage.ClientData
+        For Each f In GetType(ClientDataManage.BasicClientData).GetFields().Where(Function(x) x.IsStatic AndAlso x.FieldType.IsInterface)
+            If Runtime.Remoting.RemotingServices.IsTransparentProxy(f.GetValue(Nothing)) Then f.SetValue(Nothing, Nothing)
+        Next
+        ClientDataManage.ClientPara.iCurYear = 2024 : ClientDataManage.ClientPara.iCurMonth = 3
+        ClientDataManage.ClientPara.iUserID = 1 ' admin: department 01 (VUserDeptReportByAll)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ClientDataManage.ClientPara.iUserID = iUserID
+    End Sub
+
+    ' The report iReportJID for 2024-03-05..2024-03-31: the dialog's condition, then the form's loading from the view
+    ' sView into a grid with its columns (not the one-column grid of a report without printed columns).
+    Private Function PLoad(ByVal iReportJID As Integer, ByVal sView As String) As DataTable
+        Assert.True(iCreate = 1, sError)
+        Dim q As New QueryClient.TSReportQueryConditionForm With {.iReportJID = iReportJID}
+        q.PSetCondition(#3/5/2024#, #3/31/2024#)
+        Using f As New QueryClient.TSReportOutputForm With {.iReportJID = iReportJID, .bIsTransfer = True, .bStandard = True,
+                .sVSelectCondition = q.sSelectCondition(0), .sJBillDate1 = q.sJBillDate1, .sJBillDate2 = q.sJBillDate2,
+                .sJYear1 = q.sJYear1, .sJMonth1 = q.sJMonth1, .sJYear2 = q.sJYear2, .sJMonth2 = q.sJMonth2}
+            For Each s In {"sOpenSelectCondition", "iFirstYM", "iLastYM"}
+                GetType(QueryClient.TSReportOutputForm).GetField(s, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, q.GetType().GetField(s).GetValue(q))
+            Next
+            f.Show()
+            Assert.Equal(sView, f.sVTableName)
+            Dim g = CType(GetType(QueryClient.TSReportOutputForm).GetField("_grdList", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), C1.Win.C1FlexGrid.C1FlexGrid)
+            Assert.True(g.Cols.Count - g.Cols.Fixed > 1)
+            Return CType(GetType(QueryClient.TSReportOutputForm).GetField("oReportDataSet", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), DataSet).Tables(0)
+        End Using
+    End Function
+
+    Private Shared Function PValue(ByVal t As DataTable, ByVal sCode As String, ByVal sField As String) As Decimal
+        Return CDec(t.Select("JBillCode = '" & sCode & "'").Single()(sField))
+    End Function
+
+    ' 采购：货品进价跟踪表 lists the period's purchase lines, not the one before it
+    <Fact>
+    Public Sub PurchaseReportListsThePurchaseBill()
+        Dim t = PLoad(61225, "VPurchaseStatus")
+        Assert.Equal(3D, PValue(t, "CG02", "JPurchaseQty"))
+        Assert.Empty(t.Select("JBillCode = 'CG01'"))
+    End Sub
+
+    ' 销售：年销售汇总表 lists the sale bill's line
+    <Fact>
+    Public Sub SaleReportListsTheSaleBill()
+        Assert.Equal(1D, PValue(PLoad(61207, "VSaleStatus"), "XS01", "JSaleQty"))
+    End Sub
+
+    ' 库存：调拨送货单明细表 lists the stock move, 盘盈(亏)单明细表 the overage bill
+    <Fact>
+    Public Sub StockReportsListTheMoveAndTheOverage()
+        Assert.Equal(1D, PValue(PLoad(61812, "VMoveInOutList"), "DB01", "JGridQty"))
+        Assert.Equal(3D, PValue(PLoad(61834, "VInventBillList"), "PY01", "JBillInAmt"))
+    End Sub
+
+    ' 零售：零售货品年销售汇总表 lists the retail bill's goods line
+    <Fact>
+    Public Sub RetailReportListsTheRetailBill()
+        Assert.Equal(2D, CDec(PLoad(61905, "VPosBillList").Select("JGoodsCode = 'G02'").Single()("JGridQty")))
+    End Sub
+
+    ' 往来：供应商往来对账单 opens with the balance of the purchase before the period (PAddSupClientCurAmt's
+    ' sum, read with the dialog's condition), then the period's purchase and payment
+    <Fact>
+    Public Sub SupplierStatementOpensWithTheEarlierPurchase()
+        Dim t = PLoad(61506, "VPurchaseAccCompare")
+        Assert.Equal("期初余额", t.Rows(0)("JSummary"))
+        Assert.Equal(20D, CDec(t.Rows(0)("JBalanceAmt")))
+        Assert.Equal(30D, PValue(t, "CG02", "JGoodsAmt"))
+        Assert.Equal(25D, PValue(t, "FK01", "JPayAmt"))
+    End Sub
+
+End Class

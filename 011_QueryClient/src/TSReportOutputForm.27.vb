@@ -271,10 +271,10 @@ Partial Public Class TSReportOutputForm
         End If
 
         if iReportJID=61506 then
-        sTempFilter = " where (JBillDate >= '" & iYear.ToString & "-" & iMonth.ToString & "-01" & "' and JBillDate<'" & sJBillDate1 & "')" & sVSelectCondition
+        sTempFilter = Replace(sVSelectCondition, "JBillDate >= '" & sJBillDate1 & "'", "(JBillDate >= '" & iYear.ToString & "-" & iMonth.ToString & "-01" & "' and JBillDate<'" & sJBillDate1 & "')")
         sSql = " select JCurOpenAmt=isnull(sum(JGoodsAmt),0)-isnull(sum(JPayAmt),0) from " & sVTableName & sTempFilter
         Else
-        sTempFilter = " where (JBillDate >= '" & iYear.ToString & "-" & iMonth.ToString & "-01" & "' and JBillDate<'" & sJBillDate1 & "')" & sVSelectCondition
+        sTempFilter = Replace(sVSelectCondition, "JBillDate >= '" & sJBillDate1 & "'", "(JBillDate >= '" & iYear.ToString & "-" & iMonth.ToString & "-01" & "' and JBillDate<'" & sJBillDate1 & "')")
         sSql = " select JCurOpenAmt=isnull(sum(JGoodsAmt),0)-isnull(sum(JCollectAmt),0) from " & sVTableName & sTempFilter
         End if
 

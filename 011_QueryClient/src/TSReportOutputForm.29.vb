@@ -92,6 +92,95 @@ Partial Public Class TSReportOutputForm
                 sVTableName = "VSaleAnalyse"
             Case 61103, 61228, 61104 '采购统计表、含税采购统计表；其明细采购明细表 61104
                 sVTableName = "VPurchaseStatus"
+            ' 以下报表读已有的视图（行为单据行或结存），列为其 TBodyCol 所列；分组、合计由表格做
+            Case 61105, 61225, 61226 '内部采购统计表、货品进价跟踪表、供应商货品进价对比表
+                sVTableName = "VPurchaseStatus"
+            Case 62301 '采购订单统计表
+                sVTableName = "VPOrderCarryOutStatus"
+            Case 61315 '销售订单统计表
+                sVTableName = "VSaleOrderStatus"
+            Case 61305, 61306 '采购、销售计划执行情况表
+                sVTableName = "VPurchSalePlanStatus"
+            Case 61310, 61524 '序列号核销统计表、序列号收发查询
+                sVTableName = "VProductCodeIOList"
+            Case 61312 '销售合同执行情况表
+                sVTableName = "VSaleContractCarryOutStatus"
+            Case 61313 '货品预留明细表
+                sVTableName = "VGoodsKeepList"
+            Case 61318 '售卡分析表
+                sVTableName = "VCardSaleDetail"
+            Case 61327 '返利明细表
+                sVTableName = "VContractReturn1309"
+            Case 61207, 61211, 61212, 61214, 61216, 61217, 61220, 61221, 61222, 61325, 61326, 61406, 61844, 61845 '年、内部销售汇总/统计/日报/明细表，滞销、酬金、结算价、售价跟踪，销售明细统计、赠品，销量分布
+                sVTableName = "VSaleStatus"
+            Case 61205, 61210, 61213, 61215 '销售（内部销售）比重分析、明细、毛利明细表
+                sVTableName = "VSaleAnalyse"
+            Case 61229, 61782 '销售预收款日汇总表、销售日收款汇总表
+                sVTableName = "VSalePreCollect"
+            Case 61501, 61502, 61503, 61504, 61511, 61512 '付款、收款明细表与统计表，付款单、收款单返利统计表
+                sVTableName = "VPayCollectBillBrow"
+            Case 61505, 61515 '供应商、客户单据结算明细表
+                sVTableName = "VBillSettlementList"
+            Case 61522, 61523 '客户货品结算统计表、明细表
+                sVTableName = "VGoodsSettlementList"
+            Case 61507, 61509, 61517, 61518, 61520, 61530, 61609 '应付、应收（机构、内部）总账，账龄（privitec）：按年月的往来汇总
+                sVTableName = "VPayCollectGather"
+            Case 61508, 61519, 61602, 61607 '应收款账龄分析，内部应收款、应收款明细账，超期应收款
+                sVTableName = "VAccRecList"
+            Case 61510, 61521, 61601 '应付款账龄分析，内部应付款、应付款明细账
+                sVTableName = "VAccPayRecList"
+            Case 61525 '过保修期商品浏览
+                sVTableName = "VProductCodeStock"
+            Case 61401, 61402 '固定资产总账、明细账
+                sVTableName = "VFixAssetDetailReport"
+            Case 61415, 61416 '职员提成明细表、统计表
+                sVTableName = "VEmployeeComm"
+            Case 61701, 61702, 61703, 61704 '支出、收入汇总表与流水账
+                sVTableName = "VIncomeExpensesList"
+            Case 61706, 61708 '资金日报表、现金银行总账
+                sVTableName = "VBankIOList"
+            Case 61707 '在途资金报表
+                sVTableName = "VBankOnWay"
+            Case 61801, 61817 '货品明细账、转仓单统计表
+                sVTableName = "VGoodsIOSList"
+            Case 61802, 61803, 61806 '委托、受托代销库存汇总表，收发存汇总表：按年月的库存汇总
+                sVTableName = "VStockAccGather"
+            Case 61805, 61821, 61822, 61851 '库存分布表、分级库存分布表、货品批次库存表、加盟供应商实时库存表
+                sVTableName = "VStockDistribut"
+            Case 61807 '库存上下限分析
+                sVTableName = "VGoodsStockStatus"
+            Case 61819 '库存断码查询
+                sVTableName = "VAuxGoodsStock"
+            Case 61823 '可发货量查询
+                sVTableName = "VGoodsStockQty"
+            Case 61809, 61810, 61811, 61812, 61827 '调拨收货单、送货单统计表与明细表，机构调拨汇总表
+                sVTableName = "VMoveInOutList"
+            Case 61813, 61815 '入库单统计表、明细表
+                sVTableName = "VMoveInList"
+            Case 61814, 61816, 61818 '出库单统计表、明细表，转仓单明细表
+                sVTableName = "VMoveIOList"
+            Case 61833, 61834, 61839 '盘盈（亏）单统计表、明细表，盘点盈亏百分比表
+                sVTableName = "VInventBillList"
+            Case 61835 '每日发货量汇总表
+                sVTableName = "VOrderInList"
+            Case 61902, 61903, 61836, 61837 '零售统计表、零售毛利表，零售比重分析表、明细表
+                sVTableName = "VPosSaleAnalyse"
+            Case 61905, 61906, 61907, 61909 '零售货品年、月销售汇总表，销售排行榜，零售机构统计表
+                sVTableName = "VPosBillList"
+            Case 61912, 61918, 61920 '银行佣金统计表、团购金额汇总、客单分析表
+                sVTableName = "VPosBill"
+            Case 61908 '会员消费统计表
+                sVTableName = "VMemberStat"
+            Case 61913, 61925, 61982 '会员尺码统计表、会员积分储值总账、会员情况统计表
+                sVTableName = "VMemberCard"
+            Case 61914, 61917 '交班收款统计、交班统计表
+                sVTableName = "VShiftRecordBrow"
+            Case 61915, 61916 '充值卡消费统计表、明细表
+                sVTableName = "VSaveCardSaleList"
+            Case 61924 '维修单统计表
+                sVTableName = "VRepairBill"
+            Case 60185 '单据汇总表
+                sVTableName = "VStockIOBillBrow"
         End Select
         If iReportJID = 61506 Or iReportJID = 61516 Then sVOpenTableName = "VPayCollectGather" '往来期初（PAddSupClientCurAmt 亦按 sOpenSelectCondition 读它）
     End Sub

@@ -53,6 +53,12 @@ Public Class TSReportQueryConditionForm
         Else
             sSelectCondition(0) = " where JBillDate >= '" & sJBillDate1 & "' and JBillDate < '" & dEnd.AddDays(1).ToString("yyyy-MM-dd") & "'" & sSelectCondition(1)
         End If
+        Select Case iReportJID
+            Case 61507, 61509, 61517, 61518, 61520, 61530, 61609, 61802, 61803, 61806 '往来总账、库存汇总：视图按年月
+                sSelectCondition(0) = " where JYear * 100 + JMonth between " & iFirstYM & " and " & iLastYM & sSelectCondition(1)
+            Case 61305, 61306, 61415, 61416, 61525, 61805, 61921, 61807, 61819, 61821, 61822, 61823, 61851, 61913, 61914, 61917, 61925, 61982 '结存、计划、资料类：视图无单据日期
+                sSelectCondition(0) = " where 1 = 1" & sSelectCondition(1)
+        End Select
         If iReportJID = 61506 Or iReportJID = 61516 Then '往来期初读 VPayCollectGather（按年月）
             sOpenSelectCondition = " where JYear * 100 + JMonth = " & iFirstYM & sSelectCondition(1)
         Else
