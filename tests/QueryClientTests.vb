@@ -169,21 +169,33 @@ Public Class QueryClientFamilyTests
 
     ' The report iReportJID for 2024-03-05..2024-03-31: the dialog's condition, then the form's loading from the view
     ' sView into a grid with its columns (not the one-column grid of a report without printed columns).
-    Private Function PLoad(ByVal iReportJID As Integer, ByVal sView As String) As DataTable
+    Private Function POpen(ByVal iReportJID As Integer, ByVal sView As String) As QueryClient.TSReportOutputForm
         Assert.True(iCreate = 1, sError)
         Dim q As New QueryClient.TSReportQueryConditionForm With {.iReportJID = iReportJID}
         q.PSetCondition(#3/5/2024#, #3/31/2024#)
-        Using f As New QueryClient.TSReportOutputForm With {.iReportJID = iReportJID, .bIsTransfer = True, .bStandard = True,
+        Dim f As New QueryClient.TSReportOutputForm With {.iReportJID = iReportJID, .bIsTransfer = True, .bStandard = True,
                 .sVSelectCondition = q.sSelectCondition(0), .sJBillDate1 = q.sJBillDate1, .sJBillDate2 = q.sJBillDate2,
                 .sJYear1 = q.sJYear1, .sJMonth1 = q.sJMonth1, .sJYear2 = q.sJYear2, .sJMonth2 = q.sJMonth2}
-            For Each s In {"sOpenSelectCondition", "iFirstYM", "iLastYM"}
-                GetType(QueryClient.TSReportOutputForm).GetField(s, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, q.GetType().GetField(s).GetValue(q))
-            Next
-            f.Show()
-            Assert.Equal(sView, f.sVTableName)
-            Dim g = CType(GetType(QueryClient.TSReportOutputForm).GetField("_grdList", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), C1.Win.C1FlexGrid.C1FlexGrid)
-            Assert.True(g.Cols.Count - g.Cols.Fixed > 1)
-            Return CType(GetType(QueryClient.TSReportOutputForm).GetField("oReportDataSet", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), DataSet).Tables(0)
+        For Each s In {"sOpenSelectCondition", "iFirstYM", "iLastYM"}
+            GetType(QueryClient.TSReportOutputForm).GetField(s, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, q.GetType().GetField(s).GetValue(q))
+        Next
+        f.Show()
+        Assert.Equal(sView, f.sVTableName)
+        Assert.True(PGrid(f).Cols.Count - PGrid(f).Cols.Fixed > 1)
+        Return f
+    End Function
+
+    Private Shared Function PGrid(ByVal f As QueryClient.TSReportOutputForm) As C1.Win.C1FlexGrid.C1FlexGrid
+        Return CType(GetType(QueryClient.TSReportOutputForm).GetField("_grdList", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), C1.Win.C1FlexGrid.C1FlexGrid)
+    End Function
+
+    Private Shared Function PTable(ByVal f As QueryClient.TSReportOutputForm) As DataTable
+        Return CType(GetType(QueryClient.TSReportOutputForm).GetField("oReportDataSet", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), DataSet).Tables(0)
+    End Function
+
+    Private Function PLoad(ByVal iReportJID As Integer, ByVal sView As String) As DataTable
+        Using f = POpen(iReportJID, sView)
+            Return PTable(f)
         End Using
     End Function
 
@@ -199,17 +211,30 @@ Public Class QueryClientFamilyTests
         Assert.Empty(t.Select("JBillCode = 'CG01'"))
     End Sub
 
-    ' 销售：年销售汇总表 lists the sale bill's line
+    ' 销售：销售日报表 sums the sale by goods; a double click on the goods opens 销售明细表 with the report's condition
+    ' and the goods
     <Fact>
-    Public Sub SaleReportListsTheSaleBill()
-        Assert.Equal(1D, PValue(PLoad(61207, "VSaleStatus"), "XS01", "JSaleQty"))
+    Public Sub SaleDailyReportOpensItsDetailForTheGoods()
+        Using f = POpen(61206, "VSaleStatus")
+            Dim oGoods = PTable(f).Select("JCode = 'G01'").Single()
+            Assert.Equal(15D, CDec(oGoods("JGridAmt")))
+            PGrid(f).Row = PGrid(f).Rows.Fixed + PTable(f).Rows.IndexOf(oGoods)
+            GetType(QueryClient.TSReportOutputForm).GetMethod("grdList_DoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {PGrid(f), EventArgs.Empty})
+            Using d = Application.OpenForms.OfType(Of QueryClient.TSReportOutputForm).Single(Function(x) x.iReportJID = 61208)
+                Assert.Equal(f.sVSelectCondition & " and JGoodsID = 1", d.sVSelectCondition)
+                Assert.Equal("VSaleStatus", d.sVTableName)
+                Assert.Equal("XS01", PTable(d).Rows.Cast(Of DataRow).Single()("JBillCode"))
+            End Using
+        End Using
     End Sub
 
-    ' 库存：调拨送货单明细表 lists the stock move, 盘盈(亏)单明细表 the overage bill
+    ' 库存：调拨送货单明细表 lists the stock move, 盘盈(亏)单明细表 the overage bill, 货品明细账 the stock after each line
     <Fact>
-    Public Sub StockReportsListTheMoveAndTheOverage()
+    Public Sub StockReportsListTheMoveTheOverageAndTheBalance()
         Assert.Equal(1D, PValue(PLoad(61812, "VMoveInOutList"), "DB01", "JGridQty"))
         Assert.Equal(3D, PValue(PLoad(61834, "VInventBillList"), "PY01", "JBillInAmt"))
+        Dim t = PLoad(61801, "VGoodsIOSLedger")
+        Assert.Equal({5D, 4D}, {PValue(t, "CG02", "JStockQty"), PValue(t, "XS01", "JStockQty")}) ' after 2 + 3 bought, after 1 sold
     End Sub
 
     ' 零售：零售货品年销售汇总表 lists the retail bill's goods line

@@ -10907,8 +10907,26 @@ CREATE VIEW VInventBillList AS SELECT TStockIOBill.JID , TStockIOBill.JBillDate 
   LEFT OUTER JOIN TDepartment ON TDepartment.JID = TStockIOBill.JDeptID
   WHERE TStockIOBill.JUseID >= 0 AND TStockIOBill.JBillType IN( 1104 , 1204 );
 INSERT INTO tds.names (lname, name) VALUES ('vinventbilllist', 'VInventBillList') ON CONFLICT DO NOTHING;
--- TBodyCol rows for the reports that PGetVTableName gives a view and whose template rows hold no printed column (besides
--- JColorName, which the viewer drops): the view's columns that other reports' rows name, with those rows' captions, in the view's order.
+-- 货品明细账 (61801): the stock lines of VGoodsIOSList with the balance after each line (JStockQty, JStockAmt, JStockPrice),
+-- which the report's opening row (PAddOpenRow) fills for the period's start.
+CREATE VIEW VGoodsIOSLedger AS SELECT VGoodsIOSList.* ,
+  sum( JCurrentInQty - JCurrentOutQty ) OVER w AS JStockQty ,
+  CASE sum( JCurrentInQty - JCurrentOutQty ) OVER w WHEN 0 THEN 0.0 ELSE sum( JCurrentInAmt - JCurrentOutAmt ) OVER w / sum( JCurrentInQty - JCurrentOutQty ) OVER w END AS JStockPrice ,
+  sum( JCurrentInAmt - JCurrentOutAmt ) OVER w AS JStockAmt
+  FROM VGoodsIOSList WINDOW w AS ( PARTITION BY JDeptID , JStockID , JGoodsID ORDER BY JBillDate , JID , JBillType );
+INSERT INTO tds.names (lname, name) VALUES ('vgoodsiosledger', 'VGoodsIOSLedger') ON CONFLICT DO NOTHING;
+-- 应付、应收款明细账 (61601, 61602, 61519, 61521) open with the opening balance of PAddOpenRow, which calls
+-- CPayCollectAccGather with @sMachineCode unquoted (a number, as SQL Server converts it): the same procedure for it.
+CREATE FUNCTION CPayCollectAccGather(sMachineCode int, sDeptID varchar DEFAULT '', sSupClientID varchar DEFAULT '',
+  sReportID varchar DEFAULT '', sBeginDate timestamp DEFAULT NULL, sEndDate timestamp DEFAULT NULL, sFields varchar DEFAULT ' * ', sSelectCon varchar DEFAULT '')
+RETURNS TABLE (JID int, JYear int, JMonth int, JDeptID int, JDeptCode varchar, JDeptName varchar, JClassID int, JClassCode varchar, JClassName varchar,
+  JSecondDeptID int, JSecondDeptCode varchar, JSecondDeptName varchar, JSupClientID int, JFunctionID int, JSupClientCode varchar, JSupClientName varchar,
+  JPropertiesID int, JPeriodOpenAmt numeric, JOpenAmt numeric, JCurrentInAmt numeric, JCurrentOutAmt numeric, JEndAmt numeric, JPeriodEndAmt numeric,
+  JDeptAsSupClientID int)
+LANGUAGE sql AS $$ SELECT * FROM CPayCollectAccGather(sMachineCode::varchar, sDeptID, sSupClientID, sReportID, sBeginDate, sEndDate, sFields, sSelectCon) $$;
+-- TBodyCol rows for the reports that PGetVTableName gives a view and whose template rows hold no printed column but
+-- JColorName (which the viewer drops) and amounts or prices (which it drops for a user without JQtyAmtManage): the view's
+-- other columns that other reports' rows name, with those rows' captions, in the view's order.
 -- 61304: VDeptOrderConfirmList
 INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith) VALUES
   (61304, 10, 'JBillDate', '日期', '', 20, 1, true, 0, 80),
@@ -10991,6 +11009,46 @@ INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustom
   (61506, 70, 'JModel', '规格', '', 20, 1, true, 0, 80),
   (61506, 80, 'JUnit', '单位', '', 20, 1, true, 0, 80),
   (61506, 90, 'JBalanceAmt', '未完成金额', '', 20, 1, true, 0, 80);
+-- 61516: VSaleAccCompare
+INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith) VALUES
+  (61516, 10, 'JBillDate', '日期', '', 20, 1, true, 0, 80),
+  (61516, 20, 'JBillCode', '单据编号', '', 20, 1, true, 0, 80),
+  (61516, 30, 'JMemo', '备注', '', 20, 1, true, 0, 80),
+  (61516, 40, 'JSummary', '摘要', '', 20, 1, true, 0, 80),
+  (61516, 50, 'JGoodsCode', '货品编码', '', 20, 1, true, 0, 80),
+  (61516, 60, 'JGoodsName', '货品名称', '', 20, 1, true, 0, 80),
+  (61516, 70, 'JModel', '规格', '', 20, 1, true, 0, 80),
+  (61516, 80, 'JUnit', '单位', '', 20, 1, true, 0, 80),
+  (61516, 90, 'JBalanceAmt', '未完成金额', '', 20, 1, true, 0, 80);
+-- 61209: VSaleAnalyse
+INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith) VALUES
+  (61209, 10, 'JBillDate', '日期', '', 20, 1, true, 0, 80),
+  (61209, 20, 'JBillCode', '单据编号', '', 20, 1, true, 0, 80),
+  (61209, 30, 'JStockName', '仓库名称', '', 20, 1, true, 0, 80),
+  (61209, 40, 'JSecondDeptCode', '单位编号', '', 20, 1, true, 0, 80),
+  (61209, 50, 'JSecondDeptName', '单位名称', '', 20, 1, true, 0, 80),
+  (61209, 60, 'JHandleName', '经办人', '', 20, 1, true, 0, 80),
+  (61209, 70, 'JAreaName', '地区', '', 20, 1, true, 0, 80),
+  (61209, 80, 'JMemo', '备注', '', 20, 1, true, 0, 80),
+  (61209, 90, 'JClassCode', '机构编号', '', 20, 1, true, 0, 80),
+  (61209, 100, 'JClassName', '所属分类', '', 20, 1, true, 0, 80),
+  (61209, 110, 'JGoodsCode', '货品编码', '', 20, 1, true, 0, 80),
+  (61209, 120, 'JGoodsName', '货品名称', '', 20, 1, true, 0, 80),
+  (61209, 130, 'JModel', '规格', '', 20, 1, true, 0, 80),
+  (61209, 140, 'JUnit', '单位', '', 20, 1, true, 0, 80),
+  (61209, 150, 'JBrandCode', '品牌编码', '', 20, 1, true, 0, 80),
+  (61209, 160, 'JBrandName', '品牌名称', '', 20, 1, true, 0, 80),
+  (61209, 170, 'JPlace', '产地', '', 20, 1, true, 0, 80),
+  (61209, 180, 'JSaleQty', '零售数量', '', 20, 1, true, 0, 80),
+  (61209, 190, 'JSaleQuantitypercent', '数量百分比', '', 20, 1, true, 0, 80),
+  (61209, 200, 'JSaleAmt', '零售金额', '', 20, 1, true, 0, 80),
+  (61209, 210, 'JSaleAmountPercent', '金额百分比', '', 20, 1, true, 0, 80),
+  (61209, 220, 'JClrAmt', '结算金额', '', 20, 1, true, 0, 80),
+  (61209, 230, 'JCostPrice', '成本单价', '', 20, 1, true, 0, 80),
+  (61209, 240, 'JCostAmt', '成本金额', '', 20, 1, true, 0, 80),
+  (61209, 250, 'JGPAmt', '毛利额', '', 20, 1, true, 0, 80),
+  (61209, 260, 'JGPPercent', '毛利百分比', '', 20, 1, true, 0, 80),
+  (61209, 270, 'JSingleGPPercent', '单品毛利率', '', 20, 1, true, 0, 80);
 -- 61305: VPurchSalePlanStatus
 INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith) VALUES
   (61305, 10, 'JDeptCode', '机构编号', '', 20, 1, true, 0, 80),
@@ -11105,6 +11163,38 @@ INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustom
   (61207, 350, 'JPreDiscAmt', '折前金额', '', 20, 1, true, 0, 80),
   (61207, 360, 'JClrAmt', '结算金额', '', 20, 1, true, 0, 80),
   (61207, 370, 'JCostPrice', '成本单价', '', 20, 1, true, 0, 80);
+-- 61214: VSaleStatus
+INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith) VALUES
+  (61214, 10, 'JBillDate', '日期', '', 20, 1, true, 0, 80),
+  (61214, 20, 'JBillCode', '单据编号', '', 20, 1, true, 0, 80),
+  (61214, 30, 'JBatchCode', '批号', '', 20, 1, true, 0, 80),
+  (61214, 40, 'JStockName', '仓库名称', '', 20, 1, true, 0, 80),
+  (61214, 50, 'JHandleName', '经办人', '', 20, 1, true, 0, 80),
+  (61214, 60, 'JAreaName', '地区', '', 20, 1, true, 0, 80),
+  (61214, 70, 'JSupClientCode', '单位编号', '', 20, 1, true, 0, 80),
+  (61214, 80, 'JSupClientName', '往来单位', '', 20, 1, true, 0, 80),
+  (61214, 90, 'JAddress', '地址', '', 20, 1, true, 0, 80),
+  (61214, 100, 'JTele', '联系电话', '', 20, 1, true, 0, 80),
+  (61214, 110, 'JMemo', '备注', '', 20, 1, true, 0, 80),
+  (61214, 120, 'JClassCode', '机构编号', '', 20, 1, true, 0, 80),
+  (61214, 130, 'JClassName', '所属分类', '', 20, 1, true, 0, 80),
+  (61214, 140, 'JGoodsCode', '货品编码', '', 20, 1, true, 0, 80),
+  (61214, 150, 'JGoodsName', '货品名称', '', 20, 1, true, 0, 80),
+  (61214, 160, 'JModel', '规格', '', 20, 1, true, 0, 80),
+  (61214, 170, 'JUnit', '单位', '', 20, 1, true, 0, 80),
+  (61214, 180, 'JGoodsAttribute', '物料属性', '', 20, 1, true, 0, 80),
+  (61214, 190, 'JBrandCode', '品牌编码', '', 20, 1, true, 0, 80),
+  (61214, 200, 'JBrandName', '品牌名称', '', 20, 1, true, 0, 80),
+  (61214, 210, 'JPlace', '产地', '', 20, 1, true, 0, 80),
+  (61214, 220, 'JSaleQty', '零售数量', '', 20, 1, true, 0, 80),
+  (61214, 230, 'JPreDescPrice', '折前单价', '', 20, 1, true, 0, 80),
+  (61214, 240, 'JSalePrice', '销售收入(售价)', '', 20, 1, true, 0, 80),
+  (61214, 250, 'JMultiQty', '辅助数量', '', 20, 1, true, 0, 80),
+  (61214, 260, 'JMultiPrice', '辅助单价', '', 20, 1, true, 0, 80),
+  (61214, 270, 'JSaleAmt', '零售金额', '', 20, 1, true, 0, 80),
+  (61214, 280, 'JPreDiscAmt', '折前金额', '', 20, 1, true, 0, 80),
+  (61214, 290, 'JClrAmt', '结算金额', '', 20, 1, true, 0, 80),
+  (61214, 300, 'JCostPrice', '成本单价', '', 20, 1, true, 0, 80);
 -- 61216: VSaleStatus
 INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith) VALUES
   (61216, 10, 'JBillDate', '日期', '', 20, 1, true, 0, 80),
@@ -11300,6 +11390,74 @@ INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustom
   (61222, 350, 'JPreDiscAmt', '折前金额', '', 20, 1, true, 0, 80),
   (61222, 360, 'JClrAmt', '结算金额', '', 20, 1, true, 0, 80),
   (61222, 370, 'JCostPrice', '成本单价', '', 20, 1, true, 0, 80);
+-- 61205: VSaleAnalyse
+INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith) VALUES
+  (61205, 10, 'JBillDate', '日期', '', 20, 1, true, 0, 80),
+  (61205, 20, 'JBillCode', '单据编号', '', 20, 1, true, 0, 80),
+  (61205, 30, 'JStockName', '仓库名称', '', 20, 1, true, 0, 80),
+  (61205, 40, 'JDeptCode', '机构编号', '', 20, 1, true, 0, 80),
+  (61205, 50, 'JDeptName', '机构', '', 20, 1, true, 0, 80),
+  (61205, 60, 'JSecondDeptCode', '单位编号', '', 20, 1, true, 0, 80),
+  (61205, 70, 'JSecondDeptName', '单位名称', '', 20, 1, true, 0, 80),
+  (61205, 80, 'JHandleName', '经办人', '', 20, 1, true, 0, 80),
+  (61205, 90, 'JAreaName', '地区', '', 20, 1, true, 0, 80),
+  (61205, 100, 'JSupClientCode', '单位编号', '', 20, 1, true, 0, 80),
+  (61205, 110, 'JSupClientName', '往来单位', '', 20, 1, true, 0, 80),
+  (61205, 120, 'JMemo', '备注', '', 20, 1, true, 0, 80),
+  (61205, 130, 'JClassCode', '机构编号', '', 20, 1, true, 0, 80),
+  (61205, 140, 'JClassName', '所属分类', '', 20, 1, true, 0, 80),
+  (61205, 150, 'JGoodsCode', '货品编码', '', 20, 1, true, 0, 80),
+  (61205, 160, 'JGoodsName', '货品名称', '', 20, 1, true, 0, 80),
+  (61205, 170, 'JColorName', '颜色', '', 20, 1, true, 0, 80),
+  (61205, 180, 'JModel', '规格', '', 20, 1, true, 0, 80),
+  (61205, 190, 'JUnit', '单位', '', 20, 1, true, 0, 80),
+  (61205, 200, 'JBrandCode', '品牌编码', '', 20, 1, true, 0, 80),
+  (61205, 210, 'JBrandName', '品牌名称', '', 20, 1, true, 0, 80),
+  (61205, 220, 'JPlace', '产地', '', 20, 1, true, 0, 80),
+  (61205, 230, 'JSaleQty', '零售数量', '', 20, 1, true, 0, 80),
+  (61205, 240, 'JSaleQuantitypercent', '数量百分比', '', 20, 1, true, 0, 80),
+  (61205, 250, 'JSaleAmt', '零售金额', '', 20, 1, true, 0, 80),
+  (61205, 260, 'JSaleAmountPercent', '金额百分比', '', 20, 1, true, 0, 80),
+  (61205, 270, 'JClrAmt', '结算金额', '', 20, 1, true, 0, 80),
+  (61205, 280, 'JCostPrice', '成本单价', '', 20, 1, true, 0, 80),
+  (61205, 290, 'JCostAmt', '成本金额', '', 20, 1, true, 0, 80),
+  (61205, 300, 'JGPAmt', '毛利额', '', 20, 1, true, 0, 80),
+  (61205, 310, 'JGPPercent', '毛利百分比', '', 20, 1, true, 0, 80),
+  (61205, 320, 'JSingleGPPercent', '单品毛利率', '', 20, 1, true, 0, 80);
+-- 61210: VSaleAnalyse
+INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith) VALUES
+  (61210, 10, 'JBillDate', '日期', '', 20, 1, true, 0, 80),
+  (61210, 20, 'JBillCode', '单据编号', '', 20, 1, true, 0, 80),
+  (61210, 30, 'JStockName', '仓库名称', '', 20, 1, true, 0, 80),
+  (61210, 40, 'JDeptCode', '机构编号', '', 20, 1, true, 0, 80),
+  (61210, 50, 'JDeptName', '机构', '', 20, 1, true, 0, 80),
+  (61210, 60, 'JSecondDeptCode', '单位编号', '', 20, 1, true, 0, 80),
+  (61210, 70, 'JSecondDeptName', '单位名称', '', 20, 1, true, 0, 80),
+  (61210, 80, 'JHandleName', '经办人', '', 20, 1, true, 0, 80),
+  (61210, 90, 'JAreaName', '地区', '', 20, 1, true, 0, 80),
+  (61210, 100, 'JSupClientCode', '单位编号', '', 20, 1, true, 0, 80),
+  (61210, 110, 'JSupClientName', '往来单位', '', 20, 1, true, 0, 80),
+  (61210, 120, 'JMemo', '备注', '', 20, 1, true, 0, 80),
+  (61210, 130, 'JClassCode', '机构编号', '', 20, 1, true, 0, 80),
+  (61210, 140, 'JClassName', '所属分类', '', 20, 1, true, 0, 80),
+  (61210, 150, 'JGoodsCode', '货品编码', '', 20, 1, true, 0, 80),
+  (61210, 160, 'JGoodsName', '货品名称', '', 20, 1, true, 0, 80),
+  (61210, 170, 'JColorName', '颜色', '', 20, 1, true, 0, 80),
+  (61210, 180, 'JModel', '规格', '', 20, 1, true, 0, 80),
+  (61210, 190, 'JUnit', '单位', '', 20, 1, true, 0, 80),
+  (61210, 200, 'JBrandCode', '品牌编码', '', 20, 1, true, 0, 80),
+  (61210, 210, 'JBrandName', '品牌名称', '', 20, 1, true, 0, 80),
+  (61210, 220, 'JPlace', '产地', '', 20, 1, true, 0, 80),
+  (61210, 230, 'JSaleQty', '零售数量', '', 20, 1, true, 0, 80),
+  (61210, 240, 'JSaleQuantitypercent', '数量百分比', '', 20, 1, true, 0, 80),
+  (61210, 250, 'JSaleAmt', '零售金额', '', 20, 1, true, 0, 80),
+  (61210, 260, 'JSaleAmountPercent', '金额百分比', '', 20, 1, true, 0, 80),
+  (61210, 270, 'JClrAmt', '结算金额', '', 20, 1, true, 0, 80),
+  (61210, 280, 'JCostPrice', '成本单价', '', 20, 1, true, 0, 80),
+  (61210, 290, 'JCostAmt', '成本金额', '', 20, 1, true, 0, 80),
+  (61210, 300, 'JGPAmt', '毛利额', '', 20, 1, true, 0, 80),
+  (61210, 310, 'JGPPercent', '毛利百分比', '', 20, 1, true, 0, 80),
+  (61210, 320, 'JSingleGPPercent', '单品毛利率', '', 20, 1, true, 0, 80);
 -- 61213: VSaleAnalyse
 INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith) VALUES
   (61213, 10, 'JBillDate', '日期', '', 20, 1, true, 0, 80),
@@ -11335,6 +11493,36 @@ INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustom
   (61213, 310, 'JGPAmt', '毛利额', '', 20, 1, true, 0, 80),
   (61213, 320, 'JGPPercent', '毛利百分比', '', 20, 1, true, 0, 80),
   (61213, 330, 'JSingleGPPercent', '单品毛利率', '', 20, 1, true, 0, 80);
+-- 61215: VSaleAnalyse
+INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith) VALUES
+  (61215, 10, 'JBillDate', '日期', '', 20, 1, true, 0, 80),
+  (61215, 20, 'JBillCode', '单据编号', '', 20, 1, true, 0, 80),
+  (61215, 30, 'JStockName', '仓库名称', '', 20, 1, true, 0, 80),
+  (61215, 40, 'JHandleName', '经办人', '', 20, 1, true, 0, 80),
+  (61215, 50, 'JAreaName', '地区', '', 20, 1, true, 0, 80),
+  (61215, 60, 'JSupClientCode', '单位编号', '', 20, 1, true, 0, 80),
+  (61215, 70, 'JSupClientName', '往来单位', '', 20, 1, true, 0, 80),
+  (61215, 80, 'JMemo', '备注', '', 20, 1, true, 0, 80),
+  (61215, 90, 'JClassCode', '机构编号', '', 20, 1, true, 0, 80),
+  (61215, 100, 'JClassName', '所属分类', '', 20, 1, true, 0, 80),
+  (61215, 110, 'JGoodsCode', '货品编码', '', 20, 1, true, 0, 80),
+  (61215, 120, 'JGoodsName', '货品名称', '', 20, 1, true, 0, 80),
+  (61215, 130, 'JColorName', '颜色', '', 20, 1, true, 0, 80),
+  (61215, 140, 'JModel', '规格', '', 20, 1, true, 0, 80),
+  (61215, 150, 'JUnit', '单位', '', 20, 1, true, 0, 80),
+  (61215, 160, 'JBrandCode', '品牌编码', '', 20, 1, true, 0, 80),
+  (61215, 170, 'JBrandName', '品牌名称', '', 20, 1, true, 0, 80),
+  (61215, 180, 'JPlace', '产地', '', 20, 1, true, 0, 80),
+  (61215, 190, 'JSaleQty', '零售数量', '', 20, 1, true, 0, 80),
+  (61215, 200, 'JSaleQuantitypercent', '数量百分比', '', 20, 1, true, 0, 80),
+  (61215, 210, 'JSaleAmt', '零售金额', '', 20, 1, true, 0, 80),
+  (61215, 220, 'JSaleAmountPercent', '金额百分比', '', 20, 1, true, 0, 80),
+  (61215, 230, 'JClrAmt', '结算金额', '', 20, 1, true, 0, 80),
+  (61215, 240, 'JCostPrice', '成本单价', '', 20, 1, true, 0, 80),
+  (61215, 250, 'JCostAmt', '成本金额', '', 20, 1, true, 0, 80),
+  (61215, 260, 'JGPAmt', '毛利额', '', 20, 1, true, 0, 80),
+  (61215, 270, 'JGPPercent', '毛利百分比', '', 20, 1, true, 0, 80),
+  (61215, 280, 'JSingleGPPercent', '单品毛利率', '', 20, 1, true, 0, 80);
 -- 61229: VSalePreCollect
 INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith) VALUES
   (61229, 10, 'JBillDate', '日期', '', 20, 1, true, 0, 80),
@@ -11769,23 +11957,6 @@ INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustom
   (61707, 70, 'JBillAmt', '金额', '', 20, 1, true, 0, 80),
   (61707, 80, 'JSettlementName', '结算方式', '', 20, 1, true, 0, 80),
   (61707, 90, 'JSheetNumber', '票据号', '', 20, 1, true, 0, 80);
--- 61801: VGoodsIOSList
-INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith) VALUES
-  (61801, 10, 'JBillDate', '日期', '', 20, 1, true, 0, 80),
-  (61801, 20, 'JBillCode', '单据编号', '', 20, 1, true, 0, 80),
-  (61801, 30, 'JGoodsCode', '货品编码', '', 20, 1, true, 0, 80),
-  (61801, 40, 'JGoodsName', '货品名称', '', 20, 1, true, 0, 80),
-  (61801, 50, 'JColorName', '颜色', '', 20, 1, true, 0, 80),
-  (61801, 60, 'JModel', '规格', '', 20, 1, true, 0, 80),
-  (61801, 70, 'JUnit', '单位', '', 20, 1, true, 0, 80),
-  (61801, 80, 'JCurrentInQty', '本期增加', '', 20, 1, true, 0, 80),
-  (61801, 90, 'JCurrentInPrice', '收入单价', '', 20, 1, true, 0, 80),
-  (61801, 100, 'JCurrentInAmt', '本期增加', '', 20, 1, true, 0, 80),
-  (61801, 110, 'JCurrentOutQty', '本期减少', '', 20, 1, true, 0, 80),
-  (61801, 120, 'JCurrentOutPrice', '发出单价', '', 20, 1, true, 0, 80),
-  (61801, 130, 'JCurrentOutAmt', '本期减少', '', 20, 1, true, 0, 80),
-  (61801, 140, 'JMemo', '备注', '', 20, 1, true, 0, 80),
-  (61801, 150, 'JSummary', '摘要', '', 20, 1, true, 0, 80);
 -- 61817: VGoodsIOSList
 INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith) VALUES
   (61817, 10, 'JBillDate', '日期', '', 20, 1, true, 0, 80),
@@ -11803,6 +11974,26 @@ INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustom
   (61817, 130, 'JCurrentOutAmt', '本期减少', '', 20, 1, true, 0, 80),
   (61817, 140, 'JMemo', '备注', '', 20, 1, true, 0, 80),
   (61817, 150, 'JSummary', '摘要', '', 20, 1, true, 0, 80);
+-- 61801: VGoodsIOSLedger
+INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith) VALUES
+  (61801, 10, 'JBillDate', '日期', '', 20, 1, true, 0, 80),
+  (61801, 20, 'JBillCode', '单据编号', '', 20, 1, true, 0, 80),
+  (61801, 30, 'JGoodsCode', '货品编码', '', 20, 1, true, 0, 80),
+  (61801, 40, 'JGoodsName', '货品名称', '', 20, 1, true, 0, 80),
+  (61801, 50, 'JColorName', '颜色', '', 20, 1, true, 0, 80),
+  (61801, 60, 'JModel', '规格', '', 20, 1, true, 0, 80),
+  (61801, 70, 'JUnit', '单位', '', 20, 1, true, 0, 80),
+  (61801, 80, 'JCurrentInQty', '本期增加', '', 20, 1, true, 0, 80),
+  (61801, 90, 'JCurrentInPrice', '收入单价', '', 20, 1, true, 0, 80),
+  (61801, 100, 'JCurrentInAmt', '本期增加', '', 20, 1, true, 0, 80),
+  (61801, 110, 'JCurrentOutQty', '本期减少', '', 20, 1, true, 0, 80),
+  (61801, 120, 'JCurrentOutPrice', '发出单价', '', 20, 1, true, 0, 80),
+  (61801, 130, 'JCurrentOutAmt', '本期减少', '', 20, 1, true, 0, 80),
+  (61801, 140, 'JMemo', '备注', '', 20, 1, true, 0, 80),
+  (61801, 150, 'JSummary', '摘要', '', 20, 1, true, 0, 80),
+  (61801, 160, 'JStockQty', '结存数量', '', 20, 1, true, 0, 80),
+  (61801, 170, 'JStockPrice', '结存单价', '', 20, 1, true, 0, 80),
+  (61801, 180, 'JStockAmt', '结存金额', '', 20, 1, true, 0, 80);
 -- 61802: VStockAccGather
 INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith) VALUES
   (61802, 10, 'JMonth', '月', '', 20, 1, true, 0, 80),
@@ -12022,6 +12213,35 @@ INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustom
   (61812, 150, 'JPointSalePrice', '原价', '', 20, 1, true, 0, 80),
   (61812, 160, 'JGridAmt', '价税合计', '', 20, 1, true, 0, 80),
   (61812, 170, 'JHandleName', '经办人', '', 20, 1, true, 0, 80);
+-- 61815: VMoveInList
+INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith) VALUES
+  (61815, 10, 'JBillDate', '日期', '', 20, 1, true, 0, 80),
+  (61815, 20, 'JBillCode', '单据编号', '', 20, 1, true, 0, 80),
+  (61815, 30, 'JDeptCode', '机构编号', '', 20, 1, true, 0, 80),
+  (61815, 40, 'JDeptName', '机构', '', 20, 1, true, 0, 80),
+  (61815, 50, 'JGoodsCode', '货品编码', '', 20, 1, true, 0, 80),
+  (61815, 60, 'JGoodsName', '货品名称', '', 20, 1, true, 0, 80),
+  (61815, 70, 'JModel', '规格', '', 20, 1, true, 0, 80),
+  (61815, 80, 'JUnit', '单位', '', 20, 1, true, 0, 80),
+  (61815, 90, 'JGridQty', '数量', '', 20, 1, true, 0, 80),
+  (61815, 100, 'JGridAmt', '价税合计', '', 20, 1, true, 0, 80),
+  (61815, 110, 'JPointSaleAmt', '零售金额', '', 20, 1, true, 0, 80),
+  (61815, 120, 'JMemo', '备注', '', 20, 1, true, 0, 80),
+  (61815, 130, 'JSummary', '摘要', '', 20, 1, true, 0, 80);
+-- 61816: VMoveIOList
+INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith) VALUES
+  (61816, 10, 'JBillDate', '日期', '', 20, 1, true, 0, 80),
+  (61816, 20, 'JBillCode', '单据编号', '', 20, 1, true, 0, 80),
+  (61816, 30, 'JDeptCode', '机构编号', '', 20, 1, true, 0, 80),
+  (61816, 40, 'JDeptName', '机构', '', 20, 1, true, 0, 80),
+  (61816, 50, 'JGoodsCode', '货品编码', '', 20, 1, true, 0, 80),
+  (61816, 60, 'JGoodsName', '货品名称', '', 20, 1, true, 0, 80),
+  (61816, 70, 'JModel', '规格', '', 20, 1, true, 0, 80),
+  (61816, 80, 'JUnit', '单位', '', 20, 1, true, 0, 80),
+  (61816, 90, 'JGridQty', '数量', '', 20, 1, true, 0, 80),
+  (61816, 100, 'JGridAmt', '价税合计', '', 20, 1, true, 0, 80),
+  (61816, 110, 'JMemo', '备注', '', 20, 1, true, 0, 80),
+  (61816, 120, 'JSummary', '摘要', '', 20, 1, true, 0, 80);
 -- 61818: VMoveIOList
 INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith) VALUES
   (61818, 10, 'JBillDate', '日期', '', 20, 1, true, 0, 80),

@@ -86,7 +86,7 @@ Partial Public Class TSReportOutputForm
                 sVTableName = "VMemberCardValueIOList"
             Case 61923 '会员积分明细账（会员积分统计表 61926 按 JCardCode 打开）
                 sVTableName = "VMemberCardIntegralIOList"
-            Case 61208 '销售明细表（销售日报表 61206 打开）
+            Case 61208, 61206 '销售明细表（销售日报表 61206 按其分组打开）
                 sVTableName = "VSaleStatus"
             Case 61204, 61227, 61209 '销售统计表、含税销售统计表按 sGroupByID 分组；其明细销售毛利明细表 61209（带 JSupplierID、JSupplyType）
                 sVTableName = "VSaleAnalyse"
@@ -141,8 +141,10 @@ Partial Public Class TSReportOutputForm
                 sVTableName = "VBankIOList"
             Case 61707 '在途资金报表
                 sVTableName = "VBankOnWay"
-            Case 61801, 61817 '货品明细账、转仓单统计表
+            Case 61817 '转仓单统计表
                 sVTableName = "VGoodsIOSList"
+            Case 61801 '货品明细账：行后结存
+                sVTableName = "VGoodsIOSLedger"
             Case 61802, 61803, 61806 '委托、受托代销库存汇总表，收发存汇总表：按年月的库存汇总
                 sVTableName = "VStockAccGather"
             Case 61805, 61821, 61822, 61851 '库存分布表、分级库存分布表、货品批次库存表、加盟供应商实时库存表
@@ -214,7 +216,7 @@ Partial Public Class TSReportOutputForm
                     oReportDataSet = PGetSaleTaxCountReport("JBillDate = CONVERT(char(10), JBillDate, 102),JMachineID,JBillCode,JGoodsCode,JGoodsName,JModel,JUnit")
                 Case 61705
                     PGetDataBy61705(oReportDataSet, iJBankID, sJBankID)
-                Case 61103, 61204, 61227, 61228 '统计表：按所选分组合计
+                Case 61103, 61204, 61206, 61227, 61228 '统计表、销售日报表：按所选分组合计
                     oReportDataSet = PGetGroupReport()
                 Case 61804 '日收发存汇总表
                     If iStockCostMethod = 1 Then
@@ -249,7 +251,7 @@ Partial Public Class TSReportOutputForm
     End Sub
 
     ''' <summary>
-    ''' 统计表（61103、61204、61227、61228）：视图 sVTableName 按 sGroupByID（查询所选，缺省为货品 JGoodsID）分组，
+    ''' 统计表（61103、61204、61227、61228）与销售日报表（61206）：视图 sVTableName 按 sGroupByID（查询所选，缺省为货品 JGoodsID）分组，
     ''' 合计报表列（TBodyCol）中视图所有的数量、金额列；分组的编码、名称另列为 JCode、JName，单价、毛利率由合计求得。
     ''' </summary>
     Private Function PGetGroupReport() As DataSet

@@ -59,11 +59,12 @@ Public Class TSReportQueryConditionForm
             Case 61305, 61306, 61415, 61416, 61525, 61805, 61921, 61807, 61819, 61821, 61822, 61823, 61851, 61913, 61914, 61917, 61925, 61982 '结存、计划、资料类：视图无单据日期
                 sSelectCondition(0) = " where 1 = 1" & sSelectCondition(1)
         End Select
-        If iReportJID = 61506 Or iReportJID = 61516 Then '往来期初读 VPayCollectGather（按年月）
+        If iReportJID = 61506 Or iReportJID = 61516 Or iReportJID = 61801 Then '往来期初读 VPayCollectGather、货品明细账期初读库存账（按年月）
             sOpenSelectCondition = " where JYear * 100 + JMonth = " & iFirstYM & sSelectCondition(1)
         Else
             sOpenSelectCondition = " where JBillDate < '" & sJBillDate1 & "'" & sSelectCondition(1)
         End If
+        If iReportJID = 61406 Then iJID(0) = CInt(dEnd.ToString("yyyyMMdd")) '日报表表头按截止日（yyyyMMdd）取收付款与资金余额
         bIsCarryOut = True
     End Sub
 
