@@ -216,7 +216,7 @@ Partial Public Class TSReportOutputForm
                     oReportDataSet = PGetSaleTaxCountReport("JBillDate = CONVERT(char(10), JBillDate, 102),JMachineID,JBillCode,JGoodsCode,JGoodsName,JModel,JUnit")
                 Case 61705
                     PGetDataBy61705(oReportDataSet, iJBankID, sJBankID)
-                Case 61103, 61204, 61206, 61227, 61228 '统计表、销售日报表：按所选分组合计
+                Case 61103, 61105, 61204, 61205, 61206, 61212, 61213, 61227, 61228, 61836 '统计表、比重分析表、（内部）销售日报表：按所选分组合计
                     oReportDataSet = PGetGroupReport()
                 Case 61804 '日收发存汇总表
                     If iStockCostMethod = 1 Then
@@ -251,7 +251,7 @@ Partial Public Class TSReportOutputForm
     End Sub
 
     ''' <summary>
-    ''' 统计表（61103、61204、61227、61228）与销售日报表（61206）：视图 sVTableName 按 sGroupByID（查询所选，缺省为货品 JGoodsID）分组，
+    ''' 统计表（61103、61105、61204、61227、61228）、比重分析表（61205、61213、61836）与（内部）销售日报表（61206、61212）：视图 sVTableName 按 sGroupByID（查询所选，缺省为货品 JGoodsID）分组，
     ''' 合计报表列（TBodyCol）中视图所有的数量、金额列；分组的编码、名称另列为 JCode、JName，单价、毛利率由合计求得。
     ''' </summary>
     Private Function PGetGroupReport() As DataSet
