@@ -204,13 +204,7 @@ Public Class BasesTests
         BasicClientData.objTransAccBill = New DataAccess.TransAccBill
         Dim iCash, iIncome As Integer
         Using PCloseMessages()
-            For Each a In {New Object() {"1001", 1, 1}, New Object() {"6001", -1, 5}, New Object() {"4103", -1, 3}}
-                Dim fAcc As New AccEdit.Account With {.accbrowse = New ClientShare.AccBrowse, .iOperationID = 35010}
-                PRun(fAcc, "PLoadData")
-                Dim r = PData(fAcc, "objDataSet").Rows(0)
-                r("JAccCode") = a(0) : r("JAccName") = "科目" & a(0) : r("JDCID") = a(1) : r("JClassID") = a(2)
-                Assert.True(CBool(PRun(fAcc, "PSave")))
-            Next
+            PSaveAccount("1001", 1, 1) : PSaveAccount("6001", -1, 5) : PSaveAccount("4103", -1, 3)
             iCash = CInt(PSelect("TAccount", " where JAccCode = '1001'").Rows(0)("JID"))
             iIncome = CInt(PSelect("TAccount", " where JAccCode = '6001'").Rows(0)("JID"))
             Dim f As New AccEdit.AccBill With {.iFuncID = 1701, .iOperationID = 35010}

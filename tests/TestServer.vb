@@ -33,6 +33,15 @@ Friend Module TestServer
         Return CType(oType.GetField(sField, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oForm), DataSet).Tables(0)
     End Function
 
+    ' An account saved through AccEdit's account form as a user enters it (code, direction 1/-1, class).
+    Friend Sub PSaveAccount(ByVal sCode As String, ByVal iDCID As Integer, ByVal iClassID As Integer)
+        Dim f As New AccEdit.Account With {.accbrowse = New ClientShare.AccBrowse, .iOperationID = 35010}
+        PRun(f, "PLoadData")
+        Dim r = PData(f, "objDataSet").Rows(0)
+        r("JAccCode") = sCode : r("JAccName") = "科目" & sCode : r("JDCID") = iDCID : r("JClassID") = iClassID
+        PRun(f, "PSave")
+    End Sub
+
     Friend Function PSelect(ByVal sTable As String, ByVal sCondition As String) As DataTable
         Return ClientShare.UISupportForm.objClientData.PSelect(sTable, sCondition).Tables(0)
     End Function

@@ -73,10 +73,20 @@ Public Class RowColumn
         For Each oRow As DataRow In oBodyDS.Tables(0).Rows
             Dim sField As String = oRow("JFieldName").ToString
             If oGrid.Cols.Contains(sField) Then
-                If oBodyDS.Tables(0).Columns.Contains("JCustomName") AndAlso oRow("JCustomName").ToString <> "" Then oGrid.Cols(sField).Caption = oRow("JCustomName").ToString
+                Dim sCaption As String = If(oBodyDS.Tables(0).Columns.Contains("JCustomName"), oRow("JCustomName").ToString, "")
+                If sCaption = "" AndAlso oBodyDS.Tables(0).Columns.Contains("JSystemName") Then sCaption = oRow("JSystemName").ToString
+                If sCaption <> "" Then PSetCaption(oGrid, oGrid.Cols(sField).Index, sCaption)
                 If oBodyDS.Tables(0).Columns.Contains("JColumnWidth") AndAlso Val(oRow("JColumnWidth").ToString) > 0 Then oGrid.Cols(sField).Width = CInt(oRow("JColumnWidth"))
             End If
         Next
+    End Sub
+
+    ''' <summary>列标题换成 sCaption：各表头行中仍是原标题的格子一并换掉（下层的分项不动）。</summary>
+    Private Sub PSetCaption(ByVal oGrid As C1FlexGrid, ByVal iCol As Integer, ByVal sCaption As String)
+        For r As Integer = 1 To oGrid.Rows.Fixed - 1
+            If CStr(oGrid(r, iCol)) = oGrid.Cols(iCol).Caption Then oGrid(r, iCol) = sCaption
+        Next
+        oGrid.Cols(iCol).Caption = sCaption
     End Sub
 
     ''' <summary>同 PCorrectColumnWidth，另外隐藏表体中没有的列。</summary>

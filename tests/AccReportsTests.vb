@@ -1,0 +1,121 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+Imports ClientDataManage
+
+' 013 CALDETRO's books as a user runs them: accounts 1001/6001/4103, two balanced vouchers saved, audited and
+' 记账 (AccEdit, 006 AccData), then the reports of 011 opened as CALDETRO opens them (query dialog answered
+' with the current month). Needs PostgreSQL with role sa / password sa.
+Public Class AccReportsTests
+    Private Shared ReadOnly oServer As SqlServerStandIn.TdsServer = TestServer.PStartStandIn()
+    Private Shared ReadOnly iCreate As Integer
+    Private Shared ReadOnly sError As String = ""
+
+    Shared Sub New()
+        iCreate = TestServer.PCreateAccountSet("MELVARIX9970", sError)
+        BasicClientData.objTransBasic = New DataAccess.TransBasic
+        BasicClientData.objTransData = New DataAccess.TransData
+        BasicClientData.objQueryData = New DataAccess.QueryData
+        BasicClientData.objTransAccBill = New DataAccess.TransAccBill
+        SystemShare.ServerMangBasic.iUserCount = 3
+        BasicClientData.iDALPara = {9970, DataAccess.MiddleLayerPara.iClientVer, 1, 0, 0, 0}
+        ClientShare.UISupportForm.objClientData = New ClientData
+        ClientPara.iCurYear = Today.Year : ClientPara.iCurMonth = Today.Month
+        ClientPara.iUserID = 1 : ClientPara.iDeptID = 1
+        If iCreate <> 1 Then Exit Sub
+        Using PAnswer()
+            PSaveAccount("1001", 1, 1) : PSaveAccount("6001", -1, 5) : PSaveAccount("4103", -1, 3)
+            For Each v In {New Object() {"6001", 300D}, New Object() {"4103", 50.5D}}
+                Dim f As New AccEdit.AccBill With {.iFuncID = 1701, .iOperationID = 35010}
+                f.Show()
+                Dim g = PData(f, "objDataSet")
+                g.Rows.Add(g.NewRow) : g.Rows.Add(g.NewRow)
+                g.Rows(0)("JMemo") = "收现" : g.Rows(0)("JAccID") = PAccID("1001") : g.Rows(0)("JDebitAmt") = v(1)
+                g.Rows(1)("JMemo") = "收现" : g.Rows(1)("JAccID") = PAccID(v(0)) : g.Rows(1)("JCreditAmt") = v(1)
+                PRun(f, "PSave")
+                f.Close()
+            Next
+            Dim b As New AccEdit.AccBillBrowse With {.iFuncID = 1701, .iOperationID = 35040}
+            b.Show()
+            Dim flg = CType(GetType(AccEdit.AccGridForm).GetProperty("flgAcc", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(b), C1.Win.C1FlexGrid.C1FlexGrid)
+            For i = 0 To 1
+                flg.Row = flg.Rows.Fixed + i
+                b.GetType().GetMethod("PRun", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(b, {"PChkBill"})
+            Next
+            b.Close()
+            Call New AccData().PChargeAccount(True)
+        End Using
+    End Sub
+
+    Private Shared Function PAccID(ByVal sCode As String) As Integer
+        Return CInt(PSelect("TAccount", " where JAccCode = '" & sCode & "'").Rows(0)("JID"))
+    End Function
+
+    ' Modal windows answered as a user answers them: the query dialog with this month, questions with 是.
+    Private Shared Function PAnswer() As IDisposable
+        Dim oTimer As New Timer With {.Interval = 300}
+        AddHandler oTimer.Tick, Sub()
+                                    For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToArray
+                                        If TypeOf f Is QueryClient.TSReportQueryConditionForm Then
+                                            CType(f, QueryClient.TSReportQueryConditionForm).PSetCondition(Today.AddDays(1 - Today.Day), Today)
+                                            f.DialogResult = DialogResult.OK
+                                        Else
+                                            f.DialogResult = DialogResult.Yes
+                                        End If
+                                    Next
+                                End Sub
+        oTimer.Start()
+        Return oTimer
+    End Function
+
+    ' The report as CALDETRO opens it (MDIForm.4: iReportJID, bMemSys; the query dialog answered), its grid.
+    Private Shared Function POpenReport(ByVal iReportJID As Integer) As C1.Win.C1FlexGrid.C1FlexGrid
+        Dim f As New QueryClient.TSReportOutputForm With {.iReportJID = iReportJID, .bMemSys = True}
+        Using PAnswer()
+            f.Show()
+        End Using
+        Return CType(GetType(QueryClient.TSReportOutputForm).GetField("_grdList", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), C1.Win.C1FlexGrid.C1FlexGrid)
+    End Function
+
+    ' 科目余额表, 总账, 明细账 and 科目汇总表 of the month show the vouchers' debit on 1001 (350.50) in a visible column; the
+    ' administrator sees amounts (数量金额权限), and 科目汇总表's columns carry their captions from the report body.
+    <Fact>
+    Public Sub BooksOfTheMonthShowTheVouchers()
+        Assert.True(iCreate = 1, sError)
+        For Each iRep In {61751, 61752, 61753, 61754}
+            Using g = POpenReport(iRep)
+                Dim iCol = g.Cols("JDebitAmt").Index
+                Assert.True(g.Cols(iCol).Visible, iRep & " JDebitAmt hidden")
+                Assert.Contains(Enumerable.Range(g.Rows.Fixed, g.Rows.Count - g.Rows.Fixed), Function(r) Val(CStr(If(g(r, iCol), "").ToString)) = 350.5)
+                If iRep = 61754 Then Assert.Equal("本期借方金额", CStr(g(0, iCol)))
+                g.FindForm.Close()
+            End Using
+        Next
+    End Sub
+
+    ' 凭证生成 of a 费用单 (1503): the middle layer groups the expense lines by their item (JAux3), which the bill's line
+    ' view gives, so the voucher is made and its debit line keeps the item.
+    <Fact>
+    Public Sub ExpenseBillMakesItsVoucher()
+        Assert.True(iCreate = 1, sError)
+        Using c As New Data.SqlClient.SqlConnection("data source=127.0.0.1," & oServer.iPort & ";initial Catalog=MELVARIX9970;user id=sa;password=sa")
+            c.Open()
+            Using cmd As New Data.SqlClient.SqlCommand("INSERT TIncomeExpensesBill (JBillType,JDeptID,JBillDate,JBillCode,JBillAmt) VALUES (1503,1,'" & Today.ToString("yyyy-MM-dd") & "','FY01',80) " &
+                "INSERT TIncomeExpensesGrid (JBillID,JClassID,JGridAmt) SELECT max(JID),7,80 FROM TIncomeExpensesBill " &
+                "INSERT TAccForBillTrans (JDeptID,JFunctionID,JItemID,JAccID) VALUES (1,306102,7," & PAccID("4103") & "),(1,307101,0," & PAccID("1001") & ")", c)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Using oTimer = PAnswer(), f As New AccEdit.CreateAccBillForm With {.iFunctionID = 80123}
+            f.Show()
+            CType(f.GetType.GetField("cmbKind", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), ComboBox).SelectedIndex = 8 ' 费用单
+            PRun(f, "PLoadData")
+            f.GetType().GetMethod("PRun", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {"PAutoGen"})
+        End Using
+        Assert.True(CInt(PSelect("TIncomeExpensesBill", " where JBillCode = 'FY01'").Rows(0)("JAccBillID")) > 0)
+        Dim oDebit = PSelect("TAccGrid", " where JDebitAmt = 80").Rows.Cast(Of DataRow).Single
+        Assert.Equal(PAccID("4103"), CInt(oDebit("JAccID")))
+        Assert.Equal(7, CInt(oDebit("JAux3")))
+    End Sub
+
+End Class
