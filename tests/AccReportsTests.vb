@@ -78,7 +78,7 @@ Public Class AccReportsTests
     End Function
 
     ' 科目余额表, 总账, 明细账 and 科目汇总表 of the month show the vouchers' debit on 1001 (350.50) in a visible column; the
-    ' administrator sees amounts (数量金额权限), and 科目汇总表's columns carry their captions from the report body.
+    ' administrator sees amounts (数量金额权限), and 科目汇总表's columns carry the report body's captions and pixel widths.
     <Fact>
     Public Sub BooksOfTheMonthShowTheVouchers()
         Assert.True(iCreate = 1, sError)
@@ -87,7 +87,7 @@ Public Class AccReportsTests
                 Dim iCol = g.Cols("JDebitAmt").Index
                 Assert.True(g.Cols(iCol).Visible, iRep & " JDebitAmt hidden")
                 Assert.Contains(Enumerable.Range(g.Rows.Fixed, g.Rows.Count - g.Rows.Fixed), Function(r) Val(CStr(If(g(r, iCol), "").ToString)) = 350.5)
-                If iRep = 61754 Then Assert.Equal("本期借方金额", CStr(g(0, iCol)))
+                If iRep = 61754 Then Assert.Equal("本期借方金额", CStr(g(0, iCol))) : Assert.Equal(80, g.Cols(iCol).Width) ' JCoustomWith, pixels
                 g.FindForm.Close()
             End Using
         Next

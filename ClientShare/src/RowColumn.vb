@@ -76,7 +76,10 @@ Public Class RowColumn
                 Dim sCaption As String = If(oBodyDS.Tables(0).Columns.Contains("JCustomName"), oRow("JCustomName").ToString, "")
                 If sCaption = "" AndAlso oBodyDS.Tables(0).Columns.Contains("JSystemName") Then sCaption = oRow("JSystemName").ToString
                 If sCaption <> "" Then PSetCaption(oGrid, oGrid.Cols(sField).Index, sCaption)
-                If oBodyDS.Tables(0).Columns.Contains("JColumnWidth") AndAlso Val(oRow("JColumnWidth").ToString) > 0 Then oGrid.Cols(sField).Width = CInt(oRow("JColumnWidth"))
+                ' JCoustomWith holds the width in pixels (AccountSet's step sets it by column kind); JColumnWidth serves where it is 0
+                Dim iWidth As Integer = CInt(Val(If(oBodyDS.Tables(0).Columns.Contains("JCoustomWith"), oRow("JCoustomWith").ToString, "")))
+                If iWidth <= 0 AndAlso oBodyDS.Tables(0).Columns.Contains("JColumnWidth") Then iWidth = CInt(Val(oRow("JColumnWidth").ToString))
+                If iWidth > 0 Then oGrid.Cols(sField).Width = iWidth
             End If
         Next
     End Sub
