@@ -124,7 +124,7 @@ End Class
 ' One report of each family through TSReportOutputForm's own loading, with the condition the query dialog
 ' (TSReportQueryConditionForm) builds for the report and hands over as its 查询 button does: a purchase bill
 ' before and one in the period, a sale bill, a stock move, an overage bill, a retail bill and a payment, all
-' of department 01 (whose TDeptPara 7007 row the views read) and seen by the administrator.
+' of department 01 (whose TDeptPara 7007 row, which the views read, the template holds) and seen by the administrator.
 Public Class QueryClientFamilyTests
     Implements IDisposable
     Private Shared ReadOnly oServer As SqlServerStandIn.TdsServer = TestServer.PStartStandIn()
@@ -138,7 +138,6 @@ Public Class QueryClientFamilyTests
             c.Open()
             Using cmd As New Data.SqlClient.SqlCommand("INSERT TGoods (JGoodsCode,JGoodsName) VALUES ('G01','笔'),('G02','纸') " &
                     "INSERT TSupClient (JSupClientCode,JSupClientName) VALUES ('S01','文具厂') INSERT TStock (JClassCode,JClassName,JDeptID) VALUES ('01','仓库',1) " &
-                    "INSERT TDeptPara (JDeptID,JParaID,JPara) VALUES (1,7007,0) " &
                     "INSERT TStockIOBill (JBillDate,JBillType,JBillCode,JDeptID,JStockID,JSupClientID,JBillAmt,JUseID) VALUES " &
                     "('2024-03-02',1101,'CG01',1,1,1,20,0),('2024-03-10',1101,'CG02',1,1,1,30,0),('2024-03-12',1201,'XS01',1,1,1,15,0),('2024-03-15',1203,'DB01',1,1,0,0,0),('2024-03-16',1104,'PY01',1,1,0,3,0) " &
                     "INSERT TStockIOGrid (JBillID,JGoodsID,JGridQty,JGridPrice,JGridAmt,JTaxRate,JDiscRate) VALUES (1,1,2,10,20,0,1),(2,1,3,10,30,0,1),(3,1,1,15,15,0,1),(4,1,1,10,10,0,1),(5,2,1,3,3,0,1) " &
