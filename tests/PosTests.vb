@@ -122,8 +122,23 @@ Public Class PosTests
             PRun(oPos, "mnuLocalCollect_Click", Nothing, EventArgs.Empty)
         End Using
         oTimer.Stop()
-        ' the bill's card payment and the cash remainder, then the day's subtotal and the total
-        Assert.Equal({"收款员=10", "收款员=20", "小计=30", "合计=30"}, oSeen.Rows.Cast(Of DataRow).Select(Function(r) r("JInputrName") & "=" & CDec(r("JBillAmt")).ToString("0")))
+        ' the bill's cash remainder and card payment (the settlement's name kept through the grouping by its
+        ' code), then the day's subtotal and the total
+        Assert.Equal({"收款员 现金=10", "收款员 储值卡=20", "小计 =30", "合计 =30"}, oSeen.Rows.Cast(Of DataRow).Select(Function(r) r("JInputrName") & " " & r("JSettlementName") & "=" & CDec(r("JBillAmt")).ToString("0")))
+    End Sub
+
+    ' 其他 → 充值卡操作 → 充值卡发放 (and 维护): the form opens on a new issue bill and its collection lines.
+    <Fact>
+    Public Sub CardIssueFormOpensOnItsBillAndCollectionLines()
+        Assert.True(iCreate = 1, sError)
+        ClientShare.UISupportForm.objClientData = New ClientData
+        Dim oTimer As New Windows.Forms.Timer With {.Interval = 2000} ' a refused query's message would wait for a click
+        AddHandler oTimer.Tick, Sub() Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(x) x.Modal).ToList.ForEach(Sub(x) x.Close())
+        oTimer.Start()
+        Dim f As New BasicEdit.SaveCardPutOutForm With {.iFunctionID = 30680, .iOperationID = 35010}
+        PRun(f, "PLoadRecord")
+        oTimer.Stop()
+        Assert.Equal(0, CType(f.GetType().GetField("oGridDS", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), DataSet).Tables(0).Rows.Count)
     End Sub
 
 End Class

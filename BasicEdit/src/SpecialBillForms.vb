@@ -133,7 +133,7 @@ Public Class SaveCardPutOutForm
 
     Public Sub New()
         MyBase.New()
-        PSetTables("储值卡发放", "TSaveCardSaleBill", "TSaveCard")
+        PSetTables("储值卡发放", "TSaveCardSaleBill", "TSaveCardSaleCollGrid")
     End Sub
 
     Protected Overrides Sub PLoadRecord()

@@ -349,22 +349,27 @@ Public Class RowColumn
         Return New TreeRelation().PTreeID(oTable, iParentID, 0)
     End Function
 
-    ''' <summary>按 sGroupFields（逗号分隔）分组，对 sSumField 求和。</summary>
+    ''' <summary>按 sGroupFields（逗号分隔）分组，对 sSumField 求和；其余列取各组第一行的值（如按 JUserCode 分组时的 JUserName）。</summary>
     Public Function PGroupByDataTable1(ByVal oTable As DataTable, ByVal sGroupFields As String, ByVal sSumField As String) As DataTable
-        Return PGroupByDataTable2(oTable, sGroupFields, sSumField, "")
+        Return PGroupByDataTable2(oTable, sGroupFields, sSumField, "", "", "", True)
     End Function
 
     ''' <summary>
     ''' 先按 sFilter 过滤，再按 sGroupFields 分组，对 sSumFields（逗号分隔）各列求和；结果按分组列排序。
     ''' 给出 sWeightField、sAvgField 时，另加 sAvgField 列为以 sWeightField 加权的平均值（如按金额加权的税率）。
     ''' </summary>
-    Public Function PGroupByDataTable2(ByVal oTable As DataTable, ByVal sGroupFields As String, ByVal sSumFields As String, Optional ByVal sFilter As String = "", Optional ByVal sWeightField As String = "", Optional ByVal sAvgField As String = "") As DataTable
+    Public Function PGroupByDataTable2(ByVal oTable As DataTable, ByVal sGroupFields As String, ByVal sSumFields As String, Optional ByVal sFilter As String = "", Optional ByVal sWeightField As String = "", Optional ByVal sAvgField As String = "", Optional ByVal bOtherColumns As Boolean = False) As DataTable
         Dim sGroups() As String = sGroupFields.Split(","c).Select(Function(s) s.Trim).ToArray
         Dim sSums() As String = sSumFields.Split(","c).Select(Function(s) s.Trim).Where(Function(s) s <> "").ToArray
         Dim oResult As New DataTable(oTable.TableName)
         For Each sName As String In sGroups.Concat(sSums)
             oResult.Columns.Add(sName, oTable.Columns(sName).DataType)
         Next
+        If bOtherColumns Then
+            For Each oCol As DataColumn In oTable.Columns
+                If Not oResult.Columns.Contains(oCol.ColumnName) Then oResult.Columns.Add(oCol.ColumnName, oCol.DataType)
+            Next
+        End If
         Dim bAvg As Boolean = sAvgField <> "" AndAlso sWeightField <> ""
         If bAvg AndAlso Not oResult.Columns.Contains(sAvgField) Then oResult.Columns.Add(sAvgField, GetType(Decimal))
         Dim oIndex As New Dictionary(Of String, DataRow)
@@ -374,8 +379,8 @@ Public Class RowColumn
             Dim oSumRow As DataRow = Nothing
             If Not oIndex.TryGetValue(sKey, oSumRow) Then
                 oSumRow = oResult.NewRow
-                For Each sName As String In sGroups
-                    oSumRow(sName) = oRow(sName)
+                For Each oCol As DataColumn In oResult.Columns
+                    If oTable.Columns.Contains(oCol.ColumnName) Then oSumRow(oCol) = oRow(oCol.ColumnName)
                 Next
                 For Each sName As String In sSums
                     oSumRow(sName) = 0
