@@ -119,7 +119,7 @@ Public Class ServerSettingsTests
         Assert.Equal("sa", PFind(f, "txtJLogPw").Text)
         PFind(f, "txtJServer").Text = sServer
         PClick(f, "btnPSure")
-        Assert.True(f.IsDisposed) ' 测试成功
+        Assert.True(New ExcelDataImport.DataAccess().PTestConnection("Master")) ' 测试成功
         Assert.Equal("sa", SystemShare.sysFunction.PGetPassNumber(New DataAccess.TransXml().PReadXml("SAdminCon.xml").Tables(0).Rows(0)("JLogPw")))
         Assert.NotNull(New ExcelDataImport.DataAccess().PSelectIntoDS("Master", "sysdatabases", "name", " where name like 'melvarix%'"))
     End Sub
