@@ -13,13 +13,7 @@ Public Class AccReportsTests
 
     Shared Sub New()
         iCreate = TestServer.PCreateAccountSet("MELVARIX9970", sError)
-        BasicClientData.objTransBasic = New DataAccess.TransBasic
-        BasicClientData.objTransData = New DataAccess.TransData
-        BasicClientData.objQueryData = New DataAccess.QueryData
-        BasicClientData.objTransAccBill = New DataAccess.TransAccBill
-        SystemShare.ServerMangBasic.iUserCount = 3
-        BasicClientData.iDALPara = {9970, DataAccess.MiddleLayerPara.iClientVer, 1, 0, 0, 0}
-        ClientShare.UISupportForm.objClientData = New ClientData
+        TestServer.PUseMiddleLayer(9970, 1)
         ClientPara.iCurYear = Today.Year : ClientPara.iCurMonth = Today.Month
         ClientPara.iUserID = 1 : ClientPara.iDeptID = 1
         If iCreate <> 1 Then Exit Sub

@@ -13,14 +13,7 @@ Public Class BasesTests
 
     Shared Sub New()
         iCreate = TestServer.PCreateAccountSet("MELVARIX9920", sError)
-        BasicClientData.objTransBasic = New DataAccess.TransBasic
-        BasicClientData.objTransData = New DataAccess.TransData
-        BasicClientData.objTransBill = New DataAccess.TransBill
-        BasicClientData.objTransOnlyBill = New DataAccess.TransOnlyBill
-        BasicClientData.objQueryData = New DataAccess.QueryData
-        SystemShare.ServerMangBasic.iUserCount = 3
-        BasicClientData.iDALPara = {9920, DataAccess.MiddleLayerPara.iClientVer, 1, 0, 0, 0}
-        ClientShare.UISupportForm.objClientData = New ClientData
+        TestServer.PUseMiddleLayer(9920, 1)
         ClientPara.iCurYear = Today.Year : ClientPara.iCurMonth = Today.Month ' the log-in's period, which the report forms read
     End Sub
 

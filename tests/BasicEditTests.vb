@@ -12,16 +12,7 @@ Public Class BasicEditTests
 
     Shared Sub New()
         iCreate = TestServer.PCreateAccountSet("MELVARIX9912", sError)
-        ' The client's remoting proxies replaced by the middle layer's own objects.
-        BasicClientData.objTransBasic = New DataAccess.TransBasic
-        BasicClientData.objTransData = New DataAccess.TransData
-        BasicClientData.objTransBill = New DataAccess.TransBill
-        BasicClientData.objTransOnlyBill = New DataAccess.TransOnlyBill
-        BasicClientData.objQueryData = New DataAccess.QueryData
-        ' The server in its trial mode (ServerLog: 3 users); this client is station 1.
-        SystemShare.ServerMangBasic.iUserCount = 3
-        BasicClientData.iDALPara = {9912, DataAccess.MiddleLayerPara.iClientVer, 1, 0, 0, 0}
-        ClientShare.UISupportForm.objClientData = New ClientData
+        TestServer.PUseMiddleLayer(9912, 1)
     End Sub
 
     ' A message box (a refused save) would wait for a click: it is closed, so that the test fails instead.

@@ -14,15 +14,7 @@ Public Class CaldetroTests
 
     Shared Sub New()
         iCreate = TestServer.PCreateAccountSet("MELVARIX9913", sError)
-        BasicClientData.objTransBasic = New DataAccess.TransBasic
-        BasicClientData.objTransData = New DataAccess.TransData
-        BasicClientData.objTransBill = New DataAccess.TransBill
-        BasicClientData.objTransAccBill = New DataAccess.TransAccBill
-        BasicClientData.objQueryData = New DataAccess.QueryData
-        ' station 1 of a trial server (3 users)
-        BasicClientData.iDALPara = {9913, DataAccess.MiddleLayerPara.iClientVer, 1, 0, 0, 0}
-        SystemShare.ServerMangBasic.iUserCount = 3
-        ClientShare.UISupportForm.objClientData = New ClientData
+        TestServer.PUseMiddleLayer(9913, 1)
         ClientPara.iUserID = 1 : ClientPara.iDeptID = 0 : ClientPara.iCurYear = Today.Year : ClientPara.iCurMonth = Today.Month
     End Sub
 

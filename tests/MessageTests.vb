@@ -14,12 +14,7 @@ Public Class MessageTests
         iCreate = TestServer.PCreateAccountSet("MELVARIX9950", sError)
         PExecute("INSERT TUser (JUserCode,JUserName,JUserGroupID,JSendInformID) VALUES ('u2','张三',1,1),('u3','李四',1,1) " &
                  "INSERT TMemberCard (JEmpCode,JEmpName,JMobileNumber) VALUES ('M01','王五','13800000001'),('M02','赵六','13800000002')")
-        BasicClientData.objTransBasic = New DataAccess.TransBasic
-        BasicClientData.objTransData = New DataAccess.TransData
-        BasicClientData.objQueryData = New DataAccess.QueryData
-        SystemShare.ServerMangBasic.iUserCount = 3
-        BasicClientData.iDALPara = {9950, DataAccess.MiddleLayerPara.iClientVer, 1, 0, 0, 0}
-        ClientShare.UISupportForm.objClientData = New ClientData
+        TestServer.PUseMiddleLayer(9950, 1)
         For Each f In GetType(BasicClientData).GetFields().Where(Function(x) x.IsStatic AndAlso x.FieldType.IsInterface)
             If Runtime.Remoting.RemotingServices.IsTransparentProxy(f.GetValue(Nothing)) Then f.SetValue(Nothing, Nothing)
         Next

@@ -74,11 +74,7 @@ Public Class QueryClientReportTests
                 "INSERT TStockIOGrid (JBillID,JGoodsID,JGridQty,JGridPrice,JGridAmt,JTaxRate) VALUES (1,1,2,5,10,0),(1,1,1,5,5,0),(1,2,1,3,3,0)"
             Using cmd As New Data.SqlClient.SqlCommand(sSql, c) : cmd.ExecuteNonQuery() : End Using
         End Using
-        ClientDataManage.BasicClientData.objTransBasic = New DataAccess.TransBasic
-        ClientDataManage.BasicClientData.objTransData = New DataAccess.TransData
-        ClientDataManage.BasicClientData.objQueryData = New DataAccess.QueryData
-        ClientDataManage.BasicClientData.iDALPara = {9914, DataAccess.MiddleLayerPara.iClientVer, 0, 0, 0, 0}
-        ClientShare.UISupportForm.objClientData = New ClientDataManage.ClientData
+        TestServer.PUseMiddleLayer(9914, 0)
         ' the remoting proxies that New ClientData made for the other services are dropped again (other tests make their own)
         For Each f In GetType(ClientDataManage.BasicClientData).GetFields().Where(Function(x) x.IsStatic AndAlso x.FieldType.IsInterface)
             If Runtime.Remoting.RemotingServices.IsTransparentProxy(f.GetValue(Nothing)) Then f.SetValue(Nothing, Nothing)
@@ -150,11 +146,7 @@ Public Class QueryClientFamilyTests
     End Sub
 
     Public Sub New()
-        ClientDataManage.BasicClientData.objTransBasic = New DataAccess.TransBasic
-        ClientDataManage.BasicClientData.objTransData = New DataAccess.TransData
-        ClientDataManage.BasicClientData.objQueryData = New DataAccess.QueryData
-        ClientDataManage.BasicClientData.iDALPara = {9940, DataAccess.MiddleLayerPara.iClientVer, 0, 0, 0, 0}
-        ClientShare.UISupportForm.objClientData = New ClientDataManage.ClientData
+        TestServer.PUseMiddleLayer(9940, 0)
         For Each f In GetType(ClientDataManage.BasicClientData).GetFields().Where(Function(x) x.IsStatic AndAlso x.FieldType.IsInterface)
             If Runtime.Remoting.RemotingServices.IsTransparentProxy(f.GetValue(Nothing)) Then f.SetValue(Nothing, Nothing)
         Next

@@ -46,4 +46,18 @@ Friend Module TestServer
         Return ClientShare.UISupportForm.objClientData.PSelect(sTable, sCondition).Tables(0)
     End Function
 
+    ' The client's remoting proxies replaced by the middle layer's own objects: a client of account set iAccount,
+    ' station iStation of the server in its trial mode (ServerLog: 3 users).
+    Friend Sub PUseMiddleLayer(ByVal iAccount As Integer, ByVal iStation As Integer)
+        ClientDataManage.BasicClientData.objTransBasic = New DataAccess.TransBasic
+        ClientDataManage.BasicClientData.objTransData = New DataAccess.TransData
+        ClientDataManage.BasicClientData.objTransBill = New DataAccess.TransBill
+        ClientDataManage.BasicClientData.objTransOnlyBill = New DataAccess.TransOnlyBill
+        ClientDataManage.BasicClientData.objTransAccBill = New DataAccess.TransAccBill
+        ClientDataManage.BasicClientData.objQueryData = New DataAccess.QueryData
+        SystemShare.ServerMangBasic.iUserCount = 3
+        ClientDataManage.BasicClientData.iDALPara = {iAccount, DataAccess.MiddleLayerPara.iClientVer, iStation, 0, 0, 0}
+        ClientShare.UISupportForm.objClientData = New ClientDataManage.ClientData
+    End Sub
+
 End Module
