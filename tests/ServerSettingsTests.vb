@@ -80,7 +80,7 @@ Public Class ServerSettingsTests
         Assert.Equal(1, New RalraRix.ServerData().PRunSelectCmd("select name from sysdatabases where name = 'master'", 0).Tables(0).Rows.Count)
     End Sub
 
-    ' 财务数据清除, partly: vouchers before the month chosen go, the later ones stay; 分销数据清除 in full.
+    ' 财务数据清除 and 分销数据清除, partly: bills before the month chosen go, the later ones stay; 分销数据清除 in full.
     <Fact>
     Public Sub ClearsRemoveTheirRows()
         Dim sDB = "MELVARIX9930", sError = "", o As New RalraRix.ServerData
@@ -97,8 +97,16 @@ Public Class ServerSettingsTests
             PClick(f, "btnPSure")
             Dim oDS = o.PRunSelectCmd("select JBillDate from TAccBill", 9930)
             Assert.Equal({#6/1/2025#}, oDS.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CDate(r(0))).ToArray())
+            ' 分销数据清除 keeping June on: every bill table it names has JBillDate, so May's bill and its detail go, June's stay
+            o.PRunCmd("insert into TStockIOBill (JBillDate) values ('2025-05-31') insert into TStockIOBill (JBillDate) values ('2025-06-01') insert into TStockIOGrid (JBillID) select JID from TStockIOBill", 9930)
+            f = New RalraRix.BackupAccountForm With {.iOperationID = 3, .oListDS = oList}
+            f.Show()
+            CType(PFind(f, "rdbClearPart"), RadioButton).Checked = True
+            CType(PFind(f, "nudYear"), NumericUpDown).Value = 2025 : CType(PFind(f, "nudMonth"), NumericUpDown).Value = 6
+            PClick(f, "btnPSure")
+            oDS = o.PRunSelectCmd("select TStockIOBill.JBillDate from TStockIOGrid left join TStockIOBill on TStockIOBill.JID = TStockIOGrid.JBillID", 9930)
+            Assert.Equal({#6/1/2025#}, oDS.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CDate(r(0))).ToArray())
             ' 分销数据清除, all of it: every table it names is there, so the bills go
-            o.PRunCmd("insert into TStockIOBill (JBillDate) values ('2025-06-01')", 9930)
             f = New RalraRix.BackupAccountForm With {.iOperationID = 3, .oListDS = oList}
             f.Show()
             PClick(f, "btnPSure")

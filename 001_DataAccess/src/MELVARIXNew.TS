@@ -2236,6 +2236,7 @@ CREATE TABLE TQuotationBill (
   JSecondDeptID int DEFAULT 0,
   JSupClientID int DEFAULT 0,
   JBillCode varchar(20) DEFAULT '',
+  JBillDate timestamp(0),
   PRIMARY KEY (JID)
 );
 CREATE TABLE TUser (
