@@ -112,4 +112,76 @@ Public Class AccReportsTests
         Assert.Equal(7, CInt(oDebit("JAux3")))
     End Sub
 
+    ' 固定资产: a card (12000, 60 months) saved with its depreciation expense account, 计提 and 生成 in 计提折旧: the voucher
+    ' debits the expense account and credits 累计折旧 with 200 each.
+    <Fact>
+    Public Sub DepreciationMakesBalancedVoucher()
+        Assert.True(iCreate = 1, sError)
+        Using PAnswer()
+            PSaveAccount("1601", 1, 1) : PSaveAccount("1602", -1, 1) : PSaveAccount("6602", 1, 5)
+            Using c As New Data.SqlClient.SqlConnection("data source=127.0.0.1," & oServer.iPort & ";initial Catalog=MELVARIX9970;user id=sa;password=sa")
+                c.Open()
+                Call New Data.SqlClient.SqlCommand("UPDATE TAccount SET JAccName = '累计折旧' WHERE JAccCode = '1602'", c).ExecuteNonQuery()
+            End Using
+            Dim f As New AccEdit.FixedAsset With {.iFunctionID = 30773, .iOperationID = 35010, .AssetInputStatus = 1}
+            f.Show()
+            CType(GetType(AccEdit.FixedAsset).GetField("cmbExpenses", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), ComboBox).SelectedValue = PAccID("6602")
+            PPress(f, "PAdding")
+            Dim r = PData(f, "objDataSet").Rows(0)
+            r("JAssetName") = "电脑" : r("JOpenAmt") = 12000D : r("JUseableMonth") = 60D : r("JFixAccID") = PAccID("1601") : r("JDepreciationAccID") = PAccID("1602")
+            PRun(f, "PSave")
+            f.Close()
+            ClientPara.iCurrYearMonth = Today.Year * 100 + Today.Month ' as the log-in sets it
+            Dim d As New AccEdit.AssetDepreciation With {.iFunctionID = 1705}
+            d.Show()
+            PPress(d, "PCalculator")
+            PPress(d, "PSave")
+            PPress(d, "PAutoGen")
+            d.Close()
+        End Using
+        Dim g = PSelect("TAccGrid", " where JBillID = (select JBillID from TAccGrid where JDebitAmt = 200)").Rows.Cast(Of DataRow)
+        Assert.Equal({PAccID("6602"), PAccID("1602")}, g.Select(Function(x) CInt(x("JAccID"))).OrderByDescending(Function(x) x = PAccID("6602")))
+        Assert.Equal(g.Sum(Function(x) CDec(x("JDebitAmt"))), g.Sum(Function(x) CDec(x("JCreditAmt"))))
+    End Sub
+
+    ' 多栏式明细账: a ledger defined with two columns (6001, 4103) in AccEdit's AccMultiCol, then opened as the program opens it
+    ' (the query dialog picks the ledger): one amount column per defined account, with the vouchers' 300 on 6001.
+    <Fact>
+    Public Sub MultiColumnLedgerShowsItsColumns()
+        Assert.True(iCreate = 1, sError)
+        Using PAnswer()
+            Dim f As New AccEdit.AccMultiCol With {.iFunctionID = 61764}
+            f.Show()
+            PPress(f, "PAdding")
+            Dim r = PData(f, "objDataSet").Rows(0)
+            r("JMultiColName") = "收入" : r("JAccID") = PAccID("6001")
+            For Each s In {"6001", "4103"}
+                PPress(f, "PAutoGen")
+                Dim t = CType(GetType(AccEdit.AccMultiCol).GetField("oColDS", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), DataSet).Tables(0)
+                t.Rows(t.Rows.Count - 1)("JAccID") = PAccID(s) : t.Rows(t.Rows.Count - 1)("JDisplayName") = "科目" & s
+            Next
+            PPress(f, "PSave")
+            f.Close()
+        End Using
+        Assert.Equal(2, PSelect("TAccMultiColGrid", " where JBillID = (select JID from TAccMultiColBill where JMultiColName = '收入')").Rows.Count)
+        Using g = POpenReport(61764)
+            Dim iCol = g.Cols("JAccMutilCol_" & PAccID("6001") & "Amt").Index
+            Assert.True(g.Cols(iCol).Visible)
+            Assert.Contains(Enumerable.Range(g.Rows.Fixed, g.Rows.Count - g.Rows.Fixed), Function(i) Val(CStr(If(g(i, iCol), "").ToString)) = 300)
+            g.FindForm.Close()
+        End Using
+    End Sub
+
+    ' 日记账 (61763) offers the accounts to pick: its columns are 明细账's (the template copies them as the code's upgrade
+    ' step does), so the report gets past its column check to the account list.
+    <Fact>
+    Public Sub JournalOffersTheAccounts()
+        Assert.True(iCreate = 1, sError)
+        Using g = POpenReport(61763)
+            Dim cmb = CType(GetType(QueryClient.TSReportOutputForm).GetField("_cmbAccID", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(g.FindForm), ComboBox)
+            Assert.Contains(cmb.Items.Cast(Of DataRowView), Function(r) CStr(r("JAccName")) = "1001 科目1001")
+            g.FindForm.Close()
+        End Using
+    End Sub
+
 End Class

@@ -96,15 +96,85 @@ Public Class CaldetroTests
         Dim o = ClientShare.UISupportForm.objClientData
         Dim h = o.PSelect("TAccBill", " where JBillType = " & iClass).Tables(0)
         Assert.Equal(1, CInt(h.Rows(0)("JBillCode")))
+        Assert.Equal(0, CInt(h.Rows(0)("JMakerID"))) ' not 记账 until 记账 (books read JMakerID > 0)
         Assert.Equal(100D, CDec(o.PSelect("TAccGrid", " where JBillID = " & CInt(h.Rows(0)("JID")) & " and JAccID = " & iIncome).Tables(0).Rows(0)("JCreditAmt")))
         ' audited in the voucher list (1701, 35040): the checker is the operator, a second press takes it back
         Dim b As New AccEdit.AccBillBrowse With {.iFuncID = 1701, .iOperationID = 35040, .oAccBillEdit = New AccEdit.AccBill}
         b.Show()
         PCall(b, "PRun", "PChkBill")
         Assert.Equal(1, CInt(o.PSelect("TAccBill", " where JID = " & CInt(h.Rows(0)("JID"))).Tables(0).Rows(0)("JChkrID")))
+        ' 记账 (the middle layer's PChargeAccount, as AccData calls it) sets the poster, 反记账 clears it
+        For Each bMark In {True, False}
+            Assert.Equal(1, New DataAccess.TransAccBill().PChargeAccount(BasicClientData.iDALPara, bMark, 1))
+            Assert.Equal(If(bMark, 1, 0), CInt(o.PSelect("TAccBill", " where JID = " & CInt(h.Rows(0)("JID"))).Tables(0).Rows(0)("JMakerID")))
+        Next
         PCall(b, "PRun", "PChkBill")
         Assert.Equal(0, CInt(o.PSelect("TAccBill", " where JID = " & CInt(h.Rows(0)("JID"))).Tables(0).Rows(0)("JChkrID")))
         b.Close()
+    End Sub
+
+    ' 凭证类别 and 出纳日记账: two rows added and saved at once are both written (the middle layer writes every row only
+    ' under the V names of these tables).
+    <Fact>
+    Public Sub GridFormsSaveEveryNewRow()
+        Assert.True(iCreate = 1, sError)
+        PAnswerBoxes()
+        Dim iClasses = TestServer.PSelect("TAccBillClass", "").Rows.Count
+        Dim f As New AccEdit.AccBillClass With {.iFunctionID = 33520}
+        f.Show()
+        Dim t = TestServer.PData(f, "objDataSet")
+        For Each s In {"转1", "转2"}
+            PPress(f, "PAdding")
+            t.Rows(t.Rows.Count - 1)("JClassCode") = s : t.Rows(t.Rows.Count - 1)("JClassName") = s
+        Next
+        Assert.True(CBool(PCall(f, "PSave")))
+        f.Close()
+        Assert.Equal(iClasses + 2, TestServer.PSelect("TAccBillClass", "").Rows.Count)
+        Dim c As New AccEdit.CasherBrowse With {.iFuncID = 11787}
+        c.Show()
+        t = TestServer.PData(c, "objDataSet")
+        For Each d In {10D, 20D}
+            PPress(c, "PAdding")
+            t.Rows(t.Rows.Count - 1)("JDebitAmt") = d : t.Rows(t.Rows.Count - 1)("JCreditAmt") = 0D
+        Next
+        Assert.True(CBool(PCall(c, "PSave")))
+        c.Close()
+        Assert.Equal(30D, TestServer.PSelect("TUnitBankDaily", "").Rows.Cast(Of DataRow).Sum(Function(r) CDec(r("JDebitAmt"))))
+    End Sub
+
+    ' 部门资料 (BasicEdit, as CALDETRO opens it: 30100, choose type 2): a new department under the picked branch (总部, type 1)
+    ' is a department (type 0) there, so the middle layer's walk to its accounting branch ends and the save returns.
+    <Fact>
+    Public Sub NewDepartmentSavesUnderThePickedBranch()
+        Assert.True(iCreate = 1, sError)
+        PAnswerBoxes()
+        Dim f As New BasicEdit.BasicSortForm With {.iFunctionID = 30100, .iChooseType = 2}
+        f.Show()
+        Dim g = CType(GetType(BasicEdit.BasicGridForm).GetProperty("flgBasic", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), C1.Win.C1FlexGrid.C1FlexGrid)
+        g.Row = g.Rows.Fixed ' 01 总部
+        PPress(f, "PAdding")
+        Dim t = TestServer.PData(f, "objDataSet")
+        t.Rows(t.Rows.Count - 1)("JClassCode") = "0101" : t.Rows(t.Rows.Count - 1)("JClassName") = "财务部"
+        Dim oSave = Threading.Tasks.Task.Run(Function() CBool(PCall(f, "PSave")))
+        Assert.True(oSave.Wait(60000), "the save did not return")
+        Assert.True(oSave.Result)
+        f.Close()
+        Dim r = TestServer.PSelect("TDepartment", " where JClassCode = '0101'").Rows(0)
+        Assert.Equal({1, 0, 1}, {CInt(r("JParentID")), CInt(r("JDeptType")), CInt(r("JIndieDeptID"))})
+    End Sub
+
+    ' 职员 (31200) shown and saved: the record's binary column is not bound to a text box, so validation passes.
+    <Fact>
+    Public Sub EmployeeShownAndSaved()
+        Assert.True(iCreate = 1, sError)
+        PAnswerBoxes()
+        Dim f As New BasicEdit.EmployeeForm With {.iFunctionID = 31200, .iOperationID = 35010}
+        f.Show()
+        Dim r = TestServer.PData(f, "objDataSet").Rows(0)
+        r("JEmpCode") = "E01" : r("JEmpName") = "张三"
+        Assert.True(CBool(PCall(f, "PSave")))
+        f.Close()
+        Assert.Equal("张三", TestServer.PSelect("TEmployee", " where JEmpCode = 'E01'").Rows(0)("JEmpName"))
     End Sub
 
 End Class

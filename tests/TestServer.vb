@@ -60,4 +60,11 @@ Friend Module TestServer
         ClientShare.UISupportForm.objClientData = New ClientDataManage.ClientData
     End Sub
 
+    ' The form's toolbar button as a user presses it.
+    Friend Sub PPress(ByVal oForm As ClientShare.UISupportForm, ByVal sTag As String)
+        Dim oBar = CType(GetType(ClientShare.UISupportForm).GetProperty("tlbUISupport", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oForm), Windows.Forms.ToolBar)
+        Dim oButton = oBar.Buttons.Cast(Of Windows.Forms.ToolBarButton).First(Function(b) CStr(b.Tag) = sTag)
+        oForm.GetType.GetMethod("tlbUISupport_ButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oForm, {oBar, New Windows.Forms.ToolBarButtonClickEventArgs(oButton)})
+    End Sub
+
 End Module

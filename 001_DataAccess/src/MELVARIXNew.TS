@@ -13508,3 +13508,7 @@ INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustom
   (60185, 110, 'JInputrName', '操作员', '操作员', 20, '1', true, 0, 80),
   (60185, 120, 'JChkrName', '审核人', '审核人', 20, '1', true, 0, 80),
   (60185, 130, 'JMemo', '备注', '备注', 20, '1', true, 0, 80);
+-- 61763 日记账, 61764 多栏账: the columns of 61753 明细账, as the code's upgrade step (AccountSet PAfterCreate2009_2_20090413 and the 61764 step) copies them
+INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith)
+  SELECT f.jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith
+  FROM tbodycol, (VALUES (61763), (61764)) AS f (jfunctionid) WHERE tbodycol.jfunctionid = 61753;

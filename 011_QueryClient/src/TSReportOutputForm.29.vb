@@ -280,6 +280,7 @@ Partial Public Class TSReportOutputForm
 
     ''' <summary>特定报表的两行列头（第 0 行为分组标题）：尺码报表各尺码列，库存分布表的“合计”。</summary>
     Private Sub PChangeSpecificHeaderCaption()
+        If iReportJID = 61764 Then PAddMultiColBody()
         If thisGrid.Rows.Fixed < 2 Then Exit Sub
         If objSizeAL.Count > 0 Then PChangeHeaderCaptionForSize(iReportJID)
         If iReportJID = 61805 Then
@@ -287,6 +288,25 @@ Partial Public Class TSReportOutputForm
                 If thisGrid.Cols.Contains(sCol) Then thisGrid.Rows(0).Item(sCol) = "合计"
             Next
         End If
+    End Sub
+
+    ''' <summary>多栏账：各栏（TAccMultiColGrid）的金额列 JAccMutilCol_科目Amt 以其显示名称列入表体（格式同借方金额列）。</summary>
+    Private Sub PAddMultiColBody()
+        Dim oBody As DataTable = oReportBodyDataSet.Tables(0)
+        Dim oDebit() As DataRow = oBody.Select("JFieldName = 'JDebitAmt'")
+        If objAccDS Is Nothing OrElse oDebit.Length = 0 Then Exit Sub
+        For Each oAcc As DataRow In objAccDS.Tables(0).Rows
+            Dim sCol As String = "JAccMutilCol_" & oAcc("JAccID") & "Amt"
+            If Not thisGrid.Cols.Contains(sCol) OrElse oBody.Select("JFieldName = '" & sCol & "'").Length > 0 Then Continue For
+            Dim oRow As DataRow = oBody.NewRow
+            oRow.ItemArray = oDebit(0).ItemArray
+            oRow("JFieldName") = sCol
+            For Each sName As String In New String() {"JSystemName", "JCustomName"}
+                If oBody.Columns.Contains(sName) Then oRow(sName) = oAcc("JDisplayName")
+            Next
+            oBody.Rows.Add(oRow)
+            thisGrid.Cols(sCol).Caption = oAcc("JDisplayName").ToString
+        Next
     End Sub
 
     ''' <summary>

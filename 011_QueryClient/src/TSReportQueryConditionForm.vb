@@ -35,6 +35,22 @@ Public Class TSReportQueryConditionForm
     Public oArrayAccIDs As New ArrayList
 #End Region
 
+    ' 多栏账（61764）：选一个定义好的多栏账（TAccMultiColBill），报表以其栏目（TAccMultiColGrid）为各栏
+    Private cmbMultiCol As ComboBox
+
+    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+        MyBase.OnLoad(e)
+        If iReportJID <> 61764 Then Exit Sub
+        cmbMultiCol = New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList}
+        cmbMultiCol.SetBounds(56, 42, 250, 22)
+        Controls.Add(cmbMultiCol)
+        Dim oDS As DataSet = UISupportForm.objClientData.PSelect("TAccMultiColBill", " where JDeptID in (0," & ClientPara.iDeptID & ") order by JID")
+        If oDS Is Nothing Then Exit Sub
+        cmbMultiCol.DisplayMember = "JMultiColName"
+        cmbMultiCol.ValueMember = "JID"
+        cmbMultiCol.DataSource = oDS.Tables(0)
+    End Sub
+
     ''' <summary>按日期区间 dBegin..dEnd 定各条件（与按“确定”相同）。</summary>
     Public Sub PSetCondition(ByVal dBegin As Date, ByVal dEnd As Date)
         sJBillDate1 = dBegin.ToString("yyyy-MM-dd")
@@ -63,6 +79,13 @@ Public Class TSReportQueryConditionForm
             sOpenSelectCondition = " where JYear * 100 + JMonth = " & iFirstYM & sSelectCondition(1)
         Else
             sOpenSelectCondition = " where JBillDate < '" & sJBillDate1 & "'" & sSelectCondition(1)
+        End If
+        If cmbMultiCol IsNot Nothing AndAlso cmbMultiCol.SelectedValue IsNot Nothing Then
+            iAccMutilColID = cmbMultiCol.SelectedValue
+            sJMultiColName = cmbMultiCol.Text
+            ' 各栏的方向取多栏账科目的方向（贷方科目的栏以贷方为正）
+            Dim oAcc As DataSet = UISupportForm.objClientData.PSelectByFields("TAccount", "JDCID", " where JID = " & Val(CType(cmbMultiCol.SelectedItem, DataRowView)("JAccID").ToString))
+            iAccMutilColIDID = IIf(oAcc IsNot Nothing AndAlso oAcc.Tables(0).Rows.Count > 0 AndAlso Val(oAcc.Tables(0).Rows(0)("JDCID").ToString) = -1, -1, 1)
         End If
         If iReportJID = 61406 Then iJID(0) = CInt(dEnd.ToString("yyyyMMdd")) '日报表表头按截止日（yyyyMMdd）取收付款与资金余额
         bIsCarryOut = True

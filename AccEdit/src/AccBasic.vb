@@ -201,15 +201,25 @@ Public Class TransferDefine
 
 End Class
 
-''' <summary>多栏式明细账（61764）：定义 TAccMultiColBill；“明细”以 PEventSeek 交主窗体打开该账簿。</summary>
+''' <summary>
+''' 多栏式明细账（61764）：上表定义 TAccMultiColBill，下表为当前账的栏目 TAccMultiColGrid（科目、显示名称、次序；
+''' “加栏目”“删栏目”增删），保存经 PUpdate2 写回当前账及其栏目；“明细”以 PEventSeek 交主窗体打开该账簿。
+''' </summary>
 Public Class AccMultiCol
     Inherits AccGridForm
 
     Public Event PEventSeek(ByVal iRepJID As Integer)
+    Private WithEvents flgCols As New C1FlexGrid With {.Dock = DockStyle.Bottom, .Height = 180}
+    Private oColDS As DataSet
+    ' 下表栏目所属的上表行
+    Private iColsRow As Integer = -1
 
     Protected Overrides Sub PInit()
         Text = "多栏式明细账"
-        sButtons = New String() {"PAdding", "PDeleteLine", "PSave", "PProduct", "PExcel", "PExit"}
+        sButtons = New String() {"PAdding", "PDeleteLine", "PSave", "PAutoGen", "PClear", "PProduct", "PExcel", "PExit"}
+        tbbPAutoGen.Text = "加栏目"
+        tbbPClear.Text = "删栏目"
+        pnlUIBrowse.Controls.Add(flgCols)
         sVTableName = "TAccMultiColBill"
         sVSelectCondition = " where JDeptID = " & ClientPara.iDeptID
         oNewValues("JDeptID") = ClientPara.iDeptID
@@ -217,14 +227,73 @@ Public Class AccMultiCol
 
     Protected Overrides Sub PSetCols()
         PSetMap("JAccID", "VAccount", " where JDeptID in (0," & ClientPara.iDeptID & ") order by JAccCode", "JAccName")
+        PLoadCols()
     End Sub
 
-    Protected Overrides Sub tlbUISupport_ButtonClick(ByVal sender As Object, ByVal e As ToolBarButtonClickEventArgs)
-        If CStr(e.Button.Tag) = "PProduct" Then
-            RaiseEvent PEventSeek(iFunctionID)
-        Else
-            MyBase.tlbUISupport_ButtonClick(sender, e)
+    ''' <summary>当前账的栏目（新账为空表，新栏目的 JBillID 由中间层记为保存后的账）。</summary>
+    Private Sub PLoadCols()
+        Dim oBill As DataRow = PCurrentRow()
+        iColsRow = flgAcc.Row
+        Dim iBillID As Integer = -1
+        If oBill IsNot Nothing AndAlso oBill.RowState <> DataRowState.Deleted AndAlso Not IsDBNull(oBill("JID")) Then iBillID = oBill("JID")
+        oColDS = objClientData.PSelect("TAccMultiColGrid", " where JBillID = " & iBillID & " order by JOrderID")
+        If oColDS Is Nothing Then Exit Sub
+        flgCols.SetDataBinding(oColDS, oColDS.Tables(0).TableName)
+        For Each sCol As String In New String() {"JID", "JBillID", "JDCID"}
+            If flgCols.Cols.Contains(sCol) Then flgCols.Cols(sCol).Visible = False
+        Next
+        Dim oMap As New Specialized.ListDictionary
+        oMap.Add(0, "")
+        Dim oDS As DataSet = objClientData.PSelect("VAccount", " where JDeptID in (0," & ClientPara.iDeptID & ") order by JAccCode")
+        If oDS IsNot Nothing Then
+            For Each oRow As DataRow In oDS.Tables(0).Rows
+                oMap.Add(oRow("JID"), oRow("JAccCode") & " " & oRow("JAccName"))
+            Next
         End If
+        If flgCols.Cols.Contains("JAccID") Then flgCols.Cols("JAccID").DataMap = oMap
+    End Sub
+
+    Private Sub flgAcc_AfterRowColChange(ByVal sender As Object, ByVal e As RangeEventArgs) Handles flgAcc.AfterRowColChange
+        If flgAcc.Row <> iColsRow Then PLoadCols()
+    End Sub
+
+    ''' <summary>加一个栏目（次序接在最后）。</summary>
+    Private Sub PAddCol()
+        If oColDS Is Nothing Then Exit Sub
+        Dim oRow As DataRow = oColDS.Tables(0).NewRow
+        objSystemLogic.PClearRows(oRow, 0)
+        oRow("JBillID") = 0
+        oRow("JDCID") = 1
+        oRow("JOrderID") = oColDS.Tables(0).Select("", "", DataViewRowState.CurrentRows).Length + 1
+        oColDS.Tables(0).Rows.Add(oRow)
+    End Sub
+
+    ''' <summary>保存当前账及其栏目（中间层 PUpdate2：账按单据写一行，栏目按 JBillID 写全部行）。</summary>
+    Protected Overrides Function PSave() As Boolean
+        Dim oBill As DataRow = PCurrentRow()
+        If oBill Is Nothing OrElse oColDS Is Nothing Then Return MyBase.PSave()
+        Dim oBillDS As DataSet = objDataSet.Clone
+        oBillDS.Tables(0).ImportRow(oBill)
+        Return objClientData.PUpdate2(oBillDS, oColDS)
+    End Function
+
+    Protected Overrides Sub tlbUISupport_ButtonClick(ByVal sender As Object, ByVal e As ToolBarButtonClickEventArgs)
+        Select Case CStr(e.Button.Tag)
+            Case "PProduct"
+                RaiseEvent PEventSeek(iFunctionID)
+            Case "PAdding"
+                ' 新账成为当前行，下表为它的栏目
+                MyBase.tlbUISupport_ButtonClick(sender, e)
+                flgAcc.Row = flgAcc.Rows.Count - 1
+                If flgAcc.Row <> iColsRow Then PLoadCols()
+            Case "PAutoGen"
+                PAddCol()
+            Case "PClear"
+                Dim i As Integer = flgCols.Row - flgCols.Rows.Fixed
+                If oColDS IsNot Nothing AndAlso i >= 0 AndAlso i < oColDS.Tables(0).DefaultView.Count Then oColDS.Tables(0).DefaultView(i).Row.Delete()
+            Case Else
+                MyBase.tlbUISupport_ButtonClick(sender, e)
+        End Select
     End Sub
 
 End Class

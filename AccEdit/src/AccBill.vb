@@ -79,7 +79,7 @@ Public Class AccBill
             oRow = oBillDS.Tables(0).NewRow
             objSystemLogic.PClearRows(oRow, 0)
             oRow("JDeptID") = ClientPara.iDeptID
-            oRow("JMakerID") = ClientPara.iUserID
+            oRow("JMakerID") = 0 ' 记账人：记账（AccData.PChargeAccount）写入，反记账清除
             oRow("JInputrID") = ClientPara.iUserID
             oRow("JChkrID") = 0
             oRow("JCashierID") = 0

@@ -150,12 +150,26 @@ Public Class AccGridForm
         objDataSet.Tables(0).Rows.Add(oRow)
     End Sub
 
-    ''' <summary>保存：默认经 PUpdate 写回 objDataSet。</summary>
+    ''' <summary>保存：默认经 PUpdateAll 写回 objDataSet。</summary>
     Protected Overridable Function PSave() As Boolean
         If objDataSet Is Nothing OrElse objDataSet.GetChanges Is Nothing Then Return False
-        If Not objClientData.PUpdate(objDataSet) Then Return False
+        If Not PUpdateAll(objDataSet) Then Return False
         objMsg.PMsgIDFromXml(60020)
         Return True
+    End Function
+
+    ' 中间层（TransBasic.PGetUpdateType）按表名定写法：这些表以 T 名送出只写第一行，以 V 名送出则按表号写全部行
+    Private Shared ReadOnly sVNameTables() As String = {"TAccBillClass", "TAutoAccBillDefine", "TUnitBankDaily", "TBankStatement", "TCheckBill", _
+        "TFixAsset", "TFixAssetChangeBill", "TFixAssetDecrease", "TDepreciation"}
+
+    ''' <summary>经 PUpdate 写回 oDS 的全部改动；上列各表的改动以 V 名送出。</summary>
+    Protected Function PUpdateAll(ByVal oDS As DataSet) As Boolean
+        Dim sTable As String = oDS.Tables(0).TableName
+        If Array.IndexOf(sVNameTables, sTable) < 0 Then Return objClientData.PUpdate(oDS)
+        Dim oUpDS As DataSet = oDS.GetChanges
+        If oUpDS Is Nothing Then Return True
+        oUpDS.Tables(0).TableName = "V" & Mid(sTable, 2)
+        Return objClientData.PUpdate(oUpDS)
     End Function
 
     ''' <summary>本窗体的业务（生成、审核、单据按钮）。</summary>

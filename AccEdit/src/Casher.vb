@@ -158,7 +158,7 @@ Public Class CasherSettleResult
         Next
         If oBankDS.GetChanges Is Nothing Then
             objMsg.PMsgIDFromXml(60332)
-        ElseIf objClientData.PUpdate(objDataSet) AndAlso objClientData.PUpdate(oBankDS) Then
+        ElseIf PUpdateAll(objDataSet) AndAlso PUpdateAll(oBankDS) Then
             objMsg.PMsgIDFromXml(60027)
             PLoadData()
         End If

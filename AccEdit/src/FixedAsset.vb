@@ -32,6 +32,19 @@ Public Class AssetForm
         PHideCols("JAccJID", "JUseID")
     End Sub
 
+    ''' <summary>变动单、减少单的原值与累计折旧（JOld…，中间层生成凭证时读取）未填时取自所选卡片（卡片折旧额加已计提折旧）。</summary>
+    Protected Overrides Function PSave() As Boolean
+        If objDataSet IsNot Nothing AndAlso objDataSet.Tables(0).Columns.Contains("JOldOpenAmt") Then
+            For Each oRow As DataRow In objDataSet.Tables(0).Select("JFixAssetID > 0", "", DataViewRowState.Added Or DataViewRowState.ModifiedCurrent)
+                Dim oCard As DataSet = objClientData.PSelectByFields("TFixAsset", "JOpenAmt,JDepreciationAmt + coalesce((select sum(JDepreciationAmt) from TDepreciation where JFixAssetID = TFixAsset.JID), 0) as JDepreciationAmt", " where JID = " & oRow("JFixAssetID"))
+                If oCard Is Nothing OrElse oCard.Tables(0).Rows.Count = 0 Then Continue For
+                If Val(oRow("JOldOpenAmt").ToString) = 0 Then oRow("JOldOpenAmt") = oCard.Tables(0).Rows(0)("JOpenAmt")
+                If Val(oRow("JOldDepreciationAmt").ToString) = 0 Then oRow("JOldDepreciationAmt") = oCard.Tables(0).Rows(0)("JDepreciationAmt")
+            Next
+        End If
+        Return MyBase.PSave()
+    End Function
+
     Protected Overrides Sub PRun(ByVal sTag As String)
         If cmbClass.SelectedValue Is Nothing Then Exit Sub
         Dim iJID As Integer = 0
@@ -55,6 +68,7 @@ Public Class FixedAsset
     Inherits AssetForm
 
     Public AssetInputStatus As Integer
+    Private cmbExpenses As ComboBox
 
     Protected Overrides Sub PInit()
         Text = "固定资产增加"
@@ -64,7 +78,30 @@ Public Class FixedAsset
         oNewValues("JInAccDate") = Today
         If AssetInputStatus = 1 Then iBuildType = 1
         MyBase.PInit()
+        cmbExpenses = PAddCombo("折旧费用科目", "VAccount", " where JDeptID in (0," & ClientPara.iDeptID & ") order by JAccCode", "JAccName")
     End Sub
+
+    ''' <summary>
+    ''' 保存卡片后，还没有使用部门（TFixAssetDept）的卡片由本机构全部（100%）使用、折旧费用记入所选科目：
+    ''' 计提折旧按此记折旧费用科目与部门（中间层计提凭证的借方）。
+    ''' </summary>
+    Protected Overrides Function PSave() As Boolean
+        If Not MyBase.PSave() Then Return False
+        If cmbExpenses.SelectedValue Is Nothing Then Return True
+        Dim oAssetDS As DataSet = objClientData.PSelectByFields("TFixAsset", "JID", " where JDeptID = " & ClientPara.iDeptID & " and JID not in (select JFixAssetID from TFixAssetDept)")
+        Dim oUseDS As DataSet = objClientData.PSelect("TFixAssetDept", " where 1 = 0")
+        If oAssetDS Is Nothing OrElse oUseDS Is Nothing OrElse oAssetDS.Tables(0).Rows.Count = 0 Then Return True
+        For Each oAsset As DataRow In oAssetDS.Tables(0).Rows
+            Dim oRow As DataRow = oUseDS.Tables(0).NewRow
+            objSystemLogic.PClearRows(oRow, 0)
+            oRow("JFixAssetID") = oAsset("JID")
+            oRow("JDeptID") = ClientPara.iDeptID
+            oRow("JPersentRate") = 100
+            oRow("JExpensesAccID") = cmbExpenses.SelectedValue
+            oUseDS.Tables(0).Rows.Add(oRow)
+        Next
+        Return objClientData.PUpdate(oUseDS)
+    End Function
 
 End Class
 
@@ -144,8 +181,8 @@ Public Class FixAssetWorkload
 End Class
 
 ''' <summary>
-''' 计提折旧（1705）：“计提”按资产的月折旧额（JMonthDeprecAmt，未设时按（原值－净残值）÷使用月数）
-''' 写入当期折旧 TDepreciation；“生成”为当期折旧生成凭证。
+''' 计提折旧（1705）：“计提”按资产的月折旧额（JMonthDeprecAmt，未设时按（原值－净残值）÷使用月数）与使用部门的
+''' 比例写入当期折旧 TDepreciation；“生成”为当期折旧生成凭证（借折旧费用科目，贷名为“累计折旧”的科目）。
 ''' </summary>
 Public Class AssetDepreciation
     Inherits AssetForm
@@ -166,22 +203,26 @@ Public Class AssetDepreciation
             Exit Sub
         End If
         Dim oAssetDS As DataSet = objClientData.PSelect("TFixAsset", " where JDeptID = " & ClientPara.iDeptID & " and JIsCleanup = 0")
-        If oAssetDS Is Nothing OrElse objDataSet Is Nothing Then Exit Sub
+        Dim oUseDS As DataSet = objClientData.PSelect("TFixAssetDept", " where JFixAssetID in (select JID from TFixAsset where JDeptID = " & ClientPara.iDeptID & ")")
+        If oAssetDS Is Nothing OrElse oUseDS Is Nothing OrElse objDataSet Is Nothing Then Exit Sub
         For Each oAsset As DataRow In oAssetDS.Tables(0).Rows
             Dim dAmt As Decimal = oAsset("JMonthDeprecAmt")
             If dAmt = 0 AndAlso oAsset("JUseableMonth") > 0 Then dAmt = Math.Round((oAsset("JOpenAmt") - oAsset("JSalvageValue")) / oAsset("JUseableMonth"), 2)
             If dAmt = 0 OrElse objDataSet.Tables(0).Select("JFixAssetID = " & oAsset("JID")).Length > 0 Then Continue For
-            Dim oRow As DataRow = objDataSet.Tables(0).NewRow
-            objSystemLogic.PClearRows(oRow, 0)
-            oRow("JYear") = ClientPara.iCurYear
-            oRow("JMonth") = ClientPara.iCurMonth
-            oRow("JDeptID") = ClientPara.iDeptID
-            oRow("JFixAssetID") = oAsset("JID")
-            oRow("JDepreciationAmt") = dAmt
-            oRow("JDepreciationAccID") = oAsset("JDepreciationAccID")
-            oRow("JAuxDeptID") = 0
-            oRow("JAccJID") = 0
-            objDataSet.Tables(0).Rows.Add(oRow)
+            ' 按使用部门分摊：折旧费用科目（借方）与部门取自 TFixAssetDept，如模板的 VDepreciation
+            For Each oUse As DataRow In oUseDS.Tables(0).Select("JFixAssetID = " & oAsset("JID"))
+                Dim oRow As DataRow = objDataSet.Tables(0).NewRow
+                objSystemLogic.PClearRows(oRow, 0)
+                oRow("JYear") = ClientPara.iCurYear
+                oRow("JMonth") = ClientPara.iCurMonth
+                oRow("JDeptID") = ClientPara.iDeptID
+                oRow("JFixAssetID") = oAsset("JID")
+                oRow("JDepreciationAmt") = Math.Round(dAmt * oUse("JPersentRate") / 100, 2)
+                oRow("JDepreciationAccID") = oUse("JExpensesAccID")
+                oRow("JAuxDeptID") = oUse("JDeptID")
+                oRow("JAccJID") = 0
+                objDataSet.Tables(0).Rows.Add(oRow)
+            Next
         Next
     End Sub
 

@@ -103,6 +103,8 @@ Public Class BillEditForm
         pnlHead.Controls.Clear()
         For Each oCol As DataColumn In oTable.Columns
             If oCol.ColumnName = "JID" OrElse oNewValues.ContainsKey(oCol.ColumnName) Then Continue For
+            ' 二进制字段（如 JExcelInfo）不能以文本框编辑，不显示
+            If oCol.DataType Is GetType(Byte()) Then Continue For
             Dim lblField As New Label With {.Text = oCol.Caption, .Width = 100, .TextAlign = ContentAlignment.MiddleRight}
             Dim txtField As New TextBox With {.Width = 140, .Name = "txt" & oCol.ColumnName}
             txtField.ReadOnly = bReadOnly OrElse oCol.ColumnName = "JBillCode" OrElse oCol.ColumnName = "JBillType"

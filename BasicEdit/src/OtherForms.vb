@@ -17,6 +17,45 @@ Public Class BasicSortForm
                 oNewValues("JFunctionID") = iFunctionID
         End Select
         MyBase.PLoadData()
+        If sVTableName <> "TDepartment" OrElse objDataSet Is Nothing Then Exit Sub
+        ' 类型按本窗体的种类选，上级以名称显示、可选
+        Dim oTypeMap As New Specialized.ListDictionary
+        For Each sItem As String In sDeptTypes
+            oTypeMap.Add(CInt(sItem.Split("="c)(0)), sItem.Split("="c)(1))
+        Next
+        If flgBasic.Cols.Contains("JDeptType") Then flgBasic.Cols("JDeptType").DataMap = oTypeMap
+        Dim oParentMap As New Specialized.ListDictionary
+        oParentMap.Add(0, "")
+        For Each oRow As DataRow In objDataSet.Tables(0).Select("JID is not null")
+            oParentMap.Add(oRow("JID"), oRow("JClassName"))
+        Next
+        If flgBasic.Cols.Contains("JParentID") Then flgBasic.Cols("JParentID").DataMap = oParentMap
+    End Sub
+
+    ''' <summary>部门的类型：部门资料（iChooseType 2）、二级部门为 0 部门，自营机构资料为 1 独立核算、2 非独立核算机构。</summary>
+    Private ReadOnly Property sDeptTypes() As String()
+        Get
+            If iChooseType = 2 OrElse iFunctionID = 30101 Then Return New String() {"0=部门"}
+            Return New String() {"1=独立核算机构", "2=非独立核算机构"}
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' 新部门：上级为表格中选定的部门（未选时为登录机构），类型为本窗体所列的第一种；中间层
+    ''' （PUpdateIndieDeptID）由此找到所属的独立核算机构。
+    ''' </summary>
+    Protected Overrides Sub tlbUISupport_ButtonClick(ByVal sender As Object, ByVal e As ToolBarButtonClickEventArgs)
+        If CStr(e.Button.Tag) <> "PAdding" OrElse sVTableName <> "TDepartment" OrElse objDataSet Is Nothing Then
+            MyBase.tlbUISupport_ButtonClick(sender, e)
+            Exit Sub
+        End If
+        Dim oPicked As DataRow = PCurrentRow(flgBasic)
+        Dim iParentID As Integer = ClientPara.iDeptID
+        If oPicked IsNot Nothing AndAlso oPicked.RowState <> DataRowState.Deleted AndAlso Not IsDBNull(oPicked("JID")) Then iParentID = oPicked("JID")
+        MyBase.tlbUISupport_ButtonClick(sender, e)
+        Dim oRow As DataRow = objDataSet.Tables(0).Rows(objDataSet.Tables(0).Rows.Count - 1)
+        oRow("JParentID") = iParentID
+        oRow("JDeptType") = CInt(sDeptTypes(0).Split("="c)(0))
     End Sub
 
     ''' <summary>部门、仓库：中间层 PUpdate 每次存一条记录（第一行），新增、改过的行逐行保存。</summary>
