@@ -305,7 +305,6 @@ Partial Public Class TSReportOutputForm
                 If oBody.Columns.Contains(sName) Then oRow(sName) = oAcc("JDisplayName")
             Next
             oBody.Rows.Add(oRow)
-            thisGrid.Cols(sCol).Caption = oAcc("JDisplayName").ToString
         Next
     End Sub
 
