@@ -122,4 +122,85 @@ Public Class BasicEditTests
             Assert.Equal(#12/1/2026#, CDate(PSelect("TShiftClrBill", " where JBillType = 1509").Rows(0)("JBillDate")))
         End Using
     End Sub
+
+    ' 单据审核 (1000) as the administrator: the right the rights form offers for it (编辑) lets its 审核 button through.
+    <Fact>
+    Public Sub AdminMayCheckBills()
+        Assert.True(iCreate = 1, sError)
+        Dim iUser = ClientPara.iUserID
+        ClientPara.iUserID = 1
+        Try
+            Using PCloseMessages()
+                Dim f As New BasicEdit.ChkBillBrowseForm With {.iFunctionID = 1000}
+                Assert.True(CBool(GetType(BasicEdit.ChkBillBrowseForm).GetMethod("PChkOperation", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {"PChkBill"})))
+            End Using
+        Finally
+            ClientPara.iUserID = iUser
+        End Try
+    End Sub
+
+    ' A sale entered in the open form: the head's total box shows the lines' amount before the bill is saved.
+    <Fact>
+    Public Sub BillTotalShownWhileLinesEntered()
+        Assert.True(iCreate = 1, sError)
+        Using oTimer = PCloseMessages(), f As New BasicEdit.PurchSaleBillForm With {.iFunctionID = 1201, .iOperationID = 35010}
+            f.Show()
+            Dim g = PData(f, "oGridDS")
+            g.Rows.Add(g.NewRow)
+            g.Rows(0)("JGoodsID") = 7 : g.Rows(0)("JGridQty") = 2D : g.Rows(0)("JGridPrice") = 33D
+            Assert.Equal(66D, CDec(f.Controls.Find("txtJBillAmt", True)(0).Text))
+        End Using
+    End Sub
+
+    ' A warehouse of department 01 entered in 仓库 (30200): a new sale takes it, and once saved the bill is among
+    ' the department's stock lines (VGoodsIOSList takes the department from the warehouse).
+    <Fact>
+    Public Sub NewBillTakesTheDepartmentsWarehouse()
+        Assert.True(iCreate = 1, sError)
+        Dim iDept = ClientPara.iDeptID
+        ClientPara.iDeptID = 1 ' logged in to department 01
+        Try
+            Using PCloseMessages()
+                Dim s As New BasicEdit.BasicSortForm With {.iFunctionID = 30200}
+                PRun(s, "PLoadData")
+                Dim t = PData(s, "objDataSet")
+                t.Rows.Add(t.NewRow)
+                Dim r = t.Rows(t.Rows.Count - 1)
+                r("JClassCode") = "01" : r("JClassName") = "总仓" : r("JDeptID") = 1
+                Assert.True(CBool(PRun(s, "PSave")))
+                Dim iStock = CInt(PSelect("TStock", " where JClassName = '总仓'").Rows(0)("JID"))
+                Assert.True(PSaveGoods("BE-02", "仓库货品"))
+                Dim f As New BasicEdit.PurchSaleBillForm With {.iFunctionID = 1201, .iOperationID = 35010}
+                PRun(f, "PLoadRecord")
+                Assert.Equal(iStock, CInt(PData(f, "objDataSet").Rows(0)("JStockID")))
+                Dim sCode = CStr(PData(f, "objDataSet").Rows(0)("JBillCode"))
+                Dim g = PData(f, "oGridDS")
+                g.Rows.Add(g.NewRow)
+                g.Rows(0)("JGoodsID") = PSelect("TGoods", " where JGoodsCode = 'BE-02'").Rows(0)("JID") : g.Rows(0)("JGridQty") = 1D : g.Rows(0)("JGridPrice") = 5D
+                Assert.True(CBool(PRun(f, "PSave")))
+                Assert.Equal(1, PSelect("VGoodsIOSList", " where JDeptID = 1 and JBillCode = '" & sCode & "'").Rows.Count)
+            End Using
+        Finally
+            ClientPara.iDeptID = iDept
+        End Try
+    End Sub
+
+    ' A goods item entered in the goods form (30900) with this code (none if empty) and name: the form's save.
+    Private Shared Function PSaveGoods(ByVal sCode As String, ByVal sName As String) As Boolean
+        Dim f As New BasicEdit.GoodsForm With {.iPoolGoodsID = 30900, .iOperationID = 35010}
+        PRun(f, "PLoadRecord")
+        If sCode <> "" Then PData(f, "objDataSet").Rows(0)("JGoodsCode") = sCode
+        PData(f, "objDataSet").Rows(0)("JGoodsName") = sName
+        Return CBool(PRun(f, "PSave"))
+    End Function
+
+    ' A goods item with a name but no code is refused before it reaches the server (006's PUpdateChk, message 60018).
+    <Fact>
+    Public Sub GoodsWithoutCodeRefused()
+        Assert.True(iCreate = 1, sError)
+        Using PCloseMessages()
+            Assert.False(PSaveGoods("", "无编码货品"))
+            Assert.Equal(0, PSelect("TGoods", " where JGoodsName = '无编码货品'").Rows.Count)
+        End Using
+    End Sub
 End Class

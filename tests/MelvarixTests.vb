@@ -56,4 +56,16 @@ Public Class MelvarixTests
         f.Dispose()
     End Sub
 
+    ' MDIForm4 with its start page open: a desktop item (PEventInterface) looks among the open windows by number
+    ' (PShowHider) and then opens its form.
+    <Fact>
+    Public Sub Mdi4DesktopItemOpensBesideStartPage()
+        Dim f As New MELVARIX.MDIForm4
+        GetType(MELVARIX.MDIForm4).GetMethod("PShowLsvInForm", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, Nothing)
+        Assert.NotEmpty(f.MdiChildren)
+        Dim lSeen = PRunClosing(Sub() f.PEventInterface(30631))
+        Assert.Contains(GetType(ClientShare.TSBillQueryConditionForm), lSeen)
+        f.Dispose()
+    End Sub
+
 End Class

@@ -10911,6 +10911,17 @@ INSERT INTO TDeptPara (JDeptID, JParaID, JParaText, JPara)
 SELECT 1, g, '', CASE g WHEN 7027 THEN 1 ELSE 0 END FROM generate_series(7001, 7050) AS g;
 -- ==== Issue 30: the POS's basic data (SingleInstance.PGetAllDataForPOS reads the till department's staff in use) ====
 ALTER TABLE TEmployee ADD COLUMN JNoUse int DEFAULT 0;
+-- ==== Issue 35: code and name of the basic data are required ====
+-- 006's PUpdateChk refuses an empty NOT NULL column before a save; the tables the upgrade steps create
+-- (TBrand, TInOutType, TPosSettlement, TClothingSeason, TAccBillClass) declare their code and name NOT NULL.
+ALTER TABLE TGoods ALTER COLUMN JGoodsCode SET DEFAULT '', ALTER COLUMN JGoodsCode SET NOT NULL, ALTER COLUMN JGoodsName SET DEFAULT '', ALTER COLUMN JGoodsName SET NOT NULL;
+ALTER TABLE TSupClient ALTER COLUMN JSupClientCode SET DEFAULT '', ALTER COLUMN JSupClientCode SET NOT NULL, ALTER COLUMN JSupClientName SET DEFAULT '', ALTER COLUMN JSupClientName SET NOT NULL;
+ALTER TABLE TEmployee ALTER COLUMN JEmpCode SET DEFAULT '', ALTER COLUMN JEmpCode SET NOT NULL, ALTER COLUMN JEmpName SET DEFAULT '', ALTER COLUMN JEmpName SET NOT NULL;
+ALTER TABLE TDepartment ALTER COLUMN JClassCode SET DEFAULT '', ALTER COLUMN JClassCode SET NOT NULL, ALTER COLUMN JClassName SET DEFAULT '', ALTER COLUMN JClassName SET NOT NULL;
+ALTER TABLE TStock ALTER COLUMN JClassCode SET DEFAULT '', ALTER COLUMN JClassCode SET NOT NULL, ALTER COLUMN JClassName SET DEFAULT '', ALTER COLUMN JClassName SET NOT NULL;
+ALTER TABLE TBasicSort ALTER COLUMN JClassCode SET DEFAULT '', ALTER COLUMN JClassCode SET NOT NULL, ALTER COLUMN JClassName SET DEFAULT '', ALTER COLUMN JClassName SET NOT NULL;
+ALTER TABLE TSettlement ALTER COLUMN JClassCode SET DEFAULT '', ALTER COLUMN JClassCode SET NOT NULL, ALTER COLUMN JClassName SET DEFAULT '', ALTER COLUMN JClassName SET NOT NULL;
+ALTER TABLE TBank ALTER COLUMN JBankCode SET DEFAULT '', ALTER COLUMN JBankCode SET NOT NULL, ALTER COLUMN JBankName SET DEFAULT '', ALTER COLUMN JBankName SET NOT NULL;
 -- ==== Issue 29: messages, SMS account, page setup, goods photos ====
 -- TInformText.JReadID: the receiving check (TransData.PClientChkMsg) hands back the rows with JReadID 0 and sets
 -- them to 1; the senders (MsgExchangeForm, TransBasic's business notices) write the rest.

@@ -57,6 +57,8 @@ Partial Public Class MDIForm3
             objClientData.PWriteDailyBook(2, ClientPara.iDeptID, ClientPara.iUserID)
             ' Application.Exit raises this Closing again: below step 100 it closes without asking
             ClientPara.iStartStep = 0
+            ' Mono 的 Application.Exit 关闭本窗体时不引发 Closed：切换界面的重新启动（MDIForm3_Closed）在此先做
+            If bStart Then bStart = False : Process.Start(sFileName)
             Application.Exit()
         Catch ex As Exception
         End Try

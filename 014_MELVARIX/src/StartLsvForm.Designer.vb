@@ -384,7 +384,8 @@ Partial Class StartLsvForm
         Me.Controls.Add(Me.pnlDistribution)
         Me.Controls.Add(Me.pnlTop)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
-        Me.Name = "StartLsvForm"
+        ' 主窗体按名字找已打开的功能窗体（MDIForm4.PShowHider 与功能号比较），起始页面的名字也是一个数（不是功能号）
+        Me.Name = "0"
         Me.Text = "起始页面"
         Me.ResumeLayout(False)
 

@@ -76,6 +76,11 @@ Public Class ChkBillBrowseForm
         tbbPAdding.Visible = False
     End Sub
 
+    ' 审核、作废（1000、1001）在权限中只有"编辑"（35010，007 UserGroupFunctionForm.PAddCheckRow），审核按它检查
+    Protected Overrides Function PChkOperation(ByVal sTag As String) As Boolean
+        Return MyBase.PChkOperation(IIf(sTag = "PChkBill", "PAdding", sTag))
+    End Function
+
     Protected Overrides Sub tlbUISupport_ButtonClick(ByVal sender As Object, ByVal e As ToolBarButtonClickEventArgs)
         If CStr(e.Button.Tag) <> "PChkBill" Then
             MyBase.tlbUISupport_ButtonClick(sender, e)

@@ -67,6 +67,7 @@ Public Class BillEditForm
             oValues("JInputrID") = ClientPara.iUserID
             If bBill AndAlso oRow.Table.Columns.Contains("JBillCode") Then oValues("JBillCode") = PNewBillCode(Today, ClientPara.iDeptID)
             If iPurchSaleMethod > 0 Then oValues("JPurchSaleMethod") = iPurchSaleMethod
+            If bBill AndAlso oRow.Table.Columns.Contains("JStockID") Then oValues("JStockID") = PDeptStockID(ClientPara.iDeptID)
             For Each sKey As String In oNewValues.Keys
                 oValues(sKey) = oNewValues(sKey)
             Next
@@ -164,6 +165,14 @@ Public Class BillEditForm
         Return sCode & Format(iDeptID, "000") & Format(dDate, "yyMM") & "-" & Format(iNO + 1, "000000")
     End Function
 
+    ''' <summary>部门的默认仓库（TStock.JDefault），没有标为默认的取部门的第一个仓库；部门没有仓库时为 0。</summary>
+    Protected Function PDeptStockID(ByVal iDeptID As Integer) As Integer
+        Dim oDS As DataSet = objClientData.PSelect("TStock", " where JDeptID = " & iDeptID & " order by JID")
+        If oDS Is Nothing OrElse oDS.Tables(0).Rows.Count = 0 Then Return 0
+        Dim oDefault() As DataRow = oDS.Tables(0).Select("JDefault = True")
+        Return CInt(IIf(oDefault.Length > 0, oDefault, oDS.Tables(0).Select())(0)("JID"))
+    End Function
+
     ''' <summary>录入数量、单价时按中间层的规则算出金额 JGridAmt = 数量 × 单价（价格小数位），单据金额 JBillAmt 为明细金额之和。</summary>
     Private Sub PGridColumnChanged(ByVal sender As Object, ByVal e As DataColumnChangeEventArgs)
         If e.Column.ColumnName <> "JGridQty" AndAlso e.Column.ColumnName <> "JGridPrice" Then Exit Sub
@@ -182,6 +191,10 @@ Public Class BillEditForm
         If oGridDS Is Nothing OrElse objDataSet Is Nothing OrElse objDataSet.Tables(0).Rows.Count = 0 Then Exit Sub
         If Not objDataSet.Tables(0).Columns.Contains("JBillAmt") OrElse Not oGridDS.Tables(0).Columns.Contains("JGridAmt") Then Exit Sub
         objDataSet.Tables(0).Rows(0)("JBillAmt") = objSystemLogic.PSum(oGridDS.Tables(0).DefaultView, "JGridAmt")
+        ' 表头的金额框重新读出（写入行的值不会通知到绑定的框）
+        For Each txtAmt As Control In pnlHead.Controls.Find("txtJBillAmt", True)
+            txtAmt.DataBindings(0).ReadValue()
+        Next
     End Sub
 
     ''' <summary>保存表头与明细。</summary>
