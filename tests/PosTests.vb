@@ -141,4 +141,87 @@ Public Class PosTests
         Assert.Equal(0, CType(f.GetType().GetField("oGridDS", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), DataSet).Tables(0).Rows.Count)
     End Sub
 
+    ' The sales screen as Load leaves it (the bill grid on the POS basic data: payment methods 1 cash, 2 a
+    ' stored-value card), its keys pressed as the cashier presses them, with goods on the server.
+    Private Function PSalesForm(ByVal sSequence As String) As TortaNo.frmPosInterfaceForm
+        ClientPara.iUseShift = 0 : ClientPara.iStockID = 1
+        ClientPara.oPosDataDS = New DataSet
+        Dim t = ClientPara.oPosDataDS.Tables.Add("TEmployee") : t.Columns.Add("JID", GetType(Integer)) : t.Columns.Add("JEmpName")
+        t = ClientPara.oPosDataDS.Tables.Add("TPosSettlement") : t.Columns.Add("JID", GetType(Integer)) : t.Columns.Add("JClassCode") : t.Columns.Add("JClassName") : t.Columns.Add("JMarkID", GetType(Integer))
+        t.Rows.Add(1, "001", "现金", 0) : t.Rows.Add(2, "002", "储值卡", 1)
+        If PRunSql("select * from TGoods where JGoodsCode = 'P01'").Rows.Count = 0 Then PRunSql("insert into TGoods (JGoodsCode, JBarCode, JGoodsName, JUnit, JPointSalePrice) values ('P01', '6901', '可乐', '瓶', 3), ('P02', '6902', '面包', '个', 4.5)")
+        Dim f As New TortaNo.frmPosInterfaceForm With {.iLoginMachineID = 1, .iUserID = 2, .iLoginDeptID = 1, .sSequenceCode = sSequence}
+        PRun(f, "PInitializeDSBillGrid") : PRun(f, "PBindFlexGrid")
+        Return f
+    End Function
+
+    Private Shared Sub PKeys(ByVal f As TortaNo.frmPosInterfaceForm, ByVal sInput As String, ParamArray arrKeys() As Windows.Forms.Keys)
+        CType(f.GetType().GetProperty("txtInput", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), Windows.Forms.TextBox).Text = sInput
+        For Each k In arrKeys
+            f.GetType().GetMethod("ProcessCmdKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, New Object() {New Windows.Forms.Message, k})
+        Next
+    End Sub
+
+    ' 输入 by code and by barcode (this one after 数量 3), an unknown code (its message closed), 收款 in cash: the
+    ' bill and its lines reach the server at once and leave the store; the next sequence number follows.
+    <Fact>
+    Public Sub SaleRungUpAndPaidInCashReachesTheServer()
+        Assert.True(iCreate = 1, sError)
+        Dim oTimer As New Windows.Forms.Timer With {.Interval = 500}
+        Dim iSeen As Integer = 0
+        AddHandler oTimer.Tick, Sub()
+                                    For Each x In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(o) o.Modal).ToArray
+                                        iSeen += 1 : x.Close()
+                                    Next
+                                End Sub
+        oTimer.Start()
+        Using f = PSalesForm("7")
+            PKeys(f, "P01", Windows.Forms.Keys.Enter)
+            PKeys(f, "", Windows.Forms.Keys.Multiply) : PKeys(f, "3", Windows.Forms.Keys.Enter)
+            PKeys(f, "6902", Windows.Forms.Keys.Enter)
+            PKeys(f, "X9", Windows.Forms.Keys.Enter)
+            Assert.Equal(2, f.oDSGrid.Tables(0).Rows.Count)
+            PKeys(f, "", Windows.Forms.Keys.End)
+            Assert.Equal("8", f.sSequenceCode)
+            Assert.Equal(0, f.oDSGrid.Tables(0).Rows.Count)
+        End Using
+        oTimer.Stop()
+        Assert.Equal(1, iSeen) ' the unknown code's message
+        Assert.Equal(0, PLocalRows("TPosBill") + PLocalRows("TPosGrid"))
+        Dim t = PRunSql("select JID, JBillAmt, JInputrID, JStockID from TPosBill where JSequenceID = 7 and JMachineID = 1")
+        Assert.Equal({16.5D, 2D, 1D}, {CDec(t.Rows(0)("JBillAmt")), CDec(t.Rows(0)("JInputrID")), CDec(t.Rows(0)("JStockID"))})
+        Assert.Equal({"1 3", "3 13.5"}, PRunSql("select JGridQty, JGridAmt from TPosGrid where JBillID = " & t.Rows(0)("JID").ToString & " order by JGridAmt").Rows.Cast(Of DataRow).Select(Function(r) CDec(r(0)).ToString("0.##") & " " & CDec(r(1)).ToString("0.##")))
+        Assert.Equal(0, PRunSql("select * from TPosCollectGrid where JBillID = " & t.Rows(0)("JID").ToString).Rows.Count) ' cash: the bill amount less the collection rows
+    End Sub
+
+    ' 收款 with the stored-value card's settlement code in 输入: frmSaveCardCollect takes 2.00 of 4.50 from card C001,
+    ' the rest is cash; the card's collection row goes up with the bill.
+    <Fact>
+    Public Sub CardPaymentGivesTheCardsCollectionRow()
+        Assert.True(iCreate = 1, sError)
+        TortaNo.frmEventSupport.objClientData = New ClientData
+        If PRunSql("select * from TSaveCard where JSaveCardCode = 'C001'").Rows.Count = 0 Then PRunSql("insert into TSaveCard (JSaveCardCode, JSaveCardName, JOpenAmt, JStateID, JCardType) values ('C001', '王五', 100, 1, 1)")
+        Dim iCardID = CInt(PRunSql("select JID from TSaveCard where JSaveCardCode = 'C001'").Rows(0)(0))
+        Dim oTimer As New Windows.Forms.Timer With {.Interval = 500}
+        AddHandler oTimer.Tick, Sub()
+                                    For Each c In Windows.Forms.Application.OpenForms.OfType(Of TortaNo.frmSaveCardCollect).ToArray
+                                        oTimer.Stop()
+                                        Dim oBox = Function(s As String) CType(c.GetType().GetProperty(s, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(c), Windows.Forms.TextBox)
+                                        oBox("txtJCardNOTxt").Text = "C001" : PRun(c, "PGetCardByCode")
+                                        PRun(c, "txtPw_Leave", Nothing, EventArgs.Empty)
+                                        oBox("txtAmt").Text = "2" : PRun(c, "txtAmt_Leave", Nothing, EventArgs.Empty)
+                                        PRun(c, "btnSubmit_Click", Nothing, EventArgs.Empty)
+                                    Next
+                                End Sub
+        oTimer.Start()
+        Using f = PSalesForm("9")
+            PKeys(f, "P02", Windows.Forms.Keys.Enter)
+            PKeys(f, "002", Windows.Forms.Keys.End)
+        End Using
+        oTimer.Stop()
+        Dim t = PRunSql("select c.JSettlementID, c.JCollectAmt, c.JSaveCardID, c.JCreditCardNO from TPosCollectGrid c join TPosBill b on b.JID = c.JBillID where b.JSequenceID = 9 and b.JMachineID = 1")
+        Assert.Equal(1, t.Rows.Count)
+        Assert.Equal({"2", "2", iCardID.ToString, "C001"}, {CInt(t.Rows(0)(0)).ToString, CDec(t.Rows(0)(1)).ToString("0.##"), CInt(t.Rows(0)(2)).ToString, CStr(t.Rows(0)(3))})
+    End Sub
+
 End Class

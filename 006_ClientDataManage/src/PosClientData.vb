@@ -1662,6 +1662,7 @@ pricecheck:
     Public Function PSelectPOSGoods(ByVal oBasicDataDataSet As DataSet, ByVal sGoodsCode As String, ByVal iDeptID As Integer, ByVal iMerCardID As Integer, ByVal iSupClientID As Integer, ByVal dGoodsQty As Decimal, ByVal bOneKey As Boolean, ByVal iConnectSeconds As Integer, Optional ByVal iStockID As Integer = 0, Optional ByRef iCurRetID As Integer = 0, Optional ByVal bSaleStockQty As Boolean = False) As DataSet
         RetDataSet = Nothing
         sCode = sGoodsCode
+        dQty = dGoodsQty
         iCurDeptID = iDeptID
         iCurMerCardID = iMerCardID
         iCurSupClientID = iSupClientID

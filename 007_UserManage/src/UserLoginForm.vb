@@ -474,13 +474,12 @@ Public Class UserLoginForm
 
                 ' Blocks the UI thread for up to 5 seconds, polling the flag the worker sets. The
                 ' login call below runs whether or not the connection came up.
+                UIUser.objPosClientData.bIsConnect = False ''登录时的判断
                 If Not Me.bwTheadWorker.IsBusy Then bwTheadWorker.RunWorkerAsync()
 
-                UIUser.objPosClientData.bIsConnect = False ''登录时的判断
                 While Math.Abs(DateDiff(DateInterval.Second, tLoginTime, Now)) < 5
                     ''当没有连上的时候，延时5秒后仍没连上，退出。
                     If UIUser.objPosClientData.bIsConnect Then Exit While
-                    UIUser.objPosClientData.bIsConnect = False
                 End While
                 bwTheadWorker.CancelAsync()
                 bwTheadWorker.Dispose()

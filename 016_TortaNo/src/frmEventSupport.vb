@@ -103,21 +103,37 @@ Public Class frmEventSupport
         Return True
     End Function
 
-    ''' <summary>F1：快捷键说明——窗体上各键的按钮（btnF2…btnEsc）与其功能。</summary>
+    '键盘的键与窗体上的键按钮（btn 加名）：F2…F12、Ins、End、Home、PgUp、PgDn、Enter、Esc 同名，小键盘 * 为数量、/ 为单价
+    Private Shared arrKeys() As Keys = {Keys.F2, Keys.F3, Keys.F4, Keys.F5, Keys.F6, Keys.F7, Keys.F8, Keys.F9, Keys.F10, Keys.F11, Keys.F12, _
+        Keys.Insert, Keys.End, Keys.Home, Keys.PageUp, Keys.PageDown, Keys.Enter, Keys.Escape, Keys.Multiply, Keys.Divide}
+    Private Shared arrKeyNames() As String = {"F2", "F3", "F4", "F5", "F6", "F7", "F8", "F9", "F10", "F11", "F12", _
+        "Ins", "End", "Home", "PgUp", "PgDn", "Enter", "Esc", "Qty", "Price"}
+
+    ''' <summary>F1：快捷键说明——各键与其按钮（键面板隐藏时也列出）。</summary>
     Protected Sub PSubmitF1()
         Dim sText As String = ""
-        PAddKeyButtons(Me, sText)
+        For i As Integer = 0 To arrKeys.Length - 1
+            Dim oCtrls() As Control = Me.Controls.Find("btn" & arrKeyNames(i), True)
+            If oCtrls.Length > 0 Then sText = sText & If(i < 18, arrKeyNames(i), Mid("*/", i - 17, 1)) & vbTab & Trim(oCtrls(0).Text) & vbCrLf
+        Next
         MessageBox.Show(sText, "快捷键", MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
 
-    Private Sub PAddKeyButtons(ByVal oParent As Control, ByRef sText As String)
-        For Each oCtrl As Control In oParent.Controls
-            Dim sKey As String = Mid(oCtrl.Name, 4)
-            If TypeOf oCtrl Is Button AndAlso oCtrl.Visible AndAlso (sKey Like "F#*" OrElse Array.IndexOf(New String() {"Ins", "End", "Home", "PgUp", "PgDn", "Enter", "Esc"}, sKey) >= 0) Then
-                sText = sText & sKey & vbTab & Trim(oCtrl.Text) & vbCrLf
+    ''' <summary>键盘：F1 快捷键说明，别的键按下它的按钮（键面板隐藏时也按）；按过的键不再交给有焦点的控件。</summary>
+    Protected Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Message, ByVal keyData As System.Windows.Forms.Keys) As Boolean
+        If keyData = Keys.F1 Then
+            PSubmitF1()
+            Return True
+        End If
+        Dim i As Integer = Array.IndexOf(arrKeys, keyData)
+        If i >= 0 Then
+            Dim oCtrls() As Control = Me.Controls.Find("btn" & arrKeyNames(i), True)
+            If oCtrls.Length > 0 AndAlso oCtrls(0).Enabled Then
+                GetType(Button).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(oCtrls(0), New Object() {EventArgs.Empty})
+                Return True
             End If
-            PAddKeyButtons(oCtrl, sText)
-        Next
-    End Sub
+        End If
+        Return MyBase.ProcessCmdKey(msg, keyData)
+    End Function
 
 End Class

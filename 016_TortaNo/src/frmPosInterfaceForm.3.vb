@@ -44,7 +44,7 @@ Partial Public Class frmPosInterfaceForm
 
         If System.IO.File.Exists(Application.StartupPath + "\poslogo.bmp") Then
             ' Image.FromFile keeps the file locked while the image is in use.
-            ptbLogo.Image = System.Drawing.Image.FromFile(Application.StartupPath + "\poslogo.bmp")
+            ptbLogo.Image = System.Drawing.Image.FromFile(System.IO.Path.Combine(Application.StartupPath, "poslogo.bmp"))
         End If
 
         '当是asp模式时页面登陆到POS系统，故不用弹出登陆界面

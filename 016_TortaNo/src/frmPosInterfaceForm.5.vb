@@ -195,7 +195,7 @@ Partial Public Class frmPosInterfaceForm
         If ptOpenDia1.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
         If ptbLogo.Image IsNot Nothing Then ptbLogo.Image.Dispose()
         System.IO.File.Copy(ptOpenDia1.FileName, Application.StartupPath & "\poslogo.bmp", True)
-        ptbLogo.Image = System.Drawing.Image.FromFile(Application.StartupPath & "\poslogo.bmp")
+        ptbLogo.Image = System.Drawing.Image.FromFile(System.IO.Path.Combine(Application.StartupPath, "poslogo.bmp"))
     End Sub
 
     ''' <summary>F10 其他：在按钮下弹出其他功能菜单（上传单据、当班/交班、充值卡操作、数据查询……）。</summary>
@@ -333,6 +333,272 @@ Partial Public Class frmPosInterfaceForm
 
     Private Sub mnuGetTeamAmt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuGetTeamAmt.Click
         PShowReport(61918)
+    End Sub
+#End Region
+
+#Region "收银键"
+    ''' <summary>锁机：以本操作员重新登录（80009），无操作时转到锁屏，输入密码后回到前台。</summary>
+    Private Sub btnF2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnF2.Click
+        oPosUserloginForm = New UserManage.UserLoginForm
+        oPosUserloginForm.iFunctionID = 80009
+        oPosUserloginForm.ShowDialog(Me)
+    End Sub
+
+    ''' <summary>数量、单价、单品折、整单折、营业员、会员：输入框前显示键名，下一次输入（Enter）是它的值。</summary>
+    Private Sub btnInputMode_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnQty.Click, btnPrice.Click, btnHome.Click, btnPgDn.Click, btnF9.Click, btnF7.Click
+        lblInput.Tag = sender
+        lblInput.Text = Trim(CType(sender, Button).Text) & "："
+        txtInput.Focus()
+    End Sub
+
+    ''' <summary>输入：按输入框前所示，录货品（编号或条码）或定数量、单价、折扣（百分数）、营业员、会员卡；空框不做什么。</summary>
+    Private Sub btnEnter_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnEnter.Click
+        Dim sInput As String = Trim(txtInput.Text)
+        If sInput = "" Then Exit Sub
+        Dim oMode As Object = lblInput.Tag
+        lblInput.Tag = Nothing
+        lblInput.Text = "输入："
+        txtInput.Text = ""
+        If oMode Is Nothing Then
+            PAddGoods(sInput)
+        ElseIf oMode Is btnF9 Then
+            PSetHandle(sInput)
+        ElseIf oMode Is btnF7 Then
+            Dim oRows() As DataRow = ClientPara.oPosDataDS.Tables("VMemberCard").Select("JEmpCode='" & Replace(sInput, "'", "''") & "'")
+            If oRows.Length = 0 Then
+                objmsg.PMsgString(sInput & objmsg.PReadMsgXml(60335))
+            Else
+                lblCustomIDText.Text = oRows(0)("JEmpName")
+                lblCustomIDText.Tag = oRows(0)("JID")
+            End If
+        ElseIf Not IsNumeric(sInput) Then
+            objmsg.PMsgIDFromXml(60035)
+        ElseIf oMode Is btnQty Then
+            dQty = IIf(dQty < 0, -1, 1) * Math.Abs(CDec(sInput))
+            lblQtyText.Text = Format(dQty, sQtyFormat)
+        ElseIf oMode Is btnPrice Then
+            PSetPrice(CDec(sInput))
+        Else
+            PSetDisc(CDec(sInput), oMode Is btnHome)
+        End If
+        txtInput.Focus()
+    End Sub
+
+    ''' <summary>录一行：PSelectPOSGoods 按编号或条码取货品（登录部门、会员卡、挂账单位的价格；时限内问服务器，否则用本机基础数据）。</summary>
+    Private Sub PAddGoods(ByVal sCode As String)
+        Dim iRetID As Integer = 0
+        Dim oGoodsDS As DataSet = objPosClientData.PSelectPOSGoods(ClientPara.oPosDataDS, sCode, iLoginDeptID, CInt(lblCustomIDText.Tag), CInt(lblJSupclientIDTxt.Tag), dQty, rdbOneKey.Checked, iAddRecordSeconds, ClientPara.iStockID, iRetID)
+        If Not SystemLogic.PDSHasRows(oGoodsDS) OrElse oGoodsDS.Tables(0).Rows(0)("JGoodsID") = 0 Then
+            objmsg.PMsgIDFromXml(IIf(iRetID > 0, iRetID, 60588))
+            Exit Sub
+        End If
+        Dim oGrid As DataTable = oDSGrid.Tables(sVPosGridTableName)
+        Dim oRow As DataRow = oGrid.NewRow
+        For Each oColumn As DataColumn In oGrid.Columns
+            If oGoodsDS.Tables(0).Columns.Contains(oColumn.ColumnName) Then oRow(oColumn) = oGoodsDS.Tables(0).Rows(0)(oColumn.ColumnName)
+        Next
+        oRow("JGridQty") = dQty
+        oRow("JHandleID") = CInt(lblJHandleIDText.Tag)
+        oRow("JSettlementID") = iSettlementID
+        oRow("JSaveCardID") = 0
+        oGrid.Rows.Add(oRow)
+        PSetGridAmt(oRow)
+        dQty = IIf(dQty < 0, -1, 1)
+        lblQtyText.Text = Format(dQty, sQtyFormat)
+    End Sub
+
+    ''' <summary>一行的折扣率与金额（折前、折后），本单合计、次数，名称与单价标签。</summary>
+    Private Sub PSetGridAmt(ByVal oRow As DataRow)
+        oRow("JDiscRate") = If(oRow("JPointSalePrice") = 0, 1, Math.Round(oRow("JGridPrice") / oRow("JPointSalePrice"), 4))
+        oRow("JPreGridAmt") = Math.Round(oRow("JGridQty") * oRow("JPointSalePrice"), 2)
+        oRow("JGridAmt") = Math.Round(oRow("JGridQty") * oRow("JGridPrice"), 2)
+        lblName.Text = oRow("JGoodsName")
+        lblPriceText.Text = Format(oRow("JGridPrice"), sPriceFormat)
+        PSetTotal()
+    End Sub
+
+    Private Sub PSetTotal()
+        Dim oGrid As DataTable = oDSGrid.Tables(sVPosGridTableName)
+        lblTotalAmt.Text = Format(IIf(oGrid.Rows.Count = 0, 0, oGrid.Compute("sum(JGridAmt)", "")), sAmtFormat)
+        iGridCount = IIf(oGrid.Rows.Count = 0, 0, oGrid.Compute("sum(JGridQty)", ""))
+        stp5.Text = IIf(bService, "次数:", "数量:") & iGridCount
+    End Sub
+
+    ''' <summary>单价：改最后一行的折后单价，不低于 PSelectPOSGoodsLowestPrice 的最低售价。</summary>
+    Private Sub PSetPrice(ByVal dNewPrice As Decimal)
+        Dim oGrid As DataTable = oDSGrid.Tables(sVPosGridTableName)
+        If oGrid.Rows.Count = 0 Then Exit Sub
+        Dim oRow As DataRow = oGrid.Rows(oGrid.Rows.Count - 1)
+        Dim dLowest As Decimal = objPosClientData.PSelectPOSGoodsLowestPrice(oRow("JGoodsID"), oRow("JMultiUnitID"), iLoginDeptID, iAddRecordSeconds)
+        If dNewPrice < dLowest Then
+            objmsg.PMsgPosLowestPriceLimit(Format(dLowest, sPriceFormat))
+            Exit Sub
+        End If
+        oRow("JGridPrice") = dNewPrice
+        PSetGridAmt(oRow)
+    End Sub
+
+    ''' <summary>
+    ''' 单品折（最后一行）、整单折（各行）：折扣的百分数。本操作员没有折扣权限（20006、20007）时由有权限的主管输入代码与密码；
+    ''' 不低于其折扣下限（TPosOperGoodsDisc）。
+    ''' </summary>
+    Private Sub PSetDisc(ByVal dRate As Decimal, ByVal bSingle As Boolean)
+        Dim oGrid As DataTable = oDSGrid.Tables(sVPosGridTableName)
+        If oGrid.Rows.Count = 0 Then Exit Sub
+        Dim sFunc As String = " and JFunctionID=" & IIf(bSingle, 20006, 20007)
+        Dim iDiscUserID As Integer = iUserID
+        If objPosClientData.PHasRecordForDisc(ClientPara.oPosDataDS.Tables("TUserFunc"), " where JUserID=" & iDiscUserID & sFunc, True, iAddRecordSeconds) < 0 Then
+            iDiscUserID = objPosClientData.PHasRecordForValidate(ClientPara.oPosDataDS.Tables("VUserAndGroup"), " where JNoUse=0", InputBox("主管代码与密码", lblInput.Text), True, iAddRecordSeconds)
+            If iDiscUserID < 0 OrElse objPosClientData.PHasRecordForDisc(ClientPara.oPosDataDS.Tables("TUserFunc"), " where JUserID=" & iDiscUserID & sFunc, True, iAddRecordSeconds) < 0 Then
+                objmsg.PMsgIDFromXml(60091)
+                Exit Sub
+            End If
+        End If
+        Dim dLowest As Decimal = objPosClientData.PHasRecordForDisc(ClientPara.oPosDataDS.Tables("TPosOperGoodsDisc"), " where JInputrID=" & iDiscUserID, IIf(bSingle, 20006, 20007), True, iAddRecordSeconds)
+        If dRate < dLowest Then
+            objmsg.PMsgNoLowerDisc(Format(dLowest, "0.00"))
+            Exit Sub
+        End If
+        For i As Integer = IIf(bSingle, oGrid.Rows.Count - 1, 0) To oGrid.Rows.Count - 1
+            oGrid.Rows(i)("JGridPrice") = Math.Round(oGrid.Rows(i)("JPointSalePrice") * dRate / 100, 2)
+            PSetGridAmt(oGrid.Rows(i))
+        Next
+    End Sub
+
+    ''' <summary>营业员：按代码取本部门的营业员（PSelectEmployee），记在最后一行与以后各行。</summary>
+    Private Sub PSetHandle(ByVal sCode As String)
+        Dim oEmpRow As DataRow = objPosClientData.PSelectEmployee(ClientPara.oPosDataDS.Tables("TEmployee"), sCode, iLoginDeptID, iAddRecordSeconds)
+        If oEmpRow Is Nothing Then
+            objmsg.PMsgString(sCode & objmsg.PReadMsgXml(60335))
+            Exit Sub
+        End If
+        lblJHandleIDText.Text = oEmpRow("JEmpName")
+        lblJHandleIDText.Tag = oEmpRow("JID")
+        lblJHandleIDText.Visible = True
+        Dim oGrid As DataTable = oDSGrid.Tables(sVPosGridTableName)
+        If oGrid.Rows.Count > 0 Then oGrid.Rows(oGrid.Rows.Count - 1)("JHandleID") = oEmpRow("JID")
+    End Sub
+
+    ''' <summary>开新单：清掉未收款的本单。</summary>
+    Private Sub btnIns_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnIns.Click
+        oDSGrid.Tables(sVPosGridTableName).Clear()
+        PSetTotal()
+        PSetlblQty()
+        lblPriceText.Text = Format(0, sPriceFormat)
+        txtInput.Focus()
+    End Sub
+
+    ''' <summary>
+    ''' 收款：收本单的应收。输入框空着时收现金（现金不记收款行：应收减去收款行即现金）；输入框里是一种结算方式的编号时按它收：
+    ''' 储值卡（JMarkID 1 储值卡、5 会员卡）在储值卡收款窗体中刷卡，别的全额记一行。
+    ''' </summary>
+    Private Sub btnEnd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnEnd.Click
+        Dim oGrid As DataTable = oDSGrid.Tables(sVPosGridTableName)
+        If oGrid.Rows.Count = 0 OrElse Not PIsOnDuty() Then Exit Sub
+        Dim dBillAmt As Decimal = oGrid.Compute("sum(JGridAmt)", "")
+        Dim oCollectDS As DataSet = objPosClientData.PSelectIntoDS("TPosCollectGrid", "*", " where JID=-1")
+        Dim oSettleRows() As DataRow = ClientPara.oPosDataDS.Tables("TPosSettlement").Select("JClassCode='" & Replace(Trim(txtInput.Text), "'", "''") & "'")
+        If oSettleRows.Length > 0 AndAlso oSettleRows(0)("JID") <> 1 Then
+            Dim oRow As DataRow = oCollectDS.Tables(0).NewRow
+            objSystemLogic.PClearRows(oRow, 0)
+            oRow("JSettlementID") = oSettleRows(0)("JID")
+            oRow("JCollectAmt") = dBillAmt
+            oRow("JSaveCardID") = 0
+            oRow("JCreditCardNO") = ""
+            oCollectDS.Tables(0).Rows.Add(oRow)
+            If oSettleRows(0)("JMarkID") = 1 OrElse oSettleRows(0)("JMarkID") = 5 Then
+                oRow("JCollectAmt") = 0
+                Dim oCardForm As New frmSaveCardCollect
+                oCardForm.oRecPosCollectDS = oCollectDS
+                oCardForm.iSettlementID = oSettleRows(0)("JID")
+                oCardForm.iMarkSaveID = oSettleRows(0)("JMarkID")
+                oCardForm.dRecAmt = -dBillAmt
+                oCardForm.ShowDialog(Me)
+                If Not oCardForm.bOk Then Exit Sub
+                For Each oRow In oCollectDS.Tables(0).Select("JCollectAmt=0")
+                    oRow.Delete()
+                Next
+            End If
+        End If
+        If PSaveBill(dBillAmt, oCollectDS) Then
+            txtInput.Text = ""
+            lblReceipt.Text = Format(dBillAmt, sAmtFormat)
+            btnIns_Click(sender, e)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' 存单：本单、货品行、收款行与当班的各结算方式合计一并存入本机库（PUpdateAccessWithTrans，也存为最后一单），
+    ''' 联网时随即上传；流水号加一。
+    ''' </summary>
+    Private Function PSaveBill(ByVal dBillAmt As Decimal, ByVal oCollectDS As DataSet) As Boolean
+        Dim oBillDS As DataSet = objPosClientData.PSelectIntoDS("TPosBill", "*", " where JID=-1")
+        Dim oBillRow As DataRow = oBillDS.Tables(0).NewRow
+        objSystemLogic.PClearRows(oBillRow, 0)
+        oBillRow("JSequenceID") = CInt(sSequenceCode)
+        oBillRow("JMachineID") = iLoginMachineID
+        oBillRow("JInputrID") = iUserID
+        oBillRow("JStockID") = ClientPara.iStockID
+        oBillRow("JBillDate") = Now
+        oBillRow("JBillAmt") = dBillAmt
+        oBillRow("JGridType") = iGridType
+        oBillRow("JTeamCode") = lblJTeamCodeText.Text
+        oBillRow("JCustomID") = CInt(lblCustomIDText.Tag)
+        oBillRow("JSupClientID") = CInt(lblJSupclientIDTxt.Tag)
+        oBillRow("JHandleID") = CInt(lblJHandleIDText.Tag)
+        oBillRow("JHighestTemp") = sWeather(0)
+        oBillRow("JLowestTemp") = sWeather(1)
+        oBillRow("JWeather") = sWeather(2)
+        oBillRow("JClientName") = txtJClientName.Text
+        oBillRow("JClientAddress") = txtJClientAddress.Text
+        oBillDS.Tables(0).Rows.Add(oBillRow)
+        Dim oGridDS As DataSet = objPosClientData.PSelectIntoDS("TPosGrid", "*", " where JID=-1")
+        For Each oRow As DataRow In oDSGrid.Tables(sVPosGridTableName).Rows
+            Dim oNewRow As DataRow = oGridDS.Tables(0).NewRow
+            objSystemLogic.PClearRows(oNewRow, 0)
+            For Each oColumn As DataColumn In oGridDS.Tables(0).Columns
+                If oColumn.ColumnName <> "JID" AndAlso oRow.Table.Columns.Contains(oColumn.ColumnName) AndAlso Not IsDBNull(oRow(oColumn.ColumnName)) Then oNewRow(oColumn) = oRow(oColumn.ColumnName)
+            Next
+            oGridDS.Tables(0).Rows.Add(oNewRow)
+        Next
+        Dim oShiftDS As DataSet = Nothing
+        If ClientPara.iUseShift > 0 Then
+            Dim oShiftBill As DataSet = objPosClientData.PSelectIntoDS("TShiftRecordBill", "JID", " where JShiftStateID=1 and JMachineID=" & iLoginMachineID)
+            oShiftDS = objPosClientData.PSelectIntoDS("TShiftRecordGrid", "*", " where JBillID=" & oShiftBill.Tables(0).Rows(0)("JID"))
+            Dim dCash As Decimal = dBillAmt
+            For Each oRow As DataRow In oCollectDS.Tables(0).Rows
+                PAddShiftAmt(oShiftDS, oShiftBill.Tables(0).Rows(0)("JID"), oRow("JSettlementID"), oRow("JCollectAmt"))
+                dCash -= oRow("JCollectAmt")
+            Next
+            PAddShiftAmt(oShiftDS, oShiftBill.Tables(0).Rows(0)("JID"), 1, dCash)
+        End If
+        If Not objPosClientData.PUpdateAccessWithTrans(oBillDS, oGridDS, oCollectDS, oShiftDS) Then
+            objmsg.PMsgIDFromXml(25003)
+            Return False
+        End If
+        If objPosClientData.bIsConnect Then objPosClientData.PSavePosRecordToNetAndDeleLocal(True)
+        sSequenceCode = CStr(CInt(sSequenceCode) + 1)
+        lblSequenceCodeText.Text = sSequenceCode
+        Return True
+    End Function
+
+    ''' <summary>当班一种结算方式的收款合计（TShiftRecordGrid）加上 dAmt。</summary>
+    Private Sub PAddShiftAmt(ByVal oShiftDS As DataSet, ByVal iShiftID As Integer, ByVal iSettleID As Integer, ByVal dAmt As Decimal)
+        Dim oRows() As DataRow = oShiftDS.Tables(0).Select("JSettlementID=" & iSettleID)
+        If oRows.Length = 0 Then
+            oRows = New DataRow() {oShiftDS.Tables(0).NewRow}
+            objSystemLogic.PClearRows(oRows(0), 0)
+            oRows(0)("JBillID") = iShiftID
+            oRows(0)("JSettlementID") = iSettleID
+            oRows(0)("JSettleAmt") = 0
+            oShiftDS.Tables(0).Rows.Add(oRows(0))
+        End If
+        oRows(0)("JSettleAmt") += dAmt
+    End Sub
+
+    ''' <summary>退出：经 Closing 确认。</summary>
+    Private Sub btnEsc_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnEsc.Click
+        Me.Close()
     End Sub
 #End Region
 
