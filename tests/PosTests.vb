@@ -224,4 +224,36 @@ Public Class PosTests
         Assert.Equal({"2", "2", iCardID.ToString, "C001"}, {CInt(t.Rows(0)(0)).ToString, CDec(t.Rows(0)(1)).ToString("0.##"), CInt(t.Rows(0)(2)).ToString, CStr(t.Rows(0)(3))})
     End Sub
 
+    ' 单价 not below the lowest price (refused with its message), 整单折 within the cashier's right 20007 and not below
+    ' the cashier's TPosOperGoodsDisc limit (85%: 80 refused, 90 taken from the list price).
+    <Fact>
+    Public Sub PriceAndDiscountKeepToTheirLimits()
+        Assert.True(iCreate = 1, sError)
+        Dim iSeen As Integer = 0
+        Dim oTimer As New Windows.Forms.Timer With {.Interval = 500}
+        AddHandler oTimer.Tick, Sub()
+                                    For Each x In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(o) o.Modal).ToArray
+                                        iSeen += 1 : x.Close()
+                                    Next
+                                End Sub
+        oTimer.Start()
+        Using f = PSalesForm("11")
+            If PRunSql("select * from TPosOperGoodsDisc where JInputrID = 2").Rows.Count = 0 Then PRunSql("insert into TUserFunc (JUserID, JFunctionID, JOperationID) values (2, 20007, 1); insert into TPosOperGoodsDisc (JInputrID, JWholeDiscRate, JSingleDiscRate) values (2, 0.85, 1)")
+            Dim t = ClientPara.oPosDataDS.Tables.Add("TGoods") : t.Columns.Add("JID", GetType(Integer)) : t.Columns.Add("JMinInPrice", GetType(Decimal))
+            t.Rows.Add(PRunSql("select JID from TGoods where JGoodsCode = 'P01'").Rows(0)(0), 2.5D)
+            t = ClientPara.oPosDataDS.Tables.Add("TGoodsPrice") : t.Columns.Add("JGoodsID", GetType(Integer)) : t.Columns.Add("JMultiUnitID", GetType(Integer)) : t.Columns.Add("JMinInPrice", GetType(Decimal))
+            ClientPara.oPosDataDS.Tables.Add("TUserFunc") : ClientPara.oPosDataDS.Tables.Add("TPosOperGoodsDisc") ' asked on the server
+            PKeys(f, "P01", Windows.Forms.Keys.Enter)
+            PKeys(f, "", Windows.Forms.Keys.Divide) : PKeys(f, "2", Windows.Forms.Keys.Enter)
+            Assert.Equal(3D, CDec(f.oDSGrid.Tables(0).Rows(0)("JGridPrice")))
+            PKeys(f, "", Windows.Forms.Keys.Divide) : PKeys(f, "2.6", Windows.Forms.Keys.Enter)
+            Assert.Equal(2.6D, CDec(f.oDSGrid.Tables(0).Rows(0)("JGridAmt")))
+            PKeys(f, "", Windows.Forms.Keys.PageDown) : PKeys(f, "80", Windows.Forms.Keys.Enter)
+            PKeys(f, "", Windows.Forms.Keys.PageDown) : PKeys(f, "90", Windows.Forms.Keys.Enter)
+            Assert.Equal(2.7D, CDec(f.oDSGrid.Tables(0).Rows(0)("JGridAmt")))
+        End Using
+        oTimer.Stop()
+        Assert.Equal(2, iSeen)
+    End Sub
+
 End Class
