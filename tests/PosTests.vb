@@ -162,19 +162,25 @@ Public Class PosTests
         Next
     End Sub
 
-    ' 输入 by code and by barcode (this one after 数量 3), an unknown code (its message closed), 收款 in cash: the
-    ' bill and its lines reach the server at once and leave the store; the next sequence number follows.
-    <Fact>
-    Public Sub SaleRungUpAndPaidInCashReachesTheServer()
-        Assert.True(iCreate = 1, sError)
+    ' Closes the messages the keys bring up, counted in iSeen.
+    Private iSeen As Integer
+    Private Function PMessageCloser() As Windows.Forms.Timer
         Dim oTimer As New Windows.Forms.Timer With {.Interval = 500}
-        Dim iSeen As Integer = 0
         AddHandler oTimer.Tick, Sub()
                                     For Each x In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(o) o.Modal).ToArray
                                         iSeen += 1 : x.Close()
                                     Next
                                 End Sub
         oTimer.Start()
+        Return oTimer
+    End Function
+
+    ' 输入 by code and by barcode (this one after 数量 3), an unknown code (its message closed), 收款 in cash: the
+    ' bill and its lines reach the server at once and leave the store; the next sequence number follows.
+    <Fact>
+    Public Sub SaleRungUpAndPaidInCashReachesTheServer()
+        Assert.True(iCreate = 1, sError)
+        Dim oTimer = PMessageCloser()
         Using f = PSalesForm("7")
             PKeys(f, "P01", Windows.Forms.Keys.Enter)
             PKeys(f, "", Windows.Forms.Keys.Multiply) : PKeys(f, "3", Windows.Forms.Keys.Enter)
@@ -229,14 +235,7 @@ Public Class PosTests
     <Fact>
     Public Sub PriceAndDiscountKeepToTheirLimits()
         Assert.True(iCreate = 1, sError)
-        Dim iSeen As Integer = 0
-        Dim oTimer As New Windows.Forms.Timer With {.Interval = 500}
-        AddHandler oTimer.Tick, Sub()
-                                    For Each x In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(o) o.Modal).ToArray
-                                        iSeen += 1 : x.Close()
-                                    Next
-                                End Sub
-        oTimer.Start()
+        Dim oTimer = PMessageCloser()
         Using f = PSalesForm("11")
             If PRunSql("select * from TPosOperGoodsDisc where JInputrID = 2").Rows.Count = 0 Then PRunSql("insert into TUserFunc (JUserID, JFunctionID, JOperationID) values (2, 20007, 1); insert into TPosOperGoodsDisc (JInputrID, JWholeDiscRate, JSingleDiscRate) values (2, 0.85, 1)")
             Dim t = ClientPara.oPosDataDS.Tables.Add("TGoods") : t.Columns.Add("JID", GetType(Integer)) : t.Columns.Add("JMinInPrice", GetType(Decimal))
