@@ -117,6 +117,50 @@ Public Class QueryClientReportTests
 
 End Class
 
+' The account-set report tests: the middle layer in-process for account set iAccount in March 2024, as the administrator
+' (department 01, VUserDeptReportByAll), and a report from dBegin to 2024-03-31 with the condition the query dialog
+' (TSReportQueryConditionForm) builds for it, handed over as its 查询 button does.
+Friend Module QueryClientReport
+    ' The account set MELVARIX<iAccount> made by the server's code, with the rows sSql inserts.
+    Friend Function PCreateWithRows(ByVal oServer As SqlServerStandIn.TdsServer, ByVal iAccount As Integer, ByVal sSql As String, ByRef sError As String) As Integer
+        PCreateWithRows = TestServer.PCreateAccountSet("MELVARIX" & iAccount, sError)
+        Using c As New Data.SqlClient.SqlConnection("data source=127.0.0.1," & oServer.iPort & ";initial Catalog=MELVARIX" & iAccount & ";user id=sa;password=sa")
+            c.Open()
+            Using cmd As New Data.SqlClient.SqlCommand(sSql, c) : cmd.ExecuteNonQuery() : End Using
+        End Using
+    End Function
+
+    Friend Sub PUseAccountSet(ByVal iAccount As Integer)
+        TestServer.PUseMiddleLayer(iAccount, 0)
+        For Each f In GetType(ClientDataManage.BasicClientData).GetFields().Where(Function(x) x.IsStatic AndAlso x.FieldType.IsInterface)
+            If Runtime.Remoting.RemotingServices.IsTransparentProxy(f.GetValue(Nothing)) Then f.SetValue(Nothing, Nothing)
+        Next
+        ClientDataManage.ClientPara.iCurYear = 2024 : ClientDataManage.ClientPara.iCurMonth = 3
+        ClientDataManage.ClientPara.iUserID = 1
+    End Sub
+
+    Friend Function POpenReport(ByVal iReportJID As Integer, ByVal dBegin As Date) As QueryClient.TSReportOutputForm
+        Dim q As New QueryClient.TSReportQueryConditionForm With {.iReportJID = iReportJID}
+        q.PSetCondition(dBegin, #3/31/2024#)
+        Dim f As New QueryClient.TSReportOutputForm With {.iReportJID = iReportJID, .bIsTransfer = True, .bStandard = True,
+                .sVSelectCondition = q.sSelectCondition(0), .sJBillDate1 = q.sJBillDate1, .sJBillDate2 = q.sJBillDate2,
+                .sJYear1 = q.sJYear1, .sJMonth1 = q.sJMonth1, .sJYear2 = q.sJYear2, .sJMonth2 = q.sJMonth2}
+        For Each s In {"sOpenSelectCondition", "iFirstYM", "iLastYM"}
+            GetType(QueryClient.TSReportOutputForm).GetField(s, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, q.GetType().GetField(s).GetValue(q))
+        Next
+        f.Show()
+        Return f
+    End Function
+
+    Friend Function PGrid(ByVal f As QueryClient.TSReportOutputForm) As C1.Win.C1FlexGrid.C1FlexGrid
+        Return CType(GetType(QueryClient.TSReportOutputForm).GetField("_grdList", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), C1.Win.C1FlexGrid.C1FlexGrid)
+    End Function
+
+    Friend Function PTable(ByVal f As QueryClient.TSReportOutputForm) As DataTable
+        Return CType(GetType(QueryClient.TSReportOutputForm).GetField("oReportDataSet", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), DataSet).Tables(0)
+    End Function
+End Module
+
 ' One report of each family through TSReportOutputForm's own loading, with the condition the query dialog
 ' (TSReportQueryConditionForm) builds for the report and hands over as its 查询 button does: a purchase bill
 ' before and one in the period, a sale bill, a stock move, an overage bill, a retail bill and a payment, all
@@ -129,29 +173,18 @@ Public Class QueryClientFamilyTests
     Private ReadOnly iUserID As Integer = ClientDataManage.ClientPara.iUserID
 
     Shared Sub New()
-        iCreate = TestServer.PCreateAccountSet("MELVARIX9940", sError)
-        Using c As New Data.SqlClient.SqlConnection("data source=127.0.0.1," & oServer.iPort & ";initial Catalog=MELVARIX9940;user id=sa;password=sa")
-            c.Open()
-            Using cmd As New Data.SqlClient.SqlCommand("INSERT TGoods (JGoodsCode,JGoodsName) VALUES ('G01','笔'),('G02','纸') " &
+        iCreate = PCreateWithRows(oServer, 9940, "INSERT TGoods (JGoodsCode,JGoodsName) VALUES ('G01','笔'),('G02','纸') " &
                     "INSERT TSupClient (JSupClientCode,JSupClientName) VALUES ('S01','文具厂') INSERT TStock (JClassCode,JClassName,JDeptID) VALUES ('01','仓库',1) " &
                     "INSERT TStockIOBill (JBillDate,JBillType,JBillCode,JDeptID,JStockID,JSupClientID,JBillAmt,JUseID) VALUES " &
                     "('2024-03-02',1101,'CG01',1,1,1,20,0),('2024-03-10',1101,'CG02',1,1,1,30,0),('2024-03-12',1201,'XS01',1,1,1,15,0),('2024-03-15',1203,'DB01',1,1,0,0,0),('2024-03-16',1104,'PY01',1,1,0,3,0) " &
                     "INSERT TStockIOGrid (JBillID,JGoodsID,JGridQty,JGridPrice,JGridAmt,JTaxRate,JDiscRate) VALUES (1,1,2,10,20,0,1),(2,1,3,10,30,0,1),(3,1,1,15,15,0,1),(4,1,1,10,10,0,1),(5,2,1,3,3,0,1) " &
                     "INSERT TPosBill (JBillDate,JStockID,JCustomID,JBillAmt,JHandleID,JInputrID,JSequenceID,JMachineID,JMemo,JGridType,JCommissionRate,JSupClientID,JWithdrawID,JSaleType) VALUES ('2024-03-18',1,0,5,0,0,1001,0,'',3001,0,0,0,0) " &
                     "INSERT TPosGrid (JBillID,JGoodsID,JGridQty,JGridAmt) VALUES (1,2,2,5) " &
-                    "INSERT TPayCollectBill (JBillDate,JBillType,JBillCode,JDeptID,JSupClientID,JBillAmt,JUseID) VALUES ('2024-03-20',1501,'FK01',1,1,25,0)", c)
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
+                    "INSERT TPayCollectBill (JBillDate,JBillType,JBillCode,JDeptID,JSupClientID,JBillAmt,JUseID) VALUES ('2024-03-20',1501,'FK01',1,1,25,0)", sError)
     End Sub
 
     Public Sub New()
-        TestServer.PUseMiddleLayer(9940, 0)
-        For Each f In GetType(ClientDataManage.BasicClientData).GetFields().Where(Function(x) x.IsStatic AndAlso x.FieldType.IsInterface)
-            If Runtime.Remoting.RemotingServices.IsTransparentProxy(f.GetValue(Nothing)) Then f.SetValue(Nothing, Nothing)
-        Next
-        ClientDataManage.ClientPara.iCurYear = 2024 : ClientDataManage.ClientPara.iCurMonth = 3
-        ClientDataManage.ClientPara.iUserID = 1 ' admin: department 01 (VUserDeptReportByAll)
+        PUseAccountSet(9940)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -162,26 +195,10 @@ Public Class QueryClientFamilyTests
     ' sView into a grid with its columns (not the one-column grid of a report without printed columns).
     Private Function POpen(ByVal iReportJID As Integer, ByVal sView As String) As QueryClient.TSReportOutputForm
         Assert.True(iCreate = 1, sError)
-        Dim q As New QueryClient.TSReportQueryConditionForm With {.iReportJID = iReportJID}
-        q.PSetCondition(#3/5/2024#, #3/31/2024#)
-        Dim f As New QueryClient.TSReportOutputForm With {.iReportJID = iReportJID, .bIsTransfer = True, .bStandard = True,
-                .sVSelectCondition = q.sSelectCondition(0), .sJBillDate1 = q.sJBillDate1, .sJBillDate2 = q.sJBillDate2,
-                .sJYear1 = q.sJYear1, .sJMonth1 = q.sJMonth1, .sJYear2 = q.sJYear2, .sJMonth2 = q.sJMonth2}
-        For Each s In {"sOpenSelectCondition", "iFirstYM", "iLastYM"}
-            GetType(QueryClient.TSReportOutputForm).GetField(s, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, q.GetType().GetField(s).GetValue(q))
-        Next
-        f.Show()
+        Dim f = POpenReport(iReportJID, #3/5/2024#)
         Assert.Equal(sView, f.sVTableName)
         Assert.True(PGrid(f).Cols.Count - PGrid(f).Cols.Fixed > 1)
         Return f
-    End Function
-
-    Private Shared Function PGrid(ByVal f As QueryClient.TSReportOutputForm) As C1.Win.C1FlexGrid.C1FlexGrid
-        Return CType(GetType(QueryClient.TSReportOutputForm).GetField("_grdList", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), C1.Win.C1FlexGrid.C1FlexGrid)
-    End Function
-
-    Private Shared Function PTable(ByVal f As QueryClient.TSReportOutputForm) As DataTable
-        Return CType(GetType(QueryClient.TSReportOutputForm).GetField("oReportDataSet", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), DataSet).Tables(0)
     End Function
 
     Private Function PLoad(ByVal iReportJID As Integer, ByVal sView As String) As DataTable
@@ -245,4 +262,184 @@ Public Class QueryClientFamilyTests
         Assert.Equal(25D, PValue(t, "FK01", "JPayAmt"))
     End Sub
 
+End Class
+
+' The 报表 menu and its reports as a user meets them (issue 35): each menu item of CFixInfo.xml opens the report its
+' caption names; the reports, through TSReportOutputForm's own loading, show their goods, partners, quantities and
+' amounts; 货品明细账 keeps its balance at cost; the query dialog's fields and its supplier/customer filter; the chart
+' button. A purchase of two lines (235.00) from a supplier and a sale of two lines (132.00) to a customer in March 2024,
+' the account set's current period; the user sees costs.
+Public Class QueryClientMenuTests
+    Implements IDisposable
+    Private Shared ReadOnly oServer As SqlServerStandIn.TdsServer = TestServer.PStartStandIn()
+    Private Shared ReadOnly iCreate As Integer
+    Private Shared ReadOnly sError As String = ""
+    Private ReadOnly iUserID As Integer = ClientDataManage.ClientPara.iUserID
+    Private ReadOnly bQueryCost As Boolean = ClientDataManage.ClientPara.bQueryCost
+
+    Shared Sub New()
+        iCreate = PCreateWithRows(oServer, 9947, "INSERT TGoods (JGoodsCode,JGoodsName) VALUES ('G01','笔'),('G02','纸') " &
+                    "INSERT TSupClient (JSupClientCode,JSupClientName,JFunctionID) VALUES ('S01','文具厂',30800),('C01','商店',30700) INSERT TStock (JClassCode,JClassName,JDeptID) VALUES ('01','仓库',1) " &
+                    "INSERT TStockIOBill (JBillDate,JBillType,JBillCode,JDeptID,JStockID,JSupClientID,JBillAmt,JUseID) VALUES ('2024-03-10',1101,'CG01',1,1,1,235,0),('2024-03-12',1201,'XS01',1,1,2,132,0) " &
+                    "INSERT TStockIOGrid (JBillID,JGoodsID,JGridQty,JGridPrice,JGridAmt,JTaxRate,JDiscRate) VALUES (1,1,10,15,150,0,1),(1,2,17,5,85,0,1),(2,1,4,20,80,0,1),(2,2,4,13,52,0,1) " &
+                    "UPDATE TSystemPara SET JPara = 2024 WHERE JID = 41006 UPDATE TSystemPara SET JPara = 3 WHERE JID = 41007", sError)
+    End Sub
+
+    Public Sub New()
+        PUseAccountSet(9947)
+        ClientDataManage.ClientPara.bQueryCost = True
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ClientDataManage.ClientPara.iUserID = iUserID
+        ClientDataManage.ClientPara.bQueryCost = bQueryCost
+    End Sub
+
+    Private Shared Function PField(Of T)(ByVal f As Object, ByVal oType As Type, ByVal sName As String) As T
+        Return CType(oType.GetField(sName, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), T)
+    End Function
+
+    ' The report for March 2024, loaded as a report opened from another one.
+    Private Function POpen(ByVal iReportJID As Integer) As QueryClient.TSReportOutputForm
+        Assert.True(iCreate = 1, sError)
+        Return POpenReport(iReportJID, #3/1/2024#)
+    End Function
+
+    ' The report opened as from the menu: its load clicks 查询, and the dialog is answered as a user does (March 2024,
+    ' the goods sGoodsCode if given, 确定).
+    Private Function PQuery(ByVal iReportJID As Integer, ByVal sGoodsCode As String) As QueryClient.TSReportOutputForm
+        Assert.True(iCreate = 1, sError)
+        Dim bAnswered As Boolean = False
+        Dim oError As Exception = Nothing
+        Using t As New Timer With {.Interval = 50}
+            AddHandler t.Tick, Sub()
+                                   Dim q = Application.OpenForms.OfType(Of QueryClient.TSReportQueryConditionForm).FirstOrDefault(Function(x) x.Visible)
+                                   If q Is Nothing OrElse bAnswered Then Return
+                                   bAnswered = True
+                                   Try
+                                       Dim d = q.Controls.OfType(Of DateTimePicker).ToArray
+                                       d(0).Value = #3/1/2024# : d(1).Value = #3/31/2024#
+                                       If sGoodsCode <> "" Then
+                                           Dim c = CType(q.Controls.Find("cmbJGoodsID", True).Single(), ComboBox)
+                                           c.SelectedIndex = c.Items.Cast(Of DataRowView).ToList.FindIndex(Function(r) r("JCode").ToString = sGoodsCode)
+                                       End If
+                                   Catch ex As Exception
+                                       oError = ex
+                                   End Try
+                                   CType(q.AcceptButton, Button).PerformClick()
+                               End Sub
+            t.Start()
+            Dim f As New QueryClient.TSReportOutputForm With {.iReportJID = iReportJID, .bStandard = True}
+            f.Show()
+            Assert.True(bAnswered)
+            If oError IsNot Nothing Then f.Dispose() : Throw oError
+            Return f
+        End Using
+    End Function
+
+    Private Shared Function PVisible(ByVal f As QueryClient.TSReportOutputForm) As String()
+        Return PGrid(f).Cols.Cast(Of C1.Win.C1FlexGrid.Column).Where(Function(c) c.Visible).Select(Function(c) c.Name).ToArray
+    End Function
+
+    Private Shared Function PValue(ByVal t As DataTable, ByVal sFilter As String, ByVal sField As String) As Object
+        Return t.Select(sFilter).Single()(sField)
+    End Function
+
+    ' Each item of the 报表 menu opens the report whose title (PChooseReportTitle) is its caption
+    <Fact>
+    Public Sub MenuCaptionsNameTheReportsTheyOpen()
+        Dim ds As New DataSet
+        ds.ReadXml(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(QueryClient.TSReportOutputForm).Assembly.Location), "CFixInfo.xml"), XmlReadMode.ReadSchema)
+        Dim aWrong As New List(Of String)
+        Dim iChecked As Integer = 0
+        Using f As New QueryClient.TSReportOutputForm
+            Dim lbl = PField(Of Label)(f, GetType(QueryClient.TSReportOutputForm), "_lblReportTitle")
+            For Each r As DataRow In ds.Tables(0).Select("JParentID = 85050")
+                f.iReportJID = CInt(r("JID"))
+                lbl.Text = ""
+                GetType(QueryClient.TSReportOutputForm).GetMethod("PChooseReportTitle", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, Nothing)
+                If lbl.Text = "" Then Continue For ' 单据汇总表 and 定制报表 have no title of their own
+                iChecked += 1
+                If lbl.Text <> r("JClassName").ToString Then aWrong.Add(r("JID").ToString & " " & r("JClassName").ToString & " → " & lbl.Text)
+            Next
+        End Using
+        Assert.Empty(aWrong)
+        Assert.True(iChecked > 170)
+    End Sub
+
+    ' 采购/销售统计表 list the goods with quantity and amount; 采购/销售明细表 the supplier/customer under 单位编号/单位名称;
+    ' 供应商往来对账单 the amounts; 库存分布表 the balance quantity and amount
+    <Fact>
+    Public Sub ReportsShowTheirGoodsPartnersAndAmounts()
+        Using f = POpen(61103)
+            Assert.Subset(PVisible(f).ToHashSet, {"JModel", "JPurchaseQty", "JPurchasePrice", "JPurchaseAmt"}.ToHashSet)
+            Assert.Equal(10D, CDec(PValue(PTable(f), "JCode = 'G01'", "JPurchaseQty")))
+            Assert.Equal(85D, CDec(PValue(PTable(f), "JCode = 'G02'", "JPurchaseAmt")))
+        End Using
+        Using f = POpen(61204)
+            Assert.Subset(PVisible(f).ToHashSet, {"JSaleQty", "JSaleAmt", "JCostAmt"}.ToHashSet)
+            Assert.Equal(52D, CDec(PValue(PTable(f), "JCode = 'G02'", "JSaleAmt")))
+        End Using
+        For Each o In {({61104, "文具厂"}), ({61208, "商店"})}
+            Using f = POpen(CInt(o(0)))
+                Assert.Contains("JSupClientName", PVisible(f))
+                Assert.DoesNotContain("JSecondDeptName", PVisible(f))
+                Assert.Equal(o(1), PValue(PTable(f), "JGoodsCode = 'G01'", "JSupClientName"))
+            End Using
+        Next
+        Using f = POpen(61506)
+            Assert.Subset(PVisible(f).ToHashSet, {"JGoodsQty", "JGoodsAmt", "JPayAmt"}.ToHashSet)
+            Assert.Equal(235D, CDec(PTable(f).Compute("sum(JGoodsAmt)", "")))
+        End Using
+        Using f = POpen(61805)
+            Assert.Subset(PVisible(f).ToHashSet, {"JStockQty", "JStockAmt"}.ToHashSet)
+            Assert.Equal(6D, CDec(PValue(PTable(f), "JGoodsCode = 'G01'", "JStockQty")))
+        End Using
+    End Sub
+
+    ' 货品明细账: after the sale of 4 of the 10 bought at 15.00 the balance is 6 at cost, 90.00, as 收发存汇总表 has it
+    <Fact>
+    Public Sub GoodsLedgerBalanceIsAtCost()
+        Dim dLedger, dSummary As Decimal
+        Using f = POpen(61801)
+            dLedger = CDec(PValue(PTable(f), "JBillCode = 'XS01' and JGoodsCode = 'G01'", "JStockAmt"))
+        End Using
+        Using f = POpen(61803)
+            dSummary = CDec(PValue(PTable(f), "JGoodsCode = 'G01'", "JStockAmt"))
+        End Using
+        Assert.Equal(90D, dLedger)
+        Assert.Equal(dSummary, dLedger)
+    End Sub
+
+    ' 应付款总账 from the menu through its query dialog lists the supplier's 235.00, not the customer's 132.00
+    <Fact>
+    Public Sub PayablesLedgerListsOnlySuppliers()
+        Using f = PQuery(61507, "")
+            Assert.Equal({"S01"}, PTable(f).Rows.Cast(Of DataRow).Select(Function(r) r("JSupClientCode").ToString).ToArray)
+            Assert.Equal(235D, CDec(PTable(f).Rows(0)("JEndAmt")))
+        End Using
+    End Sub
+
+    ' The dialog's goods field: 采购明细表 lists only that goods' line and the report keeps the goods chosen
+    <Fact>
+    Public Sub QueryDialogNarrowsToTheChosenGoods()
+        Using f = PQuery(61104, "G02")
+            Assert.Equal({"G02"}, PTable(f).Rows.Cast(Of DataRow).Select(Function(r) r("JGoodsCode").ToString).ToArray)
+            Assert.Equal("G02", f.sJGoodsID)
+        End Using
+    End Sub
+
+    ' 采购统计表's 图表 button is on its toolbar and opens the chart
+    <Fact>
+    Public Sub ChartButtonShowsAndOpensTheChart()
+        Using f = POpen(61103)
+            Dim tbb = PField(Of ToolBarButton)(f, GetType(ClientShare.UIBrowseForm), "_tbbPBalance")
+            Assert.True(tbb.Visible)
+            Assert.True(tbb.Rectangle.Width > 0)
+            GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(tbb.Parent, {New ToolBarButtonClickEventArgs(tbb)})
+            Using c = Application.OpenForms.OfType(Of QueryClient.MyChartForm).Single()
+                Assert.Contains("JPurchaseAmt", c.sColName)
+            End Using
+        End Using
+    End Sub
 End Class

@@ -10952,12 +10952,16 @@ CREATE VIEW VInventBillList AS SELECT TStockIOBill.JID , TStockIOBill.JBillDate 
   WHERE TStockIOBill.JUseID >= 0 AND TStockIOBill.JBillType IN( 1104 , 1204 );
 INSERT INTO tds.names (lname, name) VALUES ('vinventbilllist', 'VInventBillList') ON CONFLICT DO NOTHING;
 -- 货品明细账 (61801): the stock lines of VGoodsIOSList with the balance after each line (JStockQty, JStockAmt, JStockPrice),
--- which the report's opening row (PAddOpenRow) fills for the period's start.
+-- which the report's opening row (PAddOpenRow) fills for the period's start. A line going out leaves the balance at
+-- the month's cost price (VSaleCostPrice, as VCurStockAcc of 收发存汇总表 costs it), not at its sale amount (JCurrentOutAmt).
 CREATE VIEW VGoodsIOSLedger AS SELECT VGoodsIOSList.* ,
   sum( JCurrentInQty - JCurrentOutQty ) OVER w AS JStockQty ,
-  CASE sum( JCurrentInQty - JCurrentOutQty ) OVER w WHEN 0 THEN 0.0 ELSE sum( JCurrentInAmt - JCurrentOutAmt ) OVER w / sum( JCurrentInQty - JCurrentOutQty ) OVER w END AS JStockPrice ,
-  sum( JCurrentInAmt - JCurrentOutAmt ) OVER w AS JStockAmt
-  FROM VGoodsIOSList WINDOW w AS ( PARTITION BY JDeptID , JStockID , JGoodsID ORDER BY JBillDate , JID , JBillType );
+  CASE sum( JCurrentInQty - JCurrentOutQty ) OVER w WHEN 0 THEN 0.0 ELSE sum( JCurrentInAmt - JCostOutAmt ) OVER w / sum( JCurrentInQty - JCurrentOutQty ) OVER w END AS JStockPrice ,
+  sum( JCurrentInAmt - JCostOutAmt ) OVER w AS JStockAmt
+  FROM ( SELECT VGoodsIOSList.* , ROUND( VGoodsIOSList.JCurrentOutQty * coalesce( VSaleCostPrice.JCostPrice , 0 ) , 2 ) AS JCostOutAmt FROM VGoodsIOSList
+    LEFT OUTER JOIN VSaleCostPrice ON VSaleCostPrice.JYear = YEAR( VGoodsIOSList.JBillDate ) AND VSaleCostPrice.JMonth = MONTH( VGoodsIOSList.JBillDate )
+    AND VSaleCostPrice.JDeptID = VGoodsIOSList.JDeptID AND VSaleCostPrice.JGoodsID = VGoodsIOSList.JGoodsID ) AS VGoodsIOSList
+  WINDOW w AS ( PARTITION BY JDeptID , JStockID , JGoodsID ORDER BY JBillDate , JID , JBillType );
 INSERT INTO tds.names (lname, name) VALUES ('vgoodsiosledger', 'VGoodsIOSLedger') ON CONFLICT DO NOTHING;
 -- 应付、应收款明细账 (61601, 61602, 61519, 61521) open with the opening balance of PAddOpenRow, which calls
 -- CPayCollectAccGather with @sMachineCode unquoted (a number, as SQL Server converts it): the same procedure for it.
@@ -11251,8 +11255,6 @@ INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustom
   (61208, 310, 'JBillDate', '日期', '日期', 20, '1', true, 0, 80),
   (61208, 320, 'JBillCode', '单据编号', '单据编号', 20, '1', true, 0, 80),
   (61208, 330, 'JStockName', '仓库名称', '仓库名称', 20, '1', true, 0, 80),
-  (61208, 340, 'JSecondDeptCode', '单位编号', '单位编号', 20, '1', true, 0, 80),
-  (61208, 350, 'JSecondDeptName', '单位名称', '单位名称', 20, '1', true, 0, 80),
   (61208, 360, 'JHandleName', '经办人', '经办人', 20, '1', true, 0, 80),
   (61208, 370, 'JMemo', '备注', '备注', 20, '1', true, 0, 80),
   (61208, 380, 'JClassCode', '机构编号', '机构编号', 20, '1', true, 0, 80),
@@ -11343,8 +11345,6 @@ INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustom
 INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith) VALUES
   (61104, 310, 'JBillDate', '日期', '日期', 20, '1', true, 0, 80),
   (61104, 320, 'JBillCode', '单据编号', '单据编号', 20, '1', true, 0, 80),
-  (61104, 330, 'JSecondDeptCode', '单位编号', '单位编号', 20, '1', true, 0, 80),
-  (61104, 340, 'JSecondDeptName', '单位名称', '单位名称', 20, '1', true, 0, 80),
   (61104, 350, 'JHandleName', '经办人', '经办人', 20, '1', true, 0, 80),
   (61104, 360, 'JAreaName', '地区', '地区', 20, '1', true, 0, 80),
   (61104, 370, 'JGoodsCode', '货品编码', '货品编码', 20, '1', true, 0, 80),
@@ -13508,3 +13508,42 @@ INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustom
   (60185, 110, 'JInputrName', '操作员', '操作员', 20, '1', true, 0, 80),
   (60185, 120, 'JChkrName', '审核人', '审核人', 20, '1', true, 0, 80),
   (60185, 130, 'JMemo', '备注', '备注', 20, '1', true, 0, 80);
+-- Columns the reports lacked (issue 35): 采购统计表 (61103) and 销售统计表 (61204), grouped by goods, had only 税额/价税合计
+-- (their rows as those of 含税采购统计表 61228 and 含税销售统计表 61227); the supplier's and the customer's statements
+-- (61506, 61516) had no quantity or amount; 采购明细表 (61104) and 销售明细表 (61208) show the supplier or customer under
+-- 单位编号/单位名称 (the rows the upgrade step added hidden, not the internal department, JSecondDept*).
+-- 61103: VPurchaseStatus
+INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith) VALUES
+  (61103, 1, 'JCode', '编号', '编号', 25, '1', true, 0, 105),
+  (61103, 10, 'JName', '名称', '名称', 50, '1', true, 0, 100),
+  (61103, 15, 'JModel', '规格', '规格', 25, '1', true, 0, 70),
+  (61103, 20, 'JUnit', '单位', '单位', 15, '1', true, 0, 50),
+  (61103, 25, 'JPurchaseQty', '采购数量', '采购数量', 20, '1', true, 0, 60),
+  (61103, 30, 'JPurchasePrice', '采购单价', '采购单价', 20, '1', true, 0, 60),
+  (61103, 35, 'JPurchaseAmt', '不含税金额', '不含税金额', 25, '1', true, 0, 80);
+-- 61204: VSaleAnalyse
+INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith) VALUES
+  (61204, 1, 'JCode', '编号', '编号', 25, '1', true, 0, 105),
+  (61204, 10, 'JName', '名称', '名称', 50, '1', true, 0, 100),
+  (61204, 15, 'JModel', '规格', '规格', 25, '1', true, 0, 70),
+  (61204, 20, 'JUnit', '单位', '单位', 15, '1', true, 0, 50),
+  (61204, 25, 'JSaleQty', '销售数量', '销售数量', 20, '1', true, 0, 60),
+  (61204, 30, 'JSaleAmt', '不含税金额', '不含税金额', 25, '1', true, 0, 80),
+  (61204, 45, 'JCostAmt', '成本', '成本', 25, '1', true, 0, 80),
+  (61204, 50, 'JGPAmt', '毛利', '毛利', 25, '1', true, 0, 80),
+  (61204, 55, 'JSingleGPPercent', '毛利率', '毛利率', 20, '1', true, 0, 80);
+-- 61506: VPurchaseAccCompare
+INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith) VALUES
+  (61506, 82, 'JGoodsQty', '数量', '数量', 20, '1', true, 0, 60),
+  (61506, 84, 'JGoodsPrice', '单价', '单价', 20, '1', true, 0, 60),
+  (61506, 86, 'JGoodsAmt', '采购金额', '采购金额', 25, '1', true, 0, 80),
+  (61506, 88, 'JPayAmt', '付款金额', '付款金额', 25, '1', true, 0, 80);
+-- 61516: VSaleAccCompare
+INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith) VALUES
+  (61516, 382, 'JGoodsQty', '数量', '数量', 20, '1', true, 0, 60),
+  (61516, 384, 'JGoodsPrice', '单价', '单价', 20, '1', true, 0, 60),
+  (61516, 386, 'JGoodsAmt', '销售金额', '销售金额', 25, '1', true, 0, 80),
+  (61516, 388, 'JCollectAmt', '收款金额', '收款金额', 25, '1', true, 0, 80);
+-- 61104: VPurchaseStatus, 61208: VSaleStatus
+UPDATE tbodycol SET jisprint = true, jisdisp = true, jcustomname = jsystemname
+  WHERE jfunctionid IN (61104, 61208) AND jfieldname IN ('JSupClientCode', 'JSupClientName');

@@ -17,9 +17,9 @@ Partial Public Class TSReportOutputForm
 #Region "取报表数据"
     ''' <summary>
     ''' 按报表号定报表所取的视图/表（sVTableName）。由专门过程取数的报表（科目、日记账、零售收款汇总等）
-    ''' 在过程中自定表名，这里不改。
+    ''' 在过程中自定表名，这里不改。查询条件窗体（TSReportQueryConditionForm）也由它知道视图有哪些条件列。
     ''' </summary>
-    Private Sub PGetVTableName()
+    Friend Sub PGetVTableName()
         Select Case iReportJID
             Case 61901 '零售单据浏览：汇总为单据，明细为货品行
                 sVTableName = IIf(bIsCollect, "VPosBill", "VPosBillList")

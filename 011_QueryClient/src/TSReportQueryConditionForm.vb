@@ -1,6 +1,7 @@
 ''' <summary>
-''' 报表查询条件：日期（或年月）区间与机构，确定后 bIsCarryOut 为 True，TSReportOutputForm 取回各条件字段。
-''' sSelectCondition(0) 为报表视图的 where 条件，(1) 为机构权限条件；iJID()、sSelectCondition() 按位置存各条件。
+''' 报表查询条件：日期（或年月）区间，机构、仓库、往来单位、货品、经手人（报表视图有其 ID 列时），确定后 bIsCarryOut 为 True，
+''' TSReportOutputForm 取回各条件字段（iJDeptID… 为所选 ID，sJDeptID… 为表头上显示的名称）。
+''' sSelectCondition(0) 为报表视图的 where 条件，(1) 为机构权限条件，(3) 为经手人条件；iJID()、sSelectCondition() 按位置存各条件。
 ''' </summary>
 Public Class TSReportQueryConditionForm
     Inherits ClientShare.DateRangeForm
@@ -35,6 +36,95 @@ Public Class TSReportQueryConditionForm
     Public oArrayAccIDs As New ArrayList
 #End Region
 
+#Region "条件栏"
+    ' 各栏：视图中的 ID 列、取选项的表与其编码列、名称列、标签
+    Private Shared ReadOnly aConditionFields()() As String = {
+        New String() {"JDeptID", "TDepartment", "JClassCode", "JClassName", "机构"},
+        New String() {"JStockID", "TStock", "JClassCode", "JClassName", "仓库"},
+        New String() {"JSupClientID", "TSupClient", "JSupClientCode", "JSupClientName", "往来单位"},
+        New String() {"JGoodsID", "TGoods", "JGoodsCode", "JGoodsName", "货品"},
+        New String() {"JHandleID", "TEmployee", "JEmpCode", "JEmpName", "经手人"}}
+    Private ReadOnly cmbConditions(aConditionFields.Length - 1) As ComboBox
+
+    Public Sub New()
+        MyBase.New()
+        For i As Integer = 0 To aConditionFields.Length - 1
+            Dim lblCondition As New Label With {.Text = aConditionFields(i)(4) & "：", .TextAlign = ContentAlignment.MiddleRight}
+            lblCondition.SetBounds(4, 50 + i * 28, 70, 22)
+            cmbConditions(i) = New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Name = "cmb" & aConditionFields(i)(0)}
+            cmbConditions(i).SetBounds(76, 50 + i * 28, 230, 22)
+            Controls.AddRange(New Control() {lblCondition, cmbConditions(i)})
+        Next
+        ClientSize = New Size(ClientSize.Width, ClientSize.Height + aConditionFields.Length * 28)
+    End Sub
+
+    ''' <summary>各栏列出其表的记录（机构只列有报表权限的），首项“全部”（ID 0）。</summary>
+    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+        MyBase.OnLoad(e)
+        For i As Integer = 0 To aConditionFields.Length - 1
+            Dim sField() As String = aConditionFields(i)
+            Dim sCon As String = " where JID > 0"
+            If sField(1) = "TDepartment" Then sCon &= New ClientShare.UIBrowseForm().PGetMaxDeptLimCondition("JID", 0)
+            Dim oTable As DataTable = ClientShare.UISupportForm.objClientData.PSelectByFields(sField(1), "JID," & sField(2) & " as JCode," & sField(3) & " as JName", sCon & " order by " & sField(2)).Tables(0)
+            oTable.Columns.Add("JText", GetType(String), "JCode + ' ' + JName")
+            Dim oAll As DataRow = oTable.NewRow
+            oAll("JID") = 0 : oAll("JCode") = "" : oAll("JName") = "全部"
+            oTable.Rows.InsertAt(oAll, 0)
+            cmbConditions(i).DisplayMember = "JText"
+            cmbConditions(i).ValueMember = "JID"
+            cmbConditions(i).DataSource = oTable
+        Next
+    End Sub
+
+    ''' <summary>选定栏 sField（如 "JGoodsID"）的记录；全部时为 Nothing。</summary>
+    Private Function PChosenRow(ByVal sField As String) As DataRowView
+        For i As Integer = 0 To aConditionFields.Length - 1
+            If aConditionFields(i)(0) = sField AndAlso TypeOf cmbConditions(i).SelectedItem Is DataRowView Then
+                Dim oRow As DataRowView = CType(cmbConditions(i).SelectedItem, DataRowView)
+                If CInt(oRow("JID")) > 0 Then Return oRow
+            End If
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>报表（已打开的 TSReportOutputForm）所读视图的列；不经视图取数的报表为 Nothing。</summary>
+    Private Function PViewColumns() As DataColumnCollection
+        Dim oReport As TSReportOutputForm = Application.OpenForms.OfType(Of TSReportOutputForm)().FirstOrDefault(Function(f) f.iReportJID = iReportJID)
+        If oReport Is Nothing Then Return Nothing
+        oReport.PGetVTableName()
+        If String.IsNullOrEmpty(oReport.sVTableName) Then Return Nothing
+        Return ClientShare.UISupportForm.objClientData.PSelect(oReport.sVTableName, " where 1 = 0").Tables(0).Columns
+    End Function
+
+    ''' <summary>
+    ''' 所选各栏：记下其 ID 与名称（货品为编码与名称），视图有其 ID 列时加入视图条件，期初表（往来对账单的 VPayCollectGather、
+    ''' 货品明细账的库存账）有其列时也加入期初条件；经手人另放 iJID(3)、sSelectCondition(3)。
+    ''' </summary>
+    Private Sub PSetFieldConditions()
+        Dim oColumns As DataColumnCollection = PViewColumns()
+        Dim sOpenFields As String = ""
+        If iReportJID = 61506 Or iReportJID = 61516 Then sOpenFields = "JDeptID,JSupClientID"
+        If iReportJID = 61801 Then sOpenFields = "JDeptID,JStockID,JGoodsID"
+        For Each sField() As String In aConditionFields
+            Dim oRow As DataRowView = PChosenRow(sField(0))
+            If oRow Is Nothing Then Continue For
+            Dim iID As Integer = CInt(oRow("JID"))
+            Dim sName As String = oRow("JName").ToString
+            Select Case sField(0)
+                Case "JDeptID" : iJDeptID = iID : sJDeptID = sName
+                Case "JStockID" : iJStockID = iID : sJStockID = sName
+                Case "JSupClientID" : iJSupClientID = iID : sJSupClientID = sName
+                Case "JGoodsID" : iJGoodsID = iID : sJGoodsID = oRow("JCode").ToString : sJGoodsName = sName
+                Case "JHandleID" : iJHandleID = iID : sJHandleID = sName : iJID(3) = iID : sSelectCondition(3) = " and JHandleID = " & iID
+            End Select
+            If oColumns IsNot Nothing AndAlso oColumns.Contains(sField(0)) Then
+                sSelectCondition(0) &= " and " & sField(0) & " = " & iID
+                If sOpenFields.Split(","c).Contains(sField(0)) Then sOpenSelectCondition &= " and " & sField(0) & " = " & iID
+            End If
+        Next
+    End Sub
+#End Region
+
     ''' <summary>按日期区间 dBegin..dEnd 定各条件（与按“确定”相同）。</summary>
     Public Sub PSetCondition(ByVal dBegin As Date, ByVal dEnd As Date)
         sJBillDate1 = dBegin.ToString("yyyy-MM-dd")
@@ -65,11 +155,24 @@ Public Class TSReportQueryConditionForm
             sOpenSelectCondition = " where JBillDate < '" & sJBillDate1 & "'" & sSelectCondition(1)
         End If
         If iReportJID = 61406 Then iJID(0) = CInt(dEnd.ToString("yyyyMMdd")) '日报表表头按截止日（yyyyMMdd）取收付款与资金余额
+        ' 应付账表只列供应商及兼为供应商（JPropertiesID 1）的客户，应收账表只列客户（同 61406 表头取应付、应收的条件）；
+        ' 没有往来单位资料的行（内部机构往来）照列
+        Dim sSupClientType As String = ""
+        Select Case iReportJID
+            Case 61507, 61510, 61520, 61521, 61601, 61609
+                isupclienttype = 30800
+                sSupClientType = "not (JFunctionID = 30800 or JFunctionID = 30700 and JPropertiesID = 1)"
+            Case 61508, 61509, 61517, 61518, 61519, 61530, 61602, 61607
+                isupclienttype = 30700
+                sSupClientType = "JFunctionID <> 30700"
+        End Select
+        If sSupClientType <> "" Then sSelectCondition(0) &= " and JSupClientID not in (select JID from TSupClient where " & sSupClientType & ")"
         bIsCarryOut = True
     End Sub
 
     Protected Overrides Sub PSure()
         PSetCondition(dtpJBillDate1.Value.Date, dtpJBillDate2.Value.Date)
+        PSetFieldConditions()
     End Sub
 
 End Class

@@ -19,7 +19,7 @@ Public Class RowColumn
         Next
     End Sub
 
-    ''' <summary>报表中表体没有的数量、金额列（名中含 Qty/Amt），按同名前缀的表体行（或第一行）补一行。</summary>
+    ''' <summary>报表中表体没有的数量、金额列（名中含 Qty/Amt，如 JStockQty_1），按字段名为其前缀的表体行补一行；没有这样的行的列不补。</summary>
     Public Sub PAddBodyRowWithQtyAmt(ByVal oBodyDS As DataSet, ByVal oReportDS As DataSet)
         For Each oCol As DataColumn In oReportDS.Tables(0).Columns
             If (oCol.ColumnName Like "*Qty*" OrElse oCol.ColumnName Like "*Amt*") Then PAddBodyRow(oBodyDS.Tables(0), oCol)
@@ -47,10 +47,11 @@ Public Class RowColumn
 
     Private Sub PAddBodyRow(ByVal oBody As DataTable, ByVal oCol As DataColumn)
         If oBody.Rows.Count = 0 OrElse oBody.Select("JFieldName = '" & oCol.ColumnName.Replace("'", "''") & "'").Length > 0 Then Exit Sub
-        Dim oTemplate As DataRow = oBody.Rows(0)
+        Dim oTemplate As DataRow = Nothing
         For Each oRow As DataRow In oBody.Select()
-            If oCol.ColumnName.StartsWith(oRow("JFieldName").ToString) Then oTemplate = oRow
+            If oRow("JFieldName").ToString <> "" AndAlso oCol.ColumnName.StartsWith(oRow("JFieldName").ToString) Then oTemplate = oRow
         Next
+        If oTemplate Is Nothing Then Exit Sub
         Dim oNew As DataRow = oBody.NewRow
         PRowToRow(oTemplate, oNew, 0)
         oNew("JFieldName") = oCol.ColumnName

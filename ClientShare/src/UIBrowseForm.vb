@@ -21,7 +21,10 @@ Public Class UIBrowseForm
         Me.tbbPBalance.ToolTipText = "图表"
         Me.tbbPBalance.ImageIndex = 26
         Me.tbbPBalance.Visible = False
-        Me.tlbUISupport.Buttons.Insert(Me.tlbUISupport.Buttons.IndexOf(Me.tbbPExit), Me.tbbPBalance)
+        ' 放在“退出”之前：Mono 的 Buttons.Insert 不给按钮设所属工具栏，按钮便不显示，故移去“退出”后依次 Add
+        Me.tlbUISupport.Buttons.Remove(Me.tbbPExit)
+        Me.tlbUISupport.Buttons.Add(Me.tbbPBalance)
+        Me.tlbUISupport.Buttons.Add(Me.tbbPExit)
         Me.pnlUIBrowse.Dock = System.Windows.Forms.DockStyle.Fill
         Me.pnlUIBrowse.Name = "pnlUIBrowse"
         Me.pnlUIBrowse.TabIndex = 1
