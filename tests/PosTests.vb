@@ -200,6 +200,27 @@ Public Class PosTests
         Assert.Equal(0, PRunSql("select * from TPosCollectGrid where JBillID = " & t.Rows(0)("JID").ToString).Rows.Count) ' cash: the bill amount less the collection rows
     End Sub
 
+    ' 收款员日报表 61904 through 011's loading (the query dialog's condition for today): a sale rung up and uploaded
+    ' by cashier c3 shows as c3's cash for the day (the other tests' bills of today are user 2's).
+    <Fact>
+    Public Sub CashiersDailyReportShowsTheUploadedSale()
+        Assert.True(iCreate = 1, sError)
+        If PRunSql("select * from TUser where JUserCode = 'c3'").Rows.Count = 0 Then PRunSql("insert into TUser (JUserCode, JUserName, JUserGroupID) values ('c2', '收款员', 1), ('c3', '收款员乙', 1); insert into TStock (JClassCode, JClassName, JDeptID) values ('01', '仓库', 1); insert into TPosSettlement (JClassCode, JClassName, JMarkID) values ('002', '储值卡', 1)")
+        Dim oTimer = PMessageCloser()
+        Using f = PSalesForm("13")
+            f.iUserID = CInt(PRunSql("select JID from TUser where JUserCode = 'c3'").Rows(0)(0))
+            PKeys(f, "P01", Windows.Forms.Keys.Enter)
+            PKeys(f, "", Windows.Forms.Keys.End)
+        End Using
+        QueryClientReport.PUseAccountSet(iAcc)
+        Using r = QueryClientReport.POpenReport(61904, Today, Today)
+            oTimer.Stop()
+            Dim g = QueryClientReport.PGrid(r) ' the builder's columns shown with their captions
+            Assert.Equal({"日期", "机构", "金额", "收款员", "结算方式"}, {"JBillDate", "JDeptName", "JBillAmt", "JUserName", "JSettlementName"}.Select(Function(c) If(g.Cols(c).Visible, CStr(g(0, g.Cols(c).Index)), "")))
+            Assert.Equal({"总部 现金=3"}, QueryClientReport.PTable(r).Select("JUserName = '收款员乙'").Select(Function(x) x("JDeptName") & " " & x("JSettlementName") & "=" & CDec(x("JBillAmt")).ToString("0.##")))
+        End Using
+    End Sub
+
     ' 收款 with the stored-value card's settlement code in 输入: frmSaveCardCollect takes 2.00 of 4.50 from card C001,
     ' the rest is cash; the card's collection row goes up with the bill.
     <Fact>

@@ -118,7 +118,7 @@ Public Class QueryClientReportTests
 End Class
 
 ' The account-set report tests: the middle layer in-process for account set iAccount in March 2024, as the administrator
-' (department 01, VUserDeptReportByAll), and a report from dBegin to 2024-03-31 with the condition the query dialog
+' (department 01, VUserDeptReportByAll), and a report from dBegin to dEnd (2024-03-31 unless given) with the condition the query dialog
 ' (TSReportQueryConditionForm) builds for it, handed over as its 查询 button does.
 Friend Module QueryClientReport
     ' The account set MELVARIX<iAccount> made by the server's code, with the rows sSql inserts.
@@ -139,9 +139,9 @@ Friend Module QueryClientReport
         ClientDataManage.ClientPara.iUserID = 1
     End Sub
 
-    Friend Function POpenReport(ByVal iReportJID As Integer, ByVal dBegin As Date) As QueryClient.TSReportOutputForm
+    Friend Function POpenReport(ByVal iReportJID As Integer, ByVal dBegin As Date, Optional ByVal dEnd As Date = #3/31/2024#) As QueryClient.TSReportOutputForm
         Dim q As New QueryClient.TSReportQueryConditionForm With {.iReportJID = iReportJID}
-        q.PSetCondition(dBegin, #3/31/2024#)
+        q.PSetCondition(dBegin, dEnd)
         Dim f As New QueryClient.TSReportOutputForm With {.iReportJID = iReportJID, .bIsTransfer = True, .bStandard = True,
                 .sVSelectCondition = q.sSelectCondition(0), .sJBillDate1 = q.sJBillDate1, .sJBillDate2 = q.sJBillDate2,
                 .sJYear1 = q.sJYear1, .sJMonth1 = q.sJMonth1, .sJYear2 = q.sJYear2, .sJMonth2 = q.sJMonth2}

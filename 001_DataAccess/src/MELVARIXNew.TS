@@ -13563,3 +13563,13 @@ INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustom
 -- 61104: VPurchaseStatus, 61208: VSaleStatus
 UPDATE tbodycol SET jisprint = true, jisdisp = true, jcustomname = jsystemname
   WHERE jfunctionid IN (61104, 61208) AND jfieldname IN ('JSupClientCode', 'JSupClientName');
+
+-- ==== 收款员日报表 61904: the columns its builder (TSReportOutputForm.PGetPosCollectReport) gives ====
+-- The template's rows for 61904 are only JSaleTypeName and a hidden JBillCode, so the grid showed none of the day's,
+-- cashier's, settlement's or amount's columns.
+INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustomname, jcolumnwidth, jisprint, jisdisp, jtextalignid, jcoustomwith) VALUES
+  (61904, 1, 'JBillDate', '日期', '日期', 20, '1', true, 0, 80),
+  (61904, 2, 'JDeptName', '机构', '机构', 20, '1', true, 0, 80),
+  (61904, 3, 'JUserName', '收款员', '收款员', 20, '1', true, 0, 80),
+  (61904, 4, 'JSettlementName', '结算方式', '结算方式', 20, '1', true, 0, 80),
+  (61904, 5, 'JBillAmt', '金额', '金额', 100, '1', true, 7, 80);
