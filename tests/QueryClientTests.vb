@@ -397,27 +397,40 @@ Public Class QueryClientMenuTests
         End Using
     End Sub
 
-    ' 货品明细账: after the sale of 4 of the 10 bought at 15.00 the balance is 6 at cost, 90.00, as 收发存汇总表 has it
+    ' 货品明细账: each goods' rows add up as shown (the balance before + 本期增加 − 本期减少, which goes out at cost, its
+    ' price × quantity), and the last balance is 库存分布表's amount: 6 of G01 left at 15.00, 90.00
     <Fact>
-    Public Sub GoodsLedgerBalanceIsAtCost()
-        Dim dLedger, dSummary As Decimal
+    Public Sub GoodsLedgerRowsAddUpAtCost()
+        Dim t As DataTable, sOut() As String
         Using f = POpen(61801)
-            dLedger = CDec(PValue(PTable(f), "JBillCode = 'XS01' and JGoodsCode = 'G01'", "JStockAmt"))
+            t = PTable(f)
+            sOut = {"Qty", "Price", "Amt"}.Select(Function(s) PVisible(f).Single(Function(c) c Like "J*Out" & s)).ToArray
         End Using
-        Using f = POpen(61803)
-            dSummary = CDec(PValue(PTable(f), "JGoodsCode = 'G01'", "JStockAmt"))
+        Using f = POpen(61805)
+            For Each g In {"G01", "G02"}
+                Dim dBalance As Decimal = 0
+                For Each r In t.Select("JGoodsCode = '" & g & "'", "JBillDate")
+                    Dim d = Function(s As String) If(IsDBNull(r(s)), 0D, CDec(r(s))) ' a zero is shown blank
+                    Assert.Equal(Math.Round(d(sOut(0)) * d(sOut(1)), 2), d(sOut(2)))
+                    dBalance += d("JCurrentInAmt") - d(sOut(2))
+                    Assert.Equal(dBalance, d("JStockAmt"))
+                Next
+                Assert.Equal(CDec(PValue(PTable(f), "JGoodsCode = '" & g & "'", "JStockAmt")), dBalance)
+            Next
         End Using
-        Assert.Equal(90D, dLedger)
-        Assert.Equal(dSummary, dLedger)
+        Assert.Equal(90D, CDec(PValue(t, "JBillCode = 'XS01' and JGoodsCode = 'G01'", "JStockAmt")))
     End Sub
 
-    ' 应付款总账 from the menu through its query dialog lists the supplier's 235.00, not the customer's 132.00
+    ' From the menu through its query dialog 应付款总账 and 供应商单据结算明细表 list the supplier's 235.00, not the
+    ' customer's 132.00; 客户单据结算明细表 the customer's only
     <Fact>
-    Public Sub PayablesLedgerListsOnlySuppliers()
-        Using f = PQuery(61507, "")
-            Assert.Equal({"S01"}, PTable(f).Rows.Cast(Of DataRow).Select(Function(r) r("JSupClientCode").ToString).ToArray)
-            Assert.Equal(235D, CDec(PTable(f).Rows(0)("JEndAmt")))
-        End Using
+    Public Sub PayablesAndReceivablesListOnlyTheirPartners()
+        For Each o In {({61507, "S01", "JEndAmt", 235D}), ({61505, "S01", "JBillAmt", 235D}), ({61515, "C01", "JBillAmt", 132D})}
+            Using f = PQuery(CInt(o(0)), "")
+                Assert.Equal({o(1)}, PTable(f).Rows.Cast(Of DataRow).Select(Function(r) r("JSupClientCode").ToString).ToArray)
+                Assert.Equal(CDec(o(3)), CDec(PTable(f).Rows(0)(o(2))))
+            End Using
+        Next
     End Sub
 
     ' The dialog's goods field: 采购明细表 lists only that goods' line and the report keeps the goods chosen

@@ -10965,16 +10965,20 @@ CREATE VIEW VInventBillList AS SELECT TStockIOBill.JID , TStockIOBill.JBillDate 
 INSERT INTO tds.names (lname, name) VALUES ('vinventbilllist', 'VInventBillList') ON CONFLICT DO NOTHING;
 -- 货品明细账 (61801): the stock lines of VGoodsIOSList with the balance after each line (JStockQty, JStockAmt, JStockPrice),
 -- which the report's opening row (PAddOpenRow) fills for the period's start. A line going out leaves the balance at
--- the month's cost price (VSaleCostPrice, as VCurStockAcc of 收发存汇总表 costs it), not at its sale amount (JCurrentOutAmt).
+-- the month's cost price (VSaleCostPrice, as VCurStockAcc of 收发存汇总表 costs it), and the report shows it going out at that
+-- price and amount (JCostOutPrice, JCostOutAmt), not at its sale ones (JCurrentOutPrice, JCurrentOutAmt), so each row adds up;
+-- they follow JCurrentOutQty, as the grid shows the view's columns in their order.
 CREATE VIEW VGoodsIOSLedger AS SELECT VGoodsIOSList.* ,
   sum( JCurrentInQty - JCurrentOutQty ) OVER w AS JStockQty ,
   CASE sum( JCurrentInQty - JCurrentOutQty ) OVER w WHEN 0 THEN 0.0 ELSE sum( JCurrentInAmt - JCostOutAmt ) OVER w / sum( JCurrentInQty - JCurrentOutQty ) OVER w END AS JStockPrice ,
   sum( JCurrentInAmt - JCostOutAmt ) OVER w AS JStockAmt
-  FROM ( SELECT VGoodsIOSList.* , ROUND( VGoodsIOSList.JCurrentOutQty * coalesce( VSaleCostPrice.JCostPrice , 0 ) , 2 ) AS JCostOutAmt FROM VGoodsIOSList
+  FROM ( SELECT VGoodsIOSList.JID , JBillDate , JBillCode , JBillType , VGoodsIOSList.JDeptID , JStockID , JClassID , VGoodsIOSList.JGoodsID , JGoodsCode , JGoodsName ,
+    JColorName , JModel , JUnit , JCurrentInQty , JCurrentInPrice , JCurrentInAmt , JCurrentOutQty , CASE JCurrentOutQty WHEN 0 THEN 0.0 ELSE coalesce( VSaleCostPrice.JCostPrice , 0 ) END AS JCostOutPrice ,
+    ROUND( JCurrentOutQty * coalesce( VSaleCostPrice.JCostPrice , 0 ) , 2 ) AS JCostOutAmt , JCurrentOutPrice , JCurrentOutAmt , JUseID , JChkrID , JSupClientID , JMemo , JOperType , JNoUse , JSummary FROM VGoodsIOSList
     LEFT OUTER JOIN VSaleCostPrice ON VSaleCostPrice.JYear = YEAR( VGoodsIOSList.JBillDate ) AND VSaleCostPrice.JMonth = MONTH( VGoodsIOSList.JBillDate )
     AND VSaleCostPrice.JDeptID = VGoodsIOSList.JDeptID AND VSaleCostPrice.JGoodsID = VGoodsIOSList.JGoodsID ) AS VGoodsIOSList
   WINDOW w AS ( PARTITION BY JDeptID , JStockID , JGoodsID ORDER BY JBillDate , JID , JBillType );
-INSERT INTO tds.names (lname, name) VALUES ('vgoodsiosledger', 'VGoodsIOSLedger') ON CONFLICT DO NOTHING;
+INSERT INTO tds.names (lname, name) VALUES ('vgoodsiosledger', 'VGoodsIOSLedger'), ('jcostoutamt', 'JCostOutAmt'), ('jcostoutprice', 'JCostOutPrice') ON CONFLICT DO NOTHING;
 -- 应付、应收款明细账 (61601, 61602, 61519, 61521) open with the opening balance of PAddOpenRow, which calls
 -- CPayCollectAccGather with @sMachineCode unquoted (a number, as SQL Server converts it): the same procedure for it.
 CREATE FUNCTION CPayCollectAccGather(sMachineCode int, sDeptID varchar DEFAULT '', sSupClientID varchar DEFAULT '',
@@ -12745,8 +12749,8 @@ INSERT INTO tbodycol (jfunctionid, jnamenumber, jfieldname, jsystemname, jcustom
   (61801, 90, 'JCurrentInPrice', '收入单价', '收入单价', 20, '1', true, 0, 80),
   (61801, 100, 'JCurrentInAmt', '本期增加', '本期增加', 20, '1', true, 0, 80),
   (61801, 110, 'JCurrentOutQty', '本期减少', '本期减少', 20, '1', true, 0, 80),
-  (61801, 120, 'JCurrentOutPrice', '发出单价', '发出单价', 20, '1', true, 0, 80),
-  (61801, 130, 'JCurrentOutAmt', '本期减少', '本期减少', 20, '1', true, 0, 80),
+  (61801, 120, 'JCostOutPrice', '发出单价', '发出单价', 20, '1', true, 0, 80),
+  (61801, 130, 'JCostOutAmt', '本期减少', '本期减少', 20, '1', true, 0, 80),
   (61801, 140, 'JMemo', '备注', '备注', 20, '1', true, 0, 80),
   (61801, 150, 'JSummary', '摘要', '摘要', 20, '1', true, 0, 80),
   (61801, 160, 'JStockQty', '结存数量', '结存数量', 20, '1', true, 0, 80),

@@ -178,10 +178,10 @@ Public Class TSReportQueryConditionForm
         ' 没有往来单位资料的行（内部机构往来）照列
         Dim sSupClientType As String = ""
         Select Case iReportJID
-            Case 61507, 61510, 61520, 61521, 61601, 61609
+            Case 61505, 61507, 61510, 61520, 61521, 61601, 61609
                 isupclienttype = 30800
                 sSupClientType = "not (JFunctionID = 30800 or JFunctionID = 30700 and JPropertiesID = 1)"
-            Case 61508, 61509, 61517, 61518, 61519, 61530, 61602, 61607
+            Case 61508, 61509, 61515, 61517, 61518, 61519, 61530, 61602, 61607
                 isupclienttype = 30700
                 sSupClientType = "JFunctionID <> 30700"
         End Select
