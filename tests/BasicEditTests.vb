@@ -185,6 +185,65 @@ Public Class BasicEditTests
         End Try
     End Sub
 
+    ' 收款单 (1502) from customer 901 against its sale of 60.00: the line takes the sale by its code, the head totals the
+    ' line's 40.00, and VPayCollectGrid shows the sale's balance beside it (60.00 before, 20.00 after); an empty one is refused.
+    <Fact>
+    Public Sub ReceiptAgainstSaleSavedWithItsTotal()
+        Assert.True(iCreate = 1, sError)
+        Using oTimer = PCloseMessages()
+            Dim s As New BasicEdit.PurchSaleBillForm With {.iFunctionID = 1201, .iOperationID = 35010}
+            PRun(s, "PLoadRecord")
+            PData(s, "objDataSet").Rows(0)("JSupClientID") = 901
+            Dim sCode = CStr(PData(s, "objDataSet").Rows(0)("JBillCode"))
+            Dim g = PData(s, "oGridDS")
+            g.Rows.Add(g.NewRow)
+            g.Rows(0)("JGoodsID") = 7 : g.Rows(0)("JGridQty") = 2D : g.Rows(0)("JGridPrice") = 30D
+            Assert.True(CBool(PRun(s, "PSave")))
+            Dim f As New BasicEdit.PayCollectBillForm With {.iFunctionID = 1502, .iOperationID = 35010}
+            PRun(f, "PLoadRecord")
+            Assert.False(CBool(PRun(f, "PSave")))
+            PData(f, "objDataSet").Rows(0)("JSupClientID") = 901
+            PPress(f, "PAdding")
+            Dim l = PData(f, "oGridDS").Rows(0)
+            l("JBillCode") = sCode : l("JCurClrAmt") = 40D
+            Assert.True(CBool(PRun(f, "PSave")))
+            Dim h = PSelect("TPayCollectBill", " where JBillType = 1502 and JSupClientID = 901").Rows(0)
+            Assert.Equal({40D, 40D}, {CDec(h("JClrAmt")), CDec(h("JBillAmt"))})
+            Dim v = PSelect("VPayCollectGrid", " where JBillID = " & CInt(h("JID"))).Rows(0)
+            Assert.Equal(sCode, v("JBillCode"))
+            Assert.Equal(60D, CDec(v("JBalanceAmt")))
+            Assert.Equal(20D, CDec(PSelect("VPSClrBalance", " where JBillCode = '" & sCode & "'").Rows(0)("JClrBalance")))
+        End Using
+    End Sub
+
+    ' 门店资料 (30903): two shops added at once, one with the parent and type the form gives it and one of type 2 under 总部;
+    ' both are saved at once (no endless parent walk), with the branch's TDeptPara rows.
+    <Fact>
+    Public Sub TwoShopsSavedAtOnce()
+        Assert.True(iCreate = 1, sError)
+        Dim iDept = ClientPara.iDeptID
+        ClientPara.iDeptID = 1
+        Try
+            Using PCloseMessages()
+                Dim f As New BasicEdit.JalnoroShopEdit With {.iFunctionID = 30903}
+                PRun(f, "PLoadData")
+                PPress(f, "PAdding") : PPress(f, "PAdding")
+                Dim t = PData(f, "objDataSet")
+                Dim r1 = t.Rows(t.Rows.Count - 2), r2 = t.Rows(t.Rows.Count - 1)
+                r1("JClassCode") = "0301" : r1("JClassName") = "一号门店"
+                r2("JClassCode") = "0302" : r2("JClassName") = "二号门店" : r2("JParentID") = 1 : r2("JDeptType") = 2
+                Assert.True(CBool(PRun(f, "PSave")))
+                For Each sName In {"一号门店", "二号门店"}
+                    Dim d = PSelect("TDepartment", " where JClassName = '" & sName & "'")
+                    Assert.Equal(1, d.Rows.Count)
+                    Assert.NotEmpty(PSelect("TDeptPara", " where JDeptID = " & CInt(d.Rows(0)("JID"))).Rows)
+                Next
+            End Using
+        Finally
+            ClientPara.iDeptID = iDept
+        End Try
+    End Sub
+
     ' A goods item entered in the goods form (30900) with this code (none if empty) and name: the form's save.
     Private Shared Function PSaveGoods(ByVal sCode As String, ByVal sName As String) As Boolean
         Dim f As New BasicEdit.GoodsForm With {.iPoolGoodsID = 30900, .iOperationID = 35010}

@@ -218,18 +218,46 @@ Public Class SalePromotionBill
 
 End Class
 
-''' <summary>付款、收款单（1501、1502、1507、1508）。</summary>
+''' <summary>
+''' 付款、收款单（1501、1502、1507、1508）：明细为所付单据，取中间层写入时的名称 VPayCollectGrid（TPayCollectGrid
+''' 的字段旁有所付单据的编号、日期、金额、已结与余额）；单据编号为空的行不保存，表头金额为各行本次结算、折扣、费用之和。
+''' </summary>
 Public Class PayCollectBillForm
     Inherits BillEditForm
 
     Public Sub New()
         MyBase.New()
-        PSetTables("收付款单", "TPayCollectBill", "TPayCollectGrid")
+        PSetTables("收付款单", "TPayCollectBill", "VPayCollectGrid")
+    End Sub
+
+    Protected Overrides Sub PLoadRecord()
+        MyBase.PLoadRecord()
+        If oGridDS IsNot Nothing Then AddHandler oGridDS.Tables(0).ColumnChanged, AddressOf PBillCodeChanged
+    End Sub
+
+    ''' <summary>录入所付单据的编号：在表头往来单位的单据（VPSClrBalance）中找出，带出其 ID、类型、日期、金额、已结与余额。</summary>
+    Private Sub PBillCodeChanged(ByVal sender As Object, ByVal e As DataColumnChangeEventArgs)
+        If e.Column.ColumnName <> "JBillCode" OrElse e.ProposedValue.ToString = "" Then Exit Sub
+        Dim oDS As DataSet = objClientData.PSelect("VPSClrBalance", " where JSupClientID = " & Val(objDataSet.Tables(0).Rows(0)("JSupClientID").ToString))
+        If oDS Is Nothing Then Exit Sub
+        For Each oBill As DataRow In oDS.Tables(0).Rows
+            If oBill("JBillCode").ToString <> e.ProposedValue.ToString Then Continue For
+            e.Row("JUseID") = oBill("JID")
+            e.Row("JUseBillType") = oBill("JBillType")
+            e.Row("JBillDaten") = oBill("JBillDate")
+            e.Row("JBillAmt") = oBill("JBillAmt")
+            e.Row("JClredAmt") = oBill("JClrAmt")
+            e.Row("JBalanceAmt") = oBill("JClrBalance")
+            Exit For
+        Next
     End Sub
 
 End Class
 
-''' <summary>按往来账收付款（1501、1502 按账）。</summary>
+''' <summary>
+''' 按往来账收付款（1501、1502 按账）：明细为收付款的账户行（TPayCollectAccGrid，没有账户的行不保存），表头金额为其金额之和；
+''' 与所付单据（VPayCollectGrid，可为空）一起经 PUpdateBillWithDS4 保存。
+''' </summary>
 Public Class PayCollectBillByAccForm
     Inherits BillEditForm
 
@@ -237,6 +265,15 @@ Public Class PayCollectBillByAccForm
         MyBase.New()
         PSetTables("按账收付款", "TPayCollectBill", "TPayCollectAccGrid")
     End Sub
+
+    Protected Overrides Function PSave() As Boolean
+        If Not ValidateChildren() Then Return False
+        BindingContext(objDataSet.Tables(0)).EndCurrentEdit()
+        Dim oRow As DataRow = objDataSet.Tables(0).Rows(0)
+        oRow("JBillAmt") = objSystemLogic.PSum(New DataView(oGridDS.Tables(0), "JBankID <> 0", "", DataViewRowState.CurrentRows), "JGridAmt")
+        Dim oBillDS As DataSet = objClientData.PSelect("VPayCollectGrid", " where JBillID = " & Val(oRow("JID").ToString))
+        Return oBillDS IsNot Nothing AndAlso objClientData.PUpdateBillWithDS4(objDataSet, oBillDS, Nothing, oGridDS, False, iOperationID)
+    End Function
 
 End Class
 

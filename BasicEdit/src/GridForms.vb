@@ -262,9 +262,9 @@ Public Class SMFormat
 
 End Class
 
-''' <summary>门店资料。</summary>
+''' <summary>门店资料（30903）：部门表，如自营机构资料（BasicSortForm）新门店取上级与类型，新增、改过的行逐行保存。</summary>
 Public Class JalnoroShopEdit
-    Inherits BasicGridForm
+    Inherits BasicSortForm
 
     Public Sub New()
         MyBase.New()

@@ -10,6 +10,8 @@ Public Class BasicSortForm
                 PSetTable("部门", "TDepartment")
             Case 30101
                 PSetTable("二级部门", "TDepartment")
+            Case 30903
+                PSetTable("门店", "TDepartment")
             Case 30200
                 PSetTable("仓库", "TStock")
             Case Else
