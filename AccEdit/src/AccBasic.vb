@@ -211,6 +211,8 @@ Public Class AccMultiCol
     Public Event PEventSeek(ByVal iRepJID As Integer)
     Private WithEvents flgCols As New C1FlexGrid With {.Dock = DockStyle.Bottom, .Height = 180}
     Private oColDS As DataSet
+    ' 下表科目列的显示（编号与名称），每次装入时取一次
+    Private oAccMap As Specialized.ListDictionary
     ' 下表栏目所属的上表行
     Private iColsRow As Integer = -1
 
@@ -227,6 +229,14 @@ Public Class AccMultiCol
 
     Protected Overrides Sub PSetCols()
         PSetMap("JAccID", "VAccount", " where JDeptID in (0," & ClientPara.iDeptID & ") order by JAccCode", "JAccName")
+        oAccMap = New Specialized.ListDictionary
+        oAccMap.Add(0, "")
+        Dim oDS As DataSet = objClientData.PSelect("VAccount", " where JDeptID in (0," & ClientPara.iDeptID & ") order by JAccCode")
+        If oDS IsNot Nothing Then
+            For Each oRow As DataRow In oDS.Tables(0).Rows
+                oAccMap.Add(oRow("JID"), oRow("JAccCode") & " " & oRow("JAccName"))
+            Next
+        End If
         PLoadCols()
     End Sub
 
@@ -242,15 +252,7 @@ Public Class AccMultiCol
         For Each sCol As String In New String() {"JID", "JBillID", "JDCID"}
             If flgCols.Cols.Contains(sCol) Then flgCols.Cols(sCol).Visible = False
         Next
-        Dim oMap As New Specialized.ListDictionary
-        oMap.Add(0, "")
-        Dim oDS As DataSet = objClientData.PSelect("VAccount", " where JDeptID in (0," & ClientPara.iDeptID & ") order by JAccCode")
-        If oDS IsNot Nothing Then
-            For Each oRow As DataRow In oDS.Tables(0).Rows
-                oMap.Add(oRow("JID"), oRow("JAccCode") & " " & oRow("JAccName"))
-            Next
-        End If
-        If flgCols.Cols.Contains("JAccID") Then flgCols.Cols("JAccID").DataMap = oMap
+        If flgCols.Cols.Contains("JAccID") Then flgCols.Cols("JAccID").DataMap = oAccMap
     End Sub
 
     Private Sub flgAcc_AfterRowColChange(ByVal sender As Object, ByVal e As RangeEventArgs) Handles flgAcc.AfterRowColChange
