@@ -99,10 +99,10 @@ Partial Public Class AccountSet
         "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=1),0) " &
         "             when 0 then 0 else TStockIOBill.JDeptID end, " &
         "         JAuxPersonID=case isnull((select top 1 JID from TAccountAuxiliaty" &
-        "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=1),0)" &
+        "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=2),0)" &
         "             when 0 then 0 else TStockIOBill.JHandleID end,  " &
         "         JAuxSupClientID=case isnull((select top 1 JID from TAccountAuxiliaty" &
-        "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=1),0) " &
+        "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=4),0) " &
         "                  when 0 then 0 else TStockIOBill.JSupClientID end, " &
         "         JDCID=1 " &
         "               from TStockIOBill " &
@@ -123,10 +123,10 @@ Partial Public Class AccountSet
         "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=1),0) " &
         "             when 0 then 0 else TStockIOBill.JDeptID end," &
         "         JAuxPersonID=case isnull((select top 1 JID from TAccountAuxiliaty" &
-        "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=1),0)" &
+        "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=2),0)" &
         "             when 0 then 0 else TStockIOBill.JHandleID end," &
         "         JAuxSupClientID=case isnull((select top 1 JID from TAccountAuxiliaty" &
-        "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=1),0) " &
+        "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=4),0) " &
         "                 when 0 then 0 else TStockIOBill.JSupClientID end," &
         "         JDCID=1 " &
         "               from TStockIOBill " &
@@ -144,7 +144,7 @@ Partial Public Class AccountSet
         "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=1),0) " &
         "             when 0 then 0 else TStockIOBill.JDeptID end,     " &
         "       JAuxPersonID=case isnull((select top 1 JID from TAccountAuxiliaty" &
-        "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=1),0)" &
+        "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=2),0)" &
         "             when 0 then 0 else TStockIOBill.JHandleID end, " &
         "                 JAuxSupClientID=case isnull((select top 1 JID from TAccountAuxiliaty" &
         "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=4),0) " &
@@ -166,7 +166,7 @@ Partial Public Class AccountSet
         "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=1),0) " &
         "             when 0 then 0 else TStockIOBill.JDeptID end,          " &
         "      JAuxPersonID=case isnull((select top 1 JID from TAccountAuxiliaty" &
-        "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=1),0)" &
+        "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=2),0)" &
         "             when 0 then 0 else TStockIOBill.JHandleID end," &
         "                JAuxSupClientID=case isnull((select top 1 JID from TAccountAuxiliaty" &
         "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=4),0)" &
@@ -185,7 +185,7 @@ Partial Public Class AccountSet
         "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=1),0) " &
         "             when 0 then 0 else TStockIOBill.JDeptID end,          " &
         "      JAuxPersonID=case isnull((select top 1 JID from TAccountAuxiliaty" &
-        "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=1),0)" &
+        "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=2),0)" &
         "             when 0 then 0 else TStockIOBill.JHandleID end," &
         "                 JAuxSupClientID=case isnull((select top 1 JID from TAccountAuxiliaty" &
         "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=4),0) " &
@@ -210,7 +210,7 @@ Partial Public Class AccountSet
         "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=1),0) " &
         "             when 0 then 0 else TStockIOBill.JDeptID end,          " &
         "      JAuxPersonID=case isnull((select top 1 JID from TAccountAuxiliaty" &
-        "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=1),0)" &
+        "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=2),0)" &
         "             when 0 then 0 else TStockIOBill.JHandleID end," &
         "                 JAuxSupClientID=case isnull((select top 1 JID from TAccountAuxiliaty" &
         "                 where JAccountID=isnull(TmpAccForBillTrans.JAccID,0) and JAuxiliatyID=4),0)" &
