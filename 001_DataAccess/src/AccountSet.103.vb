@@ -386,8 +386,8 @@ Partial Public Class AccountSet
         " JAuxAttID1=isnull(x.JAuxAttID1,0),JAuxAttID2=isnull(x.JAuxAttID2,0),            " & _
         "   JStockQty= case when JMultiUnitID>0 then" & _
         " case isnull(x.JGoodsID,0)          " & _
-        "   when 0 then -g.JGridQty else isnull(x.JAuxQty,0) end * JTransRate else " & _
-        " case isnull(x.JGoodsID,0)      when 0 then -g.JGridQty else isnull(x.JAuxQty,0) end  end         " & _
+        "   when 0 then -g.JGridQty else -isnull(x.JAuxQty,0) end * JTransRate else " & _
+        " case isnull(x.JGoodsID,0)      when 0 then -g.JGridQty else -isnull(x.JAuxQty,0) end  end         " & _
         "  from TStockIOBill  b          " & _
         "  left outer join TStockIOGrid g on g.JBillID=b.JID           " & _
         "   left outer join TStockIOGridAux x on x.JBillID=b.JID and x.JGoodsID=g.JGoodsID           " & _
@@ -653,7 +653,7 @@ Partial Public Class AccountSet
         vbTab & "exec sp_executesql @dd,N'@mySql varchar(4000) output',@AddSql2 output" & _
         "            " & _
         "     set @sSql='Select JGoodsID,JGoodsCode,JBarCode,JGoodsName,JModel,JUnit,JAuxAttID1,JAuxAttCode1," & _
-        "                          JAuxAttName1'+ @AddSql + ',JQty=sum(JStockQty),'" & _
+        "                          JAuxAttName1'+ @AddSql + ',JQty=sum(JStockQty)," & _
         "                         " & _
         "                         ' + @sCostPriceField + '" & _
         "                       JPointSalePrice," & _
