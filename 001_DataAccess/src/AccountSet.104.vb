@@ -142,8 +142,13 @@ Partial Public Class AccountSet
         " declare @TmpSaleTable varchar(50)   " & _
         " declare @sCon varchar(1000) " & _
         " declare @sBillDate varchar(1000) " & _
-        " if  @sBeginDate<>'' or @sEndDate<>'' " & _
-        " set @sBillDate='  and JBillDate > '''+ @sBeginDate +''' and JBillDate < '''+@sEndDate+''' ' " & _
+        " set @sBillDate='' " & _
+        " if @sBeginDate<>'' " & _
+        " set @sBillDate=@sBillDate+'  and JBillDate >= '''+ @sBeginDate +''' ' " & _
+        " if @sEndDate<>'' " & _
+        " set @sBillDate=@sBillDate+' and JBillDate <= '''+@sEndDate+''' ' " & _
+        " if @sSencondDeptID<>'' " & _
+        " set @sBillDate=@sBillDate+' and JDeptID in('+@sSencondDeptID+')' " & _
         " if @sVConStr<>'' " & _
         " set @sVConStr=replace( @sVConStr,'where','and') " & _
         " if @sDeptID<>'' " & _
@@ -165,9 +170,9 @@ Partial Public Class AccountSet
         "    left outer join(select JBillID,JGoodsID,JChkrQty=case when JMultiUnitID>0 then JTransRate*JChkrQty else JChkrQty end from TOrderGrid) as TOrderGrid " & _
         "    on TOrderBill.JID=JBillID left outer join TGoods " & _
         "    on TGoods.JID=TOrderGrid.JGoodsID " & _
-        "    left outer join (select JDeptID as JBillDeptID,JGoodsID,JSupclientID,JGridQty from TStockIOBill " & _
+        "    left outer join (select JDeptID as JBillDeptID,JGoodsID,JSupclientID,JGridQty=sum(JGridQty) from TStockIOBill " & _
         "   left outer join (select JBillID,JGoodsID,JGridQty=case when JMultiUnitID>0 then JTransRate*JGridQty else JGridQty end from TStockIOGrid) as g " & _
-        "  on TStockIOBill.JID=g.JBillID where JBillType in(1101,1299) and  JDeptID='+ @sSencondDeptID + @sBillDate + ' ) as TSBill " & _
+        "  on TStockIOBill.JID=g.JBillID where JBillType in(1101,1299) '+ @sBillDate + ' group by JDeptID,JGoodsID,JSupclientID ) as TSBill " & _
         "  on TSBill.JBillDeptID=JSecondDeptID and TGoods.JSupClientID=TSBill.JSupclientID and TSBill.JGoodsID =TOrderGrid.JGoodsID  " & _
         "   where  JBillType=1303 and TOrderBill.JUseID>=0 and JChkrID >0 and TGoods.JSupClientID >0 and JChkrQty > isnull(TSBill.JGridQty,0)  " & _
         "    '+@sVConStr+' ') " & _
@@ -194,8 +199,13 @@ Partial Public Class AccountSet
        " declare @TmpSaleTable varchar(50) " & _
        " declare @sCon varchar(1000) " & _
        " declare @sBillDate varchar(1000) " & _
-       " if  @sBeginDate<>'' or @sEndDate<>'' " & _
-       " set @sBillDate='  and JBillDate > '''+ @sBeginDate +''' and JBillDate < '''+@sEndDate+''' ' " & _
+       " set @sBillDate='' " & _
+       " if @sBeginDate<>'' " & _
+       " set @sBillDate=@sBillDate+'  and JBillDate >= '''+ @sBeginDate +''' ' " & _
+       " if @sEndDate<>'' " & _
+       " set @sBillDate=@sBillDate+' and JBillDate <= '''+@sEndDate+''' ' " & _
+       " if @sSencondDeptID<>'' " & _
+       " set @sBillDate=@sBillDate+' and JDeptID in('+@sSencondDeptID+')' " & _
        " if @sVConStr<>'' " & _
        " set @sVConStr=replace( @sVConStr,'where','and') " & _
        " if @sDeptID<>'' " & _
@@ -224,11 +234,11 @@ Partial Public Class AccountSet
        "       left outer join TGoodsAuxatt as TAux2 " & _
        "       on taux2.JID=JAuxAttID2 " & _
        "     left outer join (select JDeptID as JbillDeptID,g.JGoodsID,JSupclientID,JAuxID1=isnull(JAuxAttID1,0),JAuxID2=isnull(JAuxAttID2,0), " & _
-       "      JGridQty=case when JMultiUnitID >0 then isnull(JAuxQty,JGridQty)*JTransRate else isnull(JAuxQty,JGridQty) end  from TStockIOBill " & _
+       "      JGridQty=sum(case when JMultiUnitID >0 then isnull(JAuxQty,JGridQty)*JTransRate else isnull(JAuxQty,JGridQty) end)  from TStockIOBill " & _
        "      left outer join TStockIOGrid g on g.JbillID=TStockIOBill.JID " & _
        "      left outer join TStockIOGridAux x on x.JBillID=g.JBillID and x.JGoodsID=g.JGoodsid " & _
-       "      where JBillType in(1101,1299) and JDeptID='+ @sSencondDeptID + @sBillDate + ' ) as TSBill  " & _
-       "       on tsbill.JBillDeptID=TOrderBill.JDeptID and JAuxID1=JAuxAttID1 and JAuxID2=JAuxAttID2 and TSBill.JGoodsID=g.JGoodsID and TSBill.JSupClientID=TGoods.JSupClientID " & _
+       "      where JBillType in(1101,1299) '+ @sBillDate + ' group by JDeptID,g.JGoodsID,JSupclientID,isnull(JAuxAttID1,0),isnull(JAuxAttID2,0) ) as TSBill  " & _
+       "       on tsbill.JBillDeptID=JSecondDeptID and JAuxID1=JAuxAttID1 and JAuxID2=JAuxAttID2 and TSBill.JGoodsID=g.JGoodsID and TSBill.JSupClientID=TGoods.JSupClientID " & _
        "     where  JBillType=1303 and TOrderBill.JUseID>=0 and JChkrID >0 and TGoods.JSupClientID >0  " & _
        "        '+@sVConStr+' ')  " & _
        "      " & _
