@@ -247,7 +247,7 @@ Partial Public Class AccountSet
                 "  OB.JDiscRate, " & _
                 "   OB.JGridAmt,          " & _
                 "JCarryOutQty = ISNULL(S_B.JGridQty, 0.0)," & _
-                "       JCarryOut1Amt = ISNULL(S_B.JGridQty, 0.0) * ISNULL(ROUND(OB.JGridAmt/OB.JGridQty,6), 0),  " & _
+                "       JCarryOut1Amt = ISNULL(S_B.JGridQty, 0.0) * ISNULL(ROUND(OB.JGridAmt/NULLIF(OB.JGridQty, 0),6), 0),  " & _
                 " JBalanceQty = CASE       " & _
                 "                    WHEN OB.JGridQty > ISNULL(S_B.JGridQty, 0.0) THEN       " & _
                 "                         OB.JGridQty       " & _
@@ -395,7 +395,7 @@ Partial Public Class AccountSet
                    "  OB.JTaxRate," & _
                    "   OB.JGridAmt,          " & _
                    "JCarryOutQty = ISNULL(S_B.JGridQty, 0.0)," & _
-                   "       JCarryOut1Amt = ISNULL(S_B.JGridQty, 0.0) * ISNULL(ROUND(OB.JGridAmt/OB.JGridQty,6), 0),  " & _
+                   "       JCarryOut1Amt = ISNULL(S_B.JGridQty, 0.0) * ISNULL(ROUND(OB.JGridAmt/NULLIF(OB.JGridQty, 0),6), 0),  " & _
                    " JBalanceQty = CASE       " & _
                    "                    WHEN OB.JGridQty > ISNULL(S_B.JGridQty, 0.0) THEN       " & _
                    "                         OB.JGridQty       " & _
