@@ -6,7 +6,7 @@ Partial Public Class AccountSet
         Dim bIs As Boolean
 
         Str = "UPDATE tbodycol SET jsystemname ='期初净值',jCustomName ='期初净值' where jfunctionid=61846 and jfieldname ='JNetOpenAmt' " _
-              & "UPDATE tbodycol SET jsystemname ='期初净值',jCustomName ='期初净值' where jfunctionid=61846 and jfieldname ='JNetEndAmt' "
+              & "UPDATE tbodycol SET jsystemname ='期末净值',jCustomName ='期末净值' where jfunctionid=61846 and jfieldname ='JNetEndAmt' "
         PRunTransCmd(Str)
 
         Str = "INSERT INTO TBodyCol VALUES " _
@@ -139,6 +139,7 @@ Partial Public Class AccountSet
               & "		   JDeprecCurrentOutAmt   = JOldDepreciationAmt,   " _
               & "		   JDeprecEndAmt          = 0   " _
               & "	FROM   TFixAssetDecrease   " _
+              & "	WHERE  JUseID >= 0   " _
               & ") AS a  LEFT OUTER JOIN TDepartment d ON a.JDeptID=d.JID LEFT OUTER JOIN " _
               & "TFixAsset ta ON a.JFixAssetID=ta.JID LEFT OUTER JOIN TFixAssetClass tac ON ta.JFixClassID=tac.JID "
         PRunTransCmd(Str)
