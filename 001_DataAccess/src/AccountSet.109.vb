@@ -337,7 +337,7 @@ Partial Public Class AccountSet
                   vbTab & vbTab & "                    JSupclientID = 0,  " & _
                   vbTab & vbTab & "                    JSaleType = 1  " & _
                   vbTab & vbTab & "             FROM   TSaveCardSaleBill  " & _
-                  vbTab & vbTab & "                    LEFT OUTER JOIN TStock  " & _
+                  vbTab & vbTab & "                    LEFT OUTER JOIN (select JDeptID,max(JID) as JID from TStock group by JDeptID  ) as tstock " & _
                   vbTab & vbTab & "                         ON  TStock.JDeptID = TSaveCardSaleBill.JDeptID   " & _
                   vbTab & vbTab & "             UNION ALL    " & _
                   vbTab & vbTab & "             SELECT TSaveBill.JID,  " & _
@@ -1033,7 +1033,7 @@ Partial Public Class AccountSet
                   "insert TBodyCol (JFunctionID,JNameNumber,JFieldName,JSystemName,JCustomName,JColumnWidth,JIsPrint,JIsDisp,JTextAlignID,JCoustomWith)           " & _
                   "select 11787,70,'JDebitAmt','借方金额','借方金额',25,1,1,7,0             " & _
                   "insert TBodyCol (JFunctionID,JNameNumber,JFieldName,JSystemName,JCustomName,JColumnWidth,JIsPrint,JIsDisp,JTextAlignID,JCoustomWith)           " & _
-                  "select 11787,80,'JCreditAmt','贷方数量','借方金额',20,1,1,7,0     "
+                  "select 11787,80,'JCreditAmt','贷方金额','贷方金额',20,1,1,7,0     "
         PRunTransCmd(strSql)
 
         strSql = "       insert TBodyCol (JFunctionID,JNameNumber,JFieldName,JSystemName,JCustomName,JColumnWidth,JIsPrint,JIsDisp,JTextAlignID,JCoustomWith)           " & _
@@ -1049,7 +1049,7 @@ Partial Public Class AccountSet
                   "insert TBodyCol (JFunctionID,JNameNumber,JFieldName,JSystemName,JCustomName,JColumnWidth,JIsPrint,JIsDisp,JTextAlignID,JCoustomWith)           " & _
                   "select 11785,60,'JDebitAmt','借方金额','借方金额',25,1,1,7,0             " & _
                   "insert TBodyCol (JFunctionID,JNameNumber,JFieldName,JSystemName,JCustomName,JColumnWidth,JIsPrint,JIsDisp,JTextAlignID,JCoustomWith)           " & _
-                  "select 11785,70,'JCreditAmt','贷方数量','借方金额',20,1,1,7,0     "
+                  "select 11785,70,'JCreditAmt','贷方金额','贷方金额',20,1,1,7,0     "
         PRunTransCmd(strSql)
 
         strSql = " insert TBodyCol (JFunctionID,JNameNumber,JFieldName,JSystemName,JCustomName,JColumnWidth,JIsPrint,JIsDisp,JTextAlignID,JCoustomWith)           " & _
@@ -1065,7 +1065,7 @@ Partial Public Class AccountSet
                           "INSERT TBODYCOL (JFunctionID,JNameNumber,JFieldName,JSystemName,JCustomName,JColumnWidth,JIsPrint,JIsDisp,JTextAlignID,JCoustomWith)           " & _
                           "select 11789,50,'JDebitAmt','借方金额','借方金额',25,1,1,7,0             " & _
                           "insert TBodyCol (JFunctionID,JNameNumber,JFieldName,JSystemName,JCustomName,JColumnWidth,JIsPrint,JIsDisp,JTextAlignID,JCoustomWith)           " & _
-                          "select 11789,60,'JCreditAmt','贷方数量','借方金额',20,1,1,7,0     "
+                          "select 11789,60,'JCreditAmt','贷方金额','贷方金额',20,1,1,7,0     "
         PRunTransCmd(strSql)
 
         strSql = " insert TBodyCol (JFunctionID,JNameNumber,JFieldName,JSystemName,JCustomName,JColumnWidth,JIsPrint,JIsDisp,JTextAlignID,JCoustomWith)           " & _
@@ -1077,7 +1077,7 @@ Partial Public Class AccountSet
            "INSERT TBODYCOL (JFunctionID,JNameNumber,JFieldName,JSystemName,JCustomName,JColumnWidth,JIsPrint,JIsDisp,JTextAlignID,JCoustomWith)           " & _
            "select 11793,40,'JDebitAmt','借方金额','借方金额',25,1,1,7,0             " & _
            "insert TBodyCol (JFunctionID,JNameNumber,JFieldName,JSystemName,JCustomName,JColumnWidth,JIsPrint,JIsDisp,JTextAlignID,JCoustomWith)           " & _
-           "select 11793,50,'JCreditAmt','贷方数量','借方金额',20,1,1,7,0     "
+           "select 11793,50,'JCreditAmt','贷方金额','贷方金额',20,1,1,7,0     "
         PRunTransCmd(strSql)
 
         strSql = "        insert TBodyCol (JFunctionID,JNameNumber,JFieldName,JSystemName,JCustomName,JColumnWidth,JIsPrint,JIsDisp,JTextAlignID,JCoustomWith)           " & _
@@ -1761,7 +1761,7 @@ Partial Public Class AccountSet
                  "TGoods.JModel,        " & _
                  "TGoods.JUnit,        " & _
                  "TGoods.JBarCode,         " & _
-                 "ROUND(TPosGrid.JGridAmt / TPosGrid.JGridQty, 2) AS JGridPrice,        " & _
+                 "CASE TPosGrid.JGridQty WHEN 0 THEN 0 ELSE ROUND(TPosGrid.JGridAmt / TPosGrid.JGridQty, 2) END AS JGridPrice,        " & _
                  "TPosGrid.JGridQty,        " & _
                  "TPosGrid.JGridAmt " & _
                  "FROM   TPosGrid        " & _
