@@ -866,13 +866,13 @@ Partial Public Class AccountSet
                     "JMonth=isnull(TmpIndieDeptCost.JMonth,@iMonth),                 TmpDeptGoods.JIndieDeptID,TmpDeptGoods.JDeptID,TmpDeptGoods.JGoodsID,                 " & _
                     "JCostPrice=case when TmpIndieDeptCost.JCostPrice is null                  then isnull(TStockAcc.JStockPrice,TmpDeptGoods.JRefCostPrice)                 " & _
                     "when TmpIndieDeptCost.JCostPrice=0 then isnull(TStockAcc.JStockPrice,TmpDeptGoods.JRefCostPrice)                  else TmpIndieDeptCost.JCostPrice end'      " & _
-                    "declare @iCurYear int      declare @iCurMonth int      set select @iCuryear=jpara from tsystempara where jid=41006      " & _
-                    "set select @iCurmonth=jpara from tsystempara where jid=41007      " & _
+                    "declare @iCurYear int      declare @iCurMonth int      select @iCuryear=jpara from tsystempara where jid=41006      " & _
+                    "select @iCurmonth=jpara from tsystempara where jid=41007      " & _
                     "if ((@iCuryear*100+@iCurmonth)>=@sBeginYM and (@iCuryear*100+@iCurmonth)<=@sEndYM) or @sEndYM='0'      begin        set @sSql= '       " & vbTab & _
                     "declare @iYear int      " & vbTab & _
                     "declare @iMonth int      " & vbTab & _
-                    "set select @iyear=jpara from tsystempara where jid=41006      " & vbTab & _
-                    "set select @imonth=jpara from tsystempara where jid=41007               insert into ' + @sBuildTable+ '       " & vbTab & _
+                    "select @iyear=jpara from tsystempara where jid=41006      " & vbTab & _
+                    "select @imonth=jpara from tsystempara where jid=41007               insert into ' + @sBuildTable+ '       " & vbTab & _
                     " select         " & vbTab & _
                     "       '+@sFields+'         " & vbTab & _
                     " from          " & vbTab & _
@@ -1054,8 +1054,8 @@ Partial Public Class AccountSet
                     "set @sSQL ='declare @iyear int         " & vbTab & _
                     "declare @imonth int         " & vbTab & _
                     "        " & vbTab & _
-                    "set select @iyear=jpara from tsystempara where jid=41006        " & vbTab & _
-                    "set select @imonth=jpara from tsystempara where jid=41007        " & vbTab & _
+                    "select @iyear=jpara from tsystempara where jid=41006        " & vbTab & _
+                    "select @imonth=jpara from tsystempara where jid=41007        " & vbTab & _
                     "select TAuxGoodsStock.JDeptID,TAuxGoodsStock.JStockID,TGoods.JClassID,TAuxGoodsStock.JGoodsID,          " & vbTab & _
                     "        TAuxGoodsStock.JAuxAttID1,TAuxGoodsStock.JAuxAttID2,JStockQty=sum(TAuxGoodsStock.JStockQty),TGoods.JNoUse                 into #aa          " & vbTab & _
                     "from (        " & vbTab & _
@@ -1523,7 +1523,7 @@ Partial Public Class AccountSet
                     "JGridID = TStockIOGrid.JID,                      TStockIOBill.JBillDate,                      TStockIOBill.JBillCode,                      TStockIOBill.JBillType,                      " & _
                     "TStockIOBill.JRedkey,                      TStockIOBill.JDeptID,                      TStockIOBill.JSecondDeptID,                      TStockIOBill.JStockID,                      " & _
                     "TStockIOBill.JHandleID,                      TStockIOBill.JSupClientID,                      TStockIOBill.JPurchSaleMethod,                      JGridType,                      " & _
-                    "JMemo = TStockIOBill.JMemo + ' ' + TStockIOGrid.JMemo,                      TStockIOGrid.JGoodsID,                      TStockIOGrid.JBatchCode,                      " & _
+                    "JMemo = TStockIOBill.JMemo + ' ' + isnull(TStockIOGrid.JMemo,''),                      TStockIOGrid.JGoodsID,                      TStockIOGrid.JBatchCode,                      " & _
                     "JGridQty = CASE                                       WHEN JMultiUnitID > 0 THEN JGridQty * JTransRate                                      ELSE JGridQty                                 END,                      " & _
                     "JMultiQty = JGridQty,                      JGridPrice,                      JSaleAmt = ROUND(TStockIOGrid.JGridAmt / (1 + TStockIOGrid.JTaxRate),2),                      " & _
                     "JSaleTax = TStockIOGrid.JGridAmt -ROUND(TStockIOGrid.JGridAmt / (1 + TStockIOGrid.JTaxRate), 2),                      TStockIOGrid.JGridAmt,                      " & _
@@ -1665,6 +1665,7 @@ Partial Public Class AccountSet
                     "left outer join TStockIOBill on TStockIOBill.JID=g.JBIllID where g.juseid>0 and TStockIOBill.JBIllType=1201  and isnull(x.JGoodsID,g.JGoodsID) = '+ @iGoodsID +'  " & _
                     "group by g.JUseID,g.JUseBillType,isnull(x.JGoodsID,g.JGoodsID),isnull(JAUxAttID1,0),isnull(JAuxAttID2,0) ) g on TOrderGrid.JID=g.JUseID and x.JGoodsID=g.JGoodsID and x.JAuxAttID1=g.JAuxAttID1  " & _
                     "and x.JAuxAttID2=g.JAuxAttID2 where x.JGoodsID= '+ @iGoodsID +' and x.JBIllID ='+ @iGridID exec(@sSql) "
+        PRunTransCmd(CreateSql)
 
         CreateSql = "alter VIEW VInStockSaleStatus             as       select OB.JID,JBillID=OB.JID,OB.JGridID,      OB.JBillType,OB.JRedKey,OB.JBillDate,             " & _
                     "OB.JBillCode,OB.JDeptID,JDeptName=TDepartment.JClassName,      OB.JStockID,             JStockName=TStock.JClassName,      " & _
