@@ -192,7 +192,7 @@ Partial Public Class AccountSet
               "              in ((select JPara from TSystemPara where JID=41006)*100  " & _
               "             +(select JPara from TSystemPara where JID=41007),  "
         SQL = SQL & "             (select JPara from TSystemPara where JID=41006)*100  " & _
-              "             +(select JPara from TSystemPara where JID=41007)+1) " & _
+              "             +case (select JPara from TSystemPara where JID=41007) when 12 then 89 else 1 end) " & _
               "            union all  " & _
               "             select JDeptID=TStockIOBill.JSecondDeptID,JStockID=TStockIOBill.JMoveInStockID,  " & _
               "             TStockIOGrid.JGoodsID,JAuxAttID1=isnull(TStockIOGridAux.JAuxAttID1,0),  " & _
@@ -216,22 +216,22 @@ Partial Public Class AccountSet
               "              in ((select JPara from TSystemPara where JID=41006)*100  " & _
               "             +(select JPara from TSystemPara where JID=41007),  "
         SQL = SQL & "             (select JPara from TSystemPara where JID=41006)*100  " & _
-              "             +(select JPara from TSystemPara where JID=41007)+1) " & _
+              "             +case (select JPara from TSystemPara where JID=41007) when 12 then 89 else 1 end) " & _
               "            union all  " & _
               "             select TStockIOBill.JDeptID,TStockIOBill.JStockID,TStockIOGrid.JGoodsID,  " & _
               "             JAuxAttID1=isnull(TStockIOGridAux.JAuxAttID1,0),JAuxAttID2=isnull(TStockIOGridAux.JAuxAttID2,0),  " & _
               "             JStockQty=0.0,JNowQty=0.0,  " & _
-              "             JEnsendQty=-(case when case TStockIOGridAux.JGoodsID when 0 then isnull(TStockIOGrid.JGridQty,0)  " & _
+              "             JEnsendQty=-(case when case isnull(TStockIOGridAux.JGoodsID,0) when 0 then isnull(TStockIOGrid.JGridQty,0)  " & _
               "              else isnull(TStockIOGridAux.JAuxQty,0) end-isnull(VStockOutBill.JGridQty,0)<0 then 0  " & _
-              "              else case TStockIOGridAux.JGoodsID when 0 then isnull(TStockIOGrid.JGridQty,0)  " & _
+              "              else case isnull(TStockIOGridAux.JGoodsID,0) when 0 then isnull(TStockIOGrid.JGridQty,0)  " & _
               "             else isnull(TStockIOGridAux.JAuxQty,0) end-isnull(VStockOutBill.JGridQty,0) end)  " & _
               "             from TStockIOBill  "
         SQL = SQL & "              left outer join TStockIOGrid on TStockIOGrid.JBillID=TStockIOBill.JID  " & _
               "             left outer join TStockIOGridAux on TStockIOGridAux.JBillID=TStockIOBill.JID  " & _
-              "              and TStockIOGridAux.JGoodsID=TStockIOGrid.JGoodsID  " & _
+              "              and TStockIOGridAux.JGridOrderID=TStockIOGrid.JOrderID and TStockIOGridAux.JGoodsID=TStockIOGrid.JGoodsID  " & _
               "              left outer join (select TStockIOBill.JUseID,TStockIOGrid.JGoodsID,  " & _
               "             JAuxAttID1=isnull(TStockIOGridAux.JAuxAttID1,0),JAuxAttID2=isnull(TStockIOGridAux.JAuxAttID2,0),  " & _
-              "             JGridQty=sum(case TStockIOGridAux.JGoodsID when 0 then TStockIOGrid.JGridQty  "
+              "             JGridQty=sum(case isnull(TStockIOGridAux.JGoodsID,0) when 0 then TStockIOGrid.JGridQty  "
         SQL = SQL & "              else TStockIOGridAux.JAuxQty end)  " & _
               "             from TStockIOBill left outer join TStockIOGrid on TStockIOGrid.JBillID=TStockIOBill.JID  " & _
               "             left outer join TStockIOGridAux on TStockIOGrid.JBillID=TStockIOGridAux.JBillID and  " & _
@@ -242,8 +242,8 @@ Partial Public Class AccountSet
               "             Having TStockIOBill.JBillType=1202)  " & _
               "             as VStockOutBill  " & _
               "             on VStockOutBill.JUseID=TStockIOBill.JID and VStockOutBill.JGoodsID=TStockIOGrid.JGoodsID  " & _
-              "             and VStockOutBill.JAuxAttID1=TStockIOGridAux.JAuxAttID1  " & _
-              "              and VStockOutBill.JAuxAttID2=TStockIOGridAux.JAuxAttID2  " & _
+              "             and VStockOutBill.JAuxAttID1=isnull(TStockIOGridAux.JAuxAttID1,0)  " & _
+              "              and VStockOutBill.JAuxAttID2=isnull(TStockIOGridAux.JAuxAttID2,0)  " & _
               "             where TStockIOBill.JBillType in (1201,1206) AND JPurchSaleMethod NOT IN (4002,5002) and TStockIOBill.JUseID>=0  "
         SQL = SQL & "             and TStockIOBill.JDeptID in (select JDeptID from TDeptPara where JParaID=7007 and JPara=1) " & _
               "            union all  " & _
@@ -285,14 +285,13 @@ Partial Public Class AccountSet
               "               ) " & _
               "         as " & _
               "          DECLARE @SQL     VARCHAR(7000) " & _
-              "         IF EXISTS (SELECT name FROM sysobjects " & _
-              "             WHERE name = 'tmpAuxGoodsStock') " & _
-              "          DROP table tmpAuxGoodsStock " & _
+              "         IF OBJECT_ID('tempdb..#tmpAuxGoodsStock') IS NOT NULL " & _
+              "          DROP table #tmpAuxGoodsStock " & _
               "         begin " & _
               "                 select TAuxGoodsStock.JDeptID,TAuxGoodsStock.JStockID,TGoods.JClassID,TAuxGoodsStock.JGoodsID, " & _
               "                   TAuxGoodsStock.JAuxAttID1,TAuxGoodsStock.JAuxAttID2,JStockQty=sum(TAuxGoodsStock.JStockQty), " & _
               "                   JNowQty=sum(TAuxGoodsStock.JNowQty),JEnsendQty=sum(TAuxGoodsStock.JEnsendQty),TGoods.JNoUse " & _
-              "                   into tmpAuxGoodsStock   "
+              "                   into #tmpAuxGoodsStock   "
         SQL = SQL & "           from (             	select TStockAcc.JDeptID,TStockAcc.JStockID,TStockAcc.JGoodsID, " & _
               "                       JAuxAttID1=isnull(TStockAuxAcc.JAuxAttID1,0),JAuxAttID2=isnull(TStockAuxAcc.JAuxAttID2,0), " & _
               "                       JStockQty=case isnull(TStockAuxAcc.JGoodsID,0) when 0 then TStockAcc.JOpenQty " & _
@@ -336,7 +335,7 @@ Partial Public Class AccountSet
               "                        in ((select JPara from TSystemPara where JID=41006)*100 " & _
               "                       +(select JPara from TSystemPara where JID=41007), " & _
               "                       (select JPara from TSystemPara where JID=41006)*100 " & _
-              "                       +(select JPara from TSystemPara where JID=41007)+1) " & _
+              "                       +case (select JPara from TSystemPara where JID=41007) when 12 then 89 else 1 end) " & _
               "                       and TStockIOBill.JBillDate<@sEndDate " & _
               "                            union all " & _
               "                       select JDeptID=TStockIOBill.JSecondDeptID,JStockID=TStockIOBill.JMoveInStockID, " & _
@@ -361,14 +360,14 @@ Partial Public Class AccountSet
               "                        in ((select JPara from TSystemPara where JID=41006)*100 " & _
               "                       +(select JPara from TSystemPara where JID=41007), " & _
               "                       (select JPara from TSystemPara where JID=41006)*100 " & _
-              "                       +(select JPara from TSystemPara where JID=41007)+1) and TStockIOBill.JBillDate<@sEndDate "
+              "                       +case (select JPara from TSystemPara where JID=41007) when 12 then 89 else 1 end) and TStockIOBill.JBillDate<@sEndDate "
         SQL = SQL & "                     union all " & _
               "                       select TStockIOBill.JDeptID,TStockIOBill.JStockID,TStockIOGrid.JGoodsID, " & _
               "                       JAuxAttID1=isnull(TStockIOGridAux.JAuxAttID1,0),JAuxAttID2=isnull(TStockIOGridAux.JAuxAttID2,0), " & _
               "                       JStockQty=0.0,JNowQty=0.0, " & _
-              "                       JEnsendQty=-(case when case TStockIOGridAux.JGoodsID when 0 then isnull(TStockIOGrid.JGridQty,0) " & _
+              "                       JEnsendQty=-(case when case isnull(TStockIOGridAux.JGoodsID,0) when 0 then isnull(TStockIOGrid.JGridQty,0) " & _
               "                        else isnull(TStockIOGridAux.JAuxQty,0) end-isnull(VStockOutBill.JGridQty,0)<0 then 0 " & _
-              "                        else case TStockIOGridAux.JGoodsID when 0 then isnull(TStockIOGrid.JGridQty,0) " & _
+              "                        else case isnull(TStockIOGridAux.JGoodsID,0) when 0 then isnull(TStockIOGrid.JGridQty,0) " & _
               "                       else isnull(TStockIOGridAux.JAuxQty,0) end-isnull(VStockOutBill.JGridQty,0) end) " & _
               "                       from TStockIOBill " & _
               "                        left outer join TStockIOGrid on TStockIOGrid.JBillID=TStockIOBill.JID " & _
@@ -377,18 +376,18 @@ Partial Public Class AccountSet
               "				and TStockIOGridAux.JGoodsID=TStockIOGrid.JGoodsID " & _
               "                    left outer join (select TStockIOBill.JUseID,TStockIOGrid.JGoodsID, " & _
               "                       JAuxAttID1=isnull(TStockIOGridAux.JAuxAttID1,0),JAuxAttID2=isnull(TStockIOGridAux.JAuxAttID2,0), " & _
-              "                       JGridQty=sum(case TStockIOGridAux.JGoodsID when 0 then TStockIOGrid.JGridQty " & _
+              "                       JGridQty=sum(case isnull(TStockIOGridAux.JGoodsID,0) when 0 then TStockIOGrid.JGridQty " & _
               "                        else TStockIOGridAux.JAuxQty end) " & _
               "                       from TStockIOBill left outer join TStockIOGrid on TStockIOGrid.JBillID=TStockIOBill.JID "
         SQL = SQL & "                      left outer join TStockIOGridAux on TStockIOGridAux.JBillID=TStockIOBill.JID " & _
-              "                        and TStockIOGridAux.JGoodsID=TStockIOGrid.JGoodsID " & _
+              "                        and TStockIOGridAux.JGridOrderID=TStockIOGrid.JOrderID and TStockIOGridAux.JGoodsID=TStockIOGrid.JGoodsID " & _
               "                        group by TStockIOBill.JUseID,TStockIOGrid.JGoodsID,TStockIOGridAux.JAuxAttID1, " & _
               "                       TStockIOGridAux.JAuxAttID2,TStockIOBill.JBillType " & _
               "                       Having TStockIOBill.JBillType=1202) " & _
               "                       as VStockOutBill " & _
               "                       on VStockOutBill.JUseID=TStockIOBill.JID and VStockOutBill.JGoodsID=TStockIOGrid.JGoodsID " & _
-              "                       and VStockOutBill.JAuxAttID1=TStockIOGridAux.JAuxAttID1 " & _
-              "                        and VStockOutBill.JAuxAttID2=TStockIOGridAux.JAuxAttID2 " & _
+              "                       and VStockOutBill.JAuxAttID1=isnull(TStockIOGridAux.JAuxAttID1,0) " & _
+              "                        and VStockOutBill.JAuxAttID2=isnull(TStockIOGridAux.JAuxAttID2,0) " & _
               "                       where TStockIOBill.JBillType in (1201,1206) AND JPurchSaleMethod NOT IN (4002,5002) and TStockIOBill.JUseID>=0 " & _
               "                       and TStockIOBill.JDeptID in (select JDeptID from TDeptPara where JParaID=7007 and JPara=1) " & _
               "                       and TStockIOBill.JBillDate<@sEndDate " & _
@@ -445,7 +444,7 @@ Partial Public Class AccountSet
               "                   tmpAuxGoodsStock.JNoUse, " & _
               "                    JAttOrderID=isnull(VAuxRelation2.JOrderID,0), "
         SQL = SQL & "              TGoods.JMainProductsMark " & _
-              "                from tmpAuxGoodsStock " & _
+              "                from #tmpAuxGoodsStock as tmpAuxGoodsStock " & _
               "                      left outer join TGoods on tmpAuxGoodsStock.JGoodsID=TGoods.JID " & _
               "                      left outer join TGoodsAuxAtt as TGoodsAuxAtt1 on TGoodsAuxAtt1.JID=tmpAuxGoodsStock.JAuxAttID1 " & _
               "                      left outer join TGoodsAuxAtt as TGoodsAuxAtt2 on TGoodsAuxAtt2.JID=tmpAuxGoodsStock.JAuxAttID2 " & _
