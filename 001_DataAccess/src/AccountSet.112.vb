@@ -147,6 +147,7 @@ Partial Public Class AccountSet
                     Next
                     '非叠加金额
                     decPAmt = objSystemLogic.PGetGridSum(dsGrid.Tables(0), "sum(JGridAmt)", "JIntegralType>=0")
+                    decIntegral = 0
                     If dsMCIntegralInfo.Tables(0).Rows.Count > 0 Then
                         If dsMCIntegralInfo.Tables(0).Rows(0).Item("JAmt") <> 0 Then
                             ' Int floors, so only whole steps count. For example, 250 spent, JAmt
@@ -237,6 +238,7 @@ Partial Public Class AccountSet
                     Next
                     '非叠加金额
                     decPAmt = objSystemLogic.PGetGridSum(dsGrid.Tables(0), "sum(JGridAmt)", "JIntegralType>=0")
+                    decIntegral = 0
                     If dsMCIntegralInfo.Tables(0).Rows.Count > 0 Then
                         If dsMCIntegralInfo.Tables(0).Rows(0).Item("JAmt") <> 0 Then
                             decIntegral = Int(decPAmt / dsMCIntegralInfo.Tables(0).Rows(0).Item("JAmt")) * dsMCIntegralInfo.Tables(0).Rows(0).Item("JIntegral")
@@ -249,7 +251,7 @@ Partial Public Class AccountSet
             End Select
             ' Bill and grid are written back after the Select Case. When JIntegralID is not 1 to
             ' 4, the rows are rewritten unchanged.
-            PUpDateTableByTrans(dsBill, dsBill.Tables(0).TableName, sFldCmd, " Where JID =" & rowBill.Item(sKey))
+            PUpDateTableByTrans(dsBill, dsBill.Tables(0).TableName, sFldCmd, " Where JID =" & rowBill.Item("JID"))
             PUpDateTableByTrans(dsGrid, dsGrid.Tables(0).TableName, sGridFldCmd, " Where JBillID =" & rowBill.Item(sKey))
         Next
     End Sub
