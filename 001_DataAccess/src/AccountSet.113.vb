@@ -1411,7 +1411,10 @@ Partial Public Class AccountSet
             sErrorMsg = ex.ToString
             ' Undoes everything done through objTrans, including steps that had completed before
             ' the one that failed.
-            objTrans.Rollback()
+            Try
+                objTrans.Rollback()
+            Catch
+            End Try
         Finally
             ' Runs on both the success and the failure path.
             objConnection.Close()
