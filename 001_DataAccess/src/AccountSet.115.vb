@@ -207,7 +207,7 @@ Partial Public Class AccountSet
                 & " insert into TPreSetAccount(JAccCode,JAccName,JDCID,JClassID) values('1251','委托加工物资',1,1)" _
                 & " insert into TPreSetAccount(JAccCode,JAccName,JDCID,JClassID) values('1261','委托代销商品',1,1)" _
                 & " insert into TPreSetAccount(JAccCode,JAccName,JDCID,JClassID) values('1271','受托代销商品',1,1)" _
-                & " insert into TPreSetAccount(JAccCode,JAccName,JDCID,JClassID) values('1281','存货跌价准备',1,1)" _
+                & " insert into TPreSetAccount(JAccCode,JAccName,JDCID,JClassID) values('1281','存货跌价准备',-1,1)" _
                 & " insert into TPreSetAccount(JAccCode,JAccName,JDCID,JClassID) values('1291','分期收款发出商品',1,1)" _
                 & " insert into TPreSetAccount(JAccCode,JAccName,JDCID,JClassID) values('1301','待摊费用',1,1)" _
                 & " insert into TPreSetAccount(JAccCode,JAccName,JDCID,JClassID) values('1401','长期股权投资',1,1)" _
