@@ -219,7 +219,7 @@ Partial Public Class AccountSet
                  " insert TUserReportGrid(JBillID,JRowID,JColID,JDispText,JFormulatext,JStyleName,JWidth,JHeight,JFunctionID) " & _
                  " values (1,32,9,'','','C11122',0,0,0)" & _
                  " insert TUserReportGrid(JBillID,JRowID,JColID,JDispText,JFormulatext,JStyleName,JWidth,JHeight,JFunctionID) " & _
-                 " values (1,33,2,'','" & "　　固定资产净值" & "','C11212',0,0,0)" & _
+                 " values (1,33,2,'','" & "　　固定资产净额" & "','C11212',0,0,0)" & _
                  " insert TUserReportGrid(JBillID,JRowID,JColID,JDispText,JFormulatext,JStyleName,JWidth,JHeight,JFunctionID) " & _
                  " values (1,33,3,'','28','C11111',0,0,0)" & _
                  " insert TUserReportGrid(JBillID,JRowID,JColID,JDispText,JFormulatext,JStyleName,JWidth,JHeight,JFunctionID) " & _
