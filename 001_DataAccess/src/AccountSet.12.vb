@@ -30,9 +30,9 @@ Partial Public Class AccountSet
                  " where name ='TGoods')) ALTER TABLE TGoods ADD JUseAuxID int default 0 "
         PRunTransCmd(sSql)
 
-        ' ALTER TABLE ADD with a default does not fill existing rows, so this sets every goods row
-        ' to 0. It runs every time, including when the column already existed.
-        sSql = "update TGoods set JUseAuxID =0 "
+        ' ALTER TABLE ADD with a default does not fill existing rows, so this sets goods rows that
+        ' are still null to 0. It runs every time, and leaves values already set.
+        sSql = "update TGoods set JUseAuxID =0 where JUseAuxID is null "
         PRunTransCmd(sSql)
 
     End Sub
