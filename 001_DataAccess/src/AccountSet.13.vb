@@ -32,7 +32,7 @@ Partial Public Class AccountSet
         ' string. JDay is unique in TSaleTaxSetup.
         For i = 1 To 31
             strSql = strSql & _
-                "insert into TSaleTaxSetup values(" & i & ",0.2) "
+                "if not exists (select * from TSaleTaxSetup where JDay=" & i & ") insert into TSaleTaxSetup values(" & i & ",0.2) "
         Next
         PRunTransCmd(strSql)
 
