@@ -563,7 +563,7 @@ Partial Public Class AccountSet
                "in ((select JPara from TSystemPara where JID=41006)*100     " & _
                "+(select JPara from TSystemPara where JID=41007),     " & _
                "(select JPara from TSystemPara where JID=41006)*100     " & _
-               "+(select JPara from TSystemPara where JID=41007)+1)   " & _
+               "+(select JPara from TSystemPara where JID=41007)+case (select JPara from TSystemPara where JID=41007) when 12 then 89 else 1 end)   " & _
                "union all     " & _
                "select JDeptID=TStockIOBill.JSecondDeptID,JStockID=TStockIOBill.JMoveInStockID,     " & _
                "TStockIOGrid.JGoodsID,JAuxAttID1=isnull(TStockIOGridAux.JAuxAttID1,0),     " & _
@@ -586,14 +586,14 @@ Partial Public Class AccountSet
                "in ((select JPara from TSystemPara where JID=41006)*100     " & _
                "+(select JPara from TSystemPara where JID=41007),     " & _
                "(select JPara from TSystemPara where JID=41006)*100     " & _
-               "+(select JPara from TSystemPara where JID=41007)+1)   " & _
+               "+(select JPara from TSystemPara where JID=41007)+case (select JPara from TSystemPara where JID=41007) when 12 then 89 else 1 end)   " & _
                "union all     " & _
                "select TStockIOBill.JDeptID,TStockIOBill.JStockID,TStockIOGrid.JGoodsID,     " & _
                "JAuxAttID1=isnull(TStockIOGridAux.JAuxAttID1,0),JAuxAttID2=isnull(TStockIOGridAux.JAuxAttID2,0),     " & _
                "JStockQty=0.0,JNowQty=0.0,     " & _
-               "JEnsendQty=-(case when case TStockIOGridAux.JGoodsID when 0 then isnull(TStockIOGrid.JGridQty,0)      " & _
+               "JEnsendQty=-(case when case isnull(TStockIOGridAux.JGoodsID,0) when 0 then isnull(TStockIOGrid.JGridQty,0)      " & _
                "else isnull(TStockIOGridAux.JAuxQty,0) end-isnull(VStockOutBill.JGridQty,0)<0 then 0      " & _
-               "else case TStockIOGridAux.JGoodsID when 0 then isnull(TStockIOGrid.JGridQty,0)     " & _
+               "else case isnull(TStockIOGridAux.JGoodsID,0) when 0 then isnull(TStockIOGrid.JGridQty,0)     " & _
                "else isnull(TStockIOGridAux.JAuxQty,0) end-isnull(VStockOutBill.JGridQty,0) end)     " & _
                "from TStockIOBill      " & _
                "left outer join TStockIOGrid on TStockIOGrid.JBillID=TStockIOBill.JID     " & _
@@ -601,13 +601,13 @@ Partial Public Class AccountSet
                "and TStockIOGridAux.JGoodsID=TStockIOGrid.JGoodsID      " & _
                "left outer join (select TStockIOBill.JUseID,TStockIOGrid.JGoodsID,     " & _
                "JAuxAttID1=isnull(TStockIOGridAux.JAuxAttID1,0),JAuxAttID2=isnull(TStockIOGridAux.JAuxAttID2,0),     " & _
-               "JGridQty=sum(case TStockIOGridAux.JGoodsID when 0 then TStockIOGrid.JGridQty      " & _
+               "JGridQty=sum(case isnull(TStockIOGridAux.JGoodsID,0) when 0 then TStockIOGrid.JGridQty      " & _
                "else TStockIOGridAux.JAuxQty end)     from TStockIOBill left outer join TStockIOGrid on TStockIOGrid.JBillID=TStockIOBill.JID     " & _
                "left outer join TStockIOGridAux on TStockIOGridAux.JBillID=TStockIOBill.JID      " & _
                "and TStockIOGridAux.JGoodsID=TStockIOGrid.JGoodsID      group by TStockIOBill.JUseID,TStockIOGrid.JGoodsID,TStockIOGridAux.JAuxAttID1,     " & _
                "TStockIOGridAux.JAuxAttID2,TStockIOBill.JBillType     Having TStockIOBill.JBillType=1202)     as VStockOutBill     " & _
                "on VStockOutBill.JUseID=TStockIOBill.JID and VStockOutBill.JGoodsID=TStockIOGrid.JGoodsID     " & _
-               "and VStockOutBill.JAuxAttID1=TStockIOGridAux.JAuxAttID1      and VStockOutBill.JAuxAttID2=TStockIOGridAux.JAuxAttID2     " & _
+               "and VStockOutBill.JAuxAttID1=isnull(TStockIOGridAux.JAuxAttID1,0)      and VStockOutBill.JAuxAttID2=isnull(TStockIOGridAux.JAuxAttID2,0)     " & _
                "where TStockIOBill.JBillType in (1201,1206) and TStockIOBill.JUseID>=0     " & _
                "and TStockIOBill.JDeptID in (select JDeptID from TDeptPara " & _
                "where JParaID=7007 and JPara=1)   union all     select TStock.JDeptID,TPosBill.JStockID,TPosGrid.JGoodsID,     " & _
@@ -669,13 +669,13 @@ Partial Public Class AccountSet
                       " having TStockIOBill.JBillType=1102 and TStockIOBill.JDeptID     " & _
                       " in (select JDeptID from TDeptPara where JParaID=7007 and JPara=1) and TStockIOBill.JUseID>=0) as VStockInBill " & _
                       "left outer join     " & _
-                      " (select TStockIOBill.JBillType,TStockIOBill.JUseID,TStockIOBill.JUseBillType,TStockIOGridAux.JGoodsID,    " & _
+                      " (select TStockIOBill.JUseID,TStockIOGridAux.JGoodsID,    " & _
                       " TStockIOGridAux.JAuxAttID1,TStockIOGridAux.JAuxAttID2,JAuxQty=sum(TStockIOGridAux.JAuxQty)    " & _
                       " from TStockIOBill     " & _
                       " left outer join TStockIOGridAux on TStockIOGridAux.JBillID=TStockIOBill.JID    " & _
-                      " group by TStockIOBill.JBillType,TStockIOBill.JUseID,TStockIOBill.JUseBillType,TStockIOGridAux.JGoodsID,    " & _
-                      " TStockIOGridAux.JAuxAttID1,TStockIOGridAux.JAuxAttID2    " & _
-                      " having TStockIOBill.JBillType in (1101,1299) and TStockIOBill.JUseBillType=1102 and TStockIOBill.JUseID>0)    " & _
+                      " where TStockIOBill.JBillType in (1101,1299) and TStockIOBill.JUseBillType=1102 and TStockIOBill.JUseID>0    " & _
+                      " group by TStockIOBill.JUseID,TStockIOGridAux.JGoodsID,    " & _
+                      " TStockIOGridAux.JAuxAttID1,TStockIOGridAux.JAuxAttID2)    " & _
                       " as VPurchBill on VPurchBill.JUseID=VStockInBill.JID and VPurchBill.JGoodsID=VStockInBill.JGoodsID    " & _
                       " and VPurchBill.JAuxAttID1=VStockInBill.JAuxAttID1 and VPurchBill.JAuxAttID2=VStockInBill.JAuxAttID2 " & _
                       "left outer join TGoodsAuxAtt as TGoodsAuxAtt1 on TGoodsAuxAtt1.JID=VStockInBill.JAuxAttID1 " & _
@@ -718,7 +718,7 @@ Partial Public Class AccountSet
                     " TStockIOGridAux.JAuxAttID1,TStockIOGridAux.JAuxAttID2,JAuxQty=sum(TStockIOGridAux.JAuxQty)    " & _
                     " from TStockIOBill      " & _
                     "left outer join TStockIOGridAux on TStockIOGridAux.JBillID=TStockIOBill.JID    " & _
-                    " group by TStockIOBill.JBillType,TStockIOBill.JUseID,TStockIOBill.JUseBillType,TStockIOBill.JOperType,     " & _
+                    " group by TStockIOBill.JBillType,TStockIOBill.JUseID,TStockIOBill.JUseBillType,     " & _
                     "TStockIOGridAux.JGoodsID,TStockIOGridAux.JAuxAttID1,TStockIOGridAux.JAuxAttID2     " & _
                     "having TStockIOBill.JBillType=1202 and TStockIOBill.JUseBillType in (1201,1199)      and TStockIOBill.JUseID>0)     as VStockOutBill " & _
                     "on VStockOutBill.JUseID=VSaleBill.JID and VStockOutBill.JGoodsID=VSaleBill.JGoodsID     and VStockOutBill.JAuxAttID1=VSaleBill.JAuxAttID1 " & _
