@@ -292,9 +292,9 @@ Partial Public Class AccountSet
                 & " If Not Exists (SELECT * FROM syscolumns WHERE name = 'JOrderID' and id = (Select id From sysobjects  " _
                 & " where name ='TClassRelation')) alter table TClassRelation add JOrderID int default 0 "
         PRunTransCmd(sSql)
-        ' This resets JOrderID to 0 on every row each time the step runs, not only on rows that
-        ' had just got the column.
-        sSql = "update TClassRelation set JOrderID=0 "
+        ' This sets JOrderID to 0 only on rows where it is still null, such as rows that had just
+        ' got the column.
+        sSql = "update TClassRelation set JOrderID=0 where JOrderID is null "
         PRunTransCmd(sSql)
 
         ' 代购单表体分录 增加摘要列
@@ -302,7 +302,7 @@ Partial Public Class AccountSet
                 & " If Not Exists (SELECT * FROM syscolumns WHERE name = 'JMemo' and id = (Select id From sysobjects  " _
                 & " where name ='TContractGrid')) alter table TContractGrid add JMemo varchar(300) default '' "
         PRunTransCmd(sSql)
-        sSql = "update TContractGrid set JMemo = ''"
+        sSql = "update TContractGrid set JMemo = '' where JMemo is null"
         PRunTransCmd(sSql)
 
         '会员发卡日期
@@ -310,9 +310,9 @@ Partial Public Class AccountSet
                 & "  If Not Exists (SELECT * FROM syscolumns WHERE name = 'JSendOutDaten' and id = (Select id From sysobjects  " _
                 & "   where name ='TMemberCard')) ALTER TABLE TMemberCard ADD JSendOutDaten smalldatetime DEFAULT 0 "
         PRunTransCmd(sSql)
-        ' Every card's issue date is set to 2000-01-01 on each run, including dates entered after
-        ' the column was added.
-        sSql = "update TMemberCard set JSendOutDaten ='2000-01-01' "
+        ' Only cards whose issue date is still null are set to 2000-01-01; dates entered after
+        ' the column was added are kept.
+        sSql = "update TMemberCard set JSendOutDaten ='2000-01-01' where JSendOutDaten is null "
         PRunTransCmd(sSql)
 
         'F70 供应链子系统菜单,"其他"菜单下加"其他出入库单打印"
