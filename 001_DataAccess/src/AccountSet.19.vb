@@ -90,8 +90,8 @@ Partial Public Class AccountSet
             ' Worked example: department 12 (type 0) has parent 7 (type 20), and 7 has parent 3
             ' (type 1). The first pass reads row 7, so LIntIndieDept = 7 and LInt = 3. The second
             ' pass reads row 3, so LIntIndieDept = 3, and its type 1 stops the loop. JIndieDeptID
-            ' becomes 3. The loop ends only when a row of type 1 is read, so every type-0
-            ' department needs a type-1 department somewhere up its parent chain.
+            ' becomes 3. The loop also ends when a parent id matches no row, and JIndieDeptID
+            ' then becomes 0.
             Do While LIntDept <> 1
                 LDsParent = Me.PSelectDSWithTrans("TDepartment", " JID,JParentID,JDeptType ", _
                     " where JID =" & LInt)
@@ -99,10 +99,13 @@ Partial Public Class AccountSet
                     LIntDept = LDsParent.Tables(0).Rows(0)("JDeptType")
                     LInt = LDsParent.Tables(0).Rows(0)("JParentID")
                     LIntIndieDept = LDsParent.Tables(0).Rows(0)("JID")
+                Else
+                    LIntIndieDept = 0
+                    Exit Do
                 End If
             Loop
             ' Writes the first type-1 ancestor found by the loop as this department's independent
-            ' accounting unit.
+            ' accounting unit, or 0 when the parent chain ends without one.
             LSQL = "Update TDepartment Set JIndieDeptID =" & _
                 LIntIndieDept & " Where JID =" & LDr("JID")
 
