@@ -967,11 +967,10 @@ Partial Public Class AccountSet
                "  and month(TAdjBill.JBillDate)=(select JPara from TFinancePara where JID=41010)" + _
                "  and TAdjBill.JBillType=1404 and TAdjBill.JInventType=1 and TAdjBill.JAccBillID=0 and TAdjBill.JUseID>=0" + _
                "  union all" + _
-               "  select TAdjGrid.JID,JMemo='',TAdjGrid.JBillID,JAccID=isnull(TmpAccForBillTrans.JAccID,0)," + _
+               "  select JID=0,JMemo='',JBillID=TAdjBill.JID,JAccID=isnull(TmpAccForBillTrans.JAccID,0)," + _
                "  JDebitAmt=TAdjBill.JBillAmt,JDebitQty=0.0,JCreditAmt=0.0,JCreditQty=0.0," + _
                "  JSettlementID=0,JSheetNumber='',JSettlementDate=null,JAuxDeptID=0,JAuxPersonID=0,JAuxSupClientID=0,JDCID=1" + _
                "  from TAdjBill" + _
-               "  left outer join TAdjGrid on TAdjGrid.JBillID=TAdjBill.JID" + _
                "  left outer join TDepartment on TDepartment.JID=TAdjBill.JDeptID" + _
                "  left outer join " + _
                "    (select JDeptID,JAccID from TAccForBillTrans where JFunctionID=140402)" + _
