@@ -42,7 +42,7 @@ Partial Public Class AccountSet
                          "insert into topbottom values(1950,2,'执行人','执行人:',20,25,0,1,'JHandleName') " & _
                          "insert into topbottom values(1950,5,'执行时间','执行时间:',85,25,0,1,'JBillDate') " & _
                          "insert into topbottom values(1950,7,'区域市场','区域市场:',135,25,0,1,'JArea') " & _
-                         "insert into topbottom values(1950,10,'主题','主题:',20,31,0,1,'JSubject') " & _
+                         "insert into topbottom values(1950,10,'主题','主题:',20,31,0,1,'JTitle') " & _
                          "insert into topbottom values(1950,15,'备注','备注:',85,31,0,1,'JMemo') "
         PRunTransCmd(sSql)
         sSql = "insert into tbodycol values(1950,10,'JBrand','品牌','品牌',25,1,1,1) " & _
