@@ -412,7 +412,7 @@ Partial Public Class AccountSet
               " TSettleJointSaleGrid.JUseBillType   " & _
               " From TSettleJointSaleGrid   " & _
               " LEFT OUTER JOIN   " & _
-              " (Select TPosGridHist.JID,JBillType=1207,JBillDate,JBillCode=convert(varchar(6),JSequenceID)" & _
+              " (Select TPosGridHist.JID,JBillType=1207,JBillDate,JBillCode=convert(varchar(20),JSequenceID)" & _
               " " & vbTab & "from TPosGridHist   " & _
               " " & vbTab & "LEFT OUTER JOIN TPosBillHist on TPosGridHist.JBillID = TPosBillHist.JBillID" & _
               "         " & _
