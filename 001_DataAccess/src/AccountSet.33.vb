@@ -33,8 +33,8 @@ Partial Public Class AccountSet
         PRunTransCmd(sSql)
 
         ' SQL Server leaves existing rows NULL when a nullable column with a default is added;
-        ' this update gives every row an empty address.
-        sSql = "update tstockiobill set JClientAddr =''"
+        ' this update gives those rows an empty address.
+        sSql = "update tstockiobill set JClientAddr ='' where JClientAddr is null "
         PRunTransCmd(sSql)
 
         ' These inserts have no column list and depend on the table's column count and order. A
@@ -121,9 +121,10 @@ Partial Public Class AccountSet
         PInsUserGroupFuncValue(iArr1, iArr2, iArr3)
 
 
-        ' These column rows for 61323 and 61324 have no existence check. A second run against the
-        ' same database adds them again or stops on a duplicate key.
-        sSql = "insert into tbodycol values(61323,1,'JGoodsCode','货品编码','',25,1	,1,0)" _
+        ' The check on the first column row of 61323 and of 61324 keeps a second run against the
+        ' same database from adding them again.
+        sSql = "if not exists(select * from tbodycol where JFunctionID=61323 and JNameNumber=1) begin " _
+                    & " insert into tbodycol values(61323,1,'JGoodsCode','货品编码','',25,1	,1,0)" _
                     & " insert into tbodycol values(61323,2,'JGoodsName','货品名称','',40,1	,1,0)" _
                     & " insert into tbodycol values(61323,3,'JModel','规格','',20,1,1,0)" _
                     & " insert into tbodycol values(61323,4,'JUnit','单位','',15,1,1,0)" _
@@ -131,11 +132,13 @@ Partial Public Class AccountSet
                     & " insert into tbodycol values(61323,6,'JGridPrice','单价','',20,1,1,0)" _
                     & " insert into tbodycol values(61323,7,'JGridAmt','金额','',25,1,1,0)" _
                     & " insert into tbodycol values(61323,8,'JChkrQty','审批数量','',20,1,1,0)" _
-                    & " insert into tbodycol values(61323,9,'JChkrAmt','审批金额','',25,1,1,0) "
+                    & " insert into tbodycol values(61323,9,'JChkrAmt','审批金额','',25,1,1,0) " _
+                    & " end "
 
         PRunTransCmd(sSql)
 
-        sSql = "insert into TBodyCol values(61324,10,'JBillDate','开单日期','',20,1,1,0)" _
+        sSql = "if not exists(select * from tbodycol where JFunctionID=61324 and JNameNumber=10) begin " _
+                & " insert into TBodyCol values(61324,10,'JBillDate','开单日期','',20,1,1,0)" _
                 & " insert into TBodyCol values(61324,20,'JBillCode','单据编号','',30,1,1,0)" _
                 & " insert into TBodyCol values(61324,30,'JGoodsCode','货品编码','',25,1,1,0) " _
                 & "insert into TBodyCol values(61324,40,'JGoodsName','货品名称','',40,1,1,0)" _
@@ -147,7 +150,8 @@ Partial Public Class AccountSet
                 & " insert into TBodyCol values(61324,81,'JChkrQty','审批数量','',20,0,0,0)" _
                 & " insert into TBodyCol values(61324,82,'JChkrAmt','审批金额','',20,1,1,0)" _
                 & " insert into TBodyCol values(61324,83,'JSummary','备注','',20,1,1,0)" _
-                & " insert into TBodyCol values(61324,84,'JBillStatus','状态','',20,1,1,0) "
+                & " insert into TBodyCol values(61324,84,'JBillStatus','状态','',20,1,1,0) " _
+                & " end "
 
         PRunTransCmd(sSql)
 
@@ -409,10 +413,10 @@ Partial Public Class AccountSet
                    & " 	TBasicSort.JParentID else TBasicSort.JID end,    " _
                    & " 	JMaxClassCode=isnull(TBasicSort2.JClassCode,isnull(TBasicSort.JClassCode,'')),  " _
                    & " 	JMaxClassName=isnull(TBasicSort2.JClassName,isnull(TBasicSort.JClassName,''))," _
-                   & " 	TPosGridHist.JGridQty,JActualAmt=TPosGridHist.JGridAmt,  " _
-                   & " 	JGridAmt=TPosGridHist.JPointSalePrice*TPosGridHist.JGridQty, " _
-                   & "          JGridPrice=TPosGridHist.JPointSalePrice,  " _
+                   & " 	TPosGridHist.JGridQty,JGridPrice=TPosGridHist.JPointSalePrice,  " _
                    & "          JDiscedPrice=case when TPosGridHist.JGridQty=0 then 0.0 else TPosGridHist.JGridAmt/TPosGridHist.JGridQty end , " _
+                   & "          JActualAmt=TPosGridHist.JGridAmt,  " _
+                   & " 	JGridAmt=TPosGridHist.JPointSalePrice*TPosGridHist.JGridQty, " _
                    & "          JDiscAmt=TPosGridHist.JPointSalePrice*TPosGridHist.JGridQty-TPosGridHist.JGridAmt, " _
                    & "          JDiscRate=case when TPosGridHist.JPointSalePrice*TPosGridHist.JGridQty=0 then 0.0 else " _
                    & "              TPosGridHist.JGridAmt/(TPosGridHist.JPointSalePrice*TPosGridHist.JGridQty) end, " _
