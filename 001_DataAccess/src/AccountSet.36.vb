@@ -64,7 +64,8 @@ Partial Public Class AccountSet
                 "          in ((select JPara from TSystemPara where JID=41006)*100" & _
                 "         +(select JPara from TSystemPara where JID=41007)," & _
                 "         (select JPara from TSystemPara where JID=41006)*100" & _
-                "         +(select JPara from TSystemPara where JID=41007)+1)" & _
+                "         +(select JPara from TSystemPara where JID=41007)" & _
+                "         +case (select JPara from TSystemPara where JID=41007) when 12 then 89 else 1 end)" & _
                 "          and TStockIOBill.JPurchSaleMethod not in (4002,5002)" & _
                 "       union all" & _
                 "         select JDeptID=TStockIOBill.JSecondDeptID,JStockID=TStockIOBill.JMoveInStockID," & _
@@ -89,7 +90,7 @@ Partial Public Class AccountSet
                 "          in ((select JPara from TSystemPara where JID=41006)*100" & _
                 "         +(select JPara from TSystemPara where JID=41007)," & _
                 "         (select JPara from TSystemPara where JID=41006)*100" & _
-                "         +(select JPara from TSystemPara where JID=41007)+1)" & _
+                "         +(select JPara from TSystemPara where JID=41007)+case (select JPara from TSystemPara where JID=41007) when 12 then 89 else 1 end)" & _
                 "       union all" & _
                 "         select TConstructionBill.JDeptID,TConstructionBill.JStockID,TConstructionBill.JGoodsID," & _
                 "         JCurOutQty=case year(JBillDate)*100+month(JBillDate) when (select JPara" & _
@@ -111,7 +112,7 @@ Partial Public Class AccountSet
                 "          in ((select JPara from TSystemPara where JID=41006)*100" & _
                 "         +(select JPara from TSystemPara where JID=41007)," & _
                 "         (select JPara from TSystemPara where JID=41006)*100" & _
-                "         +(select JPara from TSystemPara where JID=41007)+1)" & _
+                "         +(select JPara from TSystemPara where JID=41007)+case (select JPara from TSystemPara where JID=41007) when 12 then 89 else 1 end)" & _
                 "       union all" & _
                 "         select TStock.JDeptID,TConstructionGrid.JStockID,TConstructionGrid.JGoodsID," & _
                 "         JCurOutQty=case year(JBillDate)*100+month(JBillDate) when (select JPara from TSystemPara" & _
@@ -135,7 +136,7 @@ Partial Public Class AccountSet
                 "          in ((select JPara from TSystemPara where JID=41006)*100" & _
                 "         +(select JPara from TSystemPara where JID=41007)," & _
                 "         (select JPara from TSystemPara where JID=41006)*100" & _
-                "         +(select JPara from TSystemPara where JID=41007)+1)" & _
+                "         +(select JPara from TSystemPara where JID=41007)+case (select JPara from TSystemPara where JID=41007) when 12 then 89 else 1 end)" & _
                 "       union all" & _
                 "         select VStockInBill.JDeptID,VStockInBill.JStockID,VStockInBill.JGoodsID," & _
                 "         JCurOutQty=0.0,JStockQty=0.0,JNowQty=0.0,JKeepQty=0.0," & _
@@ -169,7 +170,7 @@ Partial Public Class AccountSet
                 "               in ((select JPara from TSystemPara where JID=41006)*100" & _
                 "                 +(select JPara from TSystemPara where JID=41007)," & _
                 "                (select JPara from TSystemPara where JID=41006)*100" & _
-                "                +(select JPara from TSystemPara where JID=41007)+1))" & _
+                "                +(select JPara from TSystemPara where JID=41007)+case (select JPara from TSystemPara where JID=41007) when 12 then 89 else 1 end))" & _
                 "                 as VStockInBill" & _
                 "         left outer join (select TStockIOBill.JUseID,TStockIOGrid.JGoodsID," & _
                 "         JGridQty=sum(TStockIOGrid.JGridQty)" & _
@@ -219,7 +220,7 @@ Partial Public Class AccountSet
                 "               in ((select JPara from TSystemPara where JID=41006)*100" & _
                 "                 +(select JPara from TSystemPara where JID=41007)," & _
                 "                (select JPara from TSystemPara where JID=41006)*100" & _
-                "                +(select JPara from TSystemPara where JID=41007)+1))" & _
+                "                +(select JPara from TSystemPara where JID=41007)+case (select JPara from TSystemPara where JID=41007) when 12 then 89 else 1 end))" & _
                 "                 as VStockInBill" & _
                 "         left outer join (select TStockIOBill.JUseID,TStockIOGrid.JGoodsID," & _
                 "         JGridQty=sum(TStockIOGrid.JGridQty)" & _
@@ -269,7 +270,7 @@ Partial Public Class AccountSet
                 "               in ((select JPara from TSystemPara where JID=41006)*100" & _
                 "                 +(select JPara from TSystemPara where JID=41007)," & _
                 "                (select JPara from TSystemPara where JID=41006)*100" & _
-                "                +(select JPara from TSystemPara where JID=41007)+1))" & _
+                "                +(select JPara from TSystemPara where JID=41007)+case (select JPara from TSystemPara where JID=41007) when 12 then 89 else 1 end))" & _
                 "                 as VStockInBill" & _
                 "         left outer join (select TStockIOBill.JUseID,TStockIOGrid.JGoodsID," & _
                 "         JGridQty=sum(TStockIOGrid.JGridQty)" & _
