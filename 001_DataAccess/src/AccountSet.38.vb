@@ -307,6 +307,11 @@ Partial Public Class AccountSet
         PRunTransCmd(sCommand)
 
 
+        bExits = PSelectDSWithTrans("sysobjects", " where name = 'VMemberCardInOut'").Tables(0).Rows.Count > 0
+        If bExits Then
+            sCommand = " Drop View VMemberCardInOut"
+            PRunTransCmd(sCommand)
+        End If
         ' Names fall back to an empty string when a lookup misses. A JInOutType or JOutMethod of 0
         ' maps to the first label and any other value to the second. A JStateID outside -3 to 3
         ' leaves JUseState NULL.
@@ -363,8 +368,8 @@ Partial Public Class AccountSet
                     "(Select id From sysobjects  where name ='TGoods')) ALTER TABLE TGoods ADD JMakeRule int DEFAULT 0"
         PRunTransCmd(sCommand)
 
-        ' This update runs unconditionally, so every run resets JMakeRule to 0 for all goods.
-        sCommand = "update TGoods set JMakeRule=0"
+        ' This update fills only the NULL rows, so a rerun keeps any stored JMakeRule.
+        sCommand = "update TGoods set JMakeRule=0 where JMakeRule is null"
         PRunTransCmd(sCommand)
     End Sub
 
