@@ -272,7 +272,7 @@ Partial Public Class AccountSet
                   "         else TStockIOGrid.JGridAmt/ " & _
                   "         (1+convert(decimal(18,6),(select JParaText from tsystempara where JID=41037))) " & _
                   "         + TStockIOGrid.JSharedFeeAmt end, " & _
-                  "         JTaxAmt=case when TBasicSort.JFunctionType=1 then TStockIOGrid.JGridAmt+TStockIOGrid.JSharedFeeAmt " & _
+                  "         JTaxAmt=case when TBasicSort.JFunctionType=1 then 0.0 " & _
                   "         else TStockIOGrid.JGridAmt-TStockIOGrid.JGridAmt/ " & _
                   "         (1+convert(decimal(18,6),(select JParaText from tsystempara where JID=41037))) end " & _
                   "        from " & _
