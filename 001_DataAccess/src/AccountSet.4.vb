@@ -16,7 +16,7 @@ Partial Public Class AccountSet
             'End Settlement
         End If
         Dim SCmd As String
-        SCmd = "insert into TPosSettlement values('001','现金')"
+        SCmd = "if not exists (select * from TPosSettlement where JClassCode='001') insert into TPosSettlement values('001','现金')"
         Me.PRunTransCmd(SCmd)
         If Me.PSelectDSWithTrans("sysobjects", " where name = 'TPosCollectGrid'").Tables(0).Rows.Count <= 0 Then
             'TPosCollectGrid
