@@ -315,9 +315,9 @@ Partial Public Class AccountSet
     "         JGridPrice=case VSaleOrderBill.JGridQty when 0 then 0 else round(VSaleOrderBill.JGridAmt/VSaleOrderBill.JGridQty,6) end, " & _
     "         VSaleOrderBill.JGridAmt, " & _
     "         JCarryOutQty=isnull(VSaleBill.JGridQty,0.0), " & _
-    " 	JCarryOut1Amt= isnull(VSaleBill.JGridQty,0.0) * isnull(round(VSaleOrderBill.JGridAmt/VSaleOrderBill.JGridQty,6),0),  " & _
+    " 	JCarryOut1Amt= isnull(VSaleBill.JGridQty,0.0) * isnull(case VSaleOrderBill.JGridQty when 0 then 0 else round(VSaleOrderBill.JGridAmt/VSaleOrderBill.JGridQty,6) end,0),  " & _
     "         JBalanceQty=VSaleOrderBill.JGridQty-isnull(VSaleBill.JGridQty,0.0), " & _
-    "         JBalanceAmt= VSaleOrderBill.JGridAmt-isnull(VSaleBill.JGridQty,0.0) * isnull(round(VSaleOrderBill.JGridAmt/VSaleOrderBill.JGridQty,6),0), " & _
+    "         JBalanceAmt= VSaleOrderBill.JGridAmt-isnull(VSaleBill.JGridQty,0.0) * isnull(case VSaleOrderBill.JGridQty when 0 then 0 else round(VSaleOrderBill.JGridAmt/VSaleOrderBill.JGridQty,6) end,0), " & _
     "         JCarryOutID=case when VSaleOrderBill.JGridQty>isnull(VSaleBill.JGridQty,0) then 0 else 1 end, " & _
     " 	JCarryOutStatus=case when VSaleOrderBill.JGridQty>isnull(VSaleBill.JGridQty,0) then '未完成' else '完成' end, " & _
     " 	JUseAuxID=case when (JAuxClassID1 > 0 or JAuxClassID2 > 0 or JUseAuxID > 0) then 1 else 0 end " & _
