@@ -273,7 +273,7 @@ Partial Public Class AccountSet
         & "           FROM TStockIOBill LEFT OUTER JOIN   " _
         & "    	          TStockIOGrid ON TStockIOGrid.JBillID = TStockIOBill.JID   " _
         & "           GROUP BY TStockIOBill.JBillType, TStockIOBill.JUseID,   " _
-        & "    	          TStockIOBill.JUseBillType, TStockIOBill.JOperType,   " _
+        & "    	          TStockIOBill.JUseBillType,   " _
         & "    	          TStockIOGrid.JGoodsID  " _
         & "           HAVING TStockIOBill.JBillType = 1202 AND TStockIOBill.JUseBillType IN (1201,  " _
         & "    	          1199) AND TStockIOBill.JUseID > 0) AS VStockOutBill ON  " _
