@@ -108,7 +108,7 @@ Partial Public Class AccountSet
                  "       insert into tbodycol values(61980,40,'JDepName','消费机构','消费机构',20,1,1,1) " & _
                  "       insert into tbodycol values(61980,50,'JClassName','分类','分类',15,1,1,1) " & _
                  "       insert into tbodycol values(61980,60,'JConsumeAmt','消费金额','消费金额',30,1,1,1) " & _
-                 "       insert into tbodycol values(61980,70,'JIntegral','消费积分','消费积分',30,1,1,1) " & _
+                 "       insert into tbodycol values(61980,70,'JIntegralAmt','消费积分','消费积分',30,1,1,1) " & _
                  "       insert into tbodycol values(61980,80,'JInputrName','操作员','操作员',20,1,1,1) " & _
                  "       insert into tbodycol values(61980,90,'JMemo','备注','备注',80,1,1,1) "
         PRunTransCmd(strSql)
@@ -126,7 +126,7 @@ Partial Public Class AccountSet
                  "       insert into tbodycol values(61982,60,'JCustomAddress','联系地址','联系地址',40,1,1,1) " & _
                  "       insert into tbodycol values(61982,70,'JCardClassName','分类','分类',15,1,1,1) " & _
                  "       insert into tbodycol values(61982,80,'JDeptName','发卡机构','发卡机构',20,1,1,1) " & _
-                 "       insert into tbodycol values(61982,90,'JConsumeAmt','消费总额','消费总额',20,1,1,1) " & _
+                 "       insert into tbodycol values(61982,90,'JCustomAmt','消费总额','消费总额',20,1,1,1) " & _
                  "       insert into tbodycol values(61982,100,'JEndQty','总积分','总积分',20,1,1,1) " & _
                  "       insert into tbodycol values(61982,110,'JConsumeCount','消费次数','消费次数',20,1,1,1) " & _
                  "       insert into tbodycol values(61982,120,'JOpenFillAmt','期初总额','期初总额',20,1,1,1) " & _
