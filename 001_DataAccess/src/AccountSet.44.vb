@@ -125,10 +125,10 @@ Partial Public Class AccountSet
                     " ltrim(rtrim(substring(JText,1,19))) from TInformtext"
         PRunTransCmd(strSql)
         ' This runs only after JSenderDate is filled, because it removes the date prefix. Start 20
-        ' with length len-20 keeps positions 20 through len-1; for a 30-character text that is
-        ' characters 20 to 29.
+        ' with length len-19 keeps positions 20 through len; for a 30-character text that is
+        ' characters 20 to 30.
         strSql = "update TInformtext set JText =" & _
-                    " substring(JText,20,len(JText)-20) from TInformtext"
+                    " substring(JText,20,len(JText)-19) from TInformtext"
         PRunTransCmd(strSql)
         ' Removes the space that separated the date from the message.
         strSql = "update TInformtext set JText = ltrim(JText) from TInformtext"
@@ -169,10 +169,10 @@ Partial Public Class AccountSet
                     "VPurchOrderBill.JGridAmt, " & _
                     "       ISNULL(VPurchBill.JGridQty, 0.0) AS JCarryOutQty, " & _
                     "ISNULL(VPurchBill.JGridQty, 0.0) " & _
-                    "       * ISNULL(ROUND(VPurchOrderBill.JGridAmt / VPurchOrderBill.JGridQty, 6), 0) " & _
+                    "       * ISNULL(ROUND(VPurchOrderBill.JGridAmt / NULLIF(VPurchOrderBill.JGridQty, 0), 6), 0) " & _
                     "       AS JCarryOut1Amt, VPurchOrderBill.JGridQty - ISNULL(VPurchBill.JGridQty, 0.0) " & _
                     "       AS JBalanceQty, VPurchOrderBill.JGridAmt - ISNULL(VPurchBill.JGridQty, 0.0) " & _
-                    "       * ISNULL(ROUND(VPurchOrderBill.JGridAmt / VPurchOrderBill.JGridQty, 6), 0) " & _
+                    "       * ISNULL(ROUND(VPurchOrderBill.JGridAmt / NULLIF(VPurchOrderBill.JGridQty, 0), 6), 0) " & _
                     "       AS JBalanceAmt, CASE WHEN VPurchOrderBill.JGridQty > isnull(VPurchBill.JGridQty, " & _
                     "       0) THEN 0 ELSE 1 END AS JCarryOutID, " & _
                     "       CASE WHEN VPurchOrderBill.JGridQty > isnull(VPurchBill.JGridQty, 0) " & _
@@ -186,7 +186,7 @@ Partial Public Class AccountSet
                     "               JGridQty = SUM(TOrderGrid.JGridQty), JGridAmt = SUM(TOrderGrid.JGridAmt) " & _
                     "        FROM TOrderBill LEFT OUTER JOIN " & _
                     "              TOrderGrid ON TOrderGrid.JBillID = TOrderBill.JID " & _
-                    "        WHERE TOrderBill.JBillType in(1301,1302) AND TOrderBill.JUseID <> - 1 " & _
+                    "        WHERE TOrderBill.JBillType in(1301) AND TOrderBill.JUseID <> - 1 " & _
                     "        GROUP BY TOrderBill.JID, TOrderBill.JBillType, TOrderBill.JBillDate, " & _
                     "               TOrderBill.JBillCode, TOrderBill.JDeptID, TOrderBill.JStockID, " & _
                     "               TOrderBill.JHandleID, TOrderBill.JChkrID, TOrderBill.JSupClientID, " & _
