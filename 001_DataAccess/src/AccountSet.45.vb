@@ -14,7 +14,7 @@ Partial Public Class AccountSet
         A = "if not exists(select * from tbodycol where jfunctionid=61204 and jfieldname='JTaxAmt') insert into tbodycol values(61204,64,'JTaxAmt','税额','',25,1,0,0) " & _
             "if not exists(select * from tbodycol where jfunctionid=61204 and jfieldname='JGridAmt') insert into tbodycol values(61204,66,'JGridAmt','价税合计','',25,1,0,0) "
         PRunTransCmd(A)
-        A = "declare @a integer set select @a=min(jnamenumber) from tbodycol where jfunctionid=61206 " & _
+        A = "declare @a integer select @a=min(jnamenumber) from tbodycol where jfunctionid=61206 " & _
            "if @a=1 update tbodycol set jnamenumber=jnamenumber*10 where jfunctionid=61206 "
         PRunTransCmd(A)
 
@@ -22,14 +22,14 @@ Partial Public Class AccountSet
             "if not exists(select * from tbodycol where jfunctionid=61206 and jfieldname='JGridAmt') insert into tbodycol values(61206,80,'JGridAmt','价税合计','',25,1,0,0) "
         PRunTransCmd(A)
 
-        A = "declare @a integer set select @a=min(jnamenumber) from tbodycol where jfunctionid=61208 " & _
+        A = "declare @a integer select @a=min(jnamenumber) from tbodycol where jfunctionid=61208 " & _
             "if @a=1 update tbodycol set jnamenumber=jnamenumber*10 where jfunctionid=61208 "
         PRunTransCmd(A)
         A = "if not exists(select * from tbodycol where jfunctionid=61208 and jfieldname='JTaxAmt') insert into tbodycol values(61208,82,'JTaxAmt','税额','',25,1,0,0) " & _
             "if not exists(select * from tbodycol where jfunctionid=61208 and jfieldname='JGridAmt') insert into tbodycol values(61208,84,'JGridAmt','价税合计','',25,1,0,0) "
         PRunTransCmd(A)
 
-        A = "declare @a integer set select @a=min(jnamenumber) from tbodycol where jfunctionid=61209 " & _
+        A = "declare @a integer select @a=min(jnamenumber) from tbodycol where jfunctionid=61209 " & _
             "if @a=1 update tbodycol set jnamenumber=jnamenumber*10 where jfunctionid=61209 "
         PRunTransCmd(A)
 
@@ -37,13 +37,13 @@ Partial Public Class AccountSet
             "if not exists(select * from tbodycol where jfunctionid=61209 and jfieldname='JGridAmt') insert into tbodycol values(61209,84,'JGridAmt','价税合计','',25,1,0,0) "
         PRunTransCmd(A)
 
-        A = "declare @a integer set select @a=min(jnamenumber) from tbodycol where jfunctionid=61205 " & _
+        A = "declare @a integer select @a=min(jnamenumber) from tbodycol where jfunctionid=61205 " & _
             "if @a=1 update tbodycol set jnamenumber=jnamenumber*10 where jfunctionid=61205 "
         PRunTransCmd(A)
 
         A = "if not exists(select * from tbodycol where jfunctionid=61205 and jfieldname='JGridAmt') insert into tbodycol values(61205,66,'JGridAmt','含税金额','',25,1,0,0) "
         PRunTransCmd(A)
-        A = "declare @a integer set select @a=min(jnamenumber) from tbodycol where jfunctionid=61210 " & _
+        A = "declare @a integer select @a=min(jnamenumber) from tbodycol where jfunctionid=61210 " & _
             "if @a=1 update tbodycol set jnamenumber=jnamenumber*10 where jfunctionid=61210 "
         PRunTransCmd(A)
         A = "if not exists(select * from tbodycol where jfunctionid=61210 and jfieldname='JGridAmt') insert into tbodycol values(61210,86,'JGridAmt','含税金额','',25,1,0,0) "
@@ -55,14 +55,14 @@ Partial Public Class AccountSet
            "if not exists(select * from tbodycol where jfunctionid=61212 and jfieldname='JTaxAmt') insert into tbodycol values(61212,70,'JTaxAmt','税额','',25,1,0,0) " & _
             "if not exists(select * from tbodycol where jfunctionid=61212 and jfieldname='JGridAmt') insert into tbodycol values(61212,80,'JGridAmt','价税合计','',25,1,0,0) "
         PRunTransCmd(A)
-        A = "declare @a integer set select @a=min(jnamenumber) from tbodycol where jfunctionid=61214 " & _
+        A = "declare @a integer select @a=min(jnamenumber) from tbodycol where jfunctionid=61214 " & _
             "if @a=1 update tbodycol set jnamenumber=jnamenumber*10 where jfunctionid=61214 "
         PRunTransCmd(A)
 
         A = "if not exists(select * from tbodycol where jfunctionid=61214 and jfieldname='JTaxAmt') insert into tbodycol values(61214,82,'JTaxAmt','税额','',25,1,0,0) " & _
             "if not exists(select * from tbodycol where jfunctionid=61214 and jfieldname='JGridAmt') insert into tbodycol values(61214,84,'JGridAmt','价税合计','',25,1,0,0) "
         PRunTransCmd(A)
-        A = "declare @a integer set select @a=min(jnamenumber) from tbodycol where jfunctionid=61215 " & _
+        A = "declare @a integer select @a=min(jnamenumber) from tbodycol where jfunctionid=61215 " & _
             "if @a=1 update tbodycol set jnamenumber=jnamenumber*10 where jfunctionid=61215 "
         PRunTransCmd(A)
         A = "if not exists(select * from tbodycol where jfunctionid=61215 and jfieldname='JTaxAmt') insert into tbodycol values(61215,82,'JTaxAmt','税额','',25,1,0,0) " & _
@@ -73,7 +73,7 @@ Partial Public Class AccountSet
           A = "if not exists(select * from tbodycol where jfunctionid=61103 and jfieldname='JTaxAmt') insert into tbodycol values(61103,80,'JTaxAmt','税额','',25,1,0,0) " & _
             "if not exists(select * from tbodycol where jfunctionid=61103 and jfieldname='JGridAmt') insert into tbodycol values(61103,90,'JGridAmt','价税合计','',25,1,0,0) "
         PRunTransCmd(A)
-        A = "declare @a integer set select @a=min(jnamenumber) from tbodycol where jfunctionid=61104 " & _
+        A = "declare @a integer select @a=min(jnamenumber) from tbodycol where jfunctionid=61104 " & _
             "if @a=1 update tbodycol set jnamenumber=jnamenumber*10 where jfunctionid=61104 "
         PRunTransCmd(A)
         A = "if not exists(select * from tbodycol where jfunctionid=61104 and jfieldname='JTaxAmt') insert into tbodycol values(61104,90,'JTaxAmt','税额','',25,1,0,0) " & _
@@ -81,7 +81,7 @@ Partial Public Class AccountSet
         PRunTransCmd(A)
         
         '零售出库单
-    A = "declare @a integer set select @a=min(jnamenumber) from tbodycol where jfunctionid=61325 " & _
+    A = "declare @a integer select @a=min(jnamenumber) from tbodycol where jfunctionid=61325 " & _
       "if @a=1 update tbodycol set jnamenumber=jnamenumber*10 where jfunctionid=61325 "
         PRunTransCmd(A)
         A = "if not exists(select * from tbodycol where jfunctionid=61325 and jfieldname='JTaxAmt') insert into tbodycol values(61325,70,'JTaxAmt','税额','',25,1,0,0) " & _
