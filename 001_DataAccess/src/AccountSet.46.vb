@@ -60,8 +60,8 @@ Partial Public Class AccountSet
  "            declare @sTmpTable1 varchar(100) " & _
  "            declare @sTmpTable2 varchar(100) " & _
  "            declare @sTmpTable3 varchar(100) " & _
- "            declare @Sql varchar(2000) " & _
- "           declare @AddSql varchar(500) " & _
+ "            declare @Sql varchar(8000) " & _
+ "           declare @AddSql varchar(8000) " & _
  "          declare @sGroupFields varchar(30)" & _
  "           SET @sTmpTable1='Tmp1' +  @sMachineCode " & _
  "           SET @sTmpTable2='Tmp2' +  @sMachineCode " & _
@@ -96,9 +96,9 @@ Partial Public Class AccountSet
  "          While @@Fetch_STATUS=0  " & _
  "            begin  " & _
  "             SET @AddSql=@AddSql + ',JStockQty' + @JID + " & _
- "          '=sum(case when JStockID='+ @JID + ' then JStockQty else 0 end) " & _
+ "          '=sum(case when '+ @sGroupFields + @JID + ' then JStockQty else 0 end) " & _
  "         ,JStockAmt' + @JID + " & _
- "          '=sum(case when JStockID='+ @JID + ' then JStockAmt else 0 end)'" & _
+ "          '=sum(case when '+ @sGroupFields + @JID + ' then JStockAmt else 0 end)'" & _
  "         Fetch Next From TStock_Cursor into @JID " & _
  "          end  " & _
  "          Close TStock_Cursor  " & _
