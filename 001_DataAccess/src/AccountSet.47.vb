@@ -277,7 +277,7 @@ Partial Public Class AccountSet
                " + day(TContractBill.JEndDate) " & _
                " group by  TContractBill.JID,TStockIOGrid.JGoodsID ,TStockIOBill.JSupClientID,TStockIOBill.JDeptID ) " & _
                " as a on a.JID=TContractGrid.JBillID and a.JGoodsID=TContractGrid.JGoodsID " & _
-               " where JBillType =1311 "
+               " where JBillType =1311 and TContractBill.JUseID<>-1 "
         PRunTransCmd(sCmd)
 
         ' VContractReturn1309 has the same columns and formulas as VContractReturn1311. Only the
@@ -385,7 +385,7 @@ Partial Public Class AccountSet
                " + day(TContractBill.JEndDate) " & _
                " group by  TContractBill.JID,TStockIOGrid.JGoodsID ,TStockIOBill.JSupClientID,TStockIOBill.JDeptID  ) " & _
                " as a on a.JID=TContractGrid.JBillID and a.JGoodsID=TContractGrid.JGoodsID " & _
-               " where JBilltype=1309 "
+               " where JBilltype=1309 and TContractBill.JUseID<>-1 "
         PRunTransCmd(sCmd)
 
         ' VContractReturn1312 counts stock bills of type 1206 only. For 1312 contracts
@@ -491,7 +491,7 @@ Partial Public Class AccountSet
                " + day(TContractBill.JEndDate) " & _
                " group by  TContractBill.JID,TStockIOGrid.JGoodsID ,TStockIOBill.JSupClientID,TStockIOBill.JDeptID  ) " & _
                " as  a on  a.JID=TContractGrid.JBillID and a.JGoodsID=TContractGrid.JGoodsID" & _
-               " where JBilltype=1312 "
+               " where JBilltype=1312 and TContractBill.JUseID<>-1 "
         PRunTransCmd(sCmd)
 
         ''2009-07-06 机构货品关系表
