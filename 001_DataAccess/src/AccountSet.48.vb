@@ -62,7 +62,7 @@ Partial Public Class AccountSet
             ds = PSelectDSWithTransByCmd("Select max(jnamenumber) " & _
                                           " as jnamenumber from topbottom where jfunctionid=" & sFunID(k))
 
-            If ds.Tables(0).Rows.Count > 0 Then
+            If ds.Tables(0).Rows.Count > 0 AndAlso Not IsDBNull(ds.Tables(0).Rows(0).Item("jnamenumber")) Then
                 iNumber = ds.Tables(0).Rows(0).Item("jnamenumber")
             End If
             ' Items are spaced 10 apart. For example, if the current maximum is 70, the four items
@@ -373,7 +373,7 @@ Partial Public Class AccountSet
                 "       #tmp.JBillAmt, " & _
                 "        JBillAmtPercent=case @dBillAmt when 0 then 0 else round(cast(#tmp.JBillAmt/@dBillAmt as decimal(6,5)),4) end ," & _
                 "        JBillQty=1," & _
-                "        JBillQtyPercent=case @iBillCount when 0 then 0 else round(cast( 1/@iBillCount as decimal(6,5)),4) end," & _
+                "        JBillQtyPercent=case @iBillCount when 0 then 0 else round(cast( 1.0/@iBillCount as decimal(6,5)),4) end," & _
                 "        JAvgPrice=@dAvgPrice" & _
                 " from #tmp  order by #tmp.JDeptName,#tmp.JBillDate " & _
                 "'" & _
