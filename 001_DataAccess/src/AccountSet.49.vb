@@ -365,7 +365,7 @@ Partial Public Class AccountSet
                "where JBillAmt>0 and JCashAmt >0  and TMemberCard.JMemParentID>0  and TMemberCard.JMemParentID in (select JID from TMemberCard  " & _
                " '+@sCon +') " & _
                "order by TMemberCard.JMemParentID,TSaveBill.JBillDate" & _
-               " declare @dSumAmt dec " & _
+               " declare @dSumAmt dec(18,6) " & _
                "declare @iTmpJID int" & _
                " declare @iLevel int" & _
                " declare @iJID int " & _
@@ -375,8 +375,8 @@ Partial Public Class AccountSet
                " declare @sJEmpName varchar(40)" & _
                " declare @sJBillCode varchar(40)" & _
                " declare @sJBillDate varchar(30)" & _
-               " declare @dJBillAmt dec" & _
-               " declare @dJCashAmt dec" & _
+               " declare @dJBillAmt dec(18,6)" & _
+               " declare @dJCashAmt dec(18,6)" & _
                " declare @iJMemberLevel int" & _
                " declare @iJBankID int" & _
                " set @iTmpJID=0" & _
@@ -405,9 +405,9 @@ Partial Public Class AccountSet
                " set @iOldLevel=1    if @iNewLevel=0       " & _
                " set @iNewLevel=1    if @iNewLevel>@iOldLevel   " & _
                "    begin         delete from #TmpRakeoffGrid where  current of cur          " & _
-               " declare @iLevelJID int         declare @dJMinAmt dec         declare @dJMaxAmt dec        " & _
+               " declare @iLevelJID int         declare @dJMinAmt dec(18,6)         declare @dJMaxAmt dec(18,6)        " & _
                " declare @iCount int         set @iCount=0        " & _
-               " declare @dTmpAmt dec           " & _
+               " declare @dTmpAmt dec(18,6)           " & _
                " set @dTmpAmt=0        " & _
                " declare curLevel cursor            " & _
                " for         " & _
@@ -416,7 +416,7 @@ Partial Public Class AccountSet
                "into @iLevelJID,@dJMinAmt,@dJMaxAmt         " & _
                "while @@fetch_status=0             " & _
                " begin                     " & _
-               "       set @iCount=@iCount+1              declare @dLevelUpAmt dec              " & _
+               "       set @iCount=@iCount+1              declare @dLevelUpAmt dec(18,6)              " & _
                " set @dLevelUpAmt=@dJMinAmt-@dSumAmt              " & _
                " if @dTmpAmt=0                 " & _
                " set @dTmpAmt=@dJCashAmt-@dLevelUpAmt             " & _
@@ -433,9 +433,7 @@ Partial Public Class AccountSet
                " end             " & _
                " else                   " & _
                " begin                      " & _
-               " insert #TmpRakeoffGrid values(@iJID,@iJSaveCardID,@iJMemParentID,@sJEmpCode,@sJEmpName,@sJBillCode,@sJBillDate, " & _
-               "                                                   @dJBillAmt,@dJMaxAmt,@iLevelJID,@iJBankID)                       " & _
-               " set @dSumAmt=@dSumAmt+@dLevelUpAmt+@dJMaxAmt                    " & _
+               " set @dSumAmt=@dSumAmt+@dLevelUpAmt                    " & _
                " end                                " & _
                " fetch from curLevel              into @iLevelJID,@dJMinAmt,@dJMaxAmt  " & _
                "          end            close curLevel            deallocate curLevel        " & _
