@@ -627,7 +627,7 @@ Partial Public Class AccountSet
                " JCurrentOutQty,JCurrentOutAmt=0.0,JStockQty=JCurrentInQty-JCurrentOutQty,JStockAmt=0.0" & _
                " from VAuxGoodsIOSList where year(JBillDate)=(select JPara from TSystemPara where JID=41006)" & _
                " and month(JBillDate)=(select JPara from TSystemPara where JID=41007)" & _
-               " and JAuxAttID1>0 or JAuxAttID2>0) as VCurrentStockAcc" & _
+               " and (JAuxAttID1>0 or JAuxAttID2>0)) as VCurrentStockAcc" & _
                " left outer join VCurCostPrice" & _
                " on VCurCostPrice.JDeptID=VCurrentStockAcc.JDeptID" & _
                " and VCurCostPrice.JGoodsID=VCurrentStockAcc.JGoodsID" & _
