@@ -205,12 +205,12 @@ Partial Public Class AccountSet
                 "                 JCustomID = 0,JHandleID,JTeamCode = '',1-(JDiscRate /100) as JCommissionRate ,JMemo,JBillAmt, " & _
                 "               JGridType =0,JWithdrawID=0,JSupclientID = 0,JSaleType=1  " & _
                 "                 from TSaveCardSaleBill  " & _
-                "                 Left Outer Join TStock ON TStock.JDeptID=TSaveCardSaleBill.JDeptID " & _
+                "                 Left Outer Join TStock ON TStock.JID=(select max(S.JID) from TStock as S where S.JDeptID=TSaveCardSaleBill.JDeptID) " & _
                 "	       UNION ALL  " & _
                 "	       Select TSaveBill.JID,JBIllDate, JSequenceID=JBillCode,TStock.JID as JStockID,JMachineID=0,JInputrID, " & _
                 "	       JCustomID=0,JHandleID,JTeamCode='',(1-JDiscRate) as JCommissionRate,Jmemo,JBillAmt,JGridType=0, " & _
                 "	       JWithdrawID=0,JSupclientID = 0,JSaleType=2 from TSaveBill  " & _
-                "	       Left Outer Join TStock ON TStock.JDeptID=TSaveBill.JDeptID                      " & _
+                "	       Left Outer Join TStock ON TStock.JID=(select max(S.JID) from TStock as S where S.JDeptID=TSaveBill.JDeptID)                      " & _
                 "                 ) TPosBillGather LEFT OUTER JOIN  " & _
                 "                 TStock ON TPosBillGather.JStockID = TStock.JID LEFT OUTER JOIN  " & _
                 "                 TDepartment ON TStock.JDeptID = TDepartment.JID LEFT OUTER JOIN  " & _
@@ -283,7 +283,7 @@ Partial Public Class AccountSet
                 "                SELECT JBillID, JGoodsID, JMultiUnitID, JAuxAttID1, JAuxAttID2, JPointSalePrice,  " & _
                 "                       JGridQty, JGridAmt, JCRCID ,JPriceAttID,JProductCode              " & _
                 "               FROM TPosGridHist) AS VPosGrid ON   " & _
-                "              VPosGrid.JBillID = VPosBill.JID LEFT OUTER JOIN   " & _
+                "              VPosGrid.JBillID = VPosBill.JID AND VPosBill.JSaleType = 0 LEFT OUTER JOIN   " & _
                 "             TGoods ON VPosGrid.JGoodsID = TGoods.JID LEFT OUTER JOIN   " & _
                 "             TMultiUnit ON TMultiUnit.JGoodsID = VPosGrid.JGoodsID AND   " & _
                 "              TMultiUnit.JID = VPosGrid.JMultiUnitID LEFT OUTER JOIN   " & _
@@ -308,7 +308,7 @@ Partial Public Class AccountSet
                 "                          (SELECT MIN(JID)                         " & _
                 "                         FROM TPosCollectGridHist                         " & _
                 "                         GROUP BY JBillID)) AS TPosCollectGrid ON   " & _
-                "              TPosCollectGrid.JBillID = VPosBill.JID  "
+                "              TPosCollectGrid.JBillID = VPosBill.JID AND VPosBill.JSaleType = 0  "
         PRunTransCmd(sSql)
 
 
@@ -564,14 +564,14 @@ Partial Public Class AccountSet
                 "                     	) " & _
                 "           as  " & _
                 "   DECLARE @SQL     VARCHAR(7000) " & _
-                "   IF EXISTS (SELECT name FROM sysobjects " & _
-                "                   	WHERE name = 'tmpAuxGoodsStock') " & _
-                "   	DROP table tmpAuxGoodsStock " & _
+                "   IF EXISTS (SELECT name FROM tempdb..sysobjects " & _
+                "                   	WHERE id = object_id('tempdb..#tmpAuxGoodsStock')) " & _
+                "   	DROP table #tmpAuxGoodsStock " & _
                 "   begin " & _
                 " 	select TAuxGoodsStock.JDeptID,TAuxGoodsStock.JStockID,TGoods.JClassID,TAuxGoodsStock.JGoodsID, " & _
                 "                         	TAuxGoodsStock.JAuxAttID1,TAuxGoodsStock.JAuxAttID2,JStockQty=sum(TAuxGoodsStock.JStockQty), " & _
                 "                         	JNowQty=sum(TAuxGoodsStock.JNowQty),JEnsendQty=sum(TAuxGoodsStock.JEnsendQty),TGoods.JNoUse " & _
-                "                         into tmpAuxGoodsStock from (select TStockAcc.JDeptID,TStockAcc.JStockID,TStockAcc.JGoodsID, " & _
+                "                         into #tmpAuxGoodsStock from (select TStockAcc.JDeptID,TStockAcc.JStockID,TStockAcc.JGoodsID, " & _
                 "                             	JAuxAttID1=isnull(TStockAuxAcc.JAuxAttID1,0),JAuxAttID2=isnull(TStockAuxAcc.JAuxAttID2,0), " & _
                 "                             	JStockQty=case isnull(TStockAuxAcc.JGoodsID,0) when 0 then TStockAcc.JOpenQty  " & _
                 "                             	else TStockAuxAcc.JOpenQty end, " & _
@@ -612,7 +612,7 @@ Partial Public Class AccountSet
                 "                             	in ((select JPara from TSystemPara where JID=41006)*100 " & _
                 "                             +(select JPara from TSystemPara where JID=41007), " & _
                 "                             (select JPara from TSystemPara where JID=41006)*100 " & _
-                "                             +(select JPara from TSystemPara where JID=41007)+1) " & _
+                "                             +case (select JPara from TSystemPara where JID=41007) when 12 then 89 else 1 end) " & _
                 "                             and TStockIOBill.JBillDate<@sEndDate      " & _
                 "                             union all " & _
                 "                             select JDeptID=TStockIOBill.JSecondDeptID,JStockID=TStockIOBill.JMoveInStockID, " & _
@@ -636,14 +636,14 @@ Partial Public Class AccountSet
                 "                             	in ((select JPara from TSystemPara where JID=41006)*100 " & _
                 "                             +(select JPara from TSystemPara where JID=41007), " & _
                 "                             (select JPara from TSystemPara where JID=41006)*100 " & _
-                "                             +(select JPara from TSystemPara where JID=41007)+1) and TStockIOBill.JBillDate<@sEndDate " & _
+                "                             +case (select JPara from TSystemPara where JID=41007) when 12 then 89 else 1 end) and TStockIOBill.JBillDate<@sEndDate " & _
                 "                           union all " & _
                 "                             select TStockIOBill.JDeptID,TStockIOBill.JStockID,TStockIOGrid.JGoodsID, " & _
                 "                             JAuxAttID1=isnull(TStockIOGridAux.JAuxAttID1,0),JAuxAttID2=isnull(TStockIOGridAux.JAuxAttID2,0), " & _
                 "                             JStockQty=0.0,JNowQty=0.0, " & _
-                "                             JEnsendQty=-(case when case TStockIOGridAux.JGoodsID when 0 then isnull(TStockIOGrid.JGridQty,0)  " & _
+                "                             JEnsendQty=-(case when case isnull(TStockIOGridAux.JGoodsID,0) when 0 then isnull(TStockIOGrid.JGridQty,0)  " & _
                 "                             	else isnull(TStockIOGridAux.JAuxQty,0) end-isnull(VStockOutBill.JGridQty,0)<0 then 0  " & _
-                "                             	else case TStockIOGridAux.JGoodsID when 0 then isnull(TStockIOGrid.JGridQty,0) " & _
+                "                             	else case isnull(TStockIOGridAux.JGoodsID,0) when 0 then isnull(TStockIOGrid.JGridQty,0) " & _
                 "                             else isnull(TStockIOGridAux.JAuxQty,0) end-isnull(VStockOutBill.JGridQty,0) end) " & _
                 "                             from TStockIOBill  " & _
                 "                             left outer join TStockIOGrid on TStockIOGrid.JBillID=TStockIOBill.JID " & _
@@ -651,7 +651,7 @@ Partial Public Class AccountSet
                 "                              and TStockIOGridAux.JGoodsID=TStockIOGrid.JGoodsID  " & _
                 "                              left outer join (select TStockIOBill.JUseID,TStockIOGrid.JGoodsID, " & _
                 "                             JAuxAttID1=isnull(TStockIOGridAux.JAuxAttID1,0),JAuxAttID2=isnull(TStockIOGridAux.JAuxAttID2,0), " & _
-                "                             JGridQty=sum(case TStockIOGridAux.JGoodsID when 0 then TStockIOGrid.JGridQty  " & _
+                "                             JGridQty=sum(case isnull(TStockIOGridAux.JGoodsID,0) when 0 then TStockIOGrid.JGridQty  " & _
                 "                              	else TStockIOGridAux.JAuxQty end) " & _
                 "                             from TStockIOBill left outer join TStockIOGrid on TStockIOGrid.JBillID=TStockIOBill.JID " & _
                 "                             left outer join TStockIOGridAux on TStockIOGridAux.JBillID=TStockIOBill.JID " & _
@@ -661,8 +661,8 @@ Partial Public Class AccountSet
                 "                             Having TStockIOBill.JBillType=1202) " & _
                 "                             as VStockOutBill " & _
                 "                             on VStockOutBill.JUseID=TStockIOBill.JID and VStockOutBill.JGoodsID=TStockIOGrid.JGoodsID " & _
-                "                             and VStockOutBill.JAuxAttID1=TStockIOGridAux.JAuxAttID1  " & _
-                "                              and VStockOutBill.JAuxAttID2=TStockIOGridAux.JAuxAttID2 " & _
+                "                             and VStockOutBill.JAuxAttID1=isnull(TStockIOGridAux.JAuxAttID1,0)  " & _
+                "                              and VStockOutBill.JAuxAttID2=isnull(TStockIOGridAux.JAuxAttID2,0) " & _
                 "                             where TStockIOBill.JBillType in (1201,1206) and TStockIOBill.JUseID>=0 " & _
                 "                             and TStockIOBill.JDeptID in (select JDeptID from TDeptPara where JParaID=7007 and JPara=1) " & _
                 "                             and TStockIOBill.JBillDate<@sEndDate " & _
@@ -719,7 +719,7 @@ Partial Public Class AccountSet
                 "                         tmpAuxGoodsStock.JNoUse,  " & _
                 "                         JAttOrderID=isnull(VAuxRelation2.JOrderID,0),   " & _
                 "                    TGoods.JMainProductsMark  " & _
-                "                       from tmpAuxGoodsStock  " & _
+                "                       from #tmpAuxGoodsStock as tmpAuxGoodsStock  " & _
                 "                            	left outer join TGoods on tmpAuxGoodsStock.JGoodsID=TGoods.JID  " & _
                 "                            	left outer join TGoodsAuxAtt as TGoodsAuxAtt1 on TGoodsAuxAtt1.JID=tmpAuxGoodsStock.JAuxAttID1  " & _
                 "                            	left outer join TGoodsAuxAtt as TGoodsAuxAtt2 on TGoodsAuxAtt2.JID=tmpAuxGoodsStock.JAuxAttID2  " & _
@@ -938,7 +938,7 @@ Partial Public Class AccountSet
                 "                  TSaveBill.JMemo  " & _
                 "                  from TSaveBill  " & _
                 "                  left outer join TSaveCard on TSaveCard.JID=TSaveBill.JSaveCardID " & _
-                "                  left outer join TMemberCard on TMemberCard.JID=TSaveBill.JSaveCardID " & _
+                "                  left outer join TMemberCard on TMemberCard.JID=TSaveBill.JSaveCardID and TSaveBill.JCardType=2 " & _
                 "                  left outer join TDepartment on TDepartment.JID=TSaveBill.JDeptID  " & _
                 "                  left outer join TDepartment as TDepartment1 on TDepartment1.JID=TMemberCard.JDeptID  " & _
                 "                  left outer join TUser on TUser.JID=TSaveBill.JInputrID " & _
