@@ -19,15 +19,15 @@ Partial Public Class AccountSet
         ' The syscolumns check lets this step run again without failing on a column that already
         ' exists.
         PRunTransCmd(sql)
-        ' A column added with a default leaves existing rows NULL, so every row is set to zero.
-        ' This also runs when the column already existed, and it wipes any stored value.
-        sql = "update TMultiUnit set JSale6Price=0 "
+        ' A column added with a default leaves existing rows NULL, so the NULL rows are set to zero.
+        ' This also runs when the column already existed, and it keeps any stored value.
+        sql = "update TMultiUnit set JSale6Price=0 where JSale6Price is null "
         PRunTransCmd(sql)
         '增加估价
         sql = "if not exists(select id from syscolumns where name = 'JSale7Price' and id = (select id from sysobjects where name = 'TMultiUnit'))  " _
                     & "                    alter table TMultiUnit add JSale7Price decimal(18,6) default 0  "
         PRunTransCmd(sql)
-        sql = "update TMultiUnit set JSale7Price=0 "
+        sql = "update TMultiUnit set JSale7Price=0 where JSale7Price is null "
         PRunTransCmd(sql)
 
 
