@@ -441,7 +441,7 @@ Partial Public Class AccountSet
     "    on TStockIOGrid.JBillID=TStockIOBill.JID " & _
     "    left outer join TGoods  on TGoods.JID=TStockIOGrid.JGoodsID " & _
     "    inner join TDepartment on TStockIOBill.JDeptID =  TDepartment.JID  "
-        Dim sql35 As String = " left  join TDepartment as TSecondDepartment on TStockIOBill.JDeptID =  TSecondDepartment.JID   "
+        Dim sql35 As String = " left  join TDepartment as TSecondDepartment on TStockIOBill.JSecondDeptID =  TSecondDepartment.JID   "
         ' Only live bills of type 1216 are listed.
         Dim sql36 As String = " where TStockIOBill.JBillType in (1216) and TStockIOBill.JUseID >=0  "
         PRunTransCmd(SQL31 & sql35 & sql36)
