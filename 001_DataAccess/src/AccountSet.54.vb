@@ -62,10 +62,12 @@ Partial Public Class AccountSet
             lNewRow.Item("JStyleID") = 1
             myDs.Tables(0).Rows.Add(lNewRow)
         End If
-        ' Runs for every row, not only the one seeded above. Every style in TPrintStyle, whatever
-        ' its JFunctionID, gets the HTKY.frx bytes.
+        ' Runs for every 1201 waybill row named 汇通快递单, not only the one seeded above. Other
+        ' styles keep their layouts.
         For Each dr As DataRow In myDs.Tables(0).Rows
-            dr("JPrintFormat") = lFrxBytes
+            If Not IsDBNull(dr("JFunctionID")) AndAlso CInt(dr("JFunctionID")) = 1201 AndAlso dr("JFormatName").ToString() = "汇通快递单" Then
+                dr("JPrintFormat") = lFrxBytes
+            End If
         Next
         Me.PUpDateTableByTrans(myDs, "TPrintStyle", " * ", "")
     End Sub
@@ -216,8 +218,8 @@ Partial Public Class AccountSet
             & "                 TGoods.JSeasonID,  " _
             & "                  JSeasonName=isnull(TClothingSeason.JClassName,''),  " _
             & "                TGoods.JBrandID,JBrandCode = isnull(TBrand.JClassCode,''),JBrandName = isnull(TBrand.JClassName,''),TGoods.JSex, " _
-            & "               JGridQty=Tmp61817Status.JAuxQty, " _
-            & "               JGridAmt=round(Tmp61817Status.JGridQty*isnull(VSaleCostPrice.JCostPrice,0),2),  " _
+            & "               JGridQty=isnull(Tmp61817Status.JAuxQty,Tmp61817Status.JGridQty), " _
+            & "               JGridAmt=round(isnull(Tmp61817Status.JAuxQty,Tmp61817Status.JGridQty)*isnull(VSaleCostPrice.JCostPrice,0),2),  " _
             & "                  Tmp61817Status.JHandleID,    " _
             & vbTab & vbTab & "JHandleName=ISNULL(TEmployee.JEmpName,''),   " _
             & vbTab & vbTab & "Tmp61817Status.JMemo             " _
