@@ -155,7 +155,7 @@ Partial Public Class AccountSet
         PRunTransCmd(strSql)
         ' Rows are inserted by position, so the value order must follow TPreSetAccount's column
         ' order. The fifth value is -1 for all 2xxx and 4xxx codes, for 6001 to 6301, and for
-        ' 1231, 1471, 1502, 1512, 1602, 1603 and 1703; every other row has 1. The sixth value
+        ' 1231, 1471, 1502, 1512, 1602, 1603, 1702 and 1703; every other row has 1. The sixth value
         ' follows the TAccountClass numbering set up above.
         strSql = "insert TPreSetAccount values('1001','库存现金',0,0,1,1,0,'',0,0)   " + _
                 "insert TPreSetAccount values('1002','银行存款',0,0,1,1,0,'',0,0)   " + _
@@ -193,7 +193,7 @@ Partial Public Class AccountSet
                 "insert TPreSetAccount values('1605','工程物资',0,0,1,1,0,'',0,0)   " + _
                 "insert TPreSetAccount values('1606','固定资产清理',0,0,1,1,0,'',0,0)   " + _
                 "insert TPreSetAccount values('1701','无形资产',0,0,1,1,0,'',0,0)   " + _
-                "insert TPreSetAccount values('1702','累计摊销',0,0,1,1,0,'',0,0)   " + _
+                "insert TPreSetAccount values('1702','累计摊销',0,0,-1,1,0,'',0,0)   " + _
                 "insert TPreSetAccount values('1703','无形资产减值准备',0,0,-1,1,0,'',0,0)   " + _
                 "insert TPreSetAccount values('1711','商誉',0,0,1,1,0,'',0,0)   " + _
                 "insert TPreSetAccount values('1801','长期待摊费用',0,0,1,1,0,'',0,0)   " + _
@@ -475,12 +475,12 @@ Partial Public Class AccountSet
             "        )  " + _
             "          as VStockInBill  " + _
             "          left outer join   " + _
-            "               (select TStockIOBill.JBillType,TStockIOBill.JUseID,TStockIOBill.JUseBillType,TStockIOGrid.JGoodsID,  " + _
+            "               (select TStockIOBill.JUseID,TStockIOGrid.JGoodsID,  " + _
             "              JGridQty=sum(TStockIOGrid.JGridQty)  " + _
             "              from TStockIOBill   " + _
             "              left outer join TStockIOGrid on TStockIOGrid.JBillID=TStockIOBill.JID  " + _
-            "              group by TStockIOBill.JBillType,TStockIOBill.JUseID,TStockIOBill.JUseBillType,TStockIOGrid.JGoodsID  " + _
-            "              having TStockIOBill.JBillType in (1101,1299) and TStockIOBill.JUseBillType=1102 and TStockIOBill.JUseID>0)  " + _
+            "              where TStockIOBill.JBillType in (1101,1299) and TStockIOBill.JUseBillType=1102 and TStockIOBill.JUseID>0  " + _
+            "              group by TStockIOBill.JUseID,TStockIOGrid.JGoodsID)  " + _
             "              as VPurchBill on VPurchBill.JUseID=VStockInBill.JID and VPurchBill.JGoodsID=VStockInBill.JGoodsID  " + _
             "          left outer join TStock on TStock.JID=VStockInBill.JStockID  " + _
             "          left outer join TDepartment on TDepartment.JID=VStockInBill.JDeptID  " + _
@@ -684,8 +684,8 @@ Partial Public Class AccountSet
         ' TGoods row is passed over without error. Any other type does nothing. The variables are
         ' decimal(16,8), which holds 8 integer digits, while the TPosAdjGrid columns are
         ' decimal(18,6), which holds 12. A stored price of 100000000 or more therefore raises an
-        ' arithmetic overflow on fetch. A NULL in a JNew column, as left on rows that existed
-        ' before the columns were added, is written out as NULL.
+        ' arithmetic overflow on fetch. A NULL in one of the six JNew columns added above, as left
+        ' on rows that existed before they were added, keeps the stored price on update.
         strSql = " create PROCEDURE CPosPriceAdjust " + _
         "                 (	@iAdjustType	int, " + _
         "                 	@iBillID	bigint, " + _
@@ -725,8 +725,8 @@ Partial Public Class AccountSet
         " 	begin " + _
         "                      	If  exists(Select JID From TGoodsPrice Where JDeptID=@iDeptID and JGoodsID=@GoodsID)  " + _
         " 	    begin " + _
-        "                              Update TGoodsPrice set JPointSalePrice=@PointSalePrice,JSale3Price=@Sale3Price,JSale4Price=@Sale4Price, " + _
-        "              JSale5Price=@Sale5Price,JSale6Price=@Sale6Price,JSale7Price=@Sale7Price,JRefCostPrice=@RefCostPrice,JWholesalePrice=@WholesalePrice " + _
+        "                              Update TGoodsPrice set JPointSalePrice=@PointSalePrice,JSale3Price=@Sale3Price,JSale4Price=isnull(@Sale4Price,JSale4Price), " + _
+        "              JSale5Price=isnull(@Sale5Price,JSale5Price),JSale6Price=isnull(@Sale6Price,JSale6Price),JSale7Price=isnull(@Sale7Price,JSale7Price),JRefCostPrice=isnull(@RefCostPrice,JRefCostPrice),JWholesalePrice=isnull(@WholesalePrice,JWholesalePrice) " + _
         "                                   where JDeptID=@iDeptID and JGoodsID=@GoodsID " + _
         "                              end " + _
         "                         else " + _
@@ -752,8 +752,8 @@ Partial Public Class AccountSet
         "                         into @GoodsID,@PointSalePrice,@Sale3Price,@Sale4Price,@Sale5Price,@Sale6Price,@Sale7Price,@RefCostPrice,@WholesalePrice " + _
         "	While @@Fetch_STATUS=0 " + _
         " 	begin " + _
-        "                              Update TGoods Set JPointSalePrice=@PointSalePrice,JSale3Price=@Sale3Price,JSale4Price=@Sale4Price, " + _
-        "              JSale5Price=@Sale5Price,JSale6Price=@Sale6Price,JSale7Price=@Sale7Price,JRefCostPrice=@RefCostPrice,JWholesalePrice=@WholesalePrice " + _
+        "                              Update TGoods Set JPointSalePrice=@PointSalePrice,JSale3Price=@Sale3Price,JSale4Price=isnull(@Sale4Price,JSale4Price), " + _
+        "              JSale5Price=isnull(@Sale5Price,JSale5Price),JSale6Price=isnull(@Sale6Price,JSale6Price),JSale7Price=isnull(@Sale7Price,JSale7Price),JRefCostPrice=isnull(@RefCostPrice,JRefCostPrice),JWholesalePrice=isnull(@WholesalePrice,JWholesalePrice) " + _
         "                                     where JID=@GoodsID " + _
         "                              Fetch Next From TPosAdjGrid_Cursor " + _
         "                             into @GoodsID,@PointSalePrice,@Sale3Price,@Sale4Price,@Sale5Price,@Sale6Price,@Sale7Price,@RefCostPrice,@WholesalePrice " + _
