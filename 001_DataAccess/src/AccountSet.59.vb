@@ -43,8 +43,10 @@ Partial Public Class AccountSet
             "exec('Drop Table ' + @sBuildTable)     " & _
             "set @sBillCon=''   " & _
             "if  @sDeptID<>'0' and len(@sDeptID) <>''    " & _
-            "set @sBillCon=@sBillCon+' Where (JDeptID in ('  +@sDeptID + ') and JBillType in  (1201,1199,1205,1102,1103,1203,1202,1216,1104)         " & _
+            "set @sBillCon=@sBillCon+' Where (JDeptID in ('  +@sDeptID + ') and JBillType in  (1201,1199,1205,1102,1103,1203,1202,1216,1104,1204)         " & _
             "or jbilltype in (1205,1216) and jseconddeptid in ('  +@sDeptID + ')) and b.JUseID >= 0 and JPurchSaleMethod not in (4002,5002) '   " & _
+            "else   " & _
+            "set @sBillCon=@sBillCon+' Where JBillType in (1201,1199,1205,1102,1103,1203,1202,1216,1104,1204) and b.JUseID >= 0 and JPurchSaleMethod not in (4002,5002) '   " & _
             "if  @sStockID<>'0' and len(@sStockID) <>''    " & _
             "set @sBillCon=@sBillCon+' and JStockID in ('  +@sStockID + ')'   " & _
             "if  @sGoodsID<>'0' and len(@sGoodsID) <>''    " & _
@@ -93,9 +95,9 @@ Partial Public Class AccountSet
             "when 0 then  JGridQty else JGridQty*JTransRate end else 0 end,           " & _
             "JInAmt= case when JBillType in (1205,1216,1103,1199,1102,1104) then case JTransRate " & _
             "when 0 then  JGridQty*JWholeSaleprice else JGridQty*JTransRate*JWholeSaleprice end else 0 end,            " & _
-            "JOutQty=case when JBillType in (1201,1205,1216,1203,1202) then case JTransRate " & _
+            "JOutQty=case when JBillType in (1201,1205,1216,1203,1202,1204) then case JTransRate " & _
             "when 0 then  JGridQty else JGridQty*JTransRate end else 0 end,           " & _
-            "JOutAmt= case when JBillType in (1201,1205,1216,1203,1202) then case JTransRate " & _
+            "JOutAmt= case when JBillType in (1201,1205,1216,1203,1202,1204) then case JTransRate " & _
             "when 0 then  JGridQty*JWholeSaleprice else JGridQty*JTransRate*JWholeSaleprice end else 0 end    " & _
             "from TStockIOBill b    " & _
             "left outer join TStockIOGrid g on b.JID=g.JBillID    " & _
