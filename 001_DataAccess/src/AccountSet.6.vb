@@ -216,7 +216,7 @@ Partial Public Class AccountSet
         ' VBankDiscount returns below.
         iArr1 = New Integer() {61912, 61912, 61912, 61912}
         iArr2 = New Integer() {10, 20, 30, 40}
-        sArr3 = New String() {"'JSettlementName'", "'JCollectName'", "'JDiscountRate'", "'JDiscountAmt'"}
+        sArr3 = New String() {"'JSettlementName'", "'JCollectAmt'", "'JDiscountRate'", "'JDiscountAmt'"}
         sArr4 = New String() {"'收款方式'", "'金额'", "'佣金率'", "'佣金'"}
         sArr5 = New String() {"''", "''", "''", "''"}
         iArr6 = New Integer() {25, 25, 20, 25}
@@ -318,7 +318,7 @@ Partial Public Class AccountSet
         iArr3 = New Integer() {35050, 35060, 35050, 35060}
         PInsUserFuncValue(iArr1, iArr2, iArr3)
         iArr1 = New Integer() {1, 1, 2, 2, 1, 1, 2, 2}
-        iArr2 = New Integer() {61511, 61511, 61512, 61512, 61511, 61511, 61512, 61512}
+        iArr2 = New Integer() {61511, 61511, 61511, 61511, 61512, 61512, 61512, 61512}
         iArr3 = New Integer() {35050, 35060, 35050, 35060, 35050, 35060, 35050, 35060}
         PInsUserGroupFuncValue(iArr1, iArr2, iArr3)
 
