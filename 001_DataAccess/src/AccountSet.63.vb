@@ -275,7 +275,7 @@ Partial Public Class AccountSet
                  "         WHERE JGridAmt > 0 " & _
                  "         GROUP BY JBillID) VPosGridCount ON " & _
                  "       VPosGridCount.JBillID = TmpPosBillList.JID LEFT OUTER JOIN " & _
-                 "          (SELECT JID = 0, JBillID, JSettlementID, SUM(JCollectAmt) AS JCollectAmt, " & _
+                 "          (SELECT JID = 0, JBillID, JSettlementID = 0, SUM(JCollectAmt) AS JCollectAmt, " & _
                  "                JCreditCardNo = '', JSaveCardID = 0 " & _
                  "         FROM (SELECT * " & _
                  "                 FROM tposcollectgrid " & _
@@ -290,7 +290,7 @@ Partial Public Class AccountSet
                  "                           (SELECT JID " & _
                  "                          FROM TPosSettlement " & _
                  "                          WHERE JMarkID IN (3, 4))) AS TmpPosCollectGrid " & _
-                 "         GROUP BY JBillID, JSettlementID) VPosCollectGrid ON " & _
+                 "         GROUP BY JBillID) VPosCollectGrid ON " & _
                  "       VPosCollectGrid.JBillID = TmpPosBillList.JID LEFT OUTER JOIN " & _
                  "      dbo.TGoodsAuxAtt TGoodsAuxAtt1 ON " & _
                  "       TGoodsAuxAtt1.JID = TmpPosBillList.JAuxAttID1 LEFT OUTER JOIN " & _
@@ -437,7 +437,7 @@ Partial Public Class AccountSet
                 "         WHERE JGridAmt > 0 " & _
                 "         GROUP BY JBillID) VPosGridCount ON " & _
                 "       VPosGridCount.JBillID = TmpPosBillList.JID LEFT OUTER JOIN " & _
-                "          (SELECT JID = 0, JBillID, JSettlementID, SUM(JCollectAmt) AS JCollectAmt, " & _
+                "          (SELECT JID = 0, JBillID, JSettlementID = 0, SUM(JCollectAmt) AS JCollectAmt, " & _
                 "                JCreditCardNo = '', JSaveCardID = 0 " & _
                 "         FROM (SELECT * " & _
                 "                 FROM tposcollectgrid " & _
@@ -452,7 +452,7 @@ Partial Public Class AccountSet
                 "                           (SELECT JID " & _
                 "                          FROM TPosSettlement " & _
                 "                          WHERE JMarkID IN (3, 4))) AS TmpPosCollectGrid " & _
-                "         GROUP BY JBillID, JSettlementID) VPosCollectGrid ON " & _
+                "         GROUP BY JBillID) VPosCollectGrid ON " & _
                 "       VPosCollectGrid.JBillID = TmpPosBillList.JID LEFT OUTER JOIN " & _
                 "      dbo.TGoodsAuxAtt TGoodsAuxAtt1 ON " & _
                 "       TGoodsAuxAtt1.JID = TmpPosBillList.JAuxAttID1 LEFT OUTER JOIN " & _
