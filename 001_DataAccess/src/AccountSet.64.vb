@@ -96,14 +96,14 @@ Partial Public Class AccountSet
         " union all" + _
         " select JItemName='三、至本日经营分析',JItemAmt=null" + _
         " union all" + _
-        " select JItemName='  1、本日损益', JItemAmt=isnull(sum(case JBillType when 1201 then JBillAmt when 1101 then -JBillAmt when 1299 then  -JBillAmt else 0 end ),0)-isnull(sum(JExpensesAmt),0)  from #TB3" + _
+        " select JItemName='  1、本日损益', JItemAmt=isnull(sum(case JBillType when 1201 then JBillAmt when 1199 then JBillAmt when 1101 then -JBillAmt when 1299 then  -JBillAmt else 0 end ),0)-isnull(sum(JExpensesAmt),0)  from #TB3" + _
         " where Year(JBillDate)*10000 +Month(JBillDate)*100+Day(JBillDate)=@iBillDate " + _
         " union all" + _
         " select JItemName='  2、本月累计总收入', JItemAmt=isnull(sum(case JBillType when 1201 then JBillAmt when 1199 then  JBillAmt else 0 end ),0) from #TB3" + _
         " union all" + _
         " select JItemName='  3、本月累计总成本', JItemAmt=isnull(sum(case JBillType when 1101 then JBillAmt when 1299 then  JBillAmt else 0 end ),0) +isnull(sum(JExpensesAmt),0)   from #TB3" + _
         " union all" + _
-        " select JItemName='  4、本月损益', JItemAmt=isnull(sum(case JBillType when 1201 then JBillAmt when 1101 then -JBillAmt when 1299 then  -JBillAmt else 0 end ),0)-isnull(sum(JExpensesAmt),0)  from #TB3 "
+        " select JItemName='  4、本月损益', JItemAmt=isnull(sum(case JBillType when 1201 then JBillAmt when 1199 then JBillAmt when 1101 then -JBillAmt when 1299 then  -JBillAmt else 0 end ),0)-isnull(sum(JExpensesAmt),0)  from #TB3 "
         PRunTransCmd(sSQL)
 
         ' ALTER fails if the column already exists, so this step may run only once per database.
