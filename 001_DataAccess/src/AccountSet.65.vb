@@ -326,7 +326,7 @@ Partial Public Class AccountSet
                 "               TGoods.JGoodsName,TGoods.JModel,TGoods.JUnit,TGoods.JMemo,TGoods.JClassID, " & _
                 "               TGoods.JSupClientID,TGoods.JBarCode,TGoods.JPointSalePrice, " & _
                 "               TGoods.JSale3Price,JPriceAttID=isnull(TBasicSort.JPriceAttID,0),TGoods.JNoUse,TGoods.JDrawingNumber,  " & _
-                " JRetailDiscRate,JMinInPrice,JSale4Price,JWholeSalePrice,JRefCostPrice, " & _
+                " JRetailDiscRate,JMinInPrice,JWholeSalePrice,JSale4Price,JRefCostPrice, " & _
                 " TGoods.JSale5Price,TGoods.JSale6Price,TGoods.JSale7Price ,TGoods.JMainProductsMark,TGoods.JShareUse   " & _
                 "           from TGoods  " & _
                 "               left outer join TBasicSort on TBasicSort.JID=TGoods.JClassID " & _
@@ -337,7 +337,7 @@ Partial Public Class AccountSet
                 "                VMultiUnit.JGoodsName,VMultiUnit.JModel,VMultiUnit.JUnit,VMultiUnit.JMemo, " & _
                 "                VMultiUnit.JClassID,VMultiUnit.JSupClientID,VMultiUnit.JBarCode,VMultiUnit.JPointSalePrice, " & _
                 "                VMultiUnit.JSale3Price,JPriceAttID=isnull(TBasicSort.JPriceAttID,0),VMultiUnit.JNoUse,VMultiUnit.JDrawingNumber,  " & _
-                " VMultiUnit.JRetailDiscRate,VMultiUnit.JSale4Price,VMultiUnit.JWholeSalePrice,VMultiUnit.JRefCostPrice,VMultiUnit.JMinInPrice, " & _
+                " VMultiUnit.JRetailDiscRate,VMultiUnit.JMinInPrice,VMultiUnit.JWholeSalePrice,VMultiUnit.JSale4Price,VMultiUnit.JRefCostPrice, " & _
                 " VMultiUnit.JSale5Price,JSale6Price =0,JSale7Price =0,JMainProductsMark=0,VMultiUnit.JShareUse    " & _
                 "       from VMultiUnit   " & _
                 "       left outer join TBasicSort on TBasicSort.JID=VMultiUnit.JClassID     "
@@ -368,7 +368,7 @@ Partial Public Class AccountSet
 "                               TGoods.JGoodsName,TGoods.JModel,TGoods.JUnit,TGoods.JMemo,TGoods.JClassID,   " & _
 "                               TGoods.JSupClientID,TGoods.JBarCode,TGoods.JPointSalePrice,    " & _
 "                               TGoods.JSale3Price,JPriceAttID=isnull(TBasicSort.JPriceAttID,0),TGoods.JNoUse,TGoods.JDrawingNumber,  " & _
-"                 JRetailDiscRate,JMinInPrice,JSale4Price,JWholeSalePrice,JRefCostPrice,   " & _
+"                 JRetailDiscRate,JMinInPrice,JWholeSalePrice,JSale4Price,JRefCostPrice,   " & _
 "                 TGoods.JSale5Price,TGoods.JSale6Price,TGoods.JSale7Price ,TGoods.JMainProductsMark,TGoods.JShareUse,JTransRate=1    " & _
 "                           from TGoods    " & _
 "                           left outer join TBasicSort on TBasicSort.JID=TGoods.JClassID    " & _
@@ -379,11 +379,11 @@ Partial Public Class AccountSet
 "                   VMultiUnit.JGoodsName,VMultiUnit.JModel,VMultiUnit.JUnit,VMultiUnit.JMemo,    " & _
 "                           VMultiUnit.JClassID,VMultiUnit.JSupClientID,VMultiUnit.JBarCode,VMultiUnit.JPointSalePrice,    " & _
 "                           VMultiUnit.JSale3Price,JPriceAttID=isnull(TBasicSort.JPriceAttID,0),VMultiUnit.JNoUse,VMultiUnit.JDrawingNumber,  " & _
-"                 VMultiUnit.JRetailDiscRate,VMultiUnit.JSale4Price,VMultiUnit.JWholeSalePrice,VMultiUnit.JRefCostPrice,VMultiUnit.JMinInPrice,   " & _
+"                 VMultiUnit.JRetailDiscRate,VMultiUnit.JMinInPrice,VMultiUnit.JWholeSalePrice,VMultiUnit.JSale4Price,VMultiUnit.JRefCostPrice,   " & _
 "                  VMultiUnit.JSale5Price,VMultiUnit.JSale6Price,VMultiUnit.JSale7Price ,JMainProductsMark=0,VMultiUnit.JShareUse,VMultiUnit.JTransRate    " & _
 "                           from VMultiUnit    " & _
 "                           left outer join TBasicSort on TBasicSort.JID=VMultiUnit.JClassID  " & _
-" ) as TGoodsMuilt where JGoodsMarkCode= @sInputCode or JGoodsName=@sInputCode and JNoUse =0  and JMainProductsMark <>51  "
+" ) as TGoodsMuilt where (JGoodsMarkCode= @sInputCode or JGoodsName=@sInputCode) and JNoUse =0  and JMainProductsMark <>51  "
 
         PRunTransCmd(Sql)
 
