@@ -264,6 +264,8 @@ Partial Public Class AccountSet
               "     " & vbTab & "                  begin   " & _
               "                         while right(@TransStr,1)='0'   " & _
               "                                 Set @TransStr=left(@TransStr,len(@TransStr)-1)   " & _
+              "                         if right(@TransStr,1)='.'   " & _
+              "                                 Set @TransStr=left(@TransStr,len(@TransStr)-1)   " & _
               "                          end " & vbTab & "             " & vbTab & "update TAuxMultiUnit   " & _
               "      " & vbTab & "                  set JMultiUnit=JMultiUnit + '=' + @TransStr + @JUnit   " & _
               "     " & vbTab & "                   where JGoodsID=@JGoodsID   " & _
@@ -291,6 +293,8 @@ Partial Public Class AccountSet
               "                      Set @TransStr=ltrim(str(@MaxTransRate/@JTransRate,len(@MaxTransRate/@JTransRate),5))   " & _
               "                   begin   " & _
               "                  while right(@TransStr,1)='0'   " & _
+              "                          Set @TransStr=left(@TransStr,len(@TransStr)-1)   " & _
+              "                  if right(@TransStr,1)='.'   " & _
               "                          Set @TransStr=left(@TransStr,len(@TransStr)-1)   " & _
               "                   end   " & _
               "           " & vbTab & "update TAuxMultiUnit   " & _
