@@ -163,15 +163,15 @@ Partial Public Class AccountSet
                  "                 declare @iPara6  int" & _
                  "                 declare @iPara7  int " & _
                  "                 " & _
-                 "                 IF EXISTS (SELECT name FROM sysobjects " & _
-                 "                     WHERE name = 'tmpGoodsStock') " & _
-                 "                  DROP table tmpGoodsStock " & _
+                 "                 IF EXISTS (SELECT name FROM tempdb..sysobjects " & _
+                 "                     WHERE id = object_id('tempdb..#tmpGoodsStock')) " & _
+                 "                  DROP table #tmpGoodsStock " & _
                  "                 begin " & _
                  "                  set @iPara6= (select JPara from TSystemPara where JID=41006 )*100 " & _
                  "                  set @iPara7= (select JPara from TSystemPara where JID=41007)   " & _
                  "                   " & _
                  "             select JDeptID,JStockID,JGoodsID,JCurOutQty=sum(JCurOutQty),JStockQty=sum(JStockQty), " & _
-                 "                           JNowQty=sum(JNowQty),JKeepQty=sum(JKeepQty),JEnsendQty=sum(JEnsendQty)   into tmpGoodsStock     " & _
+                 "                           JNowQty=sum(JNowQty),JKeepQty=sum(JKeepQty),JEnsendQty=sum(JEnsendQty)   into #tmpGoodsStock     " & _
                  "                           from ( " & _
                  "                       select JDeptID,JStockID,JGoodsID,JCurOutQty=0.0,JStockQty=JOpenQty,JNowQty=JOpenQty, " & _
                  "                               JKeepQty=0.0,JEnsendQty=JOpenQty " & _
@@ -204,7 +204,7 @@ Partial Public Class AccountSet
                  "                               in (@iPara6" & _
                  "                               +@iPara7," & _
                  "                               @iPara6" & _
-                 "                               +@iPara7+1)  " & _
+                 "                               +@iPara7+case when @iPara7=12 then 89 else 1 end)  " & _
                  "                               and TStockIOBill.JPurchSaleMethod not in (4002,5002) and TStockIOBill.JBillDate<@sEndDate" & _
                  "                              and JStockID=@iStockID" & _
                  "                         union all " & _
@@ -223,7 +223,7 @@ Partial Public Class AccountSet
                  "                               in (@iPara6" & _
                  "                               +@iPara7," & _
                  "                               @iPara6" & _
-                 "                               +@iPara7+1)" & _
+                 "                               +@iPara7+case when @iPara7=12 then 89 else 1 end)" & _
                  "                              and TStockIOBill.JBillDate<@sEndDate  " & _
                  "                                 and JMoveInStockID=@iStockID" & _
                  "                        union all  " & _
@@ -247,7 +247,7 @@ Partial Public Class AccountSet
                  "                               in (@iPara6" & _
                  "                               +@iPara7," & _
                  "                               @iPara6" & _
-                 "                               +@iPara7+1)" & _
+                 "                               +@iPara7+case when @iPara7=12 then 89 else 1 end)" & _
                  "                              and TConstructionBill.JBillDate<@sEndDate  " & _
                  "                                 and JStockID=@iStockID" & _
                  "                     union all" & _
@@ -273,7 +273,7 @@ Partial Public Class AccountSet
                  "                               in (@iPara6" & _
                  "                               +@iPara7," & _
                  "                               @iPara6" & _
-                 "                               +@iPara7+1)" & _
+                 "                               +@iPara7+case when @iPara7=12 then 89 else 1 end)" & _
                  "                            and TConstructionBill.JBillDate<@sEndDate   " & _
                  "                                  and TConstructionGrid.JStockID=@iStockID" & _
                  "                              union all" & _
@@ -378,11 +378,11 @@ Partial Public Class AccountSet
                  "                            as TGoodsStock" & _
                  "                        group by JDeptID,JStockID,JGoodsID	 " & _
                  "      					   end" & _
-                 "               set @SQL=   'select' + @sFields +  ' from (select tmpGoodsStock.JDeptID,tmpGoodsStock.JStockID,TGoods.JClassID, " & _
-                 "                          tmpGoodsStock.JGoodsID,TGoods.JBarCode,TGoods.JGoodsCode,TGoods.JGoodsName,TGoods.JModel,TGoods.JUnit, " & _
-                 "                          tmpGoodsStock.JStockQty,tmpGoodsStock.JNowQty,tmpGoodsStock.JEnsendQty,TGoods.JNoUse ,JMainProductsMark" & _
-                 "                        from tmpGoodsStock  " & _
-                 "                          left outer join TGoods on tmpGoodsStock.JGoodsID=TGoods.JID) as A '+ @sCon " & _
+                 "               set @SQL=   'select' + @sFields +  ' from (select #tmpGoodsStock.JDeptID,#tmpGoodsStock.JStockID,TGoods.JClassID, " & _
+                 "                          #tmpGoodsStock.JGoodsID,TGoods.JBarCode,TGoods.JGoodsCode,TGoods.JGoodsName,TGoods.JModel,TGoods.JUnit, " & _
+                 "                          #tmpGoodsStock.JStockQty,#tmpGoodsStock.JNowQty,#tmpGoodsStock.JEnsendQty,TGoods.JNoUse ,JMainProductsMark" & _
+                 "                        from #tmpGoodsStock  " & _
+                 "                          left outer join TGoods on #tmpGoodsStock.JGoodsID=TGoods.JID) as A '+ @sCon " & _
                  "               exec(@SQL)    "
         PRunTransCmd(sql)
 
