@@ -25,7 +25,7 @@ Partial Public Class AccountSet
                    "select TGoods.JID,JMultiUnitID=0,JBarCode,JGoodsCode,                  " + _
                    "	JGoodsName,JModel,JUnit,TGoods.JMemo,JClassID,JSupClientID,jbrandid,jplace,        " + _
                    "	JEditDeptID,JPointSalePrice,JSale3Price,TGoods.JAuxClassID1,TGoods.JAuxClassID2,TGoods.JUseAuxID,TGoods.JTaxRate,       " + _
-                   "	JClassName = CASE JClassID WHEN 0 THEN '''' ELSE TBasicsort.JClassName END,                  " + _
+                   "	JClassName = CASE JClassID WHEN 0 THEN '' ELSE TBasicsort.JClassName END,                  " + _
                    "	JPriceAttID=isnull(TBasicSort.JPriceAttID,0),JNoUse,JDrawingNumber,TGoods.JPYCode,              " + _
                    "	JRetailDiscRate,JMinInPrice,JWholeSalePrice,JSale4Price,JRefCostPrice,TGoods.JChangePrice,          " + _
                    "	JSale5Price,JSale6Price,JSale7Price,JMainProductsMark,JShareUse,JTransRate=1           " + _
@@ -38,7 +38,7 @@ Partial Public Class AccountSet
                    "	JGoodsName,JModel,JUnit,VMultiUnit.JMemo,                  " + _
                    "	JClassID,JSupClientID,jbrandid,JPlace='',         JEditDeptID,JPointSalePrice,JSale3Price,          " + _
                    "JAuxClassID1=0,JAuxClassID2=0,JUseAuxID=0,JTaxRate=0,       " + _
-                   "	JClassName = CASE VMultiUnit.JClassID WHEN 0 THEN '''' ELSE TBasicsort.JClassName END,                 " + _
+                   "	JClassName = CASE VMultiUnit.JClassID WHEN 0 THEN '' ELSE TBasicsort.JClassName END,                 " + _
                    "	JPriceAttID=isnull(TBasicSort.JPriceAttID,0),JNoUse,JDrawingNumber,VMultiUnit.JPYCode,              " + _
                    "	JRetailDiscRate,JMinInPrice,JWholeSalePrice,JSale4Price,JRefCostPrice,JChangePrice=0,           " + _
                    "	JSale5Price,JSale6Price,JSale7Price ,JMainProductsMark,JShareUse,JTransRate                  " + _
