@@ -266,7 +266,7 @@ Partial Public Class AccountSet
             "				END, '') AS JRelationFrom " & _
             "	FROM TContractBill " & _
             "		LEFT OUTER JOIN TSupClient ON TContractBill.JSupClientID = TSupClient.JID " & _
-            "		LEFT OUTER JOIN TDepartment ON TSupClient.JDeptID = TDepartment.JID " & _
+            "		LEFT OUTER JOIN TDepartment ON TContractBill.JDeptID = TDepartment.JID " & _
             "		LEFT OUTER JOIN TUser ON TContractBill.JInputrID = TUser.JID " & _
             "		LEFT OUTER JOIN TUser TUserChkrID ON TContractBill.JChkrID = TUserChkrID.JID " & _
             "		LEFT OUTER JOIN TQuotationBill ON TContractBill.JUseID = TQuotationBill.JID " & _
@@ -1340,7 +1340,7 @@ Partial Public Class AccountSet
                 "           TOrderBill.JMaster,       TOrderBill.JMemo,    " & _
                 "                        TOrderBill.JProductDaten,TOrderBill.JCompleteDaten,  " & _
                 "             JFeedBack =case when TOrderBill.JBilltype=1301 and TOrderBill.JSupplyType>0 then  " & _
-                "                          case when JChkrID2 >0 then '未反馈' else '未反馈' end " & _
+                "                          case when JChkrID2 >0 then '已反馈' else '未反馈' end " & _
                 "                     else '' end,   TOrderBill.JReply,   " & _
                 "                            JReplyText=case TOrderBill.JReply when 0 then '未回复' when 1 then '已回复' else '' end, JFillInID, " & _
                 "                            JFillInText = case TOrderBill.JBillType " & _
