@@ -15,8 +15,8 @@ Partial Public Class AccountSet
        & " alter table TMemberCardClass add JDefaultFillDisc decimal(18,6) default 0 "
         PRunTransCmd(Sql)
         ' This runs every time the step runs, not only when the column was just added. It
-        ' overwrites every class's JDefaultFillDisc with 0.
-        Sql = "  update TMemberCardClass set JDefaultFillDisc=0 "
+        ' sets JDefaultFillDisc to 0 only where it is still NULL.
+        Sql = "  update TMemberCardClass set JDefaultFillDisc=0 where JDefaultFillDisc is null "
         PRunTransCmd(Sql)
 
         Sql = "if not exists (select * from syscolumns where name = 'JFillDisc' and id=object_id('TPosCollectGrid')) " _
@@ -24,7 +24,7 @@ Partial Public Class AccountSet
         PRunTransCmd(Sql)
         ' JFillDisc has no default, so existing rows stay NULL until this update.
         ' CPosBillListCount keeps only rows where JFillDisc <> 0, which excludes NULL as well.
-        Sql = "  update TPosCollectGrid set JFillDisc =0 "
+        Sql = "  update TPosCollectGrid set JFillDisc =0 where JFillDisc is null "
         PRunTransCmd(Sql)
         ' VMemberCardEndAmt and VMembercardFillAmt combine the live and history collection tables
         ' with select * under union all. That matches columns by position, so both tables must end
@@ -33,7 +33,7 @@ Partial Public Class AccountSet
         Sql = "if not exists (select * from syscolumns where name = 'JFillDisc' and id=object_id('TPosCollectGridHist')) " _
       & " alter table TPosCollectGridHist add JFillDisc decimal(18,6) "
         PRunTransCmd(Sql)
-        Sql = "  update TPosCollectGridHist set JFillDisc =0 "
+        Sql = "  update TPosCollectGridHist set JFillDisc =0 where JFillDisc is null "
         PRunTransCmd(Sql)
 
 
@@ -450,7 +450,7 @@ Partial Public Class AccountSet
             & vbTab & vbTab & " select b.JBillID as JID,JStockID,JCollectAmt,JCollectDiscAmt=convert(decimal(18,4),JCollectAmt*JFillDisc)    " _
             & vbTab & vbTab & " from TPosCollectGridHist g   " _
             & vbTab & vbTab & " left outer join TPosBillHist b on b.JBillID=g.JBillID   " _
-            & vbTab & vbTab & " where JFillDisc <>0 and b.JID in (select JID from '+@sIntoTable +')   " _
+            & vbTab & vbTab & " where JFillDisc <>0 and b.JBillID in (select JID from '+@sIntoTable +')   " _
             & vbTab & vbTab & ") as a    " _
             & vbTab & vbTab & "left outer join TStock on a.JStockID =TStock.JID   " _
             & vbTab & vbTab & "group by JDeptID) as b                 " _
