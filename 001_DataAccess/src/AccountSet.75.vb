@@ -217,7 +217,7 @@ Partial Public Class AccountSet
                 "  " & vbTab & vbTab & " select b.JBillID as JID,JStockID,JCollectAmt,JCollectDiscAmt=convert(decimal(18,4),JCollectAmt*JFillDisc)   " & _
                 "  " & vbTab & vbTab & " from TPosCollectGridHist g  " & _
                 " " & vbTab & vbTab & " left outer join TPosBillHist b on b.JBillID=g.JBillID  " & _
-                " " & vbTab & vbTab & " where JFillDisc <>0 and b.JID in (select JID from '+@sIntoTable +')  " & _
+                " " & vbTab & vbTab & " where JFillDisc <>0 and b.JBillID in (select JID from '+@sIntoTable +')  " & _
                 " " & vbTab & vbTab & " ) as a   " & _
                 "  " & vbTab & vbTab & vbTab & "   left outer join TStock on a.JStockID =TStock.JID  " & _
                 "  " & vbTab & vbTab & vbTab & "   group by JDeptID) as b                 on '+@sDepartPosTable+'.JDeptID = b.JDeptID'   " & _
@@ -308,7 +308,7 @@ Partial Public Class AccountSet
                 "                      select top 0 JDeptID=0,JStockID=0,JClassID=0,JGoodsID=0,JAuxAttID1=0,JAuxAttID2=0,JStockQty=convert(dec(18,6),0),JNoUse=0  into #TAuxGoodsStock  " & _
                 "                  " & vbTab & vbTab & "  insert into #TAuxGoodsStock    " & _
                 vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & _
-                "    " & vbTab & vbTab & vbTab & "  exec CCoreAuxGoodsStockCost '''+@sDeptID+''','''+@sStockID+''','''+@sGoodsID+''',@NeedCost=0 " & _
+                "    " & vbTab & vbTab & vbTab & "  exec CCoreAuxGoodsStockCost @sDeptID='''+@sDeptID+''',@sStockID='''+@sStockID+''',@sGoodsID='''+@sGoodsID+''',@NeedCost=0 " & _
                 "  " & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & _
                 "   end  " & _
                 "                  else  " & _
@@ -319,7 +319,7 @@ Partial Public Class AccountSet
                 " " & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  " & vbTab & vbTab & _
                 "insert into #TGoodsStock" & _
                 "           " & vbTab & vbTab & vbTab & vbTab & vbTab & _
-                "    exec CCoreGoodsStockCost  '''+@sDeptID+''','''+@sStockID+''','''+@sGoodsID+''',@NeedCost=0 " & _
+                "    exec CCoreGoodsStockCost  @sDeptID='''+@sDeptID+''',@sStockID='''+@sStockID+''',@sGoodsID='''+@sGoodsID+''',@NeedCost=0 " & _
                 "  " & vbTab & vbTab & vbTab & vbTab & vbTab & " end  " & _
                 "                   select TSaleGrid.JDeptID,TSaleGrid.JGoodsID,TSaleGrid.JAuxAttID1,TSaleGrid.JAuxAttID2,  " & _
                 "                  JGoodsCode,JGoodsName=case TSaleGrid.JAuxAttID1 when -1 then JGoodsName+''[销售调价单]'' else JGoodsName end, " & _
