@@ -368,8 +368,8 @@ Partial Public Class AccountSet
                "  " & _
                " 	set @sSQL ='declare @iyear int   " & _
                " 	            declare @imonth int   " & _
-               " 	            set select @iyear=jpara from tsystempara where jid=41006  " & _
-               " 	            set select @imonth=jpara from tsystempara where jid=41007  " & _
+               " 	            select @iyear=jpara from tsystempara where jid=41006  " & _
+               " 	            select @imonth=jpara from tsystempara where jid=41007  " & _
                " 	            select isnull(JDeptID,0) as JDeptID,JStockID,JGoodsID,JStockQty=sum(JStockQty)        " & _
                " 	            into #aa      " & _
                " 				from (  " & _
@@ -527,8 +527,8 @@ Partial Public Class AccountSet
                " 			from VGoodsIOSList     " & _
                " 			where (year(JBillDate)=(select JPara from TSystemPara where JID=41006)     " & _
                " 			and month(JBillDate)=(select JPara from TSystemPara where JID=41007))                  " & _
-               "          or (year(JBillDate)=(select JPara from TSystemPara where JID=41006)     " & _
-               " 			and month(JBillDate)=((select JPara from TSystemPara where JID=41007)+1))     " & _
+               "          or (year(JBillDate)*12+month(JBillDate)=(select JPara from TSystemPara where JID=41006)*12     " & _
+               " 			+(select JPara from TSystemPara where JID=41007)+1)     " & _
                "           union all  " & _
                " 			select JBillType,JDeptID,JStockID,JGoodsID,JStockQty,JStockAmt  " & _
                " 			from   " & _
@@ -560,8 +560,8 @@ Partial Public Class AccountSet
                " 				as TServiceSaleGrid  " & _
                " 		where((year(JBillDate)=(select JPara from TSystemPara where JID=41006)     " & _
                " 		and month(JBillDate)=(select JPara from TSystemPara where JID=41007))   " & _
-               " 		or (year(JBillDate)=(select JPara from TSystemPara where JID=41006)     " & _
-               " 		and month(JBillDate)=((select JPara from TSystemPara where JID=41007)+1)))                  " & _
+               " 		or (year(JBillDate)*12+month(JBillDate)=(select JPara from TSystemPara where JID=41006)*12     " & _
+               " 		+(select JPara from TSystemPara where JID=41007)+1))                  " & _
                " 		and TServiceSaleGrid.JGoodsID<>0                   )     " & _
                "        as VCurrentStockAcc                  " & _
                " 	left outer join TGoods on TGoods.JID=VCurrentStockAcc.JGoodsID     " & _
@@ -776,7 +776,7 @@ Partial Public Class AccountSet
                                "  		 select b.JBillID as JID,JStockID,JCollectAmt,JCollectDiscAmt=convert(decimal(18,4),JCollectAmt*JFillDisc)   " & _
                                "  		 from TPosCollectGridHist g   " & _
                                "  		 left outer join TPosBillHist b on b.JBillID=g.JBillID   " & _
-                               "  		 where JFillDisc <>0 and b.JID in (select JID from '+@sIntoTable +')   " & _
+                               "  		 where JFillDisc <>0 and b.JBillID in (select JID from '+@sIntoTable +')   " & _
                                "  		 ) as a    " & _
                                "   	left outer join TStock on a.JStockID =TStock.JID   " & _
                                "   	group by JDeptID) as b  " & _
@@ -852,7 +852,7 @@ Partial Public Class AccountSet
                 "					end as JBillAmt, " & _
                 "					JGridType, JWithdrawID, b.JSupclientID ,JSaleType=0   " & _
                 "				FROM TPosBillHist b " & _
-                "					left outer join tposgrid g on b.JID = g.JBillID group by g.JHandleID, b.JBillID, b.JBillDate, " & _
+                "					left outer join TPosGridHist g on b.JBillID = g.JBillID group by g.JHandleID, b.JBillID, b.JBillDate, " & _
                 "						b.JSequenceID, b.JStockID, b.JMachineID, b.JInputrID, b.JCustomID, b.JHandleID, b.JTeamCode, b.JCommissionRate, " & _
                 "						b.JMemo, b.JBillAmt, b.JGridType, b.JWithdrawID,b.JSupClientID " & _
                 "			UNion ALL " & _
@@ -860,13 +860,13 @@ Partial Public Class AccountSet
                 "					JCustomID = 0,JHandleID,JTeamCode = '',1-(JDiscRate /100) as JCommissionRate ,JMemo,JBillAmt,  " & _
                 "					JGridType =0,JWithdrawID=0,JSupclientID = 0,JSaleType=1 " & _
                 "				from TSaveCardSaleBill " & _
-                "					Left Outer Join TStock ON TStock.JDeptID=TSaveCardSaleBill.JDeptID  " & _
+                "					Left Outer Join TStock ON TStock.JID=(select max(S.JID) from TStock as S where S.JDeptID=TSaveCardSaleBill.JDeptID)  " & _
                 "			UNION ALL   " & _
                 "			Select TSaveBill.JID,JBIllDate, JSequenceID=JBillCode,TStock.JID as JStockID,JMachineID=0,JInputrID,  " & _
                 "					JCustomID=0,JHandleID,JTeamCode='',(1-JDiscRate) as JCommissionRate,Jmemo,JBillAmt,JGridType=0,  " & _
                 "					JWithdrawID=0,JSupclientID = 0,JSaleType=2 " & _
                 "				from TSaveBill   " & _
-                "					Left Outer Join TStock ON TStock.JDeptID=TSaveBill.JDeptID) TPosBillGather " & _
+                "					Left Outer Join TStock ON TStock.JID=(select max(S.JID) from TStock as S where S.JDeptID=TSaveBill.JDeptID)) TPosBillGather " & _
                 "	LEFT OUTER JOIN TStock ON TPosBillGather.JStockID = TStock.JID " & _
                 "	LEFT OUTER JOIN TDepartment ON TStock.JDeptID = TDepartment.JID " & _
                 "	LEFT OUTER JOIN TUser ON TPosBillGather.JInputrID = TUser.JID " & _
@@ -1522,7 +1522,7 @@ Partial Public Class AccountSet
                 "                  select JItemName='三、至本日经营分析',JItemAmt=null  " & _
                 "                  union all  " & _
                 "                  select JItemName='  1、本日损益',  " & _
-                "                  JItemAmt=isnull(sum(case JBillType when 1201 then JBillAmt when 1101 then -JBillAmt when 1299 then  -JBillAmt else 0 end ),0)-isnull(sum(JExpensesAmt),0)   " & _
+                "                  JItemAmt=isnull(sum(case JBillType when 1201 then JBillAmt when 1199 then JBillAmt when 1101 then -JBillAmt when 1299 then  -JBillAmt else 0 end ),0)-isnull(sum(JExpensesAmt),0)   " & _
                 "                  from #TB3  " & _
                 "                  where Year(JBillDate)*10000 +Month(JBillDate)*100+Day(JBillDate)=@iBillDate   " & _
                 "                  union all  " & _
@@ -1535,7 +1535,7 @@ Partial Public Class AccountSet
                 "                   from #TB3  " & _
                 "                  union all  " & _
                 "                  select JItemName='  4、本月损益',  " & _
-                "                  JItemAmt=isnull(sum(case JBillType when 1201 then JBillAmt when 1101 then -JBillAmt when 1299 then  -JBillAmt else 0 end ),0)-isnull(sum(JExpensesAmt),0)   " & _
+                "                  JItemAmt=isnull(sum(case JBillType when 1201 then JBillAmt when 1199 then JBillAmt when 1101 then -JBillAmt when 1299 then  -JBillAmt else 0 end ),0)-isnull(sum(JExpensesAmt),0)   " & _
                 "                  from #TB3 "
         PRunTransCmd(sSql)
 
