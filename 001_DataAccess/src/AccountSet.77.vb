@@ -64,7 +64,7 @@ Partial Public Class AccountSet
                                 & "                                 TStockIOBill.JBillCode,TStockIOBill.JBillType,TStockIOBill.JRedkey,  " _
                                 & "                                 TStockIOBill.JDeptID,TStockIOBill.JSecondDeptID,TStockIOBill.JStockID,  " _
                                 & "                            TStockIOBill.JHandleID, TStockIOBill.JSupClientID,TStockIOBill.JPurchSaleMethod,JGridType,  " _
-                                & "                          JMemo=TStockIOBill.JMemo + ' '+ TStockIOGrid.JMemo,TStockIOGrid.JGoodsID,TStockIOGrid.JBatchCode,  " _
+                                & "                          JMemo=TStockIOBill.JMemo + ' '+ isnull(TStockIOGrid.JMemo,''),TStockIOGrid.JGoodsID,TStockIOGrid.JBatchCode,  " _
                                 & "              JGridQty=case when JMultiUnitID>0 then JGridQty*JTransRate else JGridQty end,  " _
                                 & "          JMultiQty=JGridQty,  " _
                                 & "             JSaleAmt=round(TStockIOGrid.JGridAmt/(1+TStockIOGrid.JTaxRate),2),  " _
