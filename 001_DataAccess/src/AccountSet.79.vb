@@ -21,7 +21,7 @@ Partial Public Class AccountSet
               "     VSaleOrderBill.JStockID,JStockName=isnull(TStock.JClassName,''),VSaleOrderBill.JSupClientID," & _
               "     JSupClientName=isnull(TSupClient.JSupClientName,''),JUseBillType=isnull(VSaleBill.JBillType,0)," & _
               "     VSaleOrderBill.JGoodsID,TGoods.JBarCode,TGoods.JGoodsCode,TGoods.JGoodsName,   " & _
-              "     TGoods.JModel,JDiscRate, " & _
+              "     TGoods.JModel,VSaleOrderBill.JDiscRate, " & _
               "    JUnit=case VSaleOrderBill.JMultiUnitID when 0 then TGoods.JUnit else  TMultiUnit.JUnit  end, " & _
               "    VSaleOrderBill.JMultiUnitID,VSaleOrderBill.JMultiUnitText,VSaleOrderBill.JTransRate, " & _
               "    VSaleOrderBill.JGridQty,VSaleOrderBill.JGridPrice,JCarryOutQty=isnull(VSaleBill.JGridQty,0.0), " & _
@@ -48,14 +48,17 @@ Partial Public Class AccountSet
               "     as VSaleOrderBill  " & _
               "     left outer join  " & _
               "     (select TStockIOBill.JBillType,TStockIOBill.JUseBillType,TStockIOBill.JUseID,TStockIOGrid.JGoodsID, " & _
+              "     TStockIOGrid.JMultiUnitID, " & _
               "     JGridQty=sum(TStockIOGrid.JGridQty)   " & _
               "     from TStockIOBill  " & _
               "     left outer join TStockIOGrid on TStockIOGrid.JBillID=TStockIOBill.JID  " & _
               "     where TStockIOBill.JBillType = 1201 and TStockIOBill.JUseBillType=1302 and TStockIOBill.JUseID>0  " & _
-              "     group by TStockIOBill.JBillType,TStockIOBill.JUseBillType,TStockIOBill.JUseID,TStockIOGrid.JGoodsID) " & _
+              "     group by TStockIOBill.JBillType,TStockIOBill.JUseBillType,TStockIOBill.JUseID,TStockIOGrid.JGoodsID, " & _
+              "     TStockIOGrid.JMultiUnitID) " & _
               "     as VSaleBill   " & _
               "     on VSaleBill.JUseID=VSaleOrderBill.JID and VSaleBill.JUseBillType=VSaleOrderBill.JBillType  " & _
               "      and VSaleBill.JGoodsID=VSaleOrderBill.JGoodsID  " & _
+              "      and VSaleBill.JMultiUnitID=VSaleOrderBill.JMultiUnitID  " & _
               "     left outer join TDepartment on TDepartment.JID=VSaleOrderBill.JDeptID " & _
               "     left outer join TStock on TStock.JID=VSaleOrderBill.JStockID " & _
               "     left outer join TSupClient on TSupClient.JID=VSaleOrderBill.JSupClientID " & _
