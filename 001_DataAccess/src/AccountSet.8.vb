@@ -96,9 +96,10 @@ Partial Public Class AccountSet
                 & "ALTER TABLE TMemberCard ADD JBirthday smalldatetime "
         Call PRunTransCmd(sSql)
 
-        ' With no WHERE clause, every member card gets this date, including cards that already had
-        ' a birthday.
-        sSql = "update TMemberCard set JBirthday ='1990-01-01'"
+        ' Only member cards with no birthday get this date; cards that already had a birthday keep
+        ' it.
+        sSql = "if exists (Select * From sysobjects where name ='TMemberCard') " _
+                & "update TMemberCard set JBirthday ='1990-01-01' where JBirthday is null"
         Call PRunTransCmd(sSql)
 
 
