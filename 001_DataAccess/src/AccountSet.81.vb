@@ -21,13 +21,14 @@ Partial Public Class AccountSet
             "			begin " & _
             "			 drop table tmpTStock " & _
             "			end " & _
+            "		create table tmpTStock (JID int) " & _
             "		if (@iStockID=0) " & _
             "		  begin " & _
-            "			 select JID into tmpTStock from tstock where JDeptID=@iDeptID " & _
+            "			 insert into tmpTStock select JID from tstock where JDeptID=@iDeptID " & _
             "		  end " & _
             "		else " & _
             "		  begin " & _
-            "		   select JID into tmpTStock from tstock where JID=@iStockID " & _
+            "		   insert into tmpTStock select JID from tstock where JID=@iStockID " & _
             "		  end " & _
             "		if exists(select * from sysobjects where name='tmpCurStockQty') " & _
             "			begin " & _
@@ -41,10 +42,11 @@ Partial Public Class AccountSet
             "			begin " & _
             "			 drop table tmpTBasicSort " & _
             "			end " & _
+            "		create table tmpTBasicSort (JID int) " & _
            "		if (@sGoodsClass='0') "
         sSql = sSql & _
             "		  begin " & _
-              "		    select JID into tmpTBasicSort " & _
+              "		    insert into tmpTBasicSort select JID " & _
             "	 	from " & _
             "	 	( " & _
            "		select 0 as JID " & _
@@ -55,29 +57,31 @@ Partial Public Class AccountSet
             "	  end " & _
             "		else " & _
             "		  begin " & _
-            "		  exec(' select JID into tmpTBasicSort from TBasicSort  ' + @sGoodsClass )  " & _
+            "		  insert into tmpTBasicSort exec(' select JID from TBasicSort  ' + @sGoodsClass )  " & _
             "	 	 end   " & _
+            "		create table tmpTGoods (JID int) " & _
                  "		if (@iGoodsID=0) " & _
             "		  begin " & _
-            "		    select JID into tmpTGoods from TGoods where " & _
+            "		    insert into tmpTGoods select JID from TGoods where " & _
                    " JClassID in (select JID from tmpTBasicSort ) " & _
                 "	  end " & _
                 "		else " & _
                 "		  begin " & _
-                "	 	select JID into tmpTGoods from TGoods where JID=@iGoodsID and JClassID in (select JID from tmpTBasicSort ) " & _
+                "	 	insert into tmpTGoods select JID from TGoods where JID=@iGoodsID and JClassID in (select JID from tmpTBasicSort ) " & _
                 "		  end " & _
                  "		declare @iCurYear int " & _
                 "		declare @iCurMonth int " & _
                  "		select @iCurYear=JPara from tsystempara where JID=41006 " & _
                 "		select @iCurMonth=JPara from tsystempara where JID=41007 " & _
+                "		select JGoodsID,JOpenQty=sum(JOpenQty) into tmpCurStockQty from tstockacc where 1=0 group by JGoodsID " & _
                 "		if (year(convert(varchar(10),@iBillDate))=@iCurYear and month(convert(varchar(10),@iBillDate))=@iCurMonth) " & _
                 "   	   begin " & _
-                "		select JGoodsID,JOpenQty=sum(JOpenQty) into tmpCurStockQty from tstockacc where JDeptID=@iDeptID and JStockID in (select JID from tmpTStock) " & _
+                "		insert into tmpCurStockQty select JGoodsID,JOpenQty=sum(JOpenQty) from tstockacc where JDeptID=@iDeptID and JStockID in (select JID from tmpTStock) " & _
                 "		group by JGoodsID  " & _
                 "	   end " & _
                 "		else " & _
                 "	   begin " & _
-                "		select JGoodsID,JOpenQty=sum(JOpenQty) into tmpCurStockQty from tstockacchist where JDeptID=@iDeptID and JStockID in (select JID from tmpTStock) " & _
+                "		insert into tmpCurStockQty select JGoodsID,JOpenQty=sum(JOpenQty) from tstockacchist where JDeptID=@iDeptID and JStockID in (select JID from tmpTStock) " & _
                 "		group by JGoodsID " & _
                 "	   end " & _
                  "		select JGoodsID,JHappenQty=Sum(JOpenQty) into #TCurStockQty " & _
@@ -241,6 +245,8 @@ Partial Public Class AccountSet
                  "		or isnull(j.JGridAmt,0)-isnull(i.JGridAmt,0)-isnull(i.JSharedfeeAmt,0)<>0" & _
                   "		)  " & _
                   "		order by tgoods.JClassID,tgoods.JGoodsCode       "
+        ' 工作表使用会话级临时表
+        sSql = sSql.Replace("tmpTStock", "#tmpTStock").Replace("tmpCurStockQty", "#tmpCurStockQty").Replace("tmpTGoods", "#tmpTGoods").Replace("tmpTBasicSort", "#tmpTBasicSort")
         PRunTransCmd(sSql)
 
         sSql = "create VIEW VInStockPurchStatus " & _
