@@ -466,27 +466,28 @@ Partial Public Class AccountSet
         sSQL = "    alter proc CSalePAL(@iBillDate int,@iDeptID int,@iUserID int)  " & _
                         "                                          as " & _
                         "                                            set nocount on " & _
-                        "                                           if exists(select * from sysobjects where name='tmpDept') " & _
+                        "                                           if object_id('tempdb..#tmpDept') is not null " & _
                         "                                           begin " & _
-                        "                                           drop table tmpDept " & _
+                        "                                           drop table #tmpDept " & _
                         "                                           end " & _
+                        "                                           select JDeptID into #tmpDept from TUserDeptFunc where 1=0 " & _
                         "                                           if(@iDeptID=0) " & _
                         "                                           begin " & _
-                        "                                            select JDeptID into tmpDept from TUserDeptFunc where JUserID=@iUserID " & _
+                        "                                            insert into #tmpDept select JDeptID from TUserDeptFunc where JUserID=@iUserID " & _
                         "                                           end " & _
                         "                                           else " & _
                         "                                           begin " & _
-                        "                                            select JDeptID into tmpDept from TUserDeptFunc where JUserID=@iUserID and JDeptID=@iDeptID " & _
+                        "                                            insert into #tmpDept select JDeptID from TUserDeptFunc where JUserID=@iUserID and JDeptID=@iDeptID " & _
                         "                                           end " & _
                         "                                           select JAccItem='营业收入', JMonthAmt=sum(case when JAmtType=1 then JBillAmt else 0 end), " & _
                         "                                                   JYearAmt=sum(case when JAmtType=2 then JBillAmt else 0 end) into #tmpA " & _
                         "                                            from ( " & _
                         "                                           select JAmtType=1, JBillAmt=isnull(sum(JBillAmt),0) from tstockiobill " & _
-                        "                                           where JDeptID in (select JDeptID from tmpDept) and JBillType in (1201,1299) and JUseID>=0 " & _
+                        "                                           where JDeptID in (select JDeptID from #tmpDept) and JBillType in (1201,1299) and JUseID>=0 " & _
                         "                                                      and  Year(JBillDate)*100 +Month(JBillDate) =@iBillDate " & _
                         "                                           union all " & _
                         "                                           select JAmtType=2,JBillAmt=isnull(sum(JBillAmt),0)  from tstockiobill " & _
-                        "                                           where JDeptID in (select JDeptID from tmpDept)  and JBillType in (1201,1299) and JUseID>=0 " & _
+                        "                                           where JDeptID in (select JDeptID from #tmpDept)  and JBillType in (1201,1299) and JUseID>=0 " & _
                         "                                                      and  Year(JBillDate)*100 +Month(JBillDate)  between convert(int,substring(convert(varchar(10),@iBillDate),1,4))*100+1 and @iBillDate   " & _
                         "                                             ) as a " & _
                         "                                           select JAmtType=1,tbasicsort.JID,JClassName,JGridAmt=isnull(sum(JGridAmt),0),JSharedFeeAmt= isnull(sum(JSharedFeeAmt),0)  into #tmpTB " & _
@@ -500,7 +501,7 @@ Partial Public Class AccountSet
                         "                                            ( " & _
                         "                                           select JGoodsID,JGridAmt=isnull(sum(round(JGridAmt,2)),0) ,JSharedFeeAmt= isnull(sum(JSharedFeeAmt),0) from             " & _
                         "                             TStockIOGrid " & _
-                        "                                           where JBillID in (select JID from TStockIOBill where  JDeptID in (select JDeptID from tmpDept)  and   JUseID>=0 and JBillType in (1101,1299) " & _
+                        "                                           where JBillID in (select JID from TStockIOBill where  JDeptID in (select JDeptID from #tmpDept)  and   JUseID>=0 and JBillType in (1101,1299) " & _
                         "                                                              and  Year(JBillDate)*100 +Month(JBillDate) =@iBillDate) " & _
                         "                                           group by JGoodsID " & _
                         "                                           ) as b on b.JGoodsID=TGoods.JID " & _
@@ -517,7 +518,7 @@ Partial Public Class AccountSet
                         "                                            left outer join " & _
                         "                                            ( " & _
                         "                                           select JGoodsID,JGridAmt=round(isnull(sum(JGridAmt),0),2)  ,JSharedFeeAmt= isnull(sum(JSharedFeeAmt),0) from TStockIOGrid " & _
-                        "                                           where JBillID in (select JID from TStockIOBill where  JDeptID in (select JDeptID from tmpDept)  and  JUseID>=0 and JBillType in (1101,1299) " & _
+                        "                                           where JBillID in (select JID from TStockIOBill where  JDeptID in (select JDeptID from #tmpDept)  and  JUseID>=0 and JBillType in (1101,1299) " & _
                         "                                                              and  Year(JBillDate)*100 +Month(JBillDate)  between convert(int,substring(convert(varchar(10),@iBillDate),1,4))*100+1 and @iBillDate  ) " & _
                         "                                           group by JGoodsID " & _
                         "                                           ) as b on b.JGoodsID=TGoods.JID " & _
@@ -554,7 +555,7 @@ Partial Public Class AccountSet
                         "                                           ( " & _
                         "                                           select JClassID,JGridAmt from TIncomeExpensesGrid  " & _
                         "                                           where JBillID in (select JID from TIncomeExpensesBill where JBillType=1503 and JUseID>=0  " & _
-                        "                                                             and JDeptID in (select JDeptID from tmpDept)   and  Year(JBillDate)*100 +Month(JBillDate)=@iBillDate ) " & _
+                        "                                                             and JDeptID in (select JDeptID from #tmpDept)   and  Year(JBillDate)*100 +Month(JBillDate)=@iBillDate ) " & _
                         "                                           ) as a on a.JClassID=TIncomeExpenses.JID " & _
                         "                                           where JItemType=21 " & _
                         "                                           group by JID, JClassName " & _
@@ -564,7 +565,7 @@ Partial Public Class AccountSet
                         "                                           ( " & _
                         "                                           select JClassID,JGridAmt from TIncomeExpensesGrid  " & _
                         "                                           where JBillID in (select JID from TIncomeExpensesBill where JBillType=1503 and JUseID>=0  " & _
-                        "                                                             and JDeptID in (select JDeptID from tmpDept)   and  Year(JBillDate)*100 +Month(JBillDate) between convert(int,substring(convert(varchar(10),@iBillDate),1,4))*100+1 and @iBillDate   )" & _
+                        "                                                             and JDeptID in (select JDeptID from #tmpDept)   and  Year(JBillDate)*100 +Month(JBillDate) between convert(int,substring(convert(varchar(10),@iBillDate),1,4))*100+1 and @iBillDate   )" & _
                         "                                           ) as a on a.JClassID=TIncomeExpenses.JID " & _
                         "                                           where JItemType=21 " & _
                         "                                           group by JID, JClassName " & _
@@ -580,7 +581,7 @@ Partial Public Class AccountSet
                         "                                           ( " & _
                         "                                           select JClassID,JGridAmt from TIncomeExpensesGrid  " & _
                         "                                           where JBillID in (select JID from TIncomeExpensesBill where JBillType=1504 and JUseID>=0  " & _
-                        "                                                             and JDeptID in (select JDeptID from tmpDept)   and  Year(JBillDate)*100 +Month(JBillDate)=@iBillDate )" & _
+                        "                                                             and JDeptID in (select JDeptID from #tmpDept)   and  Year(JBillDate)*100 +Month(JBillDate)=@iBillDate )" & _
                         "                                           ) as a on a.JClassID=TIncomeExpenses.JID " & _
                         "                                           where JItemType=12 " & _
                         "                                           group by JID, JClassName " & _
@@ -590,7 +591,7 @@ Partial Public Class AccountSet
                         "                                           ( " & _
                         "                                           select JClassID,JGridAmt from TIncomeExpensesGrid  " & _
                         "                                           where JBillID in (select JID from TIncomeExpensesBill where JBillType=1504 and JUseID>=0  " & _
-                        "                                                             and JDeptID in (select JDeptID from tmpDept)   and  Year(JBillDate)*100 +Month(JBillDate) between convert(int,substring(convert(varchar(10),@iBillDate),1,4))*100+1 and @iBillDate   )" & _
+                        "                                                             and JDeptID in (select JDeptID from #tmpDept)   and  Year(JBillDate)*100 +Month(JBillDate) between convert(int,substring(convert(varchar(10),@iBillDate),1,4))*100+1 and @iBillDate   )" & _
                         "                                           ) as a on a.JClassID=TIncomeExpenses.JID " & _
                         "                                           where JItemType=12 " & _
                         "                                           group by JID, JClassName " & _
@@ -607,7 +608,7 @@ Partial Public Class AccountSet
                         "                                           ( " & _
                         "                                           select JClassID,JGridAmt from TIncomeExpensesGrid  " & _
                         "                                           where JBillID in (select JID from TIncomeExpensesBill where JBillType=1503 and JUseID>=0  " & _
-                        "                                                             and JDeptID in (select JDeptID from tmpDept)   and  Year(JBillDate)*100 +Month(JBillDate)=@iBillDate )" & _
+                        "                                                             and JDeptID in (select JDeptID from #tmpDept)   and  Year(JBillDate)*100 +Month(JBillDate)=@iBillDate )" & _
                         "                                           ) as a on a.JClassID=TIncomeExpenses.JID " & _
                         "                                           where JItemType=25 " & _
                         "                                           group by JID, JClassName " & _
@@ -617,7 +618,7 @@ Partial Public Class AccountSet
                         "                                           ( " & _
                         "                                           select JClassID,JGridAmt from TIncomeExpensesGrid  " & _
                         "                                           where JBillID in (select JID from TIncomeExpensesBill where JBillType=1503 and JUseID>=0  " & _
-                        "                                                             and JDeptID in (select JDeptID from tmpDept)   and  Year(JBillDate)*100 +Month(JBillDate) between convert(int,substring(convert(varchar(10),@iBillDate),1,4))*100+1 and @iBillDate   )" & _
+                        "                                                             and JDeptID in (select JDeptID from #tmpDept)   and  Year(JBillDate)*100 +Month(JBillDate) between convert(int,substring(convert(varchar(10),@iBillDate),1,4))*100+1 and @iBillDate   )" & _
                         "                                           ) as a on a.JClassID=TIncomeExpenses.JID " & _
                         "                                           where JItemType=25 " & _
                         "                                           group by JID, JClassName " & _
