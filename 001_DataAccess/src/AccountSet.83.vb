@@ -46,7 +46,7 @@ Partial Public Class AccountSet
         JSeasonName=isnull(TClothingSeason.JClassName,''), 
 		TGoods.JBrandID,JBrandCode = isnull(TBrand.JClassCode,''),JBrandName = isnull(TBrand.JClassName,''),TGoods.JSex,                              
 		JGridQty=Tmp61817Status.JAuxQty, 
-		JGridAmt=round(Tmp61817Status.JGridQty*isnull(VSaleCostPrice.JCostPrice,0),2),                 
+		JGridAmt=round(Tmp61817Status.JAuxQty*isnull(VSaleCostPrice.JCostPrice,0),2),                 
         Tmp61817Status.JHandleID,
  		JHandleName=ISNULL(TEmployee.JEmpName,''),
 		Tmp61817Status.JMemo 
@@ -577,7 +577,7 @@ alter proc CCountColorSizeFor61103
        TStockIOBill.JBillCode,TStockIOBill.JBillType,TStockIOBill.JRedkey,
                        TStockIOBill.JDeptID,TStockIOBill.JSecondDeptID,TStockIOBill.JStockID,
                   TStockIOBill.JHandleID, TStockIOBill.JSupClientID,TStockIOBill.JPurchSaleMethod,JGridType,
-                  JMemo=TStockIOBill.JMemo + ' '+ TStockIOGrid.JMemo,TStockIOGrid.JGoodsID,TStockIOGrid.JBatchCode, 
+                  JMemo=TStockIOBill.JMemo + ' '+ isnull(TStockIOGrid.JMemo,''),TStockIOGrid.JGoodsID,TStockIOGrid.JBatchCode, 
             JGridQty=case when JMultiUnitID>0 then JGridQty*JTransRate else JGridQty end, 
              JMultiQty=JGridQty,           JGridPrice, 
                   JSaleAmt=round(TStockIOGrid.JGridAmt/(1+TStockIOGrid.JTaxRate),2), 
