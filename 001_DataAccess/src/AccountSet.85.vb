@@ -128,7 +128,7 @@ Partial Public Class AccountSet
     " 		           JSupclientID = 0, " & _
     " 		           JSaleType = 1 " & _
     " 		    FROM   TSaveCardSaleBill " & _
-    " 		           LEFT OUTER JOIN TStock " & _
+    " 		           LEFT OUTER JOIN (select JDeptID,max(JID) as JID from TStock group by JDeptID) as tstock " & _
     " 		                ON  TStock.JDeptID = TSaveCardSaleBill.JDeptID  " & _
     " " & _
     " 		    UNION ALL   " & _
@@ -150,7 +150,7 @@ Partial Public Class AccountSet
     " 		           JSupclientID = 0, " & _
     " 		           JSaleType = 2 " & _
     " 		    FROM   TSaveBill " & _
-    " 		           LEFT OUTER JOIN TStock " & _
+    " 		           LEFT OUTER JOIN (select JDeptID,max(JID) as JID from TStock group by JDeptID) as tstock " & _
     " 		                ON  TStock.JDeptID = TSaveBill.JDeptID " & _
     " 		) TPosBillGather " & _
     " 		LEFT OUTER JOIN TStock " & _
@@ -336,34 +336,22 @@ Partial Public Class AccountSet
  "   set @iEndPreBillDate=year(dateadd(day,-1,convert(varchar(10),@iBillDate)))*10000 + month(dateadd(day,-1,convert(varchar(10),@iBillDate)))*100 +day(dateadd(day,-1,convert(varchar(10),@iBillDate)))     " & _
  "   end  " & _
  " " & _
- "           if exists(select * from sysobjects where name='tmpTStock')  " & _
- "                 begin  " & _
- "                  drop table tmpTStock  " & _
- "                 end  " & _
+ "           create table #tmpTStock(JID int)  " & _
  "           if (@iStockID=0)  " & _
  "               begin  " & _
- "                  select JID into tmpTStock from tstock where JDeptID=@iDeptID  " & _
+ "                  insert into #tmpTStock select JID from tstock where JDeptID=@iDeptID  " & _
  "               end  " & _
  "             else  " & _
  "               begin  " & _
- "                select JID into tmpTStock from tstock where JID=@iStockID  " & _
+ "                insert into #tmpTStock select JID from tstock where JID=@iStockID  " & _
  "               end  " & _
  " " & _
- "           if exists(select * from sysobjects where name='tmpCurStockQty')  " & _
- "                 begin  " & _
- "                  drop table tmpCurStockQty  " & _
- "                 end  " & _
- "           if exists(select * from sysobjects where name='tmpTGoods')  " & _
- "                 begin  " & _
- "                  drop table tmpTGoods  " & _
- "                 end  " & _
- "           if exists(select * from sysobjects where name='tmpTBasicSort')  " & _
- "                 begin  " & _
- "                  drop table tmpTBasicSort  " & _
- "                 end  " & _
+ "           select JGoodsID,JOpenQty=sum(JOpenQty) into #tmpCurStockQty from tstockacc where 1=0 group by JGoodsID  " & _
+ "           create table #tmpTGoods(JID int)  " & _
+ "           create table #tmpTBasicSort(JID int)  " & _
  "           if (@sGoodsClass='0')  " & _
  "               begin  " & _
- "                 select JID into tmpTBasicSort  " & _
+ "                 insert into #tmpTBasicSort select JID  " & _
  "             from  " & _
  "             (  " & _
  "             select 0 as JID  " & _
@@ -374,16 +362,16 @@ Partial Public Class AccountSet
  "               end  " & _
  "             else  " & _
  "               begin  " & _
- "              exec(' select JID into tmpTBasicSort from TBasicSort  ' + @sGoodsClass )    " & _
+ "              exec(' insert into #tmpTBasicSort select JID from TBasicSort  ' + @sGoodsClass )    " & _
  "               end  " & _
  " " & _
  "           if (@iGoodsID=0)  " & _
  "               begin  " & _
- "                  select JID into tmpTGoods from TGoods where  JClassID in (select JID from tmpTBasicSort )  " & _
+ "                  insert into #tmpTGoods select JID from TGoods where  JClassID in (select JID from #tmpTBasicSort )  " & _
  "               end  " & _
  "             else  " & _
  "               begin  " & _
- "                select JID into tmpTGoods from TGoods where JID=@iGoodsID and JClassID in (select JID from tmpTBasicSort )  " & _
+ "                insert into #tmpTGoods select JID from TGoods where JID=@iGoodsID and JClassID in (select JID from #tmpTBasicSort )  " & _
  "               end  " & _
  "           declare @iCurYear int  " & _
  "           declare @iCurMonth int  " & _
@@ -391,14 +379,14 @@ Partial Public Class AccountSet
  "           select @iCurMonth=JPara from tsystempara where JID=41007  " & _
  "           if (year(convert(varchar(10),@iBillDate))=@iCurYear and month(convert(varchar(10),@iBillDate))=@iCurMonth)    " & _
  "              begin  " & _
- "               select JGoodsID,JOpenQty=sum(JOpenQty) into tmpCurStockQty from tstockacc where JDeptID=@iDeptID and JStockID in (select JID from tmpTStock)  " & _
+ "               insert into #tmpCurStockQty select JGoodsID,JOpenQty=sum(JOpenQty) from tstockacc where JDeptID=@iDeptID and JStockID in (select JID from #tmpTStock)  " & _
  "               group by JGoodsID  " & _
  "              end  " & _
  "             else  " & _
  "              begin  " & _
- "               select JGoodsID,JOpenQty=sum(JOpenQty) into tmpCurStockQty   " & _
+ "               insert into #tmpCurStockQty select JGoodsID,JOpenQty=sum(JOpenQty)   " & _
  "                from tstockacchist  " & _
- "                where JDeptID=@iDeptID and JStockID in (select JID from tmpTStock)  " & _
+ "                where JDeptID=@iDeptID and JStockID in (select JID from #tmpTStock)  " & _
  "                       and JYear=year(convert(varchar(10),@iBillDate)) and JMonth=month(convert(varchar(10),@iBillDate))  " & _
  "               group by JGoodsID  " & _
  "              end  " & _
@@ -407,20 +395,20 @@ Partial Public Class AccountSet
  "           from   " & _
  "           (  " & _
  "           select JGoodsID, JOpenQty=sum(JCurrentInQty)-sum(JCurrentOutQty) from VGoodsIOSList   " & _
- "           where JDeptID=@iDeptID and JStockID in (select JID from tmpTStock)   " & _
+ "           where JDeptID=@iDeptID and JStockID in (select JID from #tmpTStock)   " & _
  "              and   Year(JBillDate)*10000 +Month(JBillDate)*100+Day(JBillDate)   " & _
  "                   between  Year(convert(varchar(10),@iBillDate))*10000 +Month(convert(varchar(10),@iBillDate))*100+1   " & _
  "                   and  Year(convert(varchar(10),@iBillDate))*10000 +Month(convert(varchar(10),@iBillDate))*100+Day(convert(varchar(10),@iBillDate))  " & _
  "           group by JGoodsID  " & _
  "           union all  " & _
- "           select JGoodsID, JOpenQty from tmpCurStockQty  " & _
+ "           select JGoodsID, JOpenQty from #tmpCurStockQty  " & _
  "           ) as aa group by JGoodsID  " & _
  " " & _
  "           select JGoodsID,JHappenQty=Sum(JOpenQty) into #TPreStockQty  " & _
  "           from   " & _
  "           (  " & _
  "           select JGoodsID, JOpenQty=-(sum(JCurrentInQty)-sum(JCurrentOutQty)) from VGoodsIOSList   " & _
- "           where JDeptID=@iDeptID and JStockID in (select JID from tmpTStock)   " & _
+ "           where JDeptID=@iDeptID and JStockID in (select JID from #tmpTStock)   " & _
  "              and   Year(JBillDate)*10000 +Month(JBillDate)*100+Day(JBillDate)   " & _
  "                   between  Year(convert(varchar(10),@iBillDate))*10000 +Month(convert(varchar(10),@iBillDate))*100+Day(convert(varchar(10),@iBillDate))    " & _
  "                   and  Year(convert(varchar(10),@iBillDate))*10000 +Month(convert(varchar(10),@iBillDate))*100+Day(convert(varchar(10),@iBillDate))  " & _
@@ -448,7 +436,7 @@ Partial Public Class AccountSet
  "           from tstockiogrid   " & _
  "           where JBillID in (select JID from tstockiobill where JUseID>=0 and JBillType in (1101,1299)   " & _
  "                        and  Year(JBillDate)*10000 +Month(JBillDate)*100+Day(JBillDate)=@iBillDate and JDeptID=@iDeptID   " & _
- "                        and JStockID in (select JID from tmpTStock) )  " & _
+ "                        and JStockID in (select JID from #tmpTStock) )  " & _
  "           group by JGoodsID  " & _
  "           ) as a on a.JGoodsID=tgoods.JID  " & _
  "           left outer join   " & _
@@ -458,7 +446,7 @@ Partial Public Class AccountSet
  "           from tstockiogrid   " & _
  "           where JBillID in (select JID from tstockiobill where JUseID>=0 and JBillType in (1201,1199)  " & _
  "                        and  Year(JBillDate)*10000 +Month(JBillDate)*100+Day(JBillDate)=@iBillDate  and JDeptID=@iDeptID    " & _
- "                        and JStockID in (select JID from tmpTStock))              " & _
+ "                        and JStockID in (select JID from #tmpTStock))              " & _
  "           group by JGoodsID  " & _
  "           ) as b on b.JGoodsID=tgoods.JID  " & _
  "           left outer join   " & _
@@ -467,7 +455,7 @@ Partial Public Class AccountSet
  "           from tstockiogrid   " & _
  "           where JBillID in (select JID from tstockiobill where JUseID>=0 and JBillType =1202   " & _
  "                        and  Year(JBillDate)*10000 +Month(JBillDate)*100+Day(JBillDate)=@iBillDate  and JDeptID=@iDeptID    " & _
- "                        and JStockID in (select JID from tmpTStock))  " & _
+ "                        and JStockID in (select JID from #tmpTStock))  " & _
  "           group by JGoodsID  " & _
  "           ) as c on c.JGoodsID=tgoods.JID  " & _
  "           left outer join  " & _
@@ -479,7 +467,7 @@ Partial Public Class AccountSet
  " between Year(convert(varchar(10),@iBillDate))*10000 +Month(convert(varchar(10),@iBillDate)) * 100 + 1  " & _
  " and @iBillDate   " & _
  "                        and JDeptID=@iDeptID     " & _
- "                        and JStockID in (select JID from tmpTStock))  " & _
+ "                        and JStockID in (select JID from #tmpTStock))  " & _
  "           group by JGoodsID  " & _
  "           ) as d on d.JGoodsID=tgoods.JID  " & _
  "           left outer join   " & _
@@ -489,7 +477,7 @@ Partial Public Class AccountSet
  "           left outer join tstockiobill on tstockiobill.JID=tstockiogrid.JBillID  " & _
  "           where tstockiobill.JUseID>=0 and JBillType in(1104,1204)   " & _
  "                                          and  Year(JBillDate)*10000 +Month(JBillDate)*100+Day(JBillDate)=@iBillDate  and JDeptID=@iDeptID    " & _
- "                                          and JStockID in (select JID from tmpTStock)  " & _
+ "                                          and JStockID in (select JID from #tmpTStock)  " & _
  "           group by JGoodsID  " & _
  "           ) as e on e.JGoodsID=tgoods.JID  " & _
  "           left outer join   " & _
@@ -502,7 +490,7 @@ Partial Public Class AccountSet
  " between Year(convert(varchar(10),@iBillDate))*10000 +Month(convert(varchar(10),@iBillDate)) * 100 + 1  " & _
  " and @iBillDate    " & _
  "                                          and JDeptID=@iDeptID   " & _
- "                                          and JStockID in (select JID from tmpTStock)  " & _
+ "                                          and JStockID in (select JID from #tmpTStock)  " & _
  "           group by JGoodsID  " & _
  "           ) as f on f.JGoodsID=tgoods.JID  " & _
  "           left outer join  " & _
@@ -512,7 +500,7 @@ Partial Public Class AccountSet
  "           where JBillID in (select JID from tstockiobill where JUseID>=0 and JBillType in (1101,1299)   " & _
  "                        and  Year(JBillDate)*10000 +Month(JBillDate)*100+Day(JBillDate) between @iBeginPreBillDate and @iEndPreBillDate   " & _
  "                        and JDeptID=@iDeptID    " & _
- "            and JStockID in (select JID from tmpTStock))  " & _
+ "            and JStockID in (select JID from #tmpTStock))  " & _
  "           group by JGoodsID  " & _
  "           ) as g on g.JGoodsID=tgoods.JID  " & _
  "           left outer join  " & _
@@ -522,7 +510,7 @@ Partial Public Class AccountSet
  "           where JBillID in (select JID from tstockiobill where JUseID>=0 and JBillType =1201    " & _
  "                        and  Year(JBillDate)*10000 +Month(JBillDate)*100+Day(JBillDate) between @iBeginPreBillDate and @iEndPreBillDate   " & _
  "                        and JDeptID=@iDeptID    " & _
- "            and JStockID in (select JID from tmpTStock))" & _
+ "            and JStockID in (select JID from #tmpTStock))" & _
  "           group by JGoodsID  " & _
  "           ) as h on h.JGoodsID=tgoods.JID  " & _
  "           left outer join  " & _
@@ -535,7 +523,7 @@ Partial Public Class AccountSet
  " between Year(convert(varchar(10),@iBillDate))*10000 +Month(convert(varchar(10),@iBillDate)) * 100 + 1  " & _
  " and @iBillDate   " & _
  "                        and JDeptID=@iDeptID   " & _
- "                        and JStockID in (select JID from tmpTStock) )  " & _
+ "                        and JStockID in (select JID from #tmpTStock) )  " & _
  "           group by JGoodsID  " & _
  "           ) as i on i.JGoodsID=tgoods.JID  " & _
  "           left outer join  " & _
@@ -547,7 +535,7 @@ Partial Public Class AccountSet
  " between Year(convert(varchar(10),@iBillDate))*10000 +Month(convert(varchar(10),@iBillDate)) * 100 + 1  " & _
  " and @iBillDate    " & _
  "                        and JDeptID=@iDeptID     " & _
- "                        and JStockID in (select JID from tmpTStock))  " & _
+ "                        and JStockID in (select JID from #tmpTStock))  " & _
  "           group by JGoodsID  " & _
  "           ) as j on j.JGoodsID=tgoods.JID  " & _
  "           left outer join   " & _
@@ -557,14 +545,14 @@ Partial Public Class AccountSet
  "           from tstockiogrid   " & _
  "           where JBillID in (select JID from tstockiobill where JUseID>=0 and JBillType =1201   " & _
  "                        and  Year(JBillDate)*10000 +Month(JBillDate)*100+Day(JBillDate)=@iBillDate  and JDeptID=@iDeptID    " & _
- "                        and JStockID in (select JID from tmpTStock))              " & _
+ "                        and JStockID in (select JID from #tmpTStock))              " & _
  "           group by JGoodsID  " & _
  "           ) as m on m.JGoodsID=tgoods.JID  " & _
  "           left outer join   " & _
  "           #TCurStockQty as k on k.JGoodsID=tgoods.JID  " & _
  "           left outer join   " & _
  "           #TPreStockQty as l on l.JGoodsID=tgoods.JID  " & _
- "           where tgoods.JID in ( select JID from tmpTGoods) " & _
+ "           where tgoods.JID in ( select JID from #tmpTGoods) " & _
  " 	and (isnull(a.JGridQty,0) <>0 " & _
  " 	or isnull(b.JGridQty,0)<>0 " & _
  " 	or isnull(k.JHappenQty,0)<>0 " & _
