@@ -38,14 +38,14 @@ Partial Public Class AccountSet
                 + "    set @iAux1402=-1  " _
                 + "	select top 0 JDeptID=0,JStockID=0,JClassID=0,JGoodsID=0,JAuxAttID1=0,JAuxAttID2=0,JStockQty=convert(dec(18,6),0),JNoUse=0 into #TAuxGoodsStock " _
                 + "	insert into #TAuxGoodsStock   " _
-                + "	exec CCoreAuxGoodsStockCost '''+@sDeptID+''','''+@sStockID+''','''+@sGoodsID+''',@NeedCost=0 " _
+                + "	exec CCoreAuxGoodsStockCost @sDeptID='''+@sDeptID+''',@sStockID='''+@sStockID+''',@sGoodsID='''+@sGoodsID+''',@NeedCost=0 " _
                 + " end  " _
                 + "else  " _
                 + "begin  " _
                 + "	set @iAux1402=0  " _
                 + "	select top 0 JDeptID=0,JStockID=0,JGoodsID=0,JStockQty=convert(dec(18,6),0)  into #TGoodsStock " _
                 + " 	insert into #TGoodsStock  " _
-                + "	exec CCoreGoodsStockCost  '''+@sDeptID+''','''+@sStockID+''','''+@sGoodsID+''',@NeedCost=0 " _
+                + "	exec CCoreGoodsStockCost  @sDeptID='''+@sDeptID+''',@sStockID='''+@sStockID+''',@sGoodsID='''+@sGoodsID+''',@NeedCost=0 " _
                 + " end  " _
                 + " select TSaleGrid.JDeptID,TSaleGrid.JGoodsID,TSaleGrid.JAuxAttID1,TSaleGrid.JAuxAttID2, " _
                 + "JGoodsCode,JGoodsName=case TSaleGrid.JAuxAttID1 when -1 then JGoodsName+''[销售调价单]'' else JGoodsName end, " _
@@ -98,7 +98,7 @@ Partial Public Class AccountSet
                 + "left outer join tgoods on tgoods.jid=TSaleGrid.jgoodsid " _
                 + "left outer join tbasicsort on tbasicsort.jid=tgoods.jclassid " _
                 + "left outer join ( " _
-                + "		 select jid=max(tstockiobill.jid), JDeptBillID=JDeptID,JGoodsID,JLastPrice=(max(jgridprice*JDiscRate)) from  tstockiobill  " _
+                + "		 select jid=max(tstockiobill.jid), JDeptBillID=JDeptID,JGoodsID,JLastPrice=(select top 1 jgridprice*JDiscRate from tstockiogrid g2 inner join tstockiobill b2 on b2.jid=g2.jbillid where b2.JDeptID=tstockiobill.JDeptID and g2.JGoodsID=tstockiogrid.JGoodsID and b2.jbilltype in(1101,1102,1106) and b2.JUseID<>-1 order by b2.jid desc) from  tstockiobill  " _
                 + "		 left outer join tstockiogrid " _
                 + "		 on jbillid=tstockiobill.jid " _
                 + "		 where jbilltype in(1101,1102,1106) and TStockIOBill.JUseID<>-1  " _
@@ -179,13 +179,13 @@ Partial Public Class AccountSet
 "       ISNULL(VPurchBill.JGridQty, 0.0) AS JCarryOutQty, " & vbLf & _
 "       ISNULL(VPurchBill.JGridQty, 0.0) " & vbLf & _
 "       * ISNULL( " & vbLf & _
-"           ROUND(VPurchOrderBill.JGridAmt / VPurchOrderBill.JGridQty, 6), " & vbLf & _
+"           ROUND(VPurchOrderBill.JGridAmt / NULLIF(VPurchOrderBill.JGridQty, 0), 6), " & vbLf & _
 "           0 " & vbLf & _
 "       ) AS JCarryOut1Amt, " & vbLf & _
 "       VPurchOrderBill.JGridQty - ISNULL(VPurchBill.JGridQty, 0.0) AS JBalanceQty, " & vbLf & _
 "       VPurchOrderBill.JGridAmt - ISNULL(VPurchBill.JGridQty, 0.0) " & vbLf & _
 "       * ISNULL( " & vbLf & _
-"           ROUND(VPurchOrderBill.JGridAmt / VPurchOrderBill.JGridQty, 6), " & vbLf & _
+"           ROUND(VPurchOrderBill.JGridAmt / NULLIF(VPurchOrderBill.JGridQty, 0), 6), " & vbLf & _
 "           0 " & vbLf & _
 "       ) AS JBalanceAmt, " & vbLf & _
 "       CASE  " & vbLf & _
@@ -343,8 +343,8 @@ Partial Public Class AccountSet
                  "                                    " & _
                  "                                   set @sSQL ='declare @iyear int            " & _
                  "                                    declare @imonth int            " & _
-                 "                                    set select @iyear=jpara from tsystempara where jid=41006           " & _
-                 "                                    set select @imonth=jpara from tsystempara where jid=41007           " & _
+                 "                                    select @iyear=jpara from tsystempara where jid=41006           " & _
+                 "                                    select @imonth=jpara from tsystempara where jid=41007           " & _
                  "                                   select isnull(JDeptID,0) as JDeptID,JStockID,JGoodsID,JStockQty=sum(JStockQty)                 " & _
                  "                                   into #aa              " & _
                  "                             from (           " & _
