@@ -103,14 +103,14 @@ Partial Public Class AccountSet
             & "  on TStockAcc.JYear=TmpIndieDeptCost.JYear and TStockAcc.JMonth=TmpIndieDeptCost.JMonth " _
             & " 	and TStockAcc.JIndieDeptID=TmpDeptGoods.JIndieDeptID and TStockAcc.JGoodsID=TmpDeptGoods.JGoodsID "
         PRunTransCmd(Sql)
-        Sql = "alter  proc CCostPriceForAvg (@sMachineCode varchar(100)='',@sDeptID varchar(200)='', " _
-            & "                                 @sGoodsID varchar(1000)='',@sFields varchar(5000)='', " _
+        Sql = "alter  proc CCostPriceForAvg (@sMachineCode varchar(100)='',@sDeptID varchar(8000)='', " _
+            & "                                 @sGoodsID varchar(8000)='',@sFields varchar(5000)='', " _
             & "                                 @sBeginYM int=0,@sEndYM int=0)  " _
             & "         as  " _
             & "       SET NOCOUNT ON " _
             & "  " _
-            & "      declare @sSeleCon varchar(200) " _
-            & "     declare @sSeleCon2 varchar(200) " _
+            & "      declare @sSeleCon varchar(8000) " _
+            & "     declare @sSeleCon2 varchar(8000) " _
             & "     declare @sSql varchar(8000) " _
             & "     declare @sBuildTable varchar(100) " _
             & "     set @sSeleCon='' " _
@@ -128,15 +128,17 @@ Partial Public Class AccountSet
             & "   select @sTmp=@sTmp +convert(varchar(100), JID)+'','' from  tdepartment where JIndieDeptID in " _
             & "   ( " _
             & " select JIndieDeptID from tdepartment where jid in ('+ @sDeptID+'))' " _
-            & " exec sp_executesql @sSql1,N'@sTmp varchar(2000) output',@sTmpDeptID output " _
+            & " exec sp_executesql @sSql1,N'@sTmp varchar(8000) output',@sTmpDeptID output " _
             & " if len(@sTmpDeptID)>0 " _
             & "   begin " _
             & "   set @sTmpDeptID=substring(@sTmpDeptID,1,len(@sTmpDeptID)-1)              " _
             & "               " _
             & "   set @sDeptID=@sTmpDeptID " _
             & "   end " _
+            & "   else " _
+            & "   set @sTmpDeptID=@sDeptID " _
             & "              " _
-            & "   set @sSeleCon=' and JDeptID in ('+@sDeptID+')' " _
+            & "   set @sSeleCon=' and JDeptID in ('+@sTmpDeptID+')' " _
             & "           end  " _
             & "    if @sGoodsID<>'' and @sGoodsID<>'0' " _
             & "        set @sSeleCon=@sSeleCon+' and JGoodsID in (' +@sGoodsID +')' " _
@@ -160,15 +162,15 @@ Partial Public Class AccountSet
             & "                 else TmpIndieDeptCost.JCostPrice end' " _
             & "      declare @iCurYear int " _
             & "     declare @iCurMonth int " _
-            & "     set select @iCuryear=jpara from tsystempara where jid=41006 " _
-            & "     set select @iCurmonth=jpara from tsystempara where jid=41007 " _
+            & "     select @iCuryear=jpara from tsystempara where jid=41006 " _
+            & "     select @iCurmonth=jpara from tsystempara where jid=41007 " _
             & "     if ((@iCuryear*100+@iCurmonth)>=@sBeginYM and (@iCuryear*100+@iCurmonth)<=@sEndYM) or @sEndYM='0' " _
             & "     begin " _
             & "       set @sSql= ' " _
             & "       	declare @iYear int " _
             & "      	declare @iMonth int " _
-            & "      	set select @iyear=jpara from tsystempara where jid=41006 " _
-            & "      	set select @imonth=jpara from tsystempara where jid=41007 " _
+            & "      	select @iyear=jpara from tsystempara where jid=41006 " _
+            & "      	select @imonth=jpara from tsystempara where jid=41007 " _
             & "       " _
             & "             insert into ' + @sBuildTable+ ' " _
             & "       	 select  " _
@@ -307,8 +309,8 @@ Partial Public Class AccountSet
            & "           else TmpIndieDeptCost.JCostPrice end' " _
            & "  set @sSql= '    declare @iYear int  " _
            & "  declare @iMonth int  " _
-           & "  set select @iyear=jpara from tsystempara where jid=41006  " _
-           & "  set select @imonth=jpara from tsystempara where jid=41007  " _
+           & "  select @iyear=jpara from tsystempara where jid=41006  " _
+           & "  select @imonth=jpara from tsystempara where jid=41007  " _
            & "   " _
            & "     select  " _
            & "        '+@sFields+' " _
@@ -419,15 +421,15 @@ Partial Public Class AccountSet
             & "     	as VSaleOrderBill " _
             & "     	left outer join  " _
             & "     	( " _
-            & "        select TStockIOBill.JBillType,TStockIOBill.JUseBillType,JUseID=case when TStockIOBill.JUseID>0 then TStockIOBill.JUseID else abs(TStockIOBill.JUseID/10) end,TStockIOGrid.JGoodsID, " _
+            & "        select TStockIOBill.JBillType,TStockIOBill.JUseBillType,JUseID=case when TStockIOBill.JUseID>0 then TStockIOBill.JUseID else abs(TStockIOBill.JUseID/10) end,TStockIOGrid.JGoodsID,TStockIOGrid.JMultiUnitID, " _
             & "     	JGridQty=sum(TStockIOGrid.JGridQty) " _
             & "     	from TStockIOBill  " _
             & "     	left outer join TStockIOGrid on TStockIOGrid.JBillID=TStockIOBill.JID " _
             & "     	where TStockIOBill.JBillType = 1201 and TStockIOBill.JUseBillType=1302 and TStockIOBill.JUseID<>-1 " _
-            & "     	group by TStockIOBill.JBillType,TStockIOBill.JUseBillType,case when TStockIOBill.JUseID>0 then TStockIOBill.JUseID else abs(TStockIOBill.JUseID/10) end,TStockIOGrid.JGoodsID )  " _
+            & "     	group by TStockIOBill.JBillType,TStockIOBill.JUseBillType,case when TStockIOBill.JUseID>0 then TStockIOBill.JUseID else abs(TStockIOBill.JUseID/10) end,TStockIOGrid.JGoodsID,TStockIOGrid.JMultiUnitID )  " _
             & "     as VSaleBill " _
             & "     on VSaleBill.JUseID=VSaleOrderBill.JID and VSaleBill.JUseBillType=VSaleOrderBill.JBillType  " _
-            & "      and VSaleBill.JGoodsID=VSaleOrderBill.JGoodsID  " _
+            & "      and VSaleBill.JGoodsID=VSaleOrderBill.JGoodsID and VSaleBill.JMultiUnitID=VSaleOrderBill.JMultiUnitID  " _
             & "      left outer join TDepartment on TDepartment.JID=VSaleOrderBill.JDeptID " _
             & "     left outer join TStock on TStock.JID=VSaleOrderBill.JStockID " _
             & "     left outer join TSupClient on TSupClient.JID=VSaleOrderBill.JSupClientID " _
@@ -451,12 +453,12 @@ Partial Public Class AccountSet
             & "          JCarryOutQty=isnull(VSaleBill.JGridQty,0.0), " _
             & "  	JCarryOut1Amt=  " _
             & " 	isnull(VSaleBill.JGridQty,0.0)  " _
-            & " 	* isnull(round(VSaleOrderBill.JGridAmt/VSaleOrderBill.JGridQty,6),0), " _
+            & " 	* isnull(round(VSaleOrderBill.JGridAmt/nullif(VSaleOrderBill.JGridQty,0),6),0), " _
             & "           JBalanceQty=VSaleOrderBill.JGridQty-isnull(VSaleBill.JGridQty,0.0),            " _
             & "              JBalanceAmt=   " _
             & "                VSaleOrderBill.JGridAmt    " _
             & " 	- isnull(VSaleBill.JGridQty,0.0)    " _
-            & " 	* isnull(round(VSaleOrderBill.JGridAmt/VSaleOrderBill.JGridQty,6),0), " _
+            & " 	* isnull(round(VSaleOrderBill.JGridAmt/nullif(VSaleOrderBill.JGridQty,0),6),0), " _
             & "          JCarryOutID=case when VSaleOrderBill.JGridQty>isnull(VSaleBill.JGridQty,0) then 0 else 1 end, " _
             & "  	JCarryOutStatus=case when VSaleOrderBill.JGridQty>isnull(VSaleBill.JGridQty,0) then '未完成' else '完成' end, " _
             & "  	JUseAuxID=case when (JAuxClassID1 > 0 or JAuxClassID2 > 0 or JUseAuxID > 0) then 1 else 0 end " _
@@ -505,10 +507,10 @@ Partial Public Class AccountSet
             & "               / VPurchOrderBill.JGridQty, 6) END AS JGridPrice, VPurchOrderBill.JGridAmt, " _
             & "               ISNULL(VPurchBill.JGridQty, 0.0) AS JCarryOutQty, " _
             & "               ISNULL(VPurchBill.JGridQty, 0.0) * ISNULL(ROUND(VPurchOrderBill.JGridAmt " _
-            & "               / VPurchOrderBill.JGridQty, 6), 0) AS JCarryOut1Amt, VPurchOrderBill.JGridQty " _
+            & "               / NULLIF(VPurchOrderBill.JGridQty, 0), 6), 0) AS JCarryOut1Amt, VPurchOrderBill.JGridQty " _
             & "               - ISNULL(VPurchBill.JGridQty, 0.0) AS JBalanceQty, VPurchOrderBill.JGridAmt " _
             & "               - ISNULL(VPurchBill.JGridQty, 0.0) * ISNULL(ROUND(VPurchOrderBill.JGridAmt " _
-            & "               / VPurchOrderBill.JGridQty, 6), 0) AS JBalanceAmt, CASE WHEN VPurchOrderBill.JGridQty > isnull(VPurchBill.JGridQty, " _
+            & "               / NULLIF(VPurchOrderBill.JGridQty, 0), 6), 0) AS JBalanceAmt, CASE WHEN VPurchOrderBill.JGridQty > isnull(VPurchBill.JGridQty, " _
             & "               0) THEN 0 ELSE 1 END AS JCarryOutID, " _
             & "               CASE WHEN VPurchOrderBill.JGridQty > isnull(VPurchBill.JGridQty, 0) " _
             & "               THEN '未完成' ELSE '完成' END AS JCarryOutStatus, " _
@@ -523,7 +525,7 @@ Partial Public Class AccountSet
             & "                        JGridQty = SUM(TOrderGrid.JGridQty), JGridAmt = SUM(TOrderGrid.JGridAmt) " _
             & "                 FROM TOrderBill LEFT OUTER JOIN " _
             & "                       TOrderGrid ON TOrderGrid.JBillID = TOrderBill.JID " _
-            & "                 WHERE TOrderBill.JBillType in(1301,1302) AND TOrderBill.JUseID <> - 1 " _
+            & "                 WHERE TOrderBill.JBillType in(1301) AND TOrderBill.JUseID <> - 1 " _
             & "                 GROUP BY TOrderBill.JID, TOrderBill.JBillType, TOrderBill.JBillDate, " _
             & "                        TOrderBill.JBillCode, TOrderBill.JDeptID, TOrderBill.JStockID, " _
             & "                        TOrderBill.JHandleID, TOrderBill.JChkrID, TOrderBill.JSupClientID, " _
