@@ -512,7 +512,7 @@ Partial Public Class AccountSet
                 "JEditDeptID,JBarCode,JPointSalePrice,JSale3Price, " & _
                 "JClassName = CASE VMultiUnit.JClassID WHEN 0 THEN '''' ELSE TBasicsort.JClassName END, " & _
                 "JPriceAttID=isnull(TBasicSort.JPriceAttID,0),JNoUse,JDrawingNumber,VMultiUnit.JPYCode, " & _
-                "JRetailDiscRate,JSale4Price,JWholeSalePrice,JRefCostPrice,JMinInPrice, " & _
+                "JRetailDiscRate,JMinInPrice,JWholeSalePrice,JSale4Price,JRefCostPrice, " & _
                 "JSale5Price,JSale6Price,JSale7Price ,JMainProductsMark,JShareUse,JTransRate,JColorName = ISNULL(TGoodsAuxAtt.JClassName, '''') " & _
                 "from VMultiUnit " & _
                 "left outer join TBasicSort on TBasicSort.JID=VMultiUnit.JClassID " & _
@@ -987,7 +987,7 @@ Partial Public Class AccountSet
             "                  TStockIOBill.JSupClientID, " & _
             "                  TStockIOBill.JPurchSaleMethod, " & _
             "                  JGridType, " & _
-            "                  JMemo = TStockIOBill.JMemo + ' ' + TStockIOGrid.JMemo, " & _
+            "                  JMemo = TStockIOBill.JMemo + ' ' + isnull(TStockIOGrid.JMemo,''), " & _
             "                  TStockIOGrid.JGoodsID, " & _
             "                  TStockIOGrid.JBatchCode, " & _
             "                  JGridQty = CASE " & _
@@ -2389,10 +2389,10 @@ Partial Public Class AccountSet
             "                CASE VPurchOrderBill.JGridQty WHEN 0 THEN 0 ELSE round(VPurchOrderBill.JGridAmt " & _
             "                / VPurchOrderBill.JGridQty, 6) END AS JGridPrice, VPurchOrderBill.JGridAmt, " & _
             "                ISNULL(VPurchBill.JGridQty, 0.0) AS JCarryOutQty, ISNULL(VPurchBill.JGridQty, 0.0) " & _
-            "                * ISNULL(ROUND(VPurchOrderBill.JGridAmt / VPurchOrderBill.JGridQty, 6), 0) " & _
+            "                * ISNULL(ROUND(VPurchOrderBill.JGridAmt / NULLIF(VPurchOrderBill.JGridQty, 0), 6), 0) " & _
             "                AS JCarryOut1Amt, VPurchOrderBill.JGridQty - ISNULL(VPurchBill.JGridQty, 0.0) " & _
             "                AS JBalanceQty, VPurchOrderBill.JGridAmt - ISNULL(VPurchBill.JGridQty, 0.0) " & _
-            "                * ISNULL(ROUND(VPurchOrderBill.JGridAmt / VPurchOrderBill.JGridQty, 6), 0) " & _
+            "                * ISNULL(ROUND(VPurchOrderBill.JGridAmt / NULLIF(VPurchOrderBill.JGridQty, 0), 6), 0) " & _
             "                AS JBalanceAmt, CASE WHEN VPurchOrderBill.JGridQty > isnull(VPurchBill.JGridQty, " & _
             "                0) THEN 0 ELSE 1 END AS JCarryOutID, " & _
             "                CASE WHEN VPurchOrderBill.JGridQty > isnull(VPurchBill.JGridQty, 0) " & _
@@ -2407,7 +2407,7 @@ Partial Public Class AccountSet
             "                        JGridQty = SUM(TOrderGrid.JGridQty), JGridAmt = SUM(TOrderGrid.JGridAmt) " & _
             "                 FROM TOrderBill LEFT OUTER JOIN " & _
             "                       TOrderGrid ON TOrderGrid.JBillID = TOrderBill.JID " & _
-            "                 WHERE TOrderBill.JBillType in(1301,1302) AND TOrderBill.JUseID <> - 1 " & _
+            "                 WHERE TOrderBill.JBillType in(1301) AND TOrderBill.JUseID <> - 1 " & _
             "                 GROUP BY TOrderBill.JID, TOrderBill.JBillType, TOrderBill.JBillDate, " & _
             "                        TOrderBill.JBillCode, TOrderBill.JDeptID, TOrderBill.JStockID, " & _
             "                        TOrderBill.JHandleID, TOrderBill.JChkrID, TOrderBill.JSupClientID,JColorName, " & _
@@ -2456,9 +2456,9 @@ Partial Public Class AccountSet
             " 	JGridPrice=case VSaleOrderBill.JGridQty when 0 then 0 else round(VSaleOrderBill.JGridAmt/VSaleOrderBill.JGridQty,6) end,   " & _
             " 	VSaleOrderBill.JGridAmt,   " & _
             " 	JCarryOutQty=isnull(VSaleBill.JGridQty,0.0),   	" & _
-            " 	JCarryOut1Amt= isnull(VSaleBill.JGridQty,0.0) * isnull(round(VSaleOrderBill.JGridAmt/VSaleOrderBill.JGridQty,6),0),    " & _
+            " 	JCarryOut1Amt= isnull(VSaleBill.JGridQty,0.0) * isnull(round(VSaleOrderBill.JGridAmt/nullif(VSaleOrderBill.JGridQty,0),6),0),    " & _
             " 	JBalanceQty=VSaleOrderBill.JGridQty-isnull(VSaleBill.JGridQty,0.0),    	" & _
-            " 	JBalanceAmt= VSaleOrderBill.JGridAmt-isnull(VSaleBill.JGridQty,0.0) * isnull(round(VSaleOrderBill.JGridAmt/VSaleOrderBill.JGridQty,6),0),  " & _
+            " 	JBalanceAmt= VSaleOrderBill.JGridAmt-isnull(VSaleBill.JGridQty,0.0) * isnull(round(VSaleOrderBill.JGridAmt/nullif(VSaleOrderBill.JGridQty,0),6),0),  " & _
             " 	JCarryOutID=case when VSaleOrderBill.JGridQty>isnull(VSaleBill.JGridQty,0) then 0 else 1 end,   	" & _
             " 	JCarryOutStatus=case when VSaleOrderBill.JGridQty>isnull(VSaleBill.JGridQty,0) then '未完成' else '完成' end,   	" & _
             " 	JUseAuxID=case when (JAuxClassID1 > 0 or JAuxClassID2 > 0 or JUseAuxID > 0) then 1 else 0 end  " & _
@@ -2494,8 +2494,7 @@ Partial Public Class AccountSet
             " AS SET NOCOUNT ON	" & _
             " declare @sLCondition varchar(8000)   	" & _
             " declare @sSQl varchar(8000)   	" & _
-            " if exists(select * from sysobjects where name='TemGoodsStock') " & _
-            "	exec('drop table  TemGoodsStock')	" & vbCrLf & _
+            " create table #TemGoodsStock(JDeptID int,JStockID int,JGoodsID int,JStockQty dec(18,6))	" & vbCrLf & _
             "	 exec(   " & vbCrLf & _
             "		'set nocount on    " & vbCrLf & _
             "		declare @iAux1402 int    " & vbCrLf & _
@@ -2503,15 +2502,13 @@ Partial Public Class AccountSet
             "		select @iVer=jpara from tsystempara where jid=41018    " & vbCrLf & _
             "		if @iVer=''60''    " & vbCrLf & _
             "			begin    " & vbCrLf & _
-            "				select top 0 JDeptID=0,JStockID=0,JGoodsID=0,JStockQty=convert(dec(18,6),0)  into TemGoodsStock    " & vbCrLf & _
-            "				insert into TemGoodsStock    " & vbCrLf & _
-            "				exec CCoreAuxGoodsStockCost '''+@sDeptID+''','''+@sStockID+''','''+@sGoodsID+''',@NeedCost=0     " & vbCrLf & _
+            "				insert into #TemGoodsStock    " & vbCrLf & _
+            "				exec CCoreAuxGoodsStockCost @sDeptID='''+@sDeptID+''',@sStockID='''+@sStockID+''',@sGoodsID='''+@sGoodsID+''',@NeedCost=0     " & vbCrLf & _
             "			end    " & vbCrLf & _
             "		else    " & vbCrLf & _
             "			begin    " & vbCrLf & _
-            "				select top 0 JDeptID=0,JStockID=0,JGoodsID=0,JStockQty=convert(dec(18,6),0)  into TemGoodsStock    " & vbCrLf & _
-            "				insert into TemGoodsStock    " & vbCrLf & _
-            "				exec CCoreGoodsStockCost  '''+@sDeptID+''','''+@sStockID+''','''+@sGoodsID+''',@NeedCost=0     " & vbCrLf & _
+            "				insert into #TemGoodsStock    " & vbCrLf & _
+            "				exec CCoreGoodsStockCost  @sDeptID='''+@sDeptID+''',@sStockID='''+@sStockID+''',@sGoodsID='''+@sGoodsID+''',@NeedCost=0     " & vbCrLf & _
             "			end     " & vbCrLf & _
             "		'  " & vbCrLf & _
             "	     ) 	    " & _
@@ -2520,7 +2517,7 @@ Partial Public Class AccountSet
             "	  exec( 'select  JID,JBillType,JBillDate,JBillCode,JDeptName,JStockName,JSupClientName,JHandleName,JGoodsCode,JGoodsName, " & vbCrLf & _
             "                        JModel,JUnit,JColorName=case when JBillColorName ='''' then JColorName else JBillColorName end,JGridPrice, " & vbCrLf & _
             "                       JGridQty,JGridAmt,JCarryOutQty,JCarryOut1Amt,JStockQty,JBalanceQty,JBalanceAmt,JCarryOutStatus,JUseAuxID from VSOrderCarryOutStatus " & vbCrLf & _
-            "                        left outer join (select JStockDeptID=JDeptID,JStockStockID=JStockID,JStockGoodsID=JGoodsID,JStockQty=isnull(sum(JStockQty),0) from TemGoodsStock " & vbCrLf & _
+            "                        left outer join (select JStockDeptID=JDeptID,JStockStockID=JStockID,JStockGoodsID=JGoodsID,JStockQty=isnull(sum(JStockQty),0) from #TemGoodsStock " & vbCrLf & _
             "                        group by JDeptID,JStockID,JGoodsID ) as TemGoodsStock on TemGoodsStock.JStockDeptID=VSOrderCarryOutStatus.JDeptID " & vbCrLf & _
             "                        and TemGoodsStock.JStockStockID=VSOrderCarryOutStatus.JStockID " & vbCrLf & _
             "                         and TemGoodsStock.JStockGoodsID=VSOrderCarryOutStatus.JGoodsID ' + @sCon) " & _
@@ -2531,7 +2528,7 @@ Partial Public Class AccountSet
             "	  	  exec( 'select '+ @sGroupByName +',JColorName, " & vbCrLf & _
             "					sum(JGridQty) as JGridQty ,sum(JGridAmt) as JGridAmt,sum(JCarryOutQty) as JCarryOutQty, " & vbCrLf & _
             "					sum(JCarryOut1Amt) as JCarryOut1Amt,sum(JStockQty) as JStockQty, sum(JBalanceQty) as JBalanceQty,sum(JBalanceAmt) as JBalanceAmt from VSOrderCarryOutStatus " & vbCrLf & _
-            "					left outer join (select JStockDeptID=JDeptID,JStockStockID=JStockID,JStockGoodsID=JGoodsID,JStockQty=isnull(sum(JStockQty),0) from TemGoodsStock " & vbCrLf & _
+            "					left outer join (select JStockDeptID=JDeptID,JStockStockID=JStockID,JStockGoodsID=JGoodsID,JStockQty=isnull(sum(JStockQty),0) from #TemGoodsStock " & vbCrLf & _
             "					group by JDeptID,JStockID,JGoodsID ) as TemGoodsStock on TemGoodsStock.JStockDeptID=VSOrderCarryOutStatus.JDeptID " & vbCrLf & _
             "					and TemGoodsStock.JStockStockID=VSOrderCarryOutStatus.JStockID  " & vbCrLf & _
             "					and TemGoodsStock.JStockGoodsID=VSOrderCarryOutStatus.JGoodsID '+ @sCon + ' Group By '+@sGroupByName +',JColorName') " & _
@@ -2541,7 +2538,7 @@ Partial Public Class AccountSet
             "	  	  exec( 'select '+ @sGroupByName +', " & vbCrLf & _
             "					sum(JGridQty) as JGridQty ,sum(JGridAmt) as JGridAmt,sum(JCarryOutQty) as JCarryOutQty, " & vbCrLf & _
             "					sum(JCarryOut1Amt) as JCarryOut1Amt,sum(JStockQty) as JStockQty, sum(JBalanceQty) as JBalanceQty,sum(JBalanceAmt) as JBalanceAmt from VSOrderCarryOutStatus " & vbCrLf & _
-            "					left outer join (select JStockDeptID=JDeptID,JStockStockID=JStockID,JStockGoodsID=JGoodsID,JStockQty=isnull(sum(JStockQty),0) from TemGoodsStock " & vbCrLf & _
+            "					left outer join (select JStockDeptID=JDeptID,JStockStockID=JStockID,JStockGoodsID=JGoodsID,JStockQty=isnull(sum(JStockQty),0) from #TemGoodsStock " & vbCrLf & _
             "					group by JDeptID,JStockID,JGoodsID ) as TemGoodsStock on TemGoodsStock.JStockDeptID=VSOrderCarryOutStatus.JDeptID " & vbCrLf & _
             "					and TemGoodsStock.JStockStockID=VSOrderCarryOutStatus.JStockID  " & vbCrLf & _
             "					and TemGoodsStock.JStockGoodsID=VSOrderCarryOutStatus.JGoodsID '+ @sCon + ' Group By '+@sGroupByName ) " & _
