@@ -27,10 +27,10 @@ Partial Public Class AccountSet
          "                CASE VPurchOrderBill.JGridQty WHEN 0 THEN 0 ELSE round(VPurchOrderBill.JGridAmt " & _
          "                / VPurchOrderBill.JGridQty, 6) END AS JGridPrice, VPurchOrderBill.JGridAmt, " & _
          "                ISNULL(VPurchBill.JGridQty, 0.0) AS JCarryOutQty, ISNULL(VPurchBill.JGridQty, 0.0) " & _
-         "                * ISNULL(ROUND(VPurchOrderBill.JGridAmt / VPurchOrderBill.JGridQty, 6), 0) " & _
+         "                * ISNULL(ROUND(VPurchOrderBill.JGridAmt / NULLIF(VPurchOrderBill.JGridQty, 0), 6), 0) " & _
          "                AS JCarryOut1Amt, VPurchOrderBill.JGridQty - ISNULL(VPurchBill.JGridQty, 0.0) " & _
          "                AS JBalanceQty, VPurchOrderBill.JGridAmt - ISNULL(VPurchBill.JGridQty, 0.0) " & _
-         "                * ISNULL(ROUND(VPurchOrderBill.JGridAmt / VPurchOrderBill.JGridQty, 6), 0) " & _
+         "                * ISNULL(ROUND(VPurchOrderBill.JGridAmt / NULLIF(VPurchOrderBill.JGridQty, 0), 6), 0) " & _
          "                AS JBalanceAmt, CASE WHEN VPurchOrderBill.JGridQty > isnull(VPurchBill.JGridQty, " & _
          "                0) THEN 0 ELSE 1 END AS JCarryOutID, " & _
          "                CASE WHEN VPurchOrderBill.JGridQty > isnull(VPurchBill.JGridQty, 0) " & _
@@ -45,7 +45,7 @@ Partial Public Class AccountSet
          "                        JGridQty = SUM(TOrderGrid.JGridQty), JGridAmt = SUM(TOrderGrid.JGridAmt) " & _
          "                 FROM TOrderBill LEFT OUTER JOIN " & _
          "                       TOrderGrid ON TOrderGrid.JBillID = TOrderBill.JID " & _
-         "                 WHERE TOrderBill.JBillType in(1301,1302) AND TOrderBill.JUseID <> - 1 " & _
+         "                 WHERE TOrderBill.JBillType in(1301) AND TOrderBill.JUseID <> - 1 " & _
          "                 GROUP BY TOrderBill.JID, TOrderBill.JBillType, TOrderBill.JBillDate, " & _
          "                        TOrderBill.JBillCode, TOrderBill.JDeptID, TOrderBill.JStockID, " & _
          "                        TOrderBill.JHandleID, TOrderBill.JChkrID, TOrderBill.JSupClientID,JColorName, " & _
@@ -98,9 +98,9 @@ Partial Public Class AccountSet
            "    JGridPrice=case VSaleOrderBill.JGridQty when 0 then 0 else round(VSaleOrderBill.JGridAmt/VSaleOrderBill.JGridQty,6) end, " & _
            "    VSaleOrderBill.JGridAmt, " & _
            "    JCarryOutQty=isnull(VSaleBill.JGridQty,0.0),	" & _
-           "	JCarryOut1Amt= isnull(VSaleBill.JGridQty,0.0) * isnull(round(VSaleOrderBill.JGridAmt/VSaleOrderBill.JGridQty,6),0), " & _
+           "	JCarryOut1Amt= isnull(VSaleBill.JGridQty,0.0) * isnull(round(VSaleOrderBill.JGridAmt/nullif(VSaleOrderBill.JGridQty,0),6),0), " & _
            "     JBalanceQty=VSaleOrderBill.JGridQty-isnull(VSaleBill.JGridQty,0.0),   " & _
-           " JBalanceAmt= VSaleOrderBill.JGridAmt-isnull(VSaleBill.JGridQty,0.0) * isnull(round(VSaleOrderBill.JGridAmt/VSaleOrderBill.JGridQty,6),0), " & _
+           " JBalanceAmt= VSaleOrderBill.JGridAmt-isnull(VSaleBill.JGridQty,0.0) * isnull(round(VSaleOrderBill.JGridAmt/nullif(VSaleOrderBill.JGridQty,0),6),0), " & _
            "    JCarryOutID=case when VSaleOrderBill.JGridQty>isnull(VSaleBill.JGridQty,0) then 0 else 1 end, " & _
            "	JCarryOutStatus=case when VSaleOrderBill.JGridQty>isnull(VSaleBill.JGridQty,0) then '未完成' else '完成' end, " & _
            "	JUseAuxID=case when (JAuxClassID1 > 0 or JAuxClassID2 > 0 or JUseAuxID > 0) then 1 else 0 end" & _
@@ -178,14 +178,14 @@ Partial Public Class AccountSet
         "                    set @iAux1402=-1      " & _
         "                    select top 0 JDeptID=0,JStockID=0,JClassID=0,JGoodsID=0,JAuxAttID1=0,JAuxAttID2=0,JStockQty=convert(dec(18,6),0),JNoUse=0 into #TAuxGoodsStock      " & _
         "                	insert into #TAuxGoodsStock      " & _
-        "                    exec CCoreAuxGoodsStockCost '''+@sDeptID+''','''+@sStockID+''','''+@sGoodsID+''',@NeedCost=0       " & _
+        "                    exec CCoreAuxGoodsStockCost @sDeptID='''+@sDeptID+''',@sStockID='''+@sStockID+''',@sGoodsID='''+@sGoodsID+''',@NeedCost=0       " & _
         "                end      " & _
         "                else      " & _
         "                begin      " & _
         "                    set @iAux1402=0      " & _
         "                	select top 0 JDeptID=0,JStockID=0,JGoodsID=0,JStockQty=convert(dec(18,6),0)  into #TGoodsStock      " & _
         "                 	insert into #TGoodsStock      " & _
-        "                	exec CCoreGoodsStockCost  '''+@sDeptID+''','''+@sStockID+''','''+@sGoodsID+''',@NeedCost=0       " & _
+        "                	exec CCoreGoodsStockCost  @sDeptID='''+@sDeptID+''',@sStockID='''+@sStockID+''',@sGoodsID='''+@sGoodsID+''',@NeedCost=0       " & _
         "                end       " & _
         "                select TSaleGrid.JDeptID,TSaleGrid.JGoodsID,TSaleGrid.JAuxAttID1,TSaleGrid.JAuxAttID2,      " & _
         "                JGoodsCode,JGoodsName=case TSaleGrid.JAuxAttID1 when -1 then JGoodsName+''[销售调价单]'' else JGoodsName end,      " & _
@@ -236,7 +236,7 @@ Partial Public Class AccountSet
         "                   left outer join tgoods on tgoods.jid=TSaleGrid.jgoodsid       " & _
         "                   left outer join tbasicsort on tbasicsort.jid=tgoods.jclassid    " & _
         "                   left outer join (   " & _
-        "                  	 select jid=max(tstockiobill.jid), JDeptBillID=JDeptID,JLastGoodsID=JGoodsID,JLastPrice=(max(jgridprice*JDiscRate)) from  tstockiobill    " & _
+        "                  	 select jid=max(tstockiobill.jid), JDeptBillID=JDeptID,JLastGoodsID=JGoodsID,JLastPrice=(select top 1 jgridprice*JDiscRate from tstockiogrid g2 inner join tstockiobill b2 on b2.jid=g2.jbillid where b2.JDeptID=tstockiobill.JDeptID and g2.JGoodsID=tstockiogrid.JGoodsID and b2.jbilltype in(1101,1102,1106) and b2.JUseID<>-1 order by b2.jid desc) from  tstockiobill    " & _
         "                  	 left outer join tstockiogrid   " & _
         "                  	 on jbillid=tstockiobill.jid   " & _
         "                  	 where jbilltype in(1101,1102,1106) and TStockIOBill.JUseID<>-1    " & _
