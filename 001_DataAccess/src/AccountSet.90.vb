@@ -522,11 +522,11 @@ Partial Public Class AccountSet
               "	UNION ALL " & _
               "	SELECT 61846, 30, 'JDeptName', '所属机构', '所属机构', 30, 1, 1, 1, 30 " & _
               "	UNION ALL " & _
-              "	SELECT 61846, 40, 'JAssetCode', '固定资产编号', '固定资产编号', 25, 1, 1, 1, 25 " & _
+              "	SELECT 61846, 40, 'JFixAssetCode', '固定资产编号', '固定资产编号', 25, 1, 1, 1, 25 " & _
               "	UNION ALL " & _
-              "	SELECT 61846, 50, 'JAssetName', '固定资产名称', '固定资产名称', 25, 1, 1, 1, 25 " & _
+              "	SELECT 61846, 50, 'JFixAssetName', '固定资产名称', '固定资产名称', 25, 1, 1, 1, 25 " & _
               "	UNION ALL " & _
-              "	SELECT 61846, 60, 'JFixAssetClassName', '固定资产类别', '固定资产类别', 25, 1, 1, 1, 25 " & _
+              "	SELECT 61846, 60, 'JFixAssetClass', '固定资产类别', '固定资产类别', 25, 1, 1, 1, 25 " & _
               "	UNION ALL " & _
               "	SELECT 61846, 70, 'JFixAssetOpenAmt', '期初余额', '期初余额', 20, 1, 1, 1, 20 " & _
               "	UNION ALL " & _
@@ -556,7 +556,7 @@ Partial Public Class AccountSet
               "	UNION ALL   " & _
               "	 SELECT 61847, 30, 'JFixAssetName', '固定资产名称', '固定资产名称', 25, 1, 1, 1, 25    " & _
               "	UNION ALL   " & _
-              "	 SELECT 61847, 40, 'FixAssetClassName', '固定资产类别', '固定资产类别', 25, 1, 1, 1, 25    " & _
+              "	 SELECT 61847, 40, 'JFixAssetClassName', '固定资产类别', '固定资产类别', 25, 1, 1, 1, 25    " & _
               "	UNION ALL   " & _
               "	 SELECT 61847, 50, 'JModel', '规格', '规格', 30, 1, 1, 1, 30    " & _
               "	UNION ALL   " & _
@@ -1197,6 +1197,8 @@ Partial Public Class AccountSet
             "           FROM   TFixAsset " & _
             "           WHERE  JAddType       = 1 " & _
             "                  AND JIsCleanup = 0 " & _
+            "                  AND (YEAR(JInAccDate) * 100 + MONTH(JInAccDate)) >= @BeginYM " & _
+            "                  AND (YEAR(JInAccDate) * 100 + MONTH(JInAccDate)) <= @EndYM " & _
             "           UNION ALL " & _
             " " & _
             "           SELECT JYear                  = YEAR(JBillDate), " & _
@@ -1262,6 +1264,7 @@ Partial Public Class AccountSet
             "           FROM   TFixAssetDecrease " & _
             "           WHERE  (YEAR(JBillDate) * 100 + MONTH(JBillDate))     >= @BeginYM " & _
             "                  AND (YEAR(JBillDate) * 100 + MONTH(JBillDate)) <= @EndYM " & _
+            "                  AND JUseID >= 0 " & _
             "       ) AS aa " & _
             "       LEFT OUTER JOIN TFixAsset " & _
             "            ON  TFixAsset.JID = aa.JFixAssetID " & _
@@ -1424,6 +1427,8 @@ Partial Public Class AccountSet
                 "                           FROM   TFixAssetAccHist  " & _
                 "                       ) TFAA " & _
                 "            ON  TFAA.JFixAssetID = TD.JFixAssetID " & _
+                "                AND TFAA.JYear = TD.JYear " & _
+                "                AND TFAA.JMonth = TD.JMonth " & _
                 "UNION ALL " & _
                 "SELECT JFixAssetID = JFixAssetID, " & _
                 "       JSummary = CASE JChangeType " & _
@@ -1463,6 +1468,7 @@ Partial Public Class AccountSet
                 "       JNetAmt = JNewOpenAmt - JNewDepreciationAmt " & _
                 "FROM   TFixAssetChangeBill " & _
                 "WHERE  JChangeType IN (0, 3) " & _
+                "       AND JUseID >= 0 " & _
                 "UNION ALL " & _
                 "SELECT JFixAssetID = JFixAssetID, " & _
                 "       JSummary = '资产减少', " & _
@@ -1477,6 +1483,7 @@ Partial Public Class AccountSet
                 "       JDepreciation = 0.0, " & _
                 "       JNetAmt = 0.0 " & _
                 "FROM   TFixAssetDecrease " & _
+                "WHERE  JUseID >= 0 " & _
                 "UNION ALL " & _
                 "SELECT JFixAsset = JID, " & _
                 "       JSummary = '新增资产', " & _
