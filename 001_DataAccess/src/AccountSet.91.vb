@@ -117,6 +117,8 @@ Partial Public Class AccountSet
             "           FROM   TFixAsset " & _
             "           WHERE  JAddType       = 1 " & _
             "                  AND JIsCleanup = 0 " & _
+            "                  AND (YEAR(JInAccDate) * 100 + MONTH(JInAccDate)) >= @BeginYM " & _
+            "                  AND (YEAR(JInAccDate) * 100 + MONTH(JInAccDate)) <= @EndYM " & _
             "           UNION ALL " & _
             "           SELECT JYear                  = YEAR(JBillDate), " & _
             "                  JMonth                 = MONTH(JBillDate), " & _
@@ -185,6 +187,7 @@ Partial Public Class AccountSet
             "           FROM   TFixAssetDecrease " & _
             "           WHERE  (YEAR(JBillDate) * 100 + MONTH(JBillDate))     >= @BeginYM " & _
             "                  AND (YEAR(JBillDate) * 100 + MONTH(JBillDate)) <= @EndYM " & _
+            "                  AND JUseID >= 0 " & _
             "       ) AS aa " & _
             "       LEFT OUTER JOIN TFixAsset  " & _
             "            ON  TFixAsset.JID = aa.JFixAssetID " & _
@@ -256,11 +259,11 @@ Partial Public Class AccountSet
             "            WHEN 1 THEN '本期增加' " & _
             "            WHEN 2 THEN '原始资产' " & _
             "       END          AS JAddTypeName, " & _
-            "       JISCleanup =  CASE TFixAsset.JIsCleanup " & _
-            "                  WHEN NULL THEN 0 " & _
+            "       JISCleanup =  CASE " & _
+            "                  WHEN TFixAsset.JIsCleanup IS NULL THEN 0 " & _
             "                  ELSE TFixAsset.JIsCleanup " & _
             "             END, " & _
-            "             Case TFixAsset.JIsCleanup WHEN 0 THEN '未清理' WHEN 1 THEN '已清理' END AS JIsCleanupName " & _
+            "             Case ISNULL(TFixAsset.JIsCleanup, 0) WHEN 0 THEN '未清理' WHEN 1 THEN '已清理' END AS JIsCleanupName " & _
             "FROM   TFixAsset " & _
             "       LEFT OUTER JOIN TAccount  " & _
             "            ON  TFixAsset.JFixAccID = TAccount.JID " & _
@@ -321,14 +324,14 @@ Partial Public Class AccountSet
                              "                   set @iAux1402=-1      " & _
                              "                   select top 0 JDeptID=0,JStockID=0,JClassID=0,JGoodsID=0,JAuxAttID1=0,JAuxAttID2=0,JStockQty=convert(dec(18,6),0),JNoUse=0 into #TAuxGoodsStock      " & _
                              "               	insert into #TAuxGoodsStock      " & _
-                             "                   exec CCoreAuxGoodsStockCost '''+@sDeptID+''','''+@sStockID+''','''+@sGoodsID+''',@NeedCost=0       " & _
+                             "                   exec CCoreAuxGoodsStockCost @sDeptID='''+@sDeptID+''',@sStockID='''+@sStockID+''',@sGoodsID='''+@sGoodsID+''',@NeedCost=0       " & _
                              "               end      " & _
                              "               else      " & _
                              "               begin      " & _
                              "                   set @iAux1402=0      " & _
                              "               	select top 0 JDeptID=0,JStockID=0,JGoodsID=0,JStockQty=convert(dec(18,6),0)  into #TGoodsStock      " & _
                              "                	insert into #TGoodsStock      " & _
-                             "               	exec CCoreGoodsStockCost  '''+@sDeptID+''','''+@sStockID+''','''+@sGoodsID+''',@NeedCost=0       " & _
+                             "               	exec CCoreGoodsStockCost  @sDeptID='''+@sDeptID+''',@sStockID='''+@sStockID+''',@sGoodsID='''+@sGoodsID+''',@NeedCost=0       " & _
                              "               end       " & _
                              "               select TSaleGrid.JDeptID,TSaleGrid.JGoodsID,TSaleGrid.JAuxAttID1,TSaleGrid.JAuxAttID2,      " & _
                              "               JGoodsCode,JGoodsName=case TSaleGrid.JAuxAttID1 when -1 then JGoodsName+''[销售调价单]'' else JGoodsName end,      " & _
@@ -379,7 +382,7 @@ Partial Public Class AccountSet
                              "               left outer join tgoods on tgoods.jid=TSaleGrid.jgoodsid       " & _
                              "               left outer join tbasicsort on tbasicsort.jid=tgoods.jclassid    " & _
                              "               left outer join (   " & _
-                             "  			 select jid=max(tstockiobill.jid), JDeptBillID=JDeptID,JLastGoodsID=JGoodsID,JLastPrice=(max(jgridprice*JDiscRate)) from  tstockiobill    " & _
+                             "  			 select jid=max(tstockiobill.jid), JDeptBillID=JDeptID,JLastGoodsID=JGoodsID,JLastPrice=(select top 1 jgridprice*JDiscRate from tstockiogrid g2 inner join tstockiobill b2 on b2.jid=g2.jbillid where b2.JDeptID=tstockiobill.JDeptID and g2.JGoodsID=tstockiogrid.JGoodsID and b2.jbilltype in(1101,1102,1106) and b2.JUseID<>-1 order by b2.jid desc) from  tstockiobill    " & _
                              "  			 left outer join tstockiogrid   " & _
                              "  			 on jbillid=tstockiobill.jid   " & _
                              "  			 where jbilltype in(1101,1102,1106) and TStockIOBill.JUseID<>-1    " & _
@@ -560,7 +563,7 @@ Partial Public Class AccountSet
             "	JGridAmt=TPosGrid.JPointSalePrice*TPosGrid.JGridQty,   " & _
             "                    JDiscAmt=TPosGrid.JPointSalePrice*TPosGrid.JGridQty-TPosGrid.JGridAmt,   " & _
             "                    JDiscRate=case when TPosGrid.JPointSalePrice*TPosGrid.JGridQty=0 then 0.0   " & _
-            "                            else TPosGrid.JGridAmt/TPosGrid.JPointSalePrice*TPosGrid.JGridQty end ,   " & _
+            "                            else TPosGrid.JGridAmt/(TPosGrid.JPointSalePrice*TPosGrid.JGridQty) end ,   " & _
             "                    JCardID=JSaveCardID,JCardCode=JCreditCardNO,   " & _
             "                    JCardSubAmt=case when JSaveCardID >0 then JGridAmt else 0.0 end ,   " & _
             "	TPosGrid.JHandleID,   " & _
@@ -607,7 +610,7 @@ Partial Public Class AccountSet
             "	JGridAmt=TPosGridHist.JPointSalePrice*TPosGridHist.JGridQty,   " & _
             "                    JDiscAmt=TPosGridHist.JPointSalePrice*TPosGridHist.JGridQty-TPosGridHist.JGridAmt,   " & _
             "                    JDiscRate=case when TPosGridHist.JPointSalePrice*TPosGridHist.JGridQty=0 then 0.0   " & _
-            "                            else TPosGridHist.JGridAmt/TPosGridHist.JPointSalePrice*TPosGridHist.JGridQty end ,   " & _
+            "                            else TPosGridHist.JGridAmt/(TPosGridHist.JPointSalePrice*TPosGridHist.JGridQty) end ,   " & _
             "                    JCardID=JSaveCardID,JCardCode=JCreditCardNO,   " & _
             "                    JCardSubAmt=case when JSaveCardID >0 then JGridAmt else 0.0 end ,   " & _
             "	TPosGridHist.JHandleID,   " & _
@@ -930,6 +933,7 @@ Partial Public Class AccountSet
         Dim ReadPosExcel As New BinaryReader(ostream)
         Dim bytesPosExcel As Byte()
         bytesPosExcel = ReadPosExcel.ReadBytes(CInt(ostream.Length))
+        ReadPosExcel.Close()
 
         tmpDs = PSelectDSWithTrans("TPosExcelPrint", "")
         tmpDr = tmpDs.Tables(0).NewRow
