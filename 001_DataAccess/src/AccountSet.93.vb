@@ -483,7 +483,7 @@ Partial Public Class AccountSet
             "TOrderBill.JMemo,             " & _
             "TOrderBill.JProductDaten,TOrderBill.JCompleteDaten,              " & _
             "JFeedBack =case when TOrderBill.JBilltype=1301 and TOrderBill.JSupplyType>0 then                       " & _
-            "case when JChkrID2 >0 then '未反馈' else '未反馈' end                  " & _
+            "case when JChkrID2 >0 then '已反馈' else '未反馈' end                  " & _
             "else '' end,   " & _
             "TOrderBill.JReply,   " & _
             "JReplyText=case TOrderBill.JReply when 0 then '未回复' when 1 then '已回复' else '' end, " & _
