@@ -149,8 +149,8 @@ Partial Public Class AccountSet
                 "            set @sSQL ='declare @iyear int " & _
                 "                declare @imonth int " & _
                 "                 " & _
-                "                set select @iyear=jpara from tsystempara where jid=41006 " & _
-                "                set select @imonth=jpara from tsystempara where jid=41007 " & _
+                "                select @iyear=jpara from tsystempara where jid=41006 " & _
+                "                select @imonth=jpara from tsystempara where jid=41007 " & _
                 "                select TAuxGoodsStock.JDeptID,TAuxGoodsStock.JStockID,TGoods.JClassID,TAuxGoodsStock.JGoodsID,  " & _
                 "                        TAuxGoodsStock.JAuxAttID1,TAuxGoodsStock.JAuxAttID2,JStockQty=sum(TAuxGoodsStock.JStockQty)," & _
                 "                TGoods.JNoUse " & _
@@ -393,7 +393,7 @@ Partial Public Class AccountSet
   "  select JGoodsID,JYear,JMonth,JStockID,JDeptID,JStockAmt,JStockQty,0,0,0,0,jstockamt,jstockqty,JStockPrice " & _
   " from #tmpVCurStockAcc" & _
   " declare @CurMonth int " & _
- " set select @CurMonth=JPara from tsystempara where jid=41007" & _
+ " select @CurMonth=JPara from tsystempara where jid=41007" & _
  " if @curmonth =12" & _
 " update TStockAcc set JYear=JYear+1,JMonth=1" & _
  " else  update TStockAcc set JMonth=JMonth+1 "
@@ -536,7 +536,7 @@ Partial Public Class AccountSet
           " select JGoodsID,JAuxAttID1,JAuxAttID2,JYear,JMonth,JStockID,JDeptID,JStockamt,JStockqty,0,0," & _
           " 0,0,JStockamt,JStockqty  from #tmpVCurStockAccAux" & _
           " declare @CurMonth int " & _
-          " set select @CurMonth=JPara from tsystempara where jid=41007 " & _
+          " select @CurMonth=JPara from tsystempara where jid=41007 " & _
           "if @curmonth =12 " & _
           " update TStockAuxAcc set JYear=JYear+1,JMonth=1 " & _
           "else  update TStockAuxAcc set JMonth=JMonth+1 "
