@@ -27,10 +27,10 @@ Partial Public Class AccountSet
                  "                CASE VPurchOrderBill.JGridQty WHEN 0 THEN 0 ELSE round(VPurchOrderBill.JGridAmt  " & _
                  "                / VPurchOrderBill.JGridQty, 6) END AS JGridPrice, VPurchOrderBill.JGridAmt,  " & _
                  "                ISNULL(VPurchBill.JGridQty, 0.0) AS JCarryOutQty, ISNULL(VPurchBill.JGridQty, 0.0)  " & _
-                 "                * ISNULL(ROUND(VPurchOrderBill.JGridAmt / VPurchOrderBill.JGridQty, 6), 0)  " & _
+                 "                * ISNULL(ROUND(VPurchOrderBill.JGridAmt / NULLIF(VPurchOrderBill.JGridQty, 0), 6), 0)  " & _
                  "                AS JCarryOut1Amt, VPurchOrderBill.JGridQty - ISNULL(VPurchBill.JGridQty, 0.0)  " & _
                  "                AS JBalanceQty, VPurchOrderBill.JGridAmt - ISNULL(VPurchBill.JGridQty, 0.0)  " & _
-                 "                * ISNULL(ROUND(VPurchOrderBill.JGridAmt / VPurchOrderBill.JGridQty, 6), 0)  " & _
+                 "                * ISNULL(ROUND(VPurchOrderBill.JGridAmt / NULLIF(VPurchOrderBill.JGridQty, 0), 6), 0)  " & _
                  "                AS JBalanceAmt, CASE WHEN VPurchOrderBill.JGridQty > isnull(VPurchBill.JGridQty,  " & _
                  "                0) THEN 0 ELSE 1 END AS JCarryOutID,  " & _
                  "                CASE WHEN VPurchOrderBill.JGridQty > isnull(VPurchBill.JGridQty, 0)  " & _
@@ -145,7 +145,7 @@ Partial Public Class AccountSet
                                           "         	        union all " & _
                                           "                 	        select JID=TPosBillHist.JBillID,JMachineID,JStockID,JInputrID,JChkrID=0,JHandleID,JBillType=1207,JBillDate,JBillCode=CONVERT(varchar(20),JSequenceID), " & _
                                           "            	        JSupClientID,JDeptID=0,JSecondDeptID=0,JUseID=0,JBillAmt=JCollectAmt from TPosBillHist " & _
-"          left outer join (select JBillID,JCollectAmt from tposcollectgridhist  			where JSettlementID IN(select JID from TPosSettlement where JMarkID=2)) as tposcollectgridhist 			on tposcollectgridhist.JBillID=TPosBillHist.JID where JSupClientID >0     	        ) as TPosBill   " & _
+"          left outer join (select JBillID,JCollectAmt from tposcollectgridhist  			where JSettlementID IN(select JID from TPosSettlement where JMarkID=2)) as tposcollectgridhist 			on tposcollectgridhist.JBillID=TPosBillHist.JBillID where JSupClientID >0     	        ) as TPosBill   " & _
 "            	left outer join TSupClient as TSupClient on TSupClient.JID=TPosBill.JSupClientID " & _
                                           "              	left outer join TStock as TStock on TStock.JID=TPosBill.JStockID" & _
                                           "      )" & _
