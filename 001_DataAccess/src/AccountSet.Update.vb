@@ -91,7 +91,7 @@ Partial Public Class AccountSet
                  " insert into TCustomFieldsName values(12431,'JSalePrice3','JSale3Price','会员价','会员价')  " & _
                  " insert into TCustomFieldsName values(12432,'JSalePrice4','JSale4Price','单价4','单价4')  " & _
                  " insert into TCustomFieldsName values(12433,'JSalePrice5','JSale5Price','单价5','单价5')  " & _
-                 " insert into TCustomFieldsName values(12449,'JSalePrice6','JSale6Price','单价5','单价5')  " & _
+                 " insert into TCustomFieldsName values(12449,'JSalePrice6','JSale6Price','单价6','单价6')  " & _
                  " insert into TCustomFieldsName values(12450,'JSalePrice7','JSale7Price','单价7','单价7')  " & _
                  " "
         ' One batch of inserts into the freshly created, empty table, so no key clash with older
@@ -272,7 +272,7 @@ Partial Public Class AccountSet
                     " JCarryOutStatus=case VStockInBill.JRedKey when 0 then  " & _
                     " case when VStockInBill.JAuxQty>isnull(VPurchBill.JAuxQty,0) then 0 else 1 end else   " & _
                     " case when VStockInBill.JAuxQty<isnull(VPurchBill.JAuxQty,0) then 0 else 1 end end   " & _
-                    " from (select TStockIOBill.JID,TStockIOBill.JBillType,JRedKey=1,TStockIOBill.JUseID,TStockIOGridAux.JGoodsID, " & _
+                    " from (select TStockIOBill.JID,TStockIOBill.JBillType,JRedKey=TStockIOBill.JRedKey,TStockIOBill.JUseID,TStockIOGridAux.JGoodsID, " & _
                     "      TStockIOGridAux.JAuxAttID1,TStockIOGridAux.JAuxAttID2,JAuxQty=sum(TStockIOGridAux.JAuxQty) " & _
                     "      from TStockIOBill " & _
                     "      left outer join TStockIOGridAux on TStockIOGridAux.JBillID=TStockIOBill.JID " & _
