@@ -67,7 +67,7 @@ Partial Public Class AccountSet
                 End If
             End If
         Catch ex As Exception
-
+            PSqlExceptionHandle(ex.ToString)
         Finally
             objConnection.Close()
         End Try
