@@ -63,13 +63,13 @@ Partial Public Class AccountSet
             sSql = " Drop proc CCostPriceForAvg"
             PRunTransCmd(sSql)
         End If
-        sSql = " create  proc CCostPriceForAvg (@sMachineCode varchar(100)='',@sDeptID varchar(200)='', " & _
-                                            "@sGoodsID varchar(1000)='',@sFields varchar(5000)='', " & _
+        sSql = " create  proc CCostPriceForAvg (@sMachineCode varchar(100)='',@sDeptID varchar(8000)='', " & _
+                                            "@sGoodsID varchar(8000)='',@sFields varchar(5000)='', " & _
                                             "@sBeginYM int=0,@sEndYM int=0) " & _
                       "  as  " & _
                  "  SET NOCOUNT ON " & _
-                 "  declare @sSeleCon varchar(200) " & _
-                 "  declare @sSeleCon2 varchar(200) " & _
+                 "  declare @sSeleCon varchar(8000) " & _
+                 "  declare @sSeleCon2 varchar(8000) " & _
                  "  declare @sSql varchar(8000) " & _
                  "  declare @sBuildTable varchar(100) " & _
                  "  set @sSeleCon='' " & _
@@ -83,7 +83,7 @@ Partial Public Class AccountSet
                  "			set @sTmp=''''  " & _
                  "			select @sTmp=@sTmp +convert(varchar(100), JID)+'','' from  tdepartment where JIndieDeptID in  " & _
                  "			(  select JIndieDeptID from tdepartment where jid in ('+ @sDeptID+'))' " & _
-                 "			exec sp_executesql @sSql1,N'@sTmp varchar(2000) output',@sTmpDeptID output " & _
+                 "			exec sp_executesql @sSql1,N'@sTmp varchar(8000) output',@sTmpDeptID output " & _
                  "			if len(@sTmpDeptID)>0  " & _
                  "			begin  " & _
                  "			  set @sTmpDeptID=substring(@sTmpDeptID,1,len(@sTmpDeptID)-1)  " & _
@@ -114,15 +114,15 @@ Partial Public Class AccountSet
                  "            else TmpIndieDeptCost.JCostPrice end' " & _
                  " declare @iCurYear int " & _
                  " declare @iCurMonth int" & _
-                 " set select @iCuryear=jpara from tsystempara where jid=41006" & _
-                 " set select @iCurmonth=jpara from tsystempara where jid=41007" & _
+                 " select @iCuryear=jpara from tsystempara where jid=41006" & _
+                 " select @iCurmonth=jpara from tsystempara where jid=41007" & _
                  " if ((@iCuryear*100+@iCurmonth)>=@sBeginYM and (@iCuryear*100+@iCurmonth)<=@sEndYM) or @sEndYM='0'" & _
                  " begin" & _
                  "   set @sSql= '  " & _
                   " 	declare @iYear int" & _
                  " 	declare @iMonth int" & _
-                 " 	set select @iyear=jpara from tsystempara where jid=41006" & _
-                 " 	set select @imonth=jpara from tsystempara where jid=41007 " & _
+                 " 	select @iyear=jpara from tsystempara where jid=41006" & _
+                 " 	select @imonth=jpara from tsystempara where jid=41007 " & _
                  "          " & _
                  "          insert into ' + @sBuildTable+ '  " & _
                  "  	 select " & _
