@@ -127,7 +127,7 @@ Partial Public Class AccountSet
     End Sub
 
     ''' <summary>
-    ''' Gives every entry of VUserAndGroup a starter dashboard: balance-sheet items in section
+    ''' Gives each entry of VUserAndGroup with a listed identity a starter dashboard: balance-sheet items in section
     ''' 1, profit items in section 2 and voucher items in section 3. The item lists are picked
     ''' by JIdentityID.
     ''' </summary>
@@ -202,6 +202,10 @@ Partial Public Class AccountSet
 
                         '记账凭证表
                         iColID3 = New Integer() {61204, 61208, 61206}
+
+                    Case Else
+                        ' No item lists for this identity; the entry gets no dashboard rows.
+                        Continue For
 
                 End Select
 
