@@ -236,10 +236,8 @@ Partial Public Class AccountSet
     Private Sub PAfterCreate5_4_20060224()
         Dim sSql As String
         If PSelectDSWithTrans("sysobjects", " where name = 'TProductCodeStock'").Tables(0).Rows.Count <= 0 Then
-            ' The unique key leaves out JDeptID, but the rebuild below groups by it. The same
-            ' stock, goods and code with a positive count under two departments makes that insert
-            ' fail.
-            sSql = "CREATE TABLE TProductCodeStock( JID int IDENTITY(1,1) , JDeptID int DEFAULT 0, JStockID int DEFAULT 0, JGoodsID int DEFAULT 0, JProductCode varchar(30) DEFAULT '', PRIMARY KEY(JID), Constraint DeptStockGoodsProCode  unique (JStockID,JGoodsID,JProductCode))"
+            ' The unique key includes JDeptID, matching the grouping of the rebuild below.
+            sSql = "CREATE TABLE TProductCodeStock( JID int IDENTITY(1,1) , JDeptID int DEFAULT 0, JStockID int DEFAULT 0, JGoodsID int DEFAULT 0, JProductCode varchar(30) DEFAULT '', PRIMARY KEY(JID), Constraint DeptStockGoodsProCode  unique (JDeptID,JStockID,JGoodsID,JProductCode))"
             PRunTransCmd(sSql)
         End If
 
