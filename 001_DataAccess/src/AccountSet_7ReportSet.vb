@@ -143,7 +143,7 @@ Partial Public Class AccountSet
              "begin " & _
              " insert into TBodyCol values(61320,1,'JCode','编码','',30,1,1,0)" & _
              " insert into TBodyCol values(61320,2,'JName','名称','',30,1,1,0)" & _
-             " insert into TBodyCol values(61320,3,'JPerQty','数量','',30,1,1,0)" & _
+             " insert into TBodyCol values(61320,3,'JPerQty','人次','',30,1,1,0)" & _
              " insert into TBodyCol values(61320,4,'JGridQty','数量','',30,1,1,0)" & _
              " insert into TBodyCol values(61320,5,'JGridAmt','应收金额	','',15,1,1,0)" & _
              " insert into TBodyCol values(61320,6,'JActualAmt','实收金额','',20,1,1,0)" & _
@@ -1044,8 +1044,8 @@ Partial Public Class AccountSet
                 "		from VGoodsIOSList   " & _
                 "		where (year(JBillDate)=(select JPara from TSystemPara where JID=41006)   " & _
                 "		and month(JBillDate)=(select JPara from TSystemPara where JID=41007)) " & _
-                "                 or (year(JBillDate)=(select JPara from TSystemPara where JID=41006)   " & _
-                "		and month(JBillDate)=((select JPara from TSystemPara where JID=41007)+1))        " & _
+                "                 or (year(JBillDate)*12+month(JBillDate)=(select JPara from TSystemPara where JID=41006)*12   " & _
+                "		+(select JPara from TSystemPara where JID=41007)+1)        " & _
                 "union all" & _
                " 		select JBillType,JDeptID,JStockID,JGoodsID,JStockQty,JStockAmt" & _
                " 		from " & _
@@ -1077,8 +1077,8 @@ Partial Public Class AccountSet
                " 			as TServiceSaleGrid" & _
                " 		where((year(JBillDate)=(select JPara from TSystemPara where JID=41006)   " & _
                " 		and month(JBillDate)=(select JPara from TSystemPara where JID=41007))  " & _
-               " 		or (year(JBillDate)=(select JPara from TSystemPara where JID=41006)   " & _
-               " 		and month(JBillDate)=((select JPara from TSystemPara where JID=41007)+1)))                " & _
+               " 		or (year(JBillDate)*12+month(JBillDate)=(select JPara from TSystemPara where JID=41006)*12   " & _
+               " 		+(select JPara from TSystemPara where JID=41007)+1))                " & _
                " and TServiceSaleGrid.JGoodsID<>0          )   " & _
                   "	as VCurrentStockAcc " & _
                   "        left outer join TGoods on TGoods.JID=VCurrentStockAcc.JGoodsID   " & _
