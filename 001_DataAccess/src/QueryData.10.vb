@@ -52,11 +52,11 @@ Partial Public Class QueryData
             End If
             Select Case iJReportType
                 Case 2
-                    ds = PRunSelectCmd("exec CAccAccountGather '" + sVSelectCondition + "','" + sMakerCondition + "',1", iDALPara, False)
+                    ds = PRunSelectCmd("exec CAccAccountGather '" + sVSelectCondition.Replace("'", "''") + "','" + sMakerCondition + "',1", iDALPara, False)
                 Case 3
                     ds = PRunSelectCmd("exec CAccAccountGather ", iDALPara, False)
                 Case Else
-                    ds = PRunSelectCmd("exec CAccAccountGather '" + sVSelectCondition + "','" + sMakerCondition + "'", iDALPara, False)
+                    ds = PRunSelectCmd("exec CAccAccountGather '" + sVSelectCondition.Replace("'", "''") + "','" + sMakerCondition + "'", iDALPara, False)
             End Select
 
             Try
