@@ -192,7 +192,7 @@ Partial Public Class QueryData
                                     ' With no layers, an issue leaves a negative-quantity layer.
                                     drTmp1("JOpenQty") = -decTmpQty
                                     drTmp1("JOpenPrice") = drCurGoods.Item("JCurrentOutPrice")
-                                    drTmp1("JOpenAmt") = drCurGoods.Item("JCurrentOutAmt")
+                                    drTmp1("JOpenAmt") = -drCurGoods.Item("JCurrentOutAmt")
                                     oOpenPriceQueueDataTable.Rows.Add(drTmp1)
                                     iLastRow += 1
                                     decTmpQty = 0
