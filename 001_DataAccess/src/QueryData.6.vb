@@ -250,6 +250,8 @@ Partial Public Class QueryData
                     drNew("JCurrentOutQty") = dQty
                 End If
                 myDataSet.Tables(0).Rows.Add(drNew)
+            Else
+                Exit Try
             End If
             dsPre = myDataSet.Copy
             myDataSet.Clear()
@@ -389,6 +391,7 @@ Partial Public Class QueryData
                             drNew("JPointSaleAmt") = drNew(sStockQty) * drNew("JPointSalePrice")
                         Next
                     Catch e As Exception
+                        dsStock = Nothing
                     Finally
                         objConnection.Close()
                     End Try
