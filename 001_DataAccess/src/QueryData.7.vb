@@ -131,7 +131,7 @@ Partial Public Class QueryData
             dsReturn = oSysRowColumn.PGroupByDataTable2(dsReturn.Tables(0), sGroupByFields, "JSaleQty,JSaleAmt,JTaxAmt,JGridAmt,JCostAmt,JGPAmt" & sColName)
 
         Catch ex As Exception
-            dsReturn = Nothing
+            Throw
         End Try
         If bCompress = True Then
             Return PCompressDataSet(dsReturn)
@@ -237,7 +237,7 @@ Partial Public Class QueryData
         Try
             dsReturn = PSelectByOrderFields(sVTableName, sFields, sSelectCon, sGroupByFields, iDALPara, False)
         Catch ex As Exception
-            dsReturn = Nothing
+            Throw
         End Try
         If bCompress = True Then
             Return PCompressDataSet(dsReturn)
