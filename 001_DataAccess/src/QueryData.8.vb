@@ -63,7 +63,7 @@ Partial Public Class QueryData
             dsResult.Tables(0).AcceptChanges()
             dsResult = oSysRowColumn.PGroupByDataTable2(dsResult.Tables(0), sGroupByFields, "JSaleQty,JSaleAmt,JTaxAmt,JGridAmt,JCostAmt,JGPAmt")
         Catch er As Exception
-            dsResult = Nothing
+            Throw
         End Try
 
         If bCompress Then
@@ -103,7 +103,7 @@ Partial Public Class QueryData
             End If
             dsResult.Tables(0).AcceptChanges()
         Catch er As Exception
-            dsResult = Nothing
+            Throw
         End Try
         If bCompress Then
             Return PCompressDataSet(dsResult)
