@@ -85,7 +85,7 @@ Partial Public Class QueryData
             '--------------------------------------------------------------------------------------------------------------------------------------------------------------
             '查找出前次库存的日期范围
             sBeginDate = C_YEAR.ToString & "-" & C_MONTH.ToString & "-" & "01"
-            sMyMinCon = " where (JBillDate between '" & C_YEAR.ToString & "-" & C_MONTH.ToString & "-" & "01" & "' and '" & sMyFirstDate & "')" & sMyAddCon
+            sMyMinCon = " where (JBillDate >= '" & C_YEAR.ToString & "-" & C_MONTH.ToString & "-" & "01" & "' and JBillDate < '" & sMyFirstDate & "')" & sMyAddCon
 
 
             sMySql = " select VGoodsIOSListByFirstIn.JID,VGoodsIOSListByFirstIn.JGridID,VGoodsIOSListByFirstIn.JBillType,VGoodsIOSListByFirstIn.JOperType," & _
@@ -121,11 +121,13 @@ Partial Public Class QueryData
 
                 DS2.Tables(0).Columns("JBillDateID").ColumnName = "JBillDate"
 
-                Call PUpdate(DS2, iDALPara)
+                If PUpdate(DS2, iDALPara) < 0 Then
+                    Throw New Exception("写入临时表出错")
+                End If
             End If
 
             '计算本月本金额的单据-------------------------------------------------------------------------
-            sMyMinCon = " where (JBillDate between '" & sMyFirstDate & "' and '" & Format(CType(sMyLastDate, Date).AddDays(1), "yyyy-MM-dd") & "')" & sMyAddCon
+            sMyMinCon = " where (JBillDate >= '" & sMyFirstDate & "' and JBillDate < '" & Format(CType(sMyLastDate, Date).AddDays(1), "yyyy-MM-dd") & "')" & sMyAddCon
             sMySql = " select VGoodsIOSListByFirstIn.JID,VGoodsIOSListByFirstIn.JGridID,VGoodsIOSListByFirstIn.JBillType,VGoodsIOSListByFirstIn.JOperType," & _
                     " JBillDate,JBillDateID=year(VGoodsIOSListByFirstIn.JBillDate)*10000+month(VGoodsIOSListByFirstIn.JBillDate)*100+day(VGoodsIOSListByFirstIn.JBillDate)," & _
                     " VGoodsIOSListByFirstIn.JDeptID,VGoodsIOSListByFirstIn.JStockID,VGoodsIOSListByFirstIn.JSecondStockID,VGoodsIOSListByFirstIn.JClassID,VGoodsIOSListByFirstIn.JGoodsID, VGoodsIOSListByFirstIn.JGoodsCode,VGoodsIOSListByFirstIn.JGoodsName,VGoodsIOSListByFirstIn.JModel,VGoodsIOSListByFirstIn.JUnit," & _
@@ -154,7 +156,9 @@ Partial Public Class QueryData
                 DS3.Tables(0).Columns.Remove("JGridID")
                 DS3.Tables(0).Columns.Remove("JBillDate")
                 DS3.Tables(0).Columns("JBillDateID").ColumnName = "JBillDate"
-                Call PUpdate(DS3, iDALPara)
+                If PUpdate(DS3, iDALPara) < 0 Then
+                    Throw New Exception("写入临时表出错")
+                End If
             End If
 
             '先将期初统计完成
@@ -325,7 +329,7 @@ Partial Public Class QueryData
             sMySql = " drop table " & sBillTable
             PRunSelectCmdNoReturn(sMySql, iDALPara)
         Catch ex As Exception
-
+            Throw
         End Try
 
         If bCompress = True Then
@@ -345,13 +349,14 @@ Partial Public Class QueryData
 
         If iBuildID >= 0 Then
             Try
+                objTrans = Nothing
                 objConnection.Open()
                 objTrans = objConnection.BeginTransaction
                 PUpdate = PUpdateByBuildCommand(UpDataSet1)
                 objTrans.Commit()
             Catch ex As Exception
                 '修改出错回退
-                objTrans.Rollback()
+                If objTrans IsNot Nothing Then objTrans.Rollback()
                 iDBID = -25005
                 PUpdate = iDBID
             Finally
