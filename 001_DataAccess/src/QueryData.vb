@@ -24,6 +24,7 @@ Partial Public Class QueryData
          "'VSettleRelationGrid','VSettleJointSaleGrid','VMemberCardIssueGrid','VShiftRecordGrid','VPosAdjGrid','VProductCodeReplaceGrid','VRepairGrid') order by name"
         sVTableName = "AllTable"
         PSelect()
+        If MyDataSet Is Nothing Then Return Nothing
         ' Copy it, because each PSelect in the loop below replaces MyDataSet.
         Dim dsTemp As DataSet = MyDataSet.Copy
         ' One slot per name found. With zero names the array is empty.
