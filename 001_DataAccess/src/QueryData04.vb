@@ -13,10 +13,10 @@ Partial Public Class QueryData : Inherits TransBasic : Implements IQueryData
                 objConnection.Open()
                 Dim oRow As DataRow
                 For Each oRow In oGridDS.Tables(0).Select
-                    PGetInOutPriceByBill(oBillDS.Tables(0).Rows(0), oRow, oGridDS.Tables(0).Rows(0).Item("JGoodsID"), False, dMemberDiscRate, bUsePromoSale)
+                    PGetInOutPriceByBill(oBillDS.Tables(0).Rows(0), oRow, oRow.Item("JGoodsID"), False, dMemberDiscRate, bUsePromoSale)
                 Next
             Catch ex As Exception
-
+                Throw
             Finally
                 objConnection.Close()
             End Try
@@ -94,7 +94,7 @@ Partial Public Class QueryData : Inherits TransBasic : Implements IQueryData
                     Next
                 End If
             Catch ex As Exception
-
+                oGridDS = Nothing
             Finally
                 objConnection.Close()
             End Try
@@ -166,7 +166,7 @@ Partial Public Class QueryData : Inherits TransBasic : Implements IQueryData
                 sSqlText = ""
                 Select Case iSettleType
                     Case 0
-                        sSqlText = "Select TPosGridHist.JID,JBillType=1207,JBillDate,JBillCode=convert(varchar(6),JSequenceID), " _
+                        sSqlText = "Select TPosGridHist.JID,JBillType=1207,JBillDate,JBillCode=convert(varchar(20),JSequenceID), " _
                                  & "        JGoodsID,JGoodsCode,JGoodsName,JModel,JUnit,JGridQty,JGridPrice =case JGridQty when 0 then 0 else JGridAmt/JGridQty end,JBillAmt=JGridAmt	from TPosGridHist  	" _
                                  & "LEFT OUTER JOIN TPosBillHist on TPosGridHist.JBillID = TPosBillHist.JBillID  " _
                                  & "        LEFT OUTER JOIN TGoods on TPosGridHist.JGoodsID = TGoods.JID  " _
@@ -185,7 +185,7 @@ Partial Public Class QueryData : Inherits TransBasic : Implements IQueryData
                                  & " and JGoodsID in (Select JGoodsID from TReturnContractJoinGrid Where JBillID =  " & iContractBillID & ") "
 
                     Case 1
-                        sSqlText = "Select TPosGridHist.JID,JBillType=1207,JBillDate,JBillCode=convert(varchar(6),JSequenceID), " _
+                        sSqlText = "Select TPosGridHist.JID,JBillType=1207,JBillDate,JBillCode=convert(varchar(20),JSequenceID), " _
                                  & "        JGoodsID,JGoodsCode,JGoodsName,JModel,JUnit,JGridQty,JGridPrice =case JGridQty when 0 then 0 else JGridAmt/JGridQty end,JBillAmt=JGridAmt	from TPosGridHist  	" _
                                  & "LEFT OUTER JOIN TPosBillHist on TPosGridHist.JBillID = TPosBillHist.JBillID  " _
                                  & "        LEFT OUTER JOIN TGoods on TPosGridHist.JGoodsID = TGoods.JID  " _
@@ -312,7 +312,7 @@ Partial Public Class QueryData : Inherits TransBasic : Implements IQueryData
                         oSystemLogic.PGoodsRowToRowByBarCode(oReturnGridRow, oReturnTempDs.Tables(0).Rows(0), 0)
                     End If
 
-                    sType = "select * from tproductcode where JID =(Select Max(JID) From TProductCode Where JProductCode  = '" & oProductCodeDS.Tables(0).Rows(i).Item("JProductCode") & "' " & "and JBillID in (Select JID From TStockIOBill Where JBillType in (1101,1102,1106) and JUseID >= 0) )"
+                    sType = "select * from tproductcode where JID =(Select Max(JID) From TProductCode Where JProductCode  = '" & Replace(oProductCodeDS.Tables(0).Rows(i).Item("JProductCode").ToString, "'", "''") & "' " & "and JBillID in (Select JID From TStockIOBill Where JBillType in (1101,1102,1106) and JUseID >= 0) )"
                     oReturnTempDs = Nothing
                     oReturnTempDs = PSelectWithConNoTrans(sType)
 
@@ -329,6 +329,7 @@ Partial Public Class QueryData : Inherits TransBasic : Implements IQueryData
                 Next
             End If
         Catch
+            oReturnGridDS = Nothing
         Finally
             objConnection.Close()
 
