@@ -30,6 +30,8 @@ Public Class ReBootWindows
 
     Declare Function GetCurrentProcess Lib "kernel32" () As IntPtr
 
+    Declare Function CloseHandle Lib "kernel32" (ByVal hObject As IntPtr) As Integer
+
     Declare Function ShShutDownDialog Lib "shell32" Alias "#60" _
        (ByVal YourGuess As Integer) As Integer
 
@@ -68,6 +70,8 @@ Public Class ReBootWindows
 
         ' Enable the shutdown privilege in the access token of this process.
         AdjustTokenPrivileges(hdlTokenHandle, 0, tkp, Len(tkpNewButIgnored), tkpNewButIgnored, lBufferNeeded)
+
+        If hdlTokenHandle <> IntPtr.Zero Then CloseHandle(hdlTokenHandle)
 
     End Sub
     Sub PLogOutWindows()
