@@ -9,6 +9,20 @@ Partial Public Class SingleInstance
 
 #Region "Interface Sub & Function ..."
     Private bWait As Boolean = False
+    Private ReadOnly oWaitLock As New Object
+
+    ' Waits, polling once a second, until no other call holds bWait, then takes it.
+    Private Sub PEnterWait()
+        Do
+            SyncLock oWaitLock
+                If bWait = False Then
+                    bWait = True
+                    Exit Sub
+                End If
+            End SyncLock
+            System.Threading.Thread.Sleep(1000)
+        Loop
+    End Sub
 
     Public Function PGetAllDataForPOS(ByVal iMachineID As Integer, ByVal iDeptID As Integer, ByVal iDALPara() As Integer, ByVal iDeptGoods As Integer) As Byte() Implements ISingleInstance.PGetAllDataForPOS
         Dim bytCompressBill As Byte() = Nothing
@@ -38,10 +52,7 @@ Partial Public Class SingleInstance
 
         ' Calls on this instance run one at a time by polling this flag once a second; every exit
         ' path must set bWait back to False or later calls wait forever.
-        While bWait = True
-            System.Threading.Thread.Sleep(1000)
-        End While
-        bWait = True
+        PEnterWait()
 
         ' A negative result aborts before the connection is opened; the flag is cleared here
         ' because the Finally block is not reached.
@@ -164,10 +175,7 @@ Partial Public Class SingleInstance
         Dim sTName() As String
 
 
-        While bWait = True
-            System.Threading.Thread.Sleep(1000)
-        End While
-        bWait = True
+        PEnterWait()
 
         iRe = PBuildString(iDALPara)
         If iRe < 0 Then
@@ -335,6 +343,7 @@ Partial Public Class SingleInstance
             ' A procedure call without EXEC is accepted only as the first statement of a text
             ' batch, so nothing may be prepended to it except whitespace.
             sConArray(26) = " CMembercardIntegralBalance @BalanceType = 1, @sFields = ' JMemberCardID, JEndQty ' "
+            sConArray(27) = "SELECT  * FROM TMemCardConsumeDisc "
 
         Else
             '2007.9.28:自助卡预付过滤
