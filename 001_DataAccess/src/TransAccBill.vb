@@ -15,6 +15,24 @@ Public Class TransAccBill
     ''' it clears it in a Finally block, so a failed save does not leave later callers waiting.
     ''' </summary>
     Private Shared bBillNumInUse As Boolean = False
+    Private Shared ReadOnly oBillNumLock As New Object
+    Private Shared iBillNumOwner As Integer = 0
+
+    ''' <summary>
+    ''' Waits until the numbering flag is free, then sets it and records the current thread.
+    ''' </summary>
+    Private Shared Sub PEnterBillNum()
+        Do
+            SyncLock oBillNumLock
+                If Not bBillNumInUse Then
+                    bBillNumInUse = True
+                    iBillNumOwner = System.Threading.Thread.CurrentThread.ManagedThreadId
+                    Exit Do
+                End If
+            End SyncLock
+            System.Threading.Thread.Sleep(100)
+        Loop
+    End Sub
 #Region "修改保存财务凭证"
 
     ''' <summary>
@@ -75,10 +93,7 @@ Public Class TransAccBill
         sCondition = " Where JDeptID = " + CStr(iDeptID) + " and JBillInfoID = " + CStr(iBillType) + _
                      " and JMonthNO = " + CStr(iYearMonth) + " and JYear=" + CStr(iYear) '只获得一行记录
         '同步
-        While bBillNumInUse
-            System.Threading.Thread.Sleep(100)
-        End While
-        bBillNumInUse = True
+        PEnterBillNum()
         Try
             objSelectDS = PSelectIntoDataset(sVTableName, sCondition) '只单读数据
             ' With no TAccBillNumber row for this department, type, month and year, BillNum stays
@@ -111,7 +126,7 @@ Public Class TransAccBill
             End If
             objTrans.Commit()
         Catch ex As Exception
-            objTrans.Rollback()
+            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
             iDBID = -25021
             iEndBuildNum = iDBID
             Me.PSqlExceptionHandle(ex.ToString)
@@ -147,10 +162,7 @@ Public Class TransAccBill
         sCondition = " Where JDeptID = " + CStr(iDeptID) + " and JBillInfoID = " + CStr(iBillType) + _
                      " and JMonthNO = " + CStr(iYearMonth) + " and JYear=" + CStr(iYear)
         '同步
-        While bBillNumInUse
-            System.Threading.Thread.Sleep(100)
-        End While
-        bBillNumInUse = True
+        PEnterBillNum()
         Try
             objSelectDS = PSelectDS(sVTableName, sCondition) '只单读数据
             ' The TAccBillNumber row for the period must already exist. Rows(0) throws when it
@@ -205,7 +217,7 @@ Public Class TransAccBill
         Dim iReturnValue As Boolean = True
         Dim oRow As DataRow
 
-        For Each oRow In myDataTable.Rows
+        For Each oRow In myDataTable.Select()
             If oRow.RowState = DataRowState.Deleted Then Continue For
             If oRow("JAccID") = 0 Then
                 oRow.Delete()
@@ -346,8 +358,9 @@ Public Class TransAccBill
 
             objTrans.Commit()
         Catch ex As Exception
-            objTrans.Rollback()
+            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
             iDBID = -25025
+            iVID = iDBID
             Me.PSqlExceptionHandle(ex.ToString)
         Finally
             objConnection.Close()
@@ -584,7 +597,7 @@ Public Class TransAccBill
             Next
             objTrans.Commit()
         Catch ex As Exception
-            objTrans.Rollback()
+            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
             iDBID = -25025
             sRetBillCode = ex.ToString
             Me.PSqlExceptionHandle(ex.ToString)
@@ -784,8 +797,9 @@ Public Class TransAccBill
             End If
             objTrans.Commit()
         Catch ex As Exception
-            objTrans.Rollback()
+            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
             iDBID = -25025
+            Me.iVID = iDBID
             sError = ex.ToString
             Me.PSqlExceptionHandle(ex.ToString)
         Finally
@@ -1098,15 +1112,17 @@ Public Class TransAccBill
             '3 commit
             objTrans.Commit()
         Catch ex As Exception
-            objTrans.Rollback()
+            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
             iDBID = -25021
             iRetuCode = iDBID
             Me.PSqlExceptionHandle(ex.ToString)
         Finally
             objConnection.Close()
-            ' Cleared here as well as by PAutoUpdateAddBill, so the numbering flag is always free
-            ' after this method ends.
-            bBillNumInUse = False
+            ' Cleared here as well as by PAutoUpdateAddBill, but only when this thread was the last
+            ' to take the numbering flag, so a flag held by another save is left set.
+            SyncLock oBillNumLock
+                If iBillNumOwner = System.Threading.Thread.CurrentThread.ManagedThreadId Then bBillNumInUse = False
+            End SyncLock
         End Try
         ' Returns 0 on success; error paths return a negative code.
         Return iRetuCode
@@ -1436,14 +1452,17 @@ Public Class TransAccBill
             '3 commit
             objTrans.Commit()
         Catch ex As Exception
-            objTrans.Rollback()
+            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
             iDBID = -25021
             Me.PSqlExceptionHandle(ex.ToString)
         Finally
             objConnection.Close()
-            bBillNumInUse = False
+            SyncLock oBillNumLock
+                If iBillNumOwner = System.Threading.Thread.CurrentThread.ManagedThreadId Then bBillNumInUse = False
+            End SyncLock
         End Try
         ' Runs after the commit, on the returned dataset only.
+        If oBillFromDS Is Nothing Then Return oBillFromDS
         If iFunctionID = 1207 Then PConnectBillCode(oBillFromDS)
         Call PChkrAccBill(oBillFromDS)
         Return oBillFromDS
@@ -1733,13 +1752,16 @@ Public Class TransAccBill
             objTrans.Commit()
         Catch ex As Exception
 
-            objTrans.Rollback()
+            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
             iDBID = -25021
             Me.PSqlExceptionHandle(ex.ToString)
         Finally
             objConnection.Close()
-            bBillNumInUse = False
+            SyncLock oBillNumLock
+                If iBillNumOwner = System.Threading.Thread.CurrentThread.ManagedThreadId Then bBillNumInUse = False
+            End SyncLock
         End Try
+        If oBillFromDS Is Nothing Then Return oBillFromDS
         If iFunctionID = 1207 Then PConnectBillCode(oBillFromDS)
         Call PChkrAccBill(oBillFromDS)
         Return oBillFromDS
@@ -1828,9 +1850,9 @@ Public Class TransAccBill
             ' the day after the costing date. Example: a costing date on the 15th reads from the
             ' 1st to before the 16th.
             datDateTime = dStartDate.AddDays(-dStartDate.Day() + 1)
-            sStartDate = datDateTime.ToShortDateString
+            sStartDate = datDateTime.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture)
             datDateTime = dStartDate.AddDays(+1)
-            sEndDate = datDateTime.ToShortDateString
+            sEndDate = datDateTime.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture)
             iStockID = oBillRow("JStockID")
             sCmd = " where (JBillDate >= '" + sStartDate + "' and  JBillDate<'" + sEndDate + "')  and JStockID =" + iStockID.ToString
             sTableName = "CGoodsIOQueue"
@@ -2039,7 +2061,7 @@ Public Class TransAccBill
             iRetuCode = 1
             objTrans.Commit()
         Catch ex
-            objTrans.Rollback()
+            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
             iDBID = -25025
             Me.PSqlExceptionHandle(ex.ToString)
         Finally
