@@ -93,13 +93,13 @@ Public Class TransAccess
             '建置CommandBuilder
             PBuildCommand(True)
 
-            objDataAdapter.Fill(MyDataSet, sVTableName)
+            objDataAdapter.Fill(MyDataSet, UpDataSet.Tables(0).TableName)
 
             PPassDataset(UpDataSet.Tables(0))
 
             MyDataSet.Merge(UpDataSet, False, MissingSchemaAction.Ignore)
 
-            objDataAdapter.Update(MyDataSet, sVTableName)
+            objDataAdapter.Update(MyDataSet, UpDataSet.Tables(0).TableName)
         Catch ex As Exception
             Throw ex
         Finally
@@ -196,7 +196,7 @@ Public Class TransAccess
 
             objTrans.Commit()
         Catch ex As Exception
-            objTrans.Rollback()
+            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
             PUpdate = False
         Finally
             PCloseCon()
@@ -238,7 +238,7 @@ Public Class TransAccess
         Catch ex As Exception
             PUpdate3 = False
 
-            objTrans.Rollback()
+            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
         Finally
             PCloseCon()
         End Try
@@ -248,8 +248,8 @@ Public Class TransAccess
     Function PRunSqlCmd(ByVal sDBName As String, ByVal sSqlCmd As String, _
                         Optional ByVal sDBPassword As String = "" _
                        ) As Boolean Implements SystemShare.ITransAccess.PRunSqlCmd
-        PRunSqlCmd = True
-        If POpenCon(sDBName, sDBPassword) = True Then
+        PRunSqlCmd = POpenCon(sDBName, sDBPassword)
+        If PRunSqlCmd = True Then
             Try
                 objConnection.Open()
 
@@ -274,8 +274,8 @@ Public Class TransAccess
                               ) As Boolean Implements SystemShare.ITransAccess.PRunSqlCmdByTrans
         Dim i As Integer
 
-        PRunSqlCmdByTrans = True
-        If POpenCon(sDBName, sDBPassword) = True Then
+        PRunSqlCmdByTrans = POpenCon(sDBName, sDBPassword)
+        If PRunSqlCmdByTrans = True Then
             Try
                 objConnection.Open()
                 objTrans = objConnection.BeginTransaction
@@ -293,7 +293,7 @@ Public Class TransAccess
                 objTrans.Commit()
             Catch ex As OleDbException
                 PRunSqlCmdByTrans = False
-                objTrans.Rollback()
+                If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
             Finally
                 objConnection.Close()
             End Try

@@ -112,6 +112,13 @@ Namespace Global.System.Data.OleDb
             objSqliteTrans = oTrans
         End Sub
 
+        ' The connection while the transaction is open, Nothing after Commit or Rollback.
+        Public ReadOnly Property Connection As OleDbConnection
+            Get
+                Return If(objConnection.objTrans Is Me, objConnection, Nothing)
+            End Get
+        End Property
+
         Public Sub Commit()
             objSqliteTrans.Commit()
             objConnection.objTrans = Nothing
