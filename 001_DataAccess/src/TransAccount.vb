@@ -154,7 +154,7 @@ Public Class TransAccount
 
             objTrans.Commit()
         Catch ex As Exception
-            objTrans.Rollback()
+            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
             iDBID = -25014
             iResult = iDBID
             sRetError = ex.ToString
@@ -298,7 +298,7 @@ Public Class TransAccount
 
             objTrans.Commit()
         Catch ex As Exception
-            objTrans.Rollback()
+            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
             iDBID = -25014
             iResult = iDBID
             sRetError = ex.ToString
@@ -390,7 +390,7 @@ Public Class TransAccount
             End If
             objTrans.Commit()
         Catch ex As Exception
-            objTrans.Rollback()
+            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
             iDBID = -25014
             iResult = iDBID
             sRetError = ex.ToString
@@ -1145,7 +1145,7 @@ L0:
         myDs = PSelectDSByTime("TStockIOBill", sCommand)
 
         If myDs.Tables(0).Rows.Count = 0 Then
-            Exit Sub
+            GoTo L1
         End If
         Dim scommandorg As String
         scommandorg = " Where JBillID in (Select JID From TStockIOBill " & sCommand & ")"
@@ -1184,6 +1184,7 @@ L0:
         sCondition = scommandorg
         PUpdateByBuildCommand(myDsBill)
 
+L1:
         Dim combos As Integer
         Dim iAdjdAmtIndex As Integer
         Dim objAdjdAmt As Object
@@ -1219,6 +1220,8 @@ L0:
                             myDsRowBill(iInd)("JGridPrice") = myDsRowBillU(0)("JGridPrice")
                             dAmt = Math.Round(myDsRowBill(iInd)("JGridPrice") * myDsRowBill(iInd)("JGridQty"), iAmtBit)
                             myDsRowBill(iInd)("JGridAmt") = dAmt
+                        Else
+                            dAmt = myDsRowBill(iInd)("JGridAmt")
                         End If
                         dMomAmt = dMomAmt + dAmt
                     Next
@@ -1431,7 +1434,7 @@ L0:
             objTrans.Commit()
 L0:
         Catch ex As Exception
-            objTrans.Rollback()
+            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
             iDBID = -25015
             iResult = iDBID
             sRetError = ex.ToString
@@ -1501,7 +1504,7 @@ L0:
             objTrans.Commit()
 L0:
         Catch ex As Exception
-            objTrans.Rollback()
+            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
             iDBID = -25015
             iResult = iDBID
             sRetError = ex.ToString
@@ -1577,7 +1580,7 @@ L0:
             objTrans.Commit()
 L0:
         Catch ex As Exception
-            objTrans.Rollback()
+            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
             iDBID = -25015
             iResult = iDBID
             PSqlExceptionHandle(ex.ToString)
