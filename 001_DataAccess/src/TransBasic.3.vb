@@ -157,7 +157,12 @@ Partial Public Class TransBasic
                         If objDSTmp.Tables(0).Rows.Count > 0 Then
                             Dim objtmp As DataRow() = objDSTmp.Tables(0).Select("b=1", "a")
                             If objtmp.Length > 0 Then
-                                sMax = objtmp(objtmp.Length - 1).Item(0) + 1
+                                Dim dMax As Double = 0
+                                For Each rowTmp As DataRow In objtmp
+                                    Dim dVal As Double
+                                    If Double.TryParse(CStr(rowTmp.Item(0)), dVal) AndAlso dVal > dMax Then dMax = dVal
+                                Next
+                                sMax = CStr(dMax + 1)
                             End If
                         End If
                     End If
