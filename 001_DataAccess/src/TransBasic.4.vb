@@ -149,8 +149,10 @@ Partial Public Class TransBasic
                 End If
                 If MyDataSet.Tables(0).TableName = "TFixAssetAcc" Then
                     For Each dr As DataRow In MyDataSet.Tables(0).Rows
-                        If IsDBNull(dr("JFixAssetID")) OrElse dr("JFixAssetID") = 0 Then
-                            dr("JFixAssetID") = iVID
+                        If dr.RowState <> DataRowState.Deleted Then
+                            If IsDBNull(dr("JFixAssetID")) OrElse dr("JFixAssetID") = 0 Then
+                                dr("JFixAssetID") = iVID
+                            End If
                         End If
                     Next
                 End If
@@ -227,7 +229,9 @@ Partial Public Class TransBasic
                 MyDataSet.Merge(myUpDataSet, False, MissingSchemaAction.Ignore)
 
                 For Each dr As DataRow In MyDataSet.Tables(0).Rows
-                    dr("JBillID") = iVID
+                    If dr.RowState <> DataRowState.Deleted Then
+                        dr("JBillID") = iVID
+                    End If
                 Next
             Case 13
                 ''删除表中的那些当前不需要更新的记录
