@@ -167,7 +167,7 @@ Partial Public Class TransBasic
                                     oAppendRow = oOpenPriceQueueDataTable.NewRow() '增加一行
                                     oAppendRow.Item("JOpenQty") = -curOutQty
                                     oAppendRow.Item("JOpenPrice") = orow.Item("JCurrentOutPrice")
-                                    oAppendRow.Item("JOpenAmt") = orow.Item("JCurrentOutAmt")
+                                    oAppendRow.Item("JOpenAmt") = -orow.Item("JCurrentOutAmt")
                                     oOpenPriceQueueDataTable.Rows.Add(oAppendRow) '增加新行
                                     lEndRow = lEndRow + 1
                                     curOutQty = 0
