@@ -240,7 +240,7 @@ Partial Public Class TransBasic
 
 
         If bOpenCon Then
-
+            oContractDS = PSelectWithTrans(sContractSelectCmd)
         Else
             oContractDS = PSelectWithTrans(sContractSelectCmd)
         End If
@@ -278,7 +278,7 @@ Partial Public Class TransBasic
             objDataAdapter.SelectCommand.ExecuteNonQuery()
             objDataAdapter.Fill(dsTemp)
         Catch ex As Exception
-            dsTemp = Nothing
+            Throw
         Finally
             objConnection.Close()
         End Try
