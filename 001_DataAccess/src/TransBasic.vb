@@ -380,6 +380,9 @@ Partial Public Class TransBasic
                     End If
                 Next
             Catch ex As Exception
+                iDBID = -25003
+                objDataSet = Nothing
+                PSqlExceptionHandle(String.Join(" ", sCon) + "错误" + ex.ToString)
             Finally
                 objConnection.Close()
             End Try
