@@ -17,6 +17,7 @@ Public Class TransBill
     Protected myRow As DataRow
     Protected multID As Integer = 1 '是否多计量单位的标记
     Private Shared bBillNumInUse As Boolean = False '单据编号是否正在使用中
+    Private Shared ReadOnly oBillNumLock As New Object
     Private bAddBill, bRowDelete As Boolean ''新增单据，红冲行为作记录
     Private bIO As Boolean = True '标记是入库还是出库True 入库False出库
 #End Region
@@ -214,7 +215,7 @@ Public Class TransBill
                                             oldDS = MyDataSet.Copy()
                                             If Not oldDS Is Nothing AndAlso oldDS.Tables(0).Rows.Count > 0 Then
                                                 iRet = 60875
-                                                sErrProdCode = myRowArray(i).Item("JInProductCode")
+                                                sErrProdCode = myRowArray(i).Item("JProductCode")
                                                 Return iRet
                                             End If
                                         End If
@@ -552,11 +553,7 @@ Public Class TransBill
 
         sCondition = " Where JDeptID = " & iDeptID & " and JBillInfoID = " & iMyBillType & _
                     " and JMonthNO = " & iMonth & " and JYear = " & iYear
-        Do While bBillNumInUse
-            Threading.Thread.Sleep(100)
-        Loop
-
-        bBillNumInUse = True
+        PEnterBillNum()
         Try
             oCurDS = PSelectIntoDataset(sVTableName, sCondition)
             If oCurDS.Tables(0).Rows.Count > 0 Then    ''部门，单据类型，年，月，加起来一个单号
@@ -607,7 +604,7 @@ Public Class TransBill
 
             objTrans.Commit()
         Catch ex As Exception
-            objTrans.Rollback()
+            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
             iDBID = -25021
             iMyBillNum = iDBID
             PSqlExceptionHandle(ex.ToString)
@@ -618,6 +615,17 @@ Public Class TransBill
         Return iMyBillNum
 
     End Function
+    Private Shared Sub PEnterBillNum()
+        Do
+            SyncLock oBillNumLock
+                If Not bBillNumInUse Then
+                    bBillNumInUse = True
+                    Return
+                End If
+            End SyncLock
+            Threading.Thread.Sleep(100)
+        Loop
+    End Sub
     Private Sub PUpdateDS4(ByVal myDS4 As DataSet)
         If Not myDS4 Is Nothing Then
             If myDS4.Tables(0).Rows.Count > 0 Then
@@ -649,10 +657,7 @@ Public Class TransBill
 
         sCondition = " Where JDeptID = " & iDeptID & " and JBillInfoID = " & iMyBillType & _
                     " and JMonthNO = " & iMonth & " and JYear = " & iYear
-        Do While bBillNumInUse
-            Threading.Thread.Sleep(100)
-        Loop
-        bBillNumInUse = True
+        PEnterBillNum()
         Try
             oCurDS = PSelectDS(sVTableName, sCondition)
             iBillNum = oCurDS.Tables(0).Rows(0)("JBillLastNO")
@@ -1031,7 +1036,7 @@ Public Class TransBill
 
     End Function
     ''' <summary>
-    ''' 取部门库存中不足的数量，扣除未完成的采购订单数量。
+    ''' 取部门库存中不足的数量。
     ''' </summary>
     ''' <param name="iDeptID">次级部门,出库部门</param>
     ''' <param name="iGoodsID">商品</param>
@@ -1051,7 +1056,7 @@ Public Class TransBill
                 sCmdText1 = "select JBalanceQty =isnull((select sum(JBalanceQty*JTransRate) from VPurchOrderCarryOutStatus where JGoodsID= " & iGoodsID & " and JDeptID=" & iDeptID & " and JCarryOutStatus=0),0.0) "
                 Dim oDS_Repair As DataSet = PSelectWithTrans(sCmdText1)
                 If oDS_Repair.Tables(0).Rows.Count > 0 Then iBalanceQty = oDS_Repair.Tables(0).Rows(0).Item("JBalanceQty")
-                Return oStockAnalyseDS.Tables(0).Rows(0).Item("JMaxStockQty") - iNowQty - iBalanceQty
+                Return oStockAnalyseDS.Tables(0).Rows(0).Item("JMaxStockQty") - iNowQty
 
 
             End If
@@ -1134,7 +1139,7 @@ Public Class TransBill
             End If
             objTrans.Commit()
         Catch ex As Exception
-            objTrans.Rollback()
+            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
             iDBID = -25025
             iReturn = iDBID
             PSqlExceptionHandle(ex.ToString)
@@ -1238,7 +1243,7 @@ Public Class TransBill
             Next
             objTrans.Commit()
         Catch ex As Exception
-            objTrans.Rollback()
+            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
             iDBID = -25025
             iReturn = iDBID
             PSqlExceptionHandle(ex.ToString)
@@ -1359,7 +1364,7 @@ Public Class TransBill
             End If
             objTrans.Commit()
         Catch ex As Exception
-            objTrans.Rollback()
+            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
             iDBID = -25025
             iReturn = iDBID
             PSqlExceptionHandle(ex.ToString)
@@ -1492,7 +1497,7 @@ LoopFirstDeptTable:
             End If
             objTrans.Commit()
         Catch ex As Exception
-            objTrans.Rollback()
+            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
             iDBID = -25025
             iReturn = iDBID
             PSqlExceptionHandle(ex.ToString)
@@ -1784,7 +1789,7 @@ LoopFirstDeptTable:
             Me.PUpdateByCmd()
             objTrans.Commit()
         Catch ex As Exception
-            objTrans.Rollback()
+            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
             iReturn = -25004
         Finally
             objConnection.Close()
