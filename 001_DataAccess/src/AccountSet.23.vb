@@ -376,9 +376,9 @@ Partial Public Class AccountSet
                     "    where name ='TGoods')) ALTER TABLE TGoods ADD JSale7Price decimal(18,4) default 0   "
         PRunTransCmd(strSql)
 
-        ' Fills the new price columns for existing rows, which the ADD leaves NULL. It also resets
+        ' Fills the new price columns for existing rows, which the ADD leaves NULL. It keeps
         ' any prices already stored in them.
-        strSql = "update tgoods set jsale6price=0,jsale7price=0"
+        strSql = "update tgoods set jsale6price=isnull(jsale6price,0),jsale7price=isnull(jsale7price,0)"
         PRunTransCmd(strSql)
 
 
@@ -393,7 +393,7 @@ Partial Public Class AccountSet
                     "(Select id From sysobjects   " & _
                     "    where name ='TGoodsPrice')) ALTER TABLE TGoodsPrice ADD JSale7Price decimal(18,4) default 0   "
         PRunTransCmd(strSql)
-        strSql = "update TGoodsPrice set jsale6price=0,jsale7price=0"
+        strSql = "update TGoodsPrice set jsale6price=isnull(jsale6price,0),jsale7price=isnull(jsale7price,0)"
         PRunTransCmd(strSql)
 
 
