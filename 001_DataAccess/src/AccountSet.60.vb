@@ -453,7 +453,7 @@ Partial Public Class AccountSet
                     "           else TmpIndieDeptCost.JCostPrice end'  " & _
                     "  set @sSql='  " & _
                     "  declare @iYear int declare @iMonth int   " & _
-                    "  set select @iyear=jpara from tsystempara where jid=41006 set select @imonth=jpara from tsystempara where jid=41007     " & _
+                    "  select @iyear=jpara from tsystempara where jid=41006 select @imonth=jpara from tsystempara where jid=41007     " & _
                     "   select         " & _
                      "'+@sFields+'           " & _
                     " '+@sBuildTableStr +'  " & _
