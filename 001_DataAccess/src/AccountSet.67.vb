@@ -339,7 +339,7 @@ Partial  Public Class AccountSet
                 "             JEditDeptID,JBarCode,JPointSalePrice,JSale3Price,  " & _
                 "              JClassName = CASE VMultiUnit.JClassID WHEN 0 THEN '''' ELSE TBasicsort.JClassName END, " & _
                 "                        JPriceAttID=isnull(TBasicSort.JPriceAttID,0),JNoUse,JDrawingNumber,VMultiUnit.JPYCode, " & _
-                "                    JRetailDiscRate,JSale4Price,JWholeSalePrice,JRefCostPrice,JMinInPrice, " & _
+                "                    JRetailDiscRate,JMinInPrice,JWholeSalePrice,JSale4Price,JRefCostPrice, " & _
                 "                 JSale5Price,JSale6Price,JSale7Price ,JMainProductsMark,JShareUse,JTransRate" & _
                 "                        from VMultiUnit " & _
                 "                        left outer join TBasicSort on TBasicSort.JID=VMultiUnit.JClassID " & _
