@@ -622,8 +622,8 @@ Partial Public Class AccountSet
             "            select JBillDate,b.JDeptID,g.JGoodsID," & _
             "        JAuxAttID1=isnull(x.JAuxAttID1,0),JAuxAttID2=isnull(x.JAuxAttID2,0),      " & _
             "            JStockQty= case when JMultiUnitID>0 then case isnull(x.JGoodsID,0) " & _
-            "                when 0 then -g.JGridQty else isnull(x.JAuxQty,0) end * JTransRate else case isnull(x.JGoodsID,0) " & _
-            "                when 0 then -g.JGridQty else isnull(x.JAuxQty,0) end  end " & _
+            "                when 0 then -g.JGridQty else -isnull(x.JAuxQty,0) end * JTransRate else case isnull(x.JGoodsID,0) " & _
+            "                when 0 then -g.JGridQty else -isnull(x.JAuxQty,0) end  end " & _
             "                from TStockIOBill  b  " & _
             "                left outer join TStockIOGrid g on g.JBillID=b.JID   " & _
             "                left outer join TStockIOGridAux x on x.JBillID=b.JID and x.JGoodsID=g.JGoodsID  " & _
