@@ -152,7 +152,7 @@ Partial Public Class AccountSet
               "and    (year(TStockIOBill.JBillDate)*10000 + month(TStockIOBill.JBillDate)*100 +  + day(TStockIOBill.JBillDate))    " & _
               "between  year(TContractBill.JBeginDate)*10000 + month(TContractBill.JBeginDate)*100 +  + day(TContractBill.JBeginDate)   " & _
               "and  year(TContractBill.JEndDate)*10000 + month(TContractBill.JEndDate)*100 +  + day(TContractBill.JEndDate)   group by  TContractBill.JID,TStockIOGrid.JGoodsID ,TStockIOBill.JSupClientID,TStockIOBill.JDeptID   ) as a   " & _
-              "on a.JID=TContractGrid.JBillID and a.JGoodsID=TContractGrid.JGoodsID    where JBillType =1311   "
+              "on a.JID=TContractGrid.JBillID and a.JGoodsID=TContractGrid.JGoodsID    where JBillType =1311 and TContractBill.JUseID<>-1   "
 
         PRunTransCmd(mySql)
 
@@ -189,7 +189,7 @@ Partial Public Class AccountSet
                 vbTab & vbTab & vbTab & vbTab & vbTab & "  else isnull(sum(s.JBillAmt) ,0) * JInMissionReturn/100 end      " & _
                 "from TReturnContractGrid g    left outer join TContractBill b on b.JID=g.JBillID     left outer join TStockIOBill s on s.JDeptID=b.JDeptID and s.JSupClientID=b.JSupClientID     " & _
                 "where  g.JReturnMethodType=4    AND (b.jnonpromole =0 OR (b.jnonpromole =1 AND s.JPromole=0))   and (year(s.JBillDate)*10000 + month(s.JBillDate)*100 +  + day(s.JBillDate))     between  year(g.JBeginDate)*10000 + month(g.JBeginDate)*100 +  + day(g.JBeginDate)     and  year(g.JEndDate)*10000 + month(g.JEndDate)*100 +  + day(g.JEndDate)     and s.JBilltype in(1201,1199) and s.JUseID<>-1 and b.JUseID<>-1     group by g.JID,g.JBillID,g.JReturnTimeType, g.JReturnMethodType ,     g.JBeginDate,g.JEndDate,g.JInMissionReturn ,g.JOutMissionReturn , g.JMissionAmt    ) as b on b.JBillID=TContractBill.JID  " & _
-                "left outer join( select g.JID,g.JBillID,g.JBrandID,JMissionAmt=JReturnAmt,JGridAmt=IsNull(JGridAmt,0),JReturnRate,JReturnRate2,JReturnAmt=Case when isnull(JGridAmt,0)>JReturnAmt then JReturnAmt*JReturnRate/100 + (JGridAmt-JReturnRate)*JReturnRate2/100 else isnull(JGridAmt,0)*JReturnRate end  from  TReturnContractBrandGrid g left outer join TContractBill c on g.JBillID=c.JID left outer join (select b.JDeptID,b.JSupClientID,JBrandID,JGridAmt=sum(JGridAmt) from TStockIOBill b left outer join  TStockIOGrid g on b.JID=g.JBillID left outer join TGoods on TGoods.JID=JGoodsID  where  b.JBilltype in(1201,1199) and b.JUseID<>-1 and JBrandID>0 group by b.JDeptID,b.JSupClientID,JBrandID )  as TSale on TSale.JDeptID=c.JDeptID and TSale.JSupclientID=c.JSupClientID and TSale.JBrandID=g.JBrandID where c.JUseID<>-1 and c.JReturnType=3 ) as d on  d.JBillID=TContractBill.JID  left outer join TBrand on TBrand.JID=d.JBrandID left outer join       (     select c.JID,b.JDeptID,b.JSupClientID, TStockIOGrid.JGoodsID,sum(TStockIOGrid.JGridQty) as JCompleteQty                      from TStockIOGrid     join TStockIOBill b on b.JID=TStockIOGrid.JBillID     right outer join TContractBill c on c.JDeptID=b.JDeptID     and b.JSupClientID=c.JSupClientID     WHERE b.JBilltype in(1201,1199) and b.JUseID<>-1  and c.JUseID<>-1     AND (c.jnonpromole =0 OR (c.jnonpromole =1 AND b.JPromole=0))   and (year(b.JBillDate)*10000 + month(b.JBillDate)*100 +  + day(b.JBillDate))      between  year(c.JBeginDate)*10000 + month(c.JBeginDate)*100 +  + day(c.JBeginDate)     and  year(c.JEndDate)*10000 + month(c.JEndDate)*100 +  + day(c.JEndDate)     group by  c.JID,TStockIOGrid.JGoodsID ,b.JSupClientID,b.JDeptID     ) as a     on a.JID=TContractGrid.JBillID and a.JGoodsID=TContractGrid.JGoodsID      where JBilltype=1309    "
+                "left outer join( select g.JID,g.JBillID,g.JBrandID,JMissionAmt=JReturnAmt,JGridAmt=IsNull(JGridAmt,0),JReturnRate,JReturnRate2,JReturnAmt=Case when isnull(JGridAmt,0)>JReturnAmt then JReturnAmt*JReturnRate/100 + (JGridAmt-JReturnRate)*JReturnRate2/100 else isnull(JGridAmt,0)*JReturnRate end  from  TReturnContractBrandGrid g left outer join TContractBill c on g.JBillID=c.JID left outer join (select b.JDeptID,b.JSupClientID,JBrandID,JGridAmt=sum(JGridAmt) from TStockIOBill b left outer join  TStockIOGrid g on b.JID=g.JBillID left outer join TGoods on TGoods.JID=JGoodsID  where  b.JBilltype in(1201,1199) and b.JUseID<>-1 and JBrandID>0 group by b.JDeptID,b.JSupClientID,JBrandID )  as TSale on TSale.JDeptID=c.JDeptID and TSale.JSupclientID=c.JSupClientID and TSale.JBrandID=g.JBrandID where c.JUseID<>-1 and c.JReturnType=3 ) as d on  d.JBillID=TContractBill.JID  left outer join TBrand on TBrand.JID=d.JBrandID left outer join       (     select c.JID,b.JDeptID,b.JSupClientID, TStockIOGrid.JGoodsID,sum(TStockIOGrid.JGridQty) as JCompleteQty                      from TStockIOGrid     join TStockIOBill b on b.JID=TStockIOGrid.JBillID     right outer join TContractBill c on c.JDeptID=b.JDeptID     and b.JSupClientID=c.JSupClientID     WHERE b.JBilltype in(1201,1199) and b.JUseID<>-1  and c.JUseID<>-1     AND (c.jnonpromole =0 OR (c.jnonpromole =1 AND b.JPromole=0))   and (year(b.JBillDate)*10000 + month(b.JBillDate)*100 +  + day(b.JBillDate))      between  year(c.JBeginDate)*10000 + month(c.JBeginDate)*100 +  + day(c.JBeginDate)     and  year(c.JEndDate)*10000 + month(c.JEndDate)*100 +  + day(c.JEndDate)     group by  c.JID,TStockIOGrid.JGoodsID ,b.JSupClientID,b.JDeptID     ) as a     on a.JID=TContractGrid.JBillID and a.JGoodsID=TContractGrid.JGoodsID      where JBilltype=1309 and TContractBill.JUseID<>-1    "
 
         PRunTransCmd(mySql)
 
@@ -258,7 +258,7 @@ Partial Public Class AccountSet
                 "between  year(TContractBill.JBeginDate)*10000 + month(TContractBill.JBeginDate)*100 +  + day(TContractBill.JBeginDate)   " & _
                 "and  year(TContractBill.JEndDate)*10000 + month(TContractBill.JEndDate)*100 +  + day(TContractBill.JEndDate)   " & _
                 "group by  TContractBill.JID,TStockIOGrid.JGoodsID ,TStockIOBill.JSecondDeptID,TStockIOBill.JDeptID    ) as a   " & _
-                "on  a.JID=TContractGrid.JBillID and a.JGoodsID=TContractGrid.JGoodsID    where JBilltype=1312   "
+                "on  a.JID=TContractGrid.JBillID and a.JGoodsID=TContractGrid.JGoodsID    where JBilltype=1312 and TContractBill.JUseID<>-1   "
 
         PRunTransCmd(mySql)
 
@@ -511,7 +511,7 @@ Partial Public Class AccountSet
                 vbTab & vbTab & vbTab & " select b.JBillID as JID,JStockID,JCollectAmt,JCollectDiscAmt=convert(decimal(18,4),JCollectAmt*JFillDisc)         " & _
                 vbTab & vbTab & vbTab & " from TPosCollectGridHist g        " & _
                 vbTab & vbTab & vbTab & " left outer join TPosBillHist b on b.JBillID=g.JBillID        " & _
-                vbTab & vbTab & vbTab & " where JFillDisc <>0 and b.JID in (select JID from '+@sIntoTable +')        " & _
+                vbTab & vbTab & vbTab & " where JFillDisc <>0 and b.JBillID in (select JID from '+@sIntoTable +')        " & _
                 vbTab & vbTab & vbTab & ") as a         " & _
                 vbTab & vbTab & vbTab & "left outer join TStock on a.JStockID =TStock.JID        " & _
                 vbTab & vbTab & vbTab & "group by JDeptID) as b        " & _
@@ -597,7 +597,7 @@ Partial Public Class AccountSet
                 vbTab & vbTab & vbTab & "    TOrderBill.JMemo,                 " & _
                 vbTab & vbTab & vbTab & "    TOrderBill.JProductDaten,TOrderBill.JCompleteDaten,                  " & _
                 vbTab & vbTab & vbTab & "    JFeedBack =case when TOrderBill.JBilltype=1301 and TOrderBill.JSupplyType>0 then                  " & _
-                vbTab & vbTab & vbTab & "             case when JChkrID2 >0 then '未反馈' else '未反馈' end                  " & _
+                vbTab & vbTab & vbTab & "             case when JChkrID2 >0 then '已反馈' else '未反馈' end                  " & _
                 vbTab & vbTab & vbTab & "        else '' end,       " & _
                 vbTab & vbTab & vbTab & "    TOrderBill.JReply,       " & _
                 vbTab & vbTab & vbTab & "    JReplyText=case TOrderBill.JReply when 0 then '未回复' when 1 then '已回复' else '' end,     " & _
@@ -637,7 +637,7 @@ Partial Public Class AccountSet
                 "TGoods.JGoodsName,TGoods.JModel,TGoods.JUnit,TGoods.JMemo,TGoods.JClassID,                   " & _
                 "TGoods.JSupClientID,TGoods.JBarCode,TGoods.JPointSalePrice,                   " & _
                 "TGoods.JSale3Price,JPriceAttID=isnull(TBasicSort.JPriceAttID,0),TGoods.JNoUse,TGoods.JDrawingNumber,               " & _
-                "JRetailDiscRate,JMinInPrice,JSale4Price,JWholeSalePrice,JRefCostPrice,             " & _
+                "JRetailDiscRate,JMinInPrice,JWholeSalePrice,JSale4Price,JRefCostPrice,             " & _
                 "TGoods.JSale5Price,TGoods.JSale6Price,TGoods.JSale7Price ,TGoods.JMainProductsMark,TGoods.JShareUse                   " & _
                 "from TGoods                   " & _
                 "left outer join TBasicSort on TBasicSort.JID=TGoods.JClassID                   " & _
@@ -646,7 +646,7 @@ Partial Public Class AccountSet
                 "VMultiUnit.JGoodsName,VMultiUnit.JModel,VMultiUnit.JUnit,VMultiUnit.JMemo,                   " & _
                 "VMultiUnit.JClassID,VMultiUnit.JSupClientID,VMultiUnit.JBarCode,VMultiUnit.JPointSalePrice,                   " & _
                 "VMultiUnit.JSale3Price,JPriceAttID=isnull(TBasicSort.JPriceAttID,0),VMultiUnit.JNoUse,VMultiUnit.JDrawingNumber,               " & _
-                "VMultiUnit.JRetailDiscRate,VMultiUnit.JSale4Price,VMultiUnit.JWholeSalePrice,VMultiUnit.JRefCostPrice,VMultiUnit.JMinInPrice,             " & _
+                "VMultiUnit.JRetailDiscRate,VMultiUnit.JMinInPrice,VMultiUnit.JWholeSalePrice,VMultiUnit.JSale4Price,VMultiUnit.JRefCostPrice,             " & _
                 "VMultiUnit.JSale5Price,JSale6Price =0,JSale7Price =0,JMainProductsMark=0,VMultiUnit.JShareUse                   " & _
                 "from VMultiUnit                   " & _
                 "left outer join TBasicSort on TBasicSort.JID=VMultiUnit.JClassID "
@@ -795,8 +795,13 @@ Partial Public Class AccountSet
                 vbTab & "   declare @TmpSaleTable varchar(50)          " & _
                 vbTab & "   declare @sCon varchar(1000)       " & _
                 vbTab & "   declare @sBillDate varchar(1000)      " & _
-                vbTab & "   if  @sBeginDate<>'' or @sEndDate<>''     " & _
-                vbTab & "     set @sBillDate='  and JBillDate > '''+ @sBeginDate +''' and JBillDate < '''+@sEndDate+''' '     " & _
+                vbTab & "   set @sBillDate=''     " & _
+                vbTab & "   if @sBeginDate<>''     " & _
+                vbTab & "     set @sBillDate=@sBillDate+'  and JBillDate >= '''+ @sBeginDate +''' '     " & _
+                vbTab & "   if @sEndDate<>''     " & _
+                vbTab & "     set @sBillDate=@sBillDate+' and JBillDate <= '''+@sEndDate+''' '     " & _
+                vbTab & "   if @sSencondDeptID<>''     " & _
+                vbTab & "     set @sBillDate=@sBillDate+' and JDeptID in('+@sSencondDeptID+')'     " & _
                 vbTab & "   if @sVConStr<>''       " & _
                 vbTab & "    set @sVConStr=replace( @sVConStr,'where','and')       " & _
                 vbTab & "   if @sDeptID<>''       " & _
@@ -817,9 +822,9 @@ Partial Public Class AccountSet
                 vbTab & "   left outer join(select JBillID,JGoodsID,JChkrQty=case when JMultiUnitID>0 then JTransRate*JChkrQty else JChkrQty end from TOrderGrid) as TOrderGrid       " & _
                 vbTab & "   on TOrderBill.JID=JBillID left outer join TGoods       " & _
                 vbTab & "   on TGoods.JID=TOrderGrid.JGoodsID       " & _
-                vbTab & "   left outer join (select JDeptID as JBillDeptID,JGoodsID,JSupclientID,JGridQty from TStockIOBill      " & _
+                vbTab & "   left outer join (select JDeptID as JBillDeptID,JGoodsID,JGridQty=sum(JGridQty) from TStockIOBill      " & _
                 vbTab & "   left outer join (select JBillID,JGoodsID,JGridQty=case when JMultiUnitID>0 then JTransRate*JGridQty else JGridQty end from TStockIOGrid) as g     " & _
-                vbTab & "   on TStockIOBill.JID=g.JBillID where JBillType in(1101,1299) and  JDeptID='+ @sSencondDeptID + @sBillDate + ' ) as TSBill     " & _
+                vbTab & "   on TStockIOBill.JID=g.JBillID where JBillType in(1101,1299) '+ @sBillDate + ' group by JDeptID,JGoodsID ) as TSBill     " & _
                 vbTab & "   on TSBill.JBillDeptID=JSecondDeptID and TSBill.JGoodsID =TOrderGrid.JGoodsID      " & _
                 vbTab & "   left outer join(select JGoodsID,JStockDeptID=JDeptID,JMinStockQty,JMaxStockQty,JLowestPrice,JDeliveryPeriod,JLastDate from TStockQtyAnalyse ) as TStockQtyAnalyse on TStockQtyAnalyse.JStockDeptID=JSecondDeptID  and TOrderGrid.JGoodsID = TStockQtyAnalyse.JGoodsID   " & _
                 vbTab & "   where  JBillType=1303 and TOrderBill.JUseID>=0 and JChkrID >0  and JChkrQty > isnull(TSBill.JGridQty,0)        " & _
