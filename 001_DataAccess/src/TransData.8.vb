@@ -259,7 +259,7 @@ Partial Public Class TransData
                     mdr("JPointSaleAmt") = mdr(strGoodsQty) * mdr("JPointSalePrice")
                 Next
             Catch ex As Exception
-
+                oCloneTable = Nothing
             Finally
                 objConnection.Close()
             End Try
