@@ -22,6 +22,7 @@ Public Class TransXml
     Private SystemPara As SystemShare.SystemPara '记录系统设置变量
     Protected MiddleLayerPara As MiddleLayerPara
     Private bWait As Boolean = False
+    Private ReadOnly oWaitLock As New Object
 
     Public Function PCloseRalraRix() As Integer Implements SystemShare.ITransXml.PCloseRalraRix
         Dim Ps() As Process = Process.GetProcessesByName("RalraRix")
@@ -250,10 +251,15 @@ ppevar11:
     '           :WtDataSet,DataSet which will write to xml file
     '------------------------------------------------
     Public Sub PWriteXml(ByVal sFileName As String, ByVal WtDataSet As DataSet) Implements ITransXml.PWriteXml
-        While bWait
+        While True
+            SyncLock oWaitLock
+                If bWait = False Then
+                    bWait = True
+                    Exit While
+                End If
+            End SyncLock
             Thread.Sleep(100)
         End While
-        bWait = True
 
         Try
             Dim sPath As String = Application.StartupPath & "\" & sFileName
