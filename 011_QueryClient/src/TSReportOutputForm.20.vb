@@ -84,7 +84,7 @@ Partial Public Class TSReportOutputForm
                 "	 " & _
                 "	from " & _
                 "	TPosBillHist  " & _
-                "	inner join TPosGridHist on TPosBillHist.JID=TPosGridHist.JBillID   " & sWhere & "	and  " & _
+                "	inner join TPosGridHist on TPosBillHist.JBillID=TPosGridHist.JBillID   " & sWhere & "	and  " & _
                 "	JCommissionRate>0) as TmpDT  " & _
                 "inner join TGoods on TmpDT.JGoodsID=TGoods.JID  " & _
                 "group by JGoodsID,JGoodsCode,JGoodsName,TmpDT.JPointSalePrice,TmpDT.JCommissionRate order by JGoodsID  "
