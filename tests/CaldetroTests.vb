@@ -91,11 +91,13 @@ Public Class CaldetroTests
         g.Rows(1)("JMemo") = "收现" : g.Rows(1)("JAccID") = iIncome : g.Rows(1)("JCreditAmt") = 90D
         Assert.False(CBool(PCall(f, "PSave"))) ' unbalanced: refused
         g.Rows(1)("JCreditAmt") = 100D
+        PPress(f, "PAdding") ' a line added and left blank: dropped by the save, not a failed save
         Assert.True(CBool(PCall(f, "PSave")))
         f.Close()
         Dim o = ClientShare.UISupportForm.objClientData
         Dim h = o.PSelect("TAccBill", " where JBillType = " & iClass).Tables(0)
         Assert.Equal(1, CInt(h.Rows(0)("JBillCode")))
+        Assert.Equal(2, o.PSelect("TAccGrid", " where JBillID = " & CInt(h.Rows(0)("JID"))).Tables(0).Rows.Count)
         Assert.Equal(0, CInt(h.Rows(0)("JMakerID"))) ' not 记账 until 记账 (books read JMakerID > 0)
         Assert.Equal(100D, CDec(o.PSelect("TAccGrid", " where JBillID = " & CInt(h.Rows(0)("JID")) & " and JAccID = " & iIncome).Tables(0).Rows(0)("JCreditAmt")))
         ' audited in the voucher list (1701, 35040): the checker is the operator, a second press takes it back

@@ -20,6 +20,7 @@ Public Class PosTests
         BasicClientData.objTransBasic = New DataAccess.TransBasic
         BasicClientData.objTransData = New DataAccess.TransData
         BasicClientData.objQueryData = New DataAccess.QueryData
+        BasicClientData.objTransSingleInstance = New DataAccess.SingleInstance
         SystemShare.ServerMangBasic.iUserCount = 3
     End Sub
 
@@ -125,6 +126,25 @@ Public Class PosTests
         ' the bill's cash remainder and card payment (the settlement's name kept through the grouping by its
         ' code), then the day's subtotal and the total
         Assert.Equal({"收款员 现金=10", "收款员 储值卡=20", "小计 =30", "合计 =30"}, oSeen.Rows.Cast(Of DataRow).Select(Function(r) r("JInputrName") & " " & r("JSettlementName") & "=" & CDec(r("JBillAmt")).ToString("0")))
+    End Sub
+
+    ' Load's download of the basic data (PGetBasicData) for a till of a small general edition's account set (TSystemPara
+    ' 41018 = 10, as 新建账套 writes it): they hold the member consumption discounts that a card of discount type 2 is priced by.
+    <Fact>
+    Public Sub SmallEditionsBasicDataHoldTheConsumptionDiscounts()
+        Assert.True(iCreate = 1, sError)
+        PRunSql("update TSystemPara set JPara = 10 where JID = 41018; insert into TMemCardConsumeDisc (JFunctionID, JTotalConsumeAmt, JDiscount) values (30060, 500, 0.9)")
+        Try
+            Call New ClientData().PSelect("TSystemPara", " where JID = 41018") ' the log-in: the server reads the account set's edition
+            ClientPara.oPosDataDS = Nothing
+            Using oPos As New TortaNo.frmPosInterfaceForm
+                PRun(oPos, "PGetBasicData", False)
+            End Using
+            Assert.Equal(0.9D, CDec(ClientPara.oPosDataDS?.Tables("TMemCardConsumeDisc")?.Rows(0)("JDiscount")))
+        Finally
+            PRunSql("update TSystemPara set JPara = 20 where JID = 41018; delete from TMemCardConsumeDisc")
+            Call New ClientData().PSelect("TSystemPara", " where JID = 41018")
+        End Try
     End Sub
 
     ' 其他 → 充值卡操作 → 充值卡发放 (and 维护): the form opens on a new issue bill and its collection lines.
