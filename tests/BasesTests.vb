@@ -145,6 +145,37 @@ Public Class BasesTests
         Assert.Equal(2D, t.Rows.Cast(Of DataRow).Sum(Function(x) CDec(x("JCurrentOutQty"))))
     End Sub
 
+    ' 按时间自动生成采购订单 (the MELVARIX menus' ClientData.PAutoBuildPurchOrderBill, answered 是) on the replenishment day of
+    ' supplier AP-S: the branch orders its store's open request (3) and its own shortfall up to the maximum stock (10,
+    ' none in stock), less what it has on order already (4).
+    <Fact>
+    Public Sub AutoPurchaseOrderFillsUpToTheMaximumStock()
+        Assert.True(iCreate = 1, sError)
+        Using c As New Data.SqlClient.SqlConnection("data source=127.0.0.1," & oServer.iPort & ";initial Catalog=MELVARIX9920;user id=sa;password=sa"),
+              cmd As New Data.SqlClient.SqlCommand("INSERT TSupClient (JSupClientCode,JSupClientName,JFunctionID) VALUES ('AP-S','补货供应商',30800) " &
+                "INSERT TGoods (JGoodsCode,JGoodsName,JSupClientID) SELECT 'AP-01','补货货品',JID FROM TSupClient WHERE JSupClientCode = 'AP-S' " &
+                "INSERT TPurcherPeriod (JSupClientID,JWeekDayID) SELECT JID, @iWeekDay FROM TSupClient WHERE JSupClientCode = 'AP-S' " &
+                "INSERT TStockQtyAnalyse (JDeptID,JGoodsID,JMinStockQty,JMaxStockQty) SELECT 1,JID,2,10 FROM TGoods WHERE JGoodsCode = 'AP-01' " &
+                "INSERT TDepartment (JClassCode,JClassName,JParentID,JDeptType) VALUES ('0150','补货门店',1,2) " &
+                "INSERT TOrderBill (JBillDate,JBillType,JBillCode,JDeptID,JSecondDeptID,JSupClientID) SELECT getdate(),1303,'BH-AP',JID,1,0 FROM TDepartment WHERE JClassCode = '0150' " &
+                "INSERT TOrderBill (JBillDate,JBillType,JBillCode,JDeptID,JSecondDeptID,JSupClientID) SELECT getdate(),1301,'CD-AP',1,0,JID FROM TSupClient WHERE JSupClientCode = 'AP-S' " &
+                "INSERT TOrderGrid (JBillID,JGoodsID,JGridQty,JChkrQty) SELECT b.JID,g.JID,3,3 FROM TOrderBill b, TGoods g WHERE b.JBillCode = 'BH-AP' AND g.JGoodsCode = 'AP-01' " &
+                "INSERT TOrderGrid (JBillID,JGoodsID,JGridQty,JChkrQty) SELECT b.JID,g.JID,4,4 FROM TOrderBill b, TGoods g WHERE b.JBillCode = 'CD-AP' AND g.JGoodsCode = 'AP-01'", c)
+            cmd.Parameters.AddWithValue("@iWeekDay", CInt(Now.DayOfWeek))
+            c.Open() : cmd.ExecuteNonQuery()
+        End Using
+        bAnswerYes = True
+        Try
+            Using PCloseMessages()
+                Assert.True(ClientShare.UISupportForm.objClientData.PAutoBuildPurchOrderBill())
+            End Using
+        Finally
+            bAnswerYes = False
+        End Try
+        Dim t = PSelect("TOrderGrid", " where JGoodsID in (select JID from TGoods where JGoodsCode = 'AP-01') and JBillID in (select JID from TOrderBill where JBillType = 1301)")
+        Assert.Equal({4D, 9D}, t.Rows.Cast(Of DataRow).OrderBy(Function(x) CInt(x("JBillID"))).Select(Function(x) CDec(x("JGridQty"))))
+    End Sub
+
     ' A letter in a typed head field (JStockID, Int32) is refused with 60125 and not written back; a number is taken.
     <Fact>
     Public Sub LetterInNumberFieldRefused()

@@ -69,6 +69,8 @@ Public Class QueryClientReportTests
                 "INSERT TPosBill (JBillDate,JStockID,JCustomID,JBillAmt,JHandleID,JInputrID,JSequenceID,JMachineID,JMemo,JGridType,JCommissionRate,JSupClientID,JWithdrawID,JSaleType) VALUES " &
                 "('2024-03-05',0,0,12.5,0,0,1001,0,'',3001,0,0,0,0),('2024-03-06',0,0,7.5,0,0,1002,0,'',3001,0,0,0,0) " &
                 "INSERT TPosGrid (JBillID,JGoodsID,JGridQty,JGridAmt) VALUES (1,1,1,10),(1,2,1,2.5),(2,1,1,7.5) " &
+                "INSERT TStock (JClassCode,JClassName,JDeptID) VALUES ('01','一号仓',1),('02','二号仓',1) " & ' and a stored-value card issued by department 01, which has two stores
+                "INSERT TSaveCardSaleBill (JBillDate,JDeptID,JBillCode,JBillAmt,JDiscRate) VALUES ('2024-03-06',1,'SK01',100,0) " &
                 "INSERT TGoods (JGoodsCode,JGoodsName) VALUES ('G01','笔'),('G02','纸') " & ' and a sales bill (1201): two lines of G01, one of G02
                 "INSERT TStockIOBill (JBillDate,JBillType,JBillCode,JDeptID,JUseID) VALUES ('2024-03-07',1201,'XS01',0,0) " &
                 "INSERT TStockIOGrid (JBillID,JGoodsID,JGridQty,JGridPrice,JGridAmt,JTaxRate) VALUES (1,1,2,5,10,0),(1,1,1,5,5,0),(1,2,1,3,3,0)"
@@ -82,7 +84,7 @@ Public Class QueryClientReportTests
         ClientDataManage.ClientPara.iCurYear = 2024 : ClientDataManage.ClientPara.iCurMonth = 3
     End Sub
 
-    ' 零售单据浏览 opened from another report (bIsTransfer): goods lines, then “汇总” lists the bills
+    ' 零售单据浏览 opened from another report (bIsTransfer): goods lines, then “汇总” lists the bills, the card issue once
     <Fact>
     Public Sub RetailBillBrowseOpensWithRowsAndSummarises()
         Assert.True(iCreate = 1, sError)
@@ -96,7 +98,7 @@ Public Class QueryClientReportTests
             GetType(QueryClient.TSReportOutputForm).GetMethod("tlbUISupport_ButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {f, New ToolBarButtonClickEventArgs(oProduct)})
             Assert.Equal("明细", oProduct.Text)
             Assert.Equal("VPosBill", f.sVTableName)
-            Assert.Equal(2, g.Rows.Count - g.Rows.Fixed - 1)
+            Assert.Equal(3, g.Rows.Count - g.Rows.Fixed - 1) ' the two retail bills and the card issue
         End Using
     End Sub
 
@@ -163,8 +165,9 @@ End Module
 
 ' One report of each family through TSReportOutputForm's own loading, with the condition the query dialog
 ' (TSReportQueryConditionForm) builds for the report and hands over as its 查询 button does: a purchase bill
-' before and one in the period, a sale bill, a stock move, an overage bill, a retail bill and a payment, all
-' of department 01 (whose TDeptPara 7007 row, which the views read, the template holds) and seen by the administrator.
+' before and one in the period, a sale bill, a stock move, an overage bill, a retail bill (paid by two settlements), a
+' sale order and a payment, all of department 01 (whose TDeptPara 7007 row, which the views read, the template holds)
+' and seen by the administrator.
 Public Class QueryClientFamilyTests
     Implements IDisposable
     Private Shared ReadOnly oServer As SqlServerStandIn.TdsServer = TestServer.PStartStandIn()
@@ -180,6 +183,10 @@ Public Class QueryClientFamilyTests
                     "INSERT TStockIOGrid (JBillID,JGoodsID,JGridQty,JGridPrice,JGridAmt,JTaxRate,JDiscRate) VALUES (1,1,2,10,20,0,1),(2,1,3,10,30,0,1),(3,1,1,15,15,0,1),(4,1,1,10,10,0,1),(5,2,1,3,3,0,1) " &
                     "INSERT TPosBill (JBillDate,JStockID,JCustomID,JBillAmt,JHandleID,JInputrID,JSequenceID,JMachineID,JMemo,JGridType,JCommissionRate,JSupClientID,JWithdrawID,JSaleType) VALUES ('2024-03-18',1,0,5,0,0,1001,0,'',3001,0,0,0,0) " &
                     "INSERT TPosGrid (JBillID,JGoodsID,JGridQty,JGridAmt) VALUES (1,2,2,5) " &
+                    "INSERT TPosSettlement (JClassCode,JClassName,JMarkID) VALUES ('003','优惠券',3),('004','折扣券',4) " & ' the retail bill paid by two settlements of
+                    "INSERT TPosCollectGrid (JBillID,JSettlementID,JCollectAmt) SELECT 1, JID, 2.5 FROM TPosSettlement WHERE JMarkID IN (3,4) " & ' the kinds VPosBillList sums as its discount
+                    "INSERT TOrderBill (JBillDate,JBillType,JBillCode,JDeptID,JStockID,JSupClientID,JBillAmt,JUseID) VALUES ('2024-03-08',1302,'DD01',1,1,1,40,0) " & ' a sale order, its G02 line of quantity 0
+                    "INSERT TOrderGrid (JBillID,JGoodsID,JGridQty,JGridPrice,JGridAmt,JTaxRate,JDiscRate) VALUES (1,1,4,10,40,0,1),(1,2,0,3,0,0,1) " &
                     "INSERT TPayCollectBill (JBillDate,JBillType,JBillCode,JDeptID,JSupClientID,JBillAmt,JUseID) VALUES ('2024-03-20',1501,'FK01',1,1,25,0)", sError)
     End Sub
 
@@ -192,10 +199,22 @@ Public Class QueryClientFamilyTests
     End Sub
 
     ' The report iReportJID for 2024-03-05..2024-03-31: the dialog's condition, then the form's loading from the view
-    ' sView into a grid with its columns (not the one-column grid of a report without printed columns).
+    ' sView into a grid with its columns (not the one-column grid of a report without printed columns), with no message
+    ' (a failed query's messages are noted and closed, so that the test fails instead of waiting).
     Private Function POpen(ByVal iReportJID As Integer, ByVal sView As String) As QueryClient.TSReportOutputForm
         Assert.True(iCreate = 1, sError)
-        Dim f = POpenReport(iReportJID, #3/5/2024#)
+        Dim f As QueryClient.TSReportOutputForm, lSeen As New List(Of String)
+        Using t As New Timer With {.Interval = 500}
+            AddHandler t.Tick, Sub()
+                                   For Each x In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal).ToArray
+                                       lSeen.Add(String.Join(" ", x.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).Where(Function(o) o.FieldType Is GetType(String)).Select(Function(o) o.GetValue(x))))
+                                       x.Close()
+                                   Next
+                               End Sub
+            t.Start()
+            f = POpenReport(iReportJID, #3/5/2024#)
+        End Using
+        Assert.Empty(lSeen)
         Assert.Equal(sView, f.sVTableName)
         Assert.True(PGrid(f).Cols.Count - PGrid(f).Cols.Fixed > 1)
         Return f
@@ -245,10 +264,17 @@ Public Class QueryClientFamilyTests
         Assert.Equal({5D, 4D}, {PValue(t, "CG02", "JStockQty"), PValue(t, "XS01", "JStockQty")}) ' after 2 + 3 bought, after 1 sold
     End Sub
 
-    ' 零售：零售货品年销售汇总表 lists the retail bill's goods line
+    ' 零售：零售货品年销售汇总表 lists the retail bill's goods line once, though the bill was paid by two settlements
     <Fact>
     Public Sub RetailReportListsTheRetailBill()
-        Assert.Equal(2D, CDec(PLoad(61905, "VPosBillList").Select("JGoodsCode = 'G02'").Single()("JGridQty")))
+        Assert.Equal({2D}, PLoad(61905, "VPosBillList").Select("JGoodsCode = 'G02'").Select(Function(r) CDec(r("JGridQty"))))
+    End Sub
+
+    ' 订单：销货订单完成状态 lists the sale order's lines, the one of quantity 0 too, with nothing carried out
+    <Fact>
+    Public Sub SaleOrderStatusListsTheOrdersLines()
+        Dim t = PLoad(61302, "VSOrderCarryOutStatus")
+        Assert.Equal({"G01 4 4", "G02 0 0"}, t.Select("JBillCode = 'DD01'", "JGoodsCode").Select(Function(r) r("JGoodsCode") & " " & Val(r("JGridQty").ToString) & " " & Val(r("JBalanceQty").ToString))) ' a zero is shown blank
     End Sub
 
     ' 往来：供应商往来对账单 opens with the balance of the purchase before the period (PAddSupClientCurAmt's
