@@ -1045,17 +1045,12 @@ Public Class TransBill
     Private Function PGetAllotDeptRepairQty(ByVal iDeptID As Integer, ByVal iGoodsID As Integer) As Decimal
         Dim oStockAnalyseDS As DataSet = PSelectWithTrans("Select * From TStockQtyAnalyse Where JDeptID = " & iDeptID & " and JGoodsID =" & iGoodsID)
         If oStockAnalyseDS.Tables(0).Rows.Count > 0 Then
-            Dim iBalanceQty As Decimal
             Dim iNowQty As Decimal
-            Dim sCmdText1 As String
             Dim oDS As DataSet = PSelectWithTrans("Select JGoodsID,JNowQty=sum(JNowQty) from VGoodsStock  where JDeptID=" & iDeptID & " and JGoodsID = " & iGoodsID & " Group By JGoodsID")
             If oDS.Tables(0).Rows.Count > 0 Then
                 iNowQty = oDS.Tables(0).Rows(0).Item("JNowQty")
             End If
             If iNowQty <= oStockAnalyseDS.Tables(0).Rows(0).Item("JMinStockQty") Then
-                sCmdText1 = "select JBalanceQty =isnull((select sum(JBalanceQty*JTransRate) from VPurchOrderCarryOutStatus where JGoodsID= " & iGoodsID & " and JDeptID=" & iDeptID & " and JCarryOutStatus=0),0.0) "
-                Dim oDS_Repair As DataSet = PSelectWithTrans(sCmdText1)
-                If oDS_Repair.Tables(0).Rows.Count > 0 Then iBalanceQty = oDS_Repair.Tables(0).Rows(0).Item("JBalanceQty")
                 Return oStockAnalyseDS.Tables(0).Rows(0).Item("JMaxStockQty") - iNowQty
 
 
