@@ -87,7 +87,7 @@ Public Class DeleLogic : Inherits TransBasic : Implements SystemShare.IDeleLogic
         Catch ex
             ' Undoes every delete made so far in this call, including the main row, so no
             ' dependent rows are left pointing at a missing parent.
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             ' A failed delete always ends with -25004 in iDBID and False as the result. The
             ' exception text is then passed on.
             iDBID = -25004

@@ -126,7 +126,7 @@ Public Class TransAccBill
             End If
             objTrans.Commit()
         Catch ex As Exception
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             iDBID = -25021
             iEndBuildNum = iDBID
             Me.PSqlExceptionHandle(ex.ToString)
@@ -358,7 +358,7 @@ Public Class TransAccBill
 
             objTrans.Commit()
         Catch ex As Exception
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             iDBID = -25025
             iVID = iDBID
             Me.PSqlExceptionHandle(ex.ToString)
@@ -597,7 +597,7 @@ Public Class TransAccBill
             Next
             objTrans.Commit()
         Catch ex As Exception
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             iDBID = -25025
             sRetBillCode = ex.ToString
             Me.PSqlExceptionHandle(ex.ToString)
@@ -797,7 +797,7 @@ Public Class TransAccBill
             End If
             objTrans.Commit()
         Catch ex As Exception
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             iDBID = -25025
             Me.iVID = iDBID
             sError = ex.ToString
@@ -1112,7 +1112,7 @@ Public Class TransAccBill
             '3 commit
             objTrans.Commit()
         Catch ex As Exception
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             iDBID = -25021
             iRetuCode = iDBID
             Me.PSqlExceptionHandle(ex.ToString)
@@ -1452,7 +1452,7 @@ Public Class TransAccBill
             '3 commit
             objTrans.Commit()
         Catch ex As Exception
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             iDBID = -25021
             Me.PSqlExceptionHandle(ex.ToString)
         Finally
@@ -1752,7 +1752,7 @@ Public Class TransAccBill
             objTrans.Commit()
         Catch ex As Exception
 
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             iDBID = -25021
             Me.PSqlExceptionHandle(ex.ToString)
         Finally
@@ -2061,7 +2061,7 @@ Public Class TransAccBill
             iRetuCode = 1
             objTrans.Commit()
         Catch ex
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             iDBID = -25025
             Me.PSqlExceptionHandle(ex.ToString)
         Finally

@@ -154,7 +154,7 @@ Public Class TransAccount
 
             objTrans.Commit()
         Catch ex As Exception
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             iDBID = -25014
             iResult = iDBID
             sRetError = ex.ToString
@@ -298,7 +298,7 @@ Public Class TransAccount
 
             objTrans.Commit()
         Catch ex As Exception
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             iDBID = -25014
             iResult = iDBID
             sRetError = ex.ToString
@@ -390,7 +390,7 @@ Public Class TransAccount
             End If
             objTrans.Commit()
         Catch ex As Exception
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             iDBID = -25014
             iResult = iDBID
             sRetError = ex.ToString
@@ -1434,7 +1434,7 @@ L1:
             objTrans.Commit()
 L0:
         Catch ex As Exception
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             iDBID = -25015
             iResult = iDBID
             sRetError = ex.ToString
@@ -1504,7 +1504,7 @@ L0:
             objTrans.Commit()
 L0:
         Catch ex As Exception
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             iDBID = -25015
             iResult = iDBID
             sRetError = ex.ToString
@@ -1580,7 +1580,7 @@ L0:
             objTrans.Commit()
 L0:
         Catch ex As Exception
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             iDBID = -25015
             iResult = iDBID
             PSqlExceptionHandle(ex.ToString)

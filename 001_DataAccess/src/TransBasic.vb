@@ -270,6 +270,11 @@ Partial Public Class TransBasic
         oSystemLogic.PWriteErrorString(ex.ToString)
     End Sub
 
+    ' Rolls objTrans back only while it is open: a failed open or BeginTransaction leaves none, or the last committed one.
+    Protected Sub PRollbackTrans()
+        If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+    End Sub
+
     Protected Sub PBuildCommand(ByVal bIsTrans As Boolean)
         objDataAdapter.SelectCommand = New SqlCommand
         objDataAdapter.SelectCommand.Connection = Me.objConnection

@@ -604,7 +604,7 @@ Public Class TransBill
 
             objTrans.Commit()
         Catch ex As Exception
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             iDBID = -25021
             iMyBillNum = iDBID
             PSqlExceptionHandle(ex.ToString)
@@ -1134,7 +1134,7 @@ Public Class TransBill
             End If
             objTrans.Commit()
         Catch ex As Exception
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             iDBID = -25025
             iReturn = iDBID
             PSqlExceptionHandle(ex.ToString)
@@ -1238,7 +1238,7 @@ Public Class TransBill
             Next
             objTrans.Commit()
         Catch ex As Exception
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             iDBID = -25025
             iReturn = iDBID
             PSqlExceptionHandle(ex.ToString)
@@ -1359,7 +1359,7 @@ Public Class TransBill
             End If
             objTrans.Commit()
         Catch ex As Exception
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             iDBID = -25025
             iReturn = iDBID
             PSqlExceptionHandle(ex.ToString)
@@ -1492,7 +1492,7 @@ LoopFirstDeptTable:
             End If
             objTrans.Commit()
         Catch ex As Exception
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             iDBID = -25025
             iReturn = iDBID
             PSqlExceptionHandle(ex.ToString)
@@ -1784,7 +1784,7 @@ LoopFirstDeptTable:
             Me.PUpdateByCmd()
             objTrans.Commit()
         Catch ex As Exception
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             iReturn = -25004
         Finally
             objConnection.Close()

@@ -81,7 +81,7 @@ Partial Public Class TransData
             objTrans.Commit()
             Return True
         Catch ex As Exception
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             Return False
         Finally
             objConnection.Close()

@@ -79,7 +79,7 @@ Partial Public Class TransData : Inherits TransBasic : Implements SystemShare.IT
         Catch ex As Exception
             ' A failure in either pass undoes both. On success the function returns 0, since its
             ' result is set only here.
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             iDBID = -25021
             PReCalPOSIntegral = iDBID
             Call PSqlExceptionHandle(ex.ToString)
@@ -110,7 +110,7 @@ Partial Public Class TransData : Inherits TransBasic : Implements SystemShare.IT
             PBatchUpdateShiftRecord = PUpPosShift(UpDataSet1, UpDataSet2)
             objTrans.Commit()
         Catch ex As Exception
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             iDBID = -25021
             PBatchUpdateShiftRecord = iDBID
             Call PSqlExceptionHandle(ex.ToString)

@@ -273,7 +273,7 @@ Partial Public Class TransData
 
             objTrans.Commit()
         Catch ExpErr
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             ErrorBack = -25037
         Finally
             objConnection.Close()
@@ -376,7 +376,7 @@ Partial Public Class TransData
         Catch ExpErr
             ' On any error every insert is undone, but the error strings keep what was already
             ' appended.
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             ErrorBack = -25037
         Finally
             objConnection.Close()
@@ -477,7 +477,7 @@ Partial Public Class TransData
             objTrans.Commit()
             bback = True
         Catch ExpErr
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             bback = False
         Finally
             objConnection.Close()

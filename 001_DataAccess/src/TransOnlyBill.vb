@@ -36,7 +36,7 @@ Public Class TransOnlyBill
             PUpdateAddBill = PUpdateByBuildCommand(UpDataSet1)
             objTrans.Commit()
         Catch ex As Exception
-            If objTrans IsNot Nothing AndAlso objTrans.Connection IsNot Nothing Then objTrans.Rollback()
+            PRollbackTrans()
             iDBID = -25021
             PUpdateAddBill = iDBID
             PSqlExceptionHandle(ex.ToString)
