@@ -288,6 +288,7 @@ Partial Public Class TransData
         Try
             objConnection.Open()
             Dim MDT As DataSet = PSelectWithConNoTrans("select * from " & sTempTableName)
+            objTrans = objConnection.BeginTransaction
             PDeleteByCommand(sTempTableName, "")
             If MDT.Tables(0).Rows.Count > 0 Then
                 PSetContractDescAmt(MDT, False, "JNoTaxAmt", "JCostAmt")
@@ -301,7 +302,10 @@ Partial Public Class TransData
                 Next
                 PUpdateByBuildCommand(MDS1)
             End If
+            objTrans.Commit()
         Catch ex As Exception
+            PRollbackTrans()
+            Throw
         Finally
             objConnection.Close()
         End Try
@@ -371,7 +375,7 @@ Partial Public Class TransData
 
             PUpMemberCardByReplace(iJID, iChkrID)
 
-            iJID = 60027
+            iReturnResult = 60027
             objTrans.Commit()
         Catch Err As Exception
             objTrans.Rollback()
