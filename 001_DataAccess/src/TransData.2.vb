@@ -333,6 +333,8 @@ Partial Public Class TransData : Inherits TransBasic : Implements SystemShare.IT
                     If ds.Tables(0).Rows.Count > 0 Then
                         iParentID = ds.Tables(0).Rows(0).Item("JParentID")
                         iTopAccountID = ds.Tables(0).Rows(0).Item("JID")
+                    Else
+                        Exit Do
                     End If
                 Loop
                 sCmdText = "Update TAccount Set JAncestralID =" & iTopAccountID & " Where JID =" & iVID
@@ -411,6 +413,7 @@ Partial Public Class TransData : Inherits TransBasic : Implements SystemShare.IT
             Dim oarray As Array
             oarray = row.Item("jphoto")
             stream.Write(oarray, 0, oarray.Length)
+            stream.Position = 0
 
             ' Image.FromStream is outside the Try, so unreadable photo bytes throw out to the
             ' caller and roll back its transaction. The stream must stay open while the image is
@@ -449,6 +452,8 @@ Partial Public Class TransData : Inherits TransBasic : Implements SystemShare.IT
                 smallImgage.Save(Path)
             Catch ex As Exception
             Finally
+                If tempImage IsNot Nothing Then tempImage.Dispose()
+                Origimage.Dispose()
                 stream.Close()
             End Try
 
