@@ -205,12 +205,12 @@ Partial Public Class TransData
                         If oRow.RowState = DataRowState.Added Then
                             ' Codes are mapped to IDs only for added rows. A code with no match
                             ' leaves the ID column as it was.
-                            If oSupClientSelDS.Tables(0).Select("JSupClientCode ='" & oRow.Item("JSupClientCode1") & "'").Length > 0 Then
-                                oSelSupClientRows = oSupClientSelDS.Tables(0).Select("JSupClientCode ='" & oRow.Item("JSupClientCode1") & "'")
+                            If oSupClientSelDS.Tables(0).Select("JSupClientCode ='" & Replace(oRow.Item("JSupClientCode1").ToString, "'", "''") & "'").Length > 0 Then
+                                oSelSupClientRows = oSupClientSelDS.Tables(0).Select("JSupClientCode ='" & Replace(oRow.Item("JSupClientCode1").ToString, "'", "''") & "'")
                                 oRow.Item("JSupClientID") = oSelSupClientRows(0).Item("JID")
                             End If
-                            If oClassDS.Tables(0).Select("JClassCode ='" & oRow.Item("JClassCode1") & "'").Length > 0 Then
-                                oSelClassRows = oClassDS.Tables(0).Select("JClassCode ='" & oRow.Item("JClassCode1") & "'")
+                            If oClassDS.Tables(0).Select("JClassCode ='" & Replace(oRow.Item("JClassCode1").ToString, "'", "''") & "'").Length > 0 Then
+                                oSelClassRows = oClassDS.Tables(0).Select("JClassCode ='" & Replace(oRow.Item("JClassCode1").ToString, "'", "''") & "'")
                                 oRow.Item("JClassID") = oSelClassRows(0).Item("JID")
                             End If
                         End If
@@ -308,7 +308,7 @@ Partial Public Class TransData
                 Else
                     iGoodsID = objDS.Tables(0).Rows(0).Item("JID")
                     oMultiUnitDS.Tables(0).Clear()
-                    Dim sFilterArray() As DataRow = MyUpDataSet.Tables(0).Select("JGoodsCode ='" & oRow.Item("JGoodsCode") & "'")
+                    Dim sFilterArray() As DataRow = MyUpDataSet.Tables(0).Select("JGoodsCode ='" & Replace(oRow.Item("JGoodsCode").ToString, "'", "''") & "'")
                     Dim sBarCode As String
                     Dim sSqlBarCode As String
                     If sFilterArray.Length > 0 Then
@@ -406,6 +406,8 @@ Partial Public Class TransData
                         iDeptType = objDS.Tables(0).Rows(0).Item("JDeptType")
                         ParentID = objDS.Tables(0).Rows(0).Item("JParentID")
                         iIndieDeptID = objDS.Tables(0).Rows(0).Item("JID")
+                    Else
+                        Exit While
                     End If
                 End While
                 sCmdText = "Update TDepartment Set JIndieDeptID =" & iIndieDeptID & " Where JID =" & iVID
