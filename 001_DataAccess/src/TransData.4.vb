@@ -6,8 +6,8 @@ Partial Public Class TransData
     Implements ITransData
 #Region "private Function"
     ''' <summary>
-    ''' Returns a three element array that stays empty when there is no clash, when PBuildString
-    ''' fails, or when an exception is caught. sErr(0) is 60754 for a clash in TMultiUnit and 60755
+    ''' Returns a three element array that stays empty when there is no clash or when PBuildString
+    ''' fails; an exception during the checks is passed on. sErr(0) is 60754 for a clash in TMultiUnit and 60755
     ''' for a clash in TGoods, and sErr(1) holds the goods code that already uses the barcode.
     ''' </summary>
     Public Function PChkGoodsCodeMultiUnique(ByVal myGoodsDS As DataSet, ByVal myMultiDS As DataSet, ByVal iDALPara() As Integer) As String() Implements SystemShare.ITransData.PChkGoodsCodeMultiUnique
@@ -27,7 +27,7 @@ Partial Public Class TransData
                 ' Only the first goods row is checked.
                 drArr = myGoodsDS.Tables(0).Select
                 If drArr.Length > 0 Then
-                    sbarcode = drArr(0)("JBarCode")
+                    sbarcode = drArr(0)("JBarCode") & ""
                     If Not sbarcode = String.Empty Then
                         ' A row with no JID is new, so it is compared with every row. A saved row
                         ' leaves out its own JID so it does not match itself.
@@ -71,7 +71,7 @@ Partial Public Class TransData
                 drArr = myMultiDS.Tables(0).Select
                 If drArr.Length > 0 Then
                     For i = 0 To drArr.Length - 1
-                        sbarcode = drArr(i)("JBarCode")
+                        sbarcode = drArr(i)("JBarCode") & ""
                         If Not sbarcode = String.Empty Then
                             If IsDBNull(drArr(i)("JID")) Then
                                 ds = PSelectWithTrans("select JGoodsID from TMultiUnit Where JBarCode ='" + sbarcode.Replace("'", "''") + "'")
@@ -113,6 +113,7 @@ Partial Public Class TransData
             End If
 
         Catch Ex
+            Throw
         Finally
             objConnection.Close()
 
