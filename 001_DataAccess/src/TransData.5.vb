@@ -169,7 +169,7 @@ Partial Public Class TransData
                                     ds = PRunSelectCmd("select JCanOutQty from VGoodsStockQty where JStockID = " & iStockID & " and JCanOutQty > 0 " & " and JID  = " & dsGoodsInfo.Tables(0).Rows(0)("JGoodsID"), iDALPara, False)
                                     If PDSHasRows(ds) Then
                                         If PDSHasRows(oExistDS) Then    'POS修改明细,减去本单
-                                            Dim iOutQty As Integer = oSystemLogic.PGetGridSum(oExistDS.Tables(0), "sum(JGridQty)", "JGoodsID = " & dsGoodsInfo.Tables(0).Rows(0)("JGoodsID"))
+                                            Dim iOutQty As Decimal = oSystemLogic.PGetGridSum(oExistDS.Tables(0), "sum(JGridQty)", "JGoodsID = " & dsGoodsInfo.Tables(0).Rows(0)("JGoodsID"))
                                             ' When an existing POS ticket is being edited, what
                                             ' this ticket already holds for the goods is taken off
                                             ' the sellable amount; for example sellable 10,
@@ -374,7 +374,7 @@ Partial Public Class TransData
                     If IsDBNull(oRecRow.Item("JAuxAttID1")) And IsDBNull(oRecRow.Item("JAuxAttID2")) Then
                     Else
                         If iBarCodeMethodID = 0 Then
-                            If (oRecRow.Item("JAuxAttID1") > 0) Or (oRecRow.Item("JAuxAttID2") > 0) Then
+                            If (Not IsDBNull(oRecRow.Item("JAuxAttID1")) AndAlso oRecRow.Item("JAuxAttID1") > 0) Or (Not IsDBNull(oRecRow.Item("JAuxAttID2")) AndAlso oRecRow.Item("JAuxAttID2") > 0) Then
                                 oRecRow.Item("JAuxAttID1") = 0
                                 oRecRow.Item("JAuxAttID2") = 0
                                 Exit Try
@@ -541,13 +541,14 @@ Partial Public Class TransData
             End If
 
         Catch ex As Exception
+            dsRet = Nothing
         Finally
             ' Closed on every path, including each Exit Try and a swallowed exception.
             objConnection.Close()
         End Try
 
-        ' dsRet may be Nothing after a failed stock check, an empty table, a single row with goods
-        ' ID 0, several candidates, or one priced row.
+        ' dsRet may be Nothing after a failed stock check or an error, an empty table, a single row
+        ' with goods ID 0, several candidates, or one priced row.
         Return dsRet
     End Function
 
