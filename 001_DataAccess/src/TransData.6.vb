@@ -23,7 +23,7 @@ Partial Public Class TransData : Inherits TransBasic : Implements ITransData
         oRetDS = oRetStruDS.Copy
         ' A negative result returns the blank template row without opening the connection.
         If PBuildString(iDALPara) < 0 Then Return oRetDS
-        ' Any exception is swallowed, so the caller gets the row as it stood at the failure. The
+        ' Any exception is swallowed, so the caller gets the blank template row. The
         ' connection is closed on every path.
         Try
             objConnection.Open()
@@ -78,6 +78,7 @@ Partial Public Class TransData : Inherits TransBasic : Implements ITransData
                 Exit Try
             End If
         Catch ex As Exception
+            oRetDS = oRetStruDS.Copy
         Finally
             objConnection.Close()
         End Try
@@ -180,7 +181,7 @@ Partial Public Class TransData : Inherits TransBasic : Implements ITransData
             sAuxAttCode = Left(sGoods, len - iSizeID)
         End If
         If sCode1 <> "" Then
-            sQuery = " Where JNoUse=0 and JGoodsCode = '" & Replace(sCode1, "'", "''") & "' or JPYCode = '" & Replace(sCode1, "'", "''") & "'"
+            sQuery = " Where JNoUse=0 and (JGoodsCode = '" & Replace(sCode1, "'", "''") & "' or JPYCode = '" & Replace(sCode1, "'", "''") & "')"
             oTempDS = PSelectDSWithNOTrans("VGoodsForPos", sQuery)
             If oTempDS.Tables(0).Rows.Count > 0 Then
                 icolor = sCode1.Length
@@ -189,7 +190,7 @@ Partial Public Class TransData : Inherits TransBasic : Implements ITransData
             End If
         End If
         If sCode2 <> "" Then
-            sQuery = " Where JNoUse=0 and JGoodsCode = '" & Replace(sCode2, "'", "''") & "' or JPYCode = '" & Replace(sCode2, "'", "''") & "'"
+            sQuery = " Where JNoUse=0 and (JGoodsCode = '" & Replace(sCode2, "'", "''") & "' or JPYCode = '" & Replace(sCode2, "'", "''") & "')"
             oTempDS = PSelectDSWithNOTrans("VGoodsForPos", sQuery)
             If oTempDS.Tables(0).Rows.Count > 0 Then
                 icolor = sCode2.Length
@@ -198,7 +199,7 @@ Partial Public Class TransData : Inherits TransBasic : Implements ITransData
             End If
         End If
         If sAuxAttCode <> "" Then
-            sQuery = " Where JNoUse=0 and JGoodsCode = '" & Replace(sAuxAttCode, "'", "''") & "' or JPYCode = '" & Replace(sAuxAttCode, "'", "''") & "'"
+            sQuery = " Where JNoUse=0 and (JGoodsCode = '" & Replace(sAuxAttCode, "'", "''") & "' or JPYCode = '" & Replace(sAuxAttCode, "'", "''") & "')"
             oTempDS = PSelectDSWithNOTrans("VGoodsForPos", sQuery)
             If oTempDS.Tables(0).Rows.Count > 0 Then
                 GoTo Analysis
