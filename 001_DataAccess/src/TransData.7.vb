@@ -95,6 +95,7 @@ Partial Public Class TransData
 
                 End If
             Catch myException As Exception
+                Throw
             Finally
                 objConnection.Close()
             End Try
@@ -180,6 +181,7 @@ Partial Public Class TransData
                 Next
             Catch myException As Exception
                 '外来数据检查时报错
+                Throw
             Finally
                 objConnection.Close()
             End Try
@@ -260,6 +262,7 @@ Partial Public Class TransData
                                 ' gives 0.42.
                                 If objGridDataRow(0).Item("JMultiUnitID") > 0 Then
                                     sQ = " Select JTransRate From TMultiUnit Where JID = " & objGridDataRow(0).Item("JMultiUnitID")
+                                    decAuxQty = 0
                                     oRateDS = PSelectWithConNoTrans(sQ)
                                     If Not oRateDS Is Nothing AndAlso oRateDS.Tables(0).Rows.Count > 0 Then
                                         If oRateDS.Tables(0).Rows(0).Item("JTransRate") <> 0 Then
@@ -320,6 +323,7 @@ Partial Public Class TransData
             Next
         Catch myException As Exception
             '外来数据检查时报错
+            Throw
         Finally
             objConnection.Close()
         End Try
@@ -426,6 +430,10 @@ Partial Public Class TransData
                     End If
                 End If
 goto_ok:
+                If objDataSet.Tables(0).Rows.Count = 0 Then
+                    objDataSet = Nothing
+                    Exit Try
+                End If
                 rsGoods = objDataSet.Tables(0).Rows(0)
                 iAuxClass1Len = rsGoods.Item("JAuxClassID1")
                 iAuxClass2Len = rsGoods.Item("JAuxClassID2")
@@ -495,6 +503,7 @@ goto_ok:
                 End If
             End If
         Catch myException As Exception
+            objDataSet = Nothing
         Finally
             objConnection.Close()
         End Try
