@@ -29,17 +29,19 @@ Partial Public Class TransData
             Dim sInsertGoods As String = ""
             Dim sInsertGoodsColumn As String = ""
             Dim sInsertGoodsValue As String = ""
+            Dim oNewGoodsCodes As New System.Collections.Generic.Dictionary(Of String, Boolean)(StringComparer.OrdinalIgnoreCase)
             Me.objConnection.Open()
             Me.objTrans = Me.objConnection.BeginTransaction
             Try
                 If oDS.Tables(0).Columns.Contains("JGoodsCode") Then
                     For Each oRow In oDS.Tables(0).Rows
-                        If Not (oRow("JGoodsCode") Is Nothing) Then
+                        If Trim(oRow("JGoodsCode") & "") <> "" Then
                             ' Single quotes are doubled so a code containing an apostrophe stays
                             ' inside the SQL string literal.
                             Dim dsCheckGoods As DataSet = Me.PSelectWithTrans("select * from TGoods where JGoodsCode='" & Replace(oRow("JGoodsCode") & "", "'", "''") & "'")
                             If dsCheckGoods.Tables.Count > 0 Then
-                                If dsCheckGoods.Tables(0).Rows.Count = 0 Then
+                                If dsCheckGoods.Tables(0).Rows.Count = 0 AndAlso Not oNewGoodsCodes.ContainsKey(RTrim(oRow("JGoodsCode") & "")) Then
+                                    oNewGoodsCodes.Add(RTrim(oRow("JGoodsCode") & ""), True)
                                     For iCols As Integer = 0 To oDS.Tables(0).Columns.Count - 1
                                         Dim sColumnName As String = oDS.Tables(0).Columns(iCols).ColumnName
                                         If dsCheckGoods.Tables(0).Columns.Contains(sColumnName) = False Then
@@ -52,6 +54,7 @@ Partial Public Class TransData
                                                 sInsertGoodsValue = sInsertGoodsValue & dsClass.Tables(0).Rows(0)("JID") & ","
                                                 Continue For
                                             End If
+                                            Continue For
                                         End If
 
                                         If sColumnName = "JBrandID" Then
@@ -114,7 +117,7 @@ Partial Public Class TransData
                             ' Every new goods row also gets fixed defaults: 0 for the four flag
                             ' columns, an empty attribute and today's date.
                             sInsertGoods = sInsertGoods & " insert into TGoods (" & sInsertGoodsColumn & ",JEditDeptID,JShareUse,JPosIntegral,JSex,JGoodsAttribute,JModifyTime ) values(" _
-                                & sInsertGoodsValue & ",0,0,0,0,'','" & Now.ToShortDateString & "')"
+                                & sInsertGoodsValue & ",0,0,0,0,'','" & Now.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "')"
                             ' sInsertGoods keeps every insert built so far, so sCmdText holds the
                             ' whole batch. It runs once after the loop.
                             sCmdText = sInsertGoods
@@ -435,10 +438,11 @@ Jump1:
                                             Dim dsMultUnit As DataSet = Me.PSelectDS("TMultiUnit", " where JBarCode='" & Replace(oRow.Item("M_JBarCode") & "", "'", "''") & "'")
                                             If dsMultUnit Is Nothing OrElse dsMultUnit.Tables(0).Rows.Count <= 0 Then
                                             Else
+                                                Dim oMultiUnitName As Object = oRow("M_JUnit")
                                                 oRowSingle("JMultiunitID") = dsMultUnit.Tables(0).Rows(0)("JID")
                                                 oRowSingle("JTransRate") = dsMultUnit.Tables(0).Rows(0)("JTransRate")
                                                 '将oDS中数据赋值到oRowSingle中.
-                                                oRowSingle("JUnit") = oRow("M_JUnit")
+                                                oRowSingle("JUnit") = oMultiUnitName
                                             End If
                                         End If
                                     End If
