@@ -142,10 +142,10 @@ GetDS:
                 End If
             End If
         Catch ex As Exception
-
+            Return Nothing
         Finally
-            ' Exceptions above are not rethrown. The connection is closed on every path, and
-            ' objMyDS is returned as it stood.
+            ' Exceptions above are not rethrown; Nothing is returned instead. The connection is
+            ' closed on every path.
             objConnection.Close()
 
         End Try
@@ -478,9 +478,9 @@ GetDS:
                     curYearSupplyIntegral = oSaleIntegralDS.Tables(0).Rows(0)("JYearCustomAmt")
                 End If
 
-                ' This picks a tier whose JTotalConsumeAmt is below the card's yearly amount. For
+                ' This picks the highest tier whose JTotalConsumeAmt is below the card's yearly amount. For
                 ' example, an amount of 5000 and a tier with JDiscount 0.9 turn 100 into 90.
-                oCurcSaleIntegralDS = PSelectWithConNoTrans("SELECT Top 1 * FROM TMemCardConsumeDisc WHERE JTotalConsumeAmt <" & curYearSupplyIntegral)
+                oCurcSaleIntegralDS = PSelectWithConNoTrans("SELECT Top 1 * FROM TMemCardConsumeDisc WHERE JTotalConsumeAmt <" & curYearSupplyIntegral & " ORDER BY JTotalConsumeAmt DESC")
                 If oCurcSaleIntegralDS IsNot Nothing AndAlso oCurcSaleIntegralDS.Tables(0).Rows.Count > 0 Then
                     curGivenIntegral = oCurcSaleIntegralDS.Tables(0).Rows(0)("JDiscount")
                 End If
