@@ -241,13 +241,13 @@ Public Class TransPosAccount
                     If iParentID > 0 Then
                         Dim dMemberIntegral As Decimal
                         If dLevelRate <> 0 Then
-                            dMemberIntegral = Format(dIntegral / dLevelRate, "0.0000")
+                            dMemberIntegral = Format(dIntegral * dLevelRate, "0.0000")
                         End If
 
                         sCmdText = "Insert into TMemberLevelIntegral values ('" & Format(dBillDate, "yyyy-MM-dd HH:mm:ss") & "'," & iMemberCardID & "," & iParentID & "," & dMemberIntegral & "," & dLevelRate & "," & iInputrID & ")"
                         Me.PUpdateByCmd()
                         If iLevelID = 2 Then '如果是2级，则循环操作
-                            Me.PLevelMemberIntegral(iLevelID, dLevelRate, iParentID, dMemberIntegral, dBillDate, iInputrID)
+                            Me.PLevelMemberIntegral(iLevelID - 1, dLevelRate, iParentID, dMemberIntegral, dBillDate, iInputrID)
                         End If
                     End If
             End Select
@@ -552,8 +552,9 @@ Public Class TransPosAccount
     '按金额累计
     Private Function PCurMemberIntegralByAmt(ByVal dExpendAmt As Decimal, ByVal dExpendIntegral As Decimal, ByVal oPosBillTable As DataTable, ByVal iMemberCardID As Integer, ByVal bInteBySumAmt As Boolean) As Decimal
         PCurMemberIntegralByAmt = 0
+        If dExpendAmt = 0 Then Return 0
         Dim drv() As DataRow
-        Dim iMemberCardInte As Integer = 0
+        Dim iMemberCardInte As Decimal = 0
         Dim dr As DataRow
         Dim i As Integer
         Dim dSumAmt As Decimal = 0
