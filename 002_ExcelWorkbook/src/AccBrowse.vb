@@ -23,10 +23,10 @@ Public Class AccBrowse
         If (Not Me.ClientRectangle = r) Then
             If (Me.ClientSize.Width > 0) Then
                 If (Me.ClientSize.Height > 0) Then
-                    e.Graphics.FillRectangle( _
-                    New Drawing2D.LinearGradientBrush( _
-                    Me.ClientRectangle, Color.FromArgb(252, 252, 254), SystemColors.Control, 45), _
-                    Me.ClientRectangle)
+                    Using oBrush As New Drawing2D.LinearGradientBrush( _
+                    Me.ClientRectangle, Color.FromArgb(252, 252, 254), SystemColors.Control, 45)
+                        e.Graphics.FillRectangle(oBrush, Me.ClientRectangle)
+                    End Using
                 End If
             End If
         End If
