@@ -14,11 +14,13 @@ ByVal e As System.EventArgs) Handles btnPOK.Click
             Me.ClientSize.Height > 0 Then
             ' The size check above must stay: LinearGradientBrush throws on an empty rectangle, as
             ' when the form is minimized.
-            e.Graphics.FillRectangle(New Drawing2D.LinearGradientBrush( _
+            Using brush As New Drawing2D.LinearGradientBrush( _
                 Me.ClientRectangle, _
                 Color.FromArgb(252, 252, 254), _
                 SystemColors.Control, _
-                45), Me.ClientRectangle)
+                45)
+                e.Graphics.FillRectangle(brush, Me.ClientRectangle)
+            End Using
         End If
     End Sub
 
