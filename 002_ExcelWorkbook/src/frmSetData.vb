@@ -24,8 +24,10 @@ Public Class frmSetData
         MyBase.OnPaintBackground(e)
         ' Skips an empty client area, as when minimized, where a gradient brush cannot be built.
         If Me.ClientRectangle <> New Rectangle(0, 0, 0, 0) And Me.ClientSize.Width > 0 And Me.ClientSize.Height > 0 Then
-            e.Graphics.FillRectangle(New Drawing2D.LinearGradientBrush(Me.ClientRectangle, Color.FromArgb(252, 252, 254), _
-                                    Color.FromKnownColor(KnownColor.Control), 45), Me.ClientRectangle)
+            Using oBrush As New Drawing2D.LinearGradientBrush(Me.ClientRectangle, Color.FromArgb(252, 252, 254), _
+                                    Color.FromKnownColor(KnownColor.Control), 45)
+                e.Graphics.FillRectangle(oBrush, Me.ClientRectangle)
+            End Using
         End If
     End Sub
 
