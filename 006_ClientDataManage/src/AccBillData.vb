@@ -159,11 +159,20 @@ Public Class AccBillData
         If oGridRow("JAuxGoodsID") > 0 Then
             MyAuxString = MyAuxString & "_" & oGridRow("JAuxGoodsName")
         End If
+        If IsDBNull(oGridRow("JAux1")) Then
+            oGridRow("JAux1") = 0
+        End If
         If oGridRow("JAux1") > 0 Then
             MyAuxString = MyAuxString & "_" & oGridRow("JAux1Name")
         End If
+        If IsDBNull(oGridRow("JAux2")) Then
+            oGridRow("JAux2") = 0
+        End If
         If oGridRow("JAux2") > 0 Then
             MyAuxString = MyAuxString & "_" & oGridRow("JAux2Name")
+        End If
+        If IsDBNull(oGridRow("JAux3")) Then
+            oGridRow("JAux3") = 0
         End If
         If oGridRow("JAux3") > 0 Then
             MyAuxString = MyAuxString & "_" & oGridRow("JAux3Name")
