@@ -177,12 +177,14 @@ Public Class AccData
             End If
             Cursor.Current = Cursors.WaitCursor
 
-            ' If this call throws, iResult keeps 0 and the failure branch below shows message id
-            ' 0.
+            ' If this call throws, the exception text is shown and the result messages below are
+            ' skipped.
             iResult = objTransAccBill.PChargeAccount(iDALPara, bMark, ClientPara.iUserID)
 
 
         Catch ex As Exception
+            objMsg.PShowMsgFrom("提示", ex.ToString)
+            Exit Sub
 
         Finally
             oStatusForm.Close()
@@ -227,6 +229,8 @@ Public Class AccData
 
         Catch ex As Exception
             bRet = False
+            objMsg.PShowMsgFrom("提示", ex.ToString)
+            Return bRet
         Finally
             oStatusForm.Close()
             Cursor.Current = Cursors.Default
@@ -281,6 +285,8 @@ Public Class AccData
         Catch ex As Exception
 
             bRet = False
+            objMsg.PShowMsgFrom("提示", ex.ToString)
+            Return bRet
         Finally
             oStatusForm.Close()
             Cursor.Current = Cursors.Default
@@ -326,6 +332,8 @@ Public Class AccData
         Catch ex As Exception
 
             bRet = False
+            objMsg.PShowMsgFrom("提示", ex.ToString)
+            Return bRet
         Finally
             oStatusForm.Close()
             Cursor.Current = Cursors.Default
