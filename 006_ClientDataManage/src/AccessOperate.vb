@@ -18,6 +18,7 @@ Public Class AccessOperate
 
     Dim objConnectionStr As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\PosDB.mdb" & ";Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
     Private Shared bBillNumInUse As Boolean = False
+    Private Shared ReadOnly oBillNumLock As New Object
 
 
     Function POpenCon() As Boolean
@@ -188,6 +189,7 @@ Public Class AccessOperate
     '提交更新，更新一个表
     Function PUpdate(ByVal oUpdateDS As DataSet, Optional ByVal sTableName As String = "") As Boolean
         Dim bReturnBool As Boolean = True
+        Dim sOldName As String = Nothing
         If POpenCon() = False Then
             bReturnBool = False
         Else
@@ -197,14 +199,19 @@ Public Class AccessOperate
 
                 If sTableName = "" Then sTableName = oUpdateDS.Tables(0).TableName
                 sVTableName = sTableName
+                If Not oUpdateDS Is Nothing Then
+                    sOldName = oUpdateDS.Tables(0).TableName
+                    oUpdateDS.Tables(0).TableName = sTableName
+                End If
 
                 Call PUpdateByBuildCommand(oUpdateDS)
 
                 objTrans.Commit()
             Catch ex As Exception
-                objTrans.Rollback()
+                If Not objTrans Is Nothing AndAlso Not objTrans.Connection Is Nothing Then objTrans.Rollback()
                 bReturnBool = False
             Finally
+                If Not sOldName Is Nothing Then oUpdateDS.Tables(0).TableName = sOldName
                 PCloseCon()
             End Try
         End If
@@ -218,10 +225,15 @@ Public Class AccessOperate
             bReturnBool = False
         Else
             Try
-                Do While bBillNumInUse
+                Do
+                    SyncLock oBillNumLock
+                        If Not bBillNumInUse Then
+                            bBillNumInUse = True
+                            Exit Do
+                        End If
+                    End SyncLock
                     Threading.Thread.Sleep(100)
                 Loop
-                bBillNumInUse = True
                 objConnection.Open()
                 objTrans = objConnection.BeginTransaction
                 odsCmd = PSelectCmdDS("Select max(JID)+1 as JMaxID from TPosBill", True)
@@ -259,7 +271,7 @@ Public Class AccessOperate
                 objTrans.Commit()
             Catch ex As Exception
                 bReturnBool = False
-                objTrans.Rollback()
+                If Not objTrans Is Nothing AndAlso Not objTrans.Connection Is Nothing Then objTrans.Rollback()
                 sEX = ex.ToString
             Finally
                 PCloseCon()
@@ -304,7 +316,7 @@ Public Class AccessOperate
                 objTrans.Commit()
             Catch ex As Exception
                 bReturnBool = False
-                objTrans.Rollback()
+                If Not objTrans Is Nothing AndAlso Not objTrans.Connection Is Nothing Then objTrans.Rollback()
             Finally
                 PCloseCon()
             End Try
@@ -352,7 +364,7 @@ Public Class AccessOperate
                 objTrans.Commit()
             Catch ex As Exception
                 bReturnBool = False
-                objTrans.Rollback()
+                If Not objTrans Is Nothing AndAlso Not objTrans.Connection Is Nothing Then objTrans.Rollback()
             Finally
                 PCloseCon()
             End Try
@@ -408,7 +420,7 @@ Public Class AccessOperate
                 objTrans.Commit()
             Catch ex As OleDbException
                 bReturnBool = False
-                objTrans.Rollback()
+                If Not objTrans Is Nothing AndAlso Not objTrans.Connection Is Nothing Then objTrans.Rollback()
             Finally
                 objConnection.Close()
             End Try
