@@ -309,6 +309,8 @@ Partial Public Class ClientData
             iRet = objTransBill.PUpdateBill(UpDataSet1, UpDataSet2, bModify, iRetCreate, iDALPara, iOperationID)
         Catch ex As Exception
             bError = True
+            objMsg.PMsgString(ex.Message)
+            Return False
         Finally
             Cursor.Current = Cursors.Default
             ClientPara.sStatus = "就绪"
@@ -349,6 +351,8 @@ Partial Public Class ClientData
             iRet = objTransBill.PToPurchOrderBill(ClientPara.iUserID, sBillDate, oGridDS, iSupclientID, iDALPara)
         Catch ex As Exception
             bError = True
+            objMsg.PMsgString(ex.Message)
+            Return False
         Finally
             Cursor.Current = Cursors.Default
             ClientPara.sStatus = "就绪"
@@ -377,6 +381,8 @@ Partial Public Class ClientData
             iRet = objTransBill.PToInnerSaleBill(ClientPara.iUserID, sBillID, iDALPara)
         Catch ex As Exception
             bError = True
+            objMsg.PMsgString(ex.Message)
+            Return False
         Finally
             Cursor.Current = Cursors.Default
             ClientPara.sStatus = "就绪"
@@ -425,6 +431,8 @@ Partial Public Class ClientData
             iRet = objTransBill.PAutobuildRepairBill(ClientPara.iUserID, iDALPara, bplbIsBackwranhouse)
         Catch ex As Exception
             bError = True
+            objMsg.PMsgString(ex.Message)
+            Return False
         Finally
             Cursor.Current = Cursors.Default
             ' The status form is closed in Finally, so it closes even when the service call
