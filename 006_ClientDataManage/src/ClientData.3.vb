@@ -21,10 +21,14 @@ Partial Public Class ClientData
             iReturnID = (objTransBill.PAutoSaleOrderBillToRepairBill(oGridDS, ClientPara.iUserID, dBillDate, iDALPara))
         Catch ex As Exception
             bError = True
+            objMsg.PMsgString(ex.Message)
         Finally
             Cursor.Current = Cursors.Default
             oStatusForm.Close()
         End Try
+        If bError Then
+            Return False
+        End If
 
         ' Only a negative return counts as failure, and that value is itself the id of the message
         ' shown.
@@ -55,10 +59,14 @@ Partial Public Class ClientData
             iReturnID = objTransBill.PSaleToOrderBill(ClientPara.iUserID, iJDeptID, iJStockID, dBuildDate, oBuildDS, iDALPara)
         Catch ex As Exception
             bError = True
+            objMsg.PMsgString(ex.Message)
         Finally
             Cursor.Current = Cursors.Default
             oStatusForm.Close()
         End Try
+        If bError Then
+            Return False
+        End If
 
         If iReturnID < 0 Then
             objMsg.PMsgIDFromXml(iReturnID)
@@ -95,10 +103,14 @@ Partial Public Class ClientData
             iReturnID = objTransBill.PGroupRepairBillToParentRepairBill(oGridDS, ClientPara.iUserID, dBillDate, iDeptID, iParentDeptID, oStrBillCodes, iFuncID, iDALPara)
         Catch ex As Exception
             bError = True
+            objMsg.PMsgString(ex.Message)
         Finally
             Cursor.Current = Cursors.Default
             oStatusForm.Close()
         End Try
+        If bError Then
+            Return False
+        End If
 
         If iReturnID < 0 Then
             objMsg.PMsgIDFromXml(iReturnID)
@@ -128,10 +140,14 @@ Partial Public Class ClientData
             iReturnID = (objTransBill.PAutobuildAllotBill(ClientPara.iUserID, iDALPara))
         Catch ex As Exception
             bError = True
+            objMsg.PMsgString(ex.Message)
         Finally
             Cursor.Current = Cursors.Default
             oStatusForm.Close()
         End Try
+        If bError Then
+            Return False
+        End If
 
         If iReturnID < 0 Then
             objMsg.PMsgIDFromXml(iReturnID)
@@ -159,10 +175,14 @@ Partial Public Class ClientData
             iReturnID = (objTransBill.PToPurchOrderBill(ClientPara.iUserID, "", 2, iDALPara))
         Catch ex As Exception
             bError = True
+            objMsg.PMsgString(ex.Message)
         Finally
             Cursor.Current = Cursors.Default
             oStatusForm.Close()
         End Try
+        If bError Then
+            Return False
+        End If
 
         If iReturnID < 0 Then
             objMsg.PMsgIDFromXml(iReturnID)
@@ -191,10 +211,14 @@ Partial Public Class ClientData
             iReturnID = objTransOnlyBill.PUpdateOnlyBill(UpDataSet1, iDALPara)
         Catch ex As Exception
             bError = True
+            objMsg.PMsgString(ex.Message)
         Finally
             Cursor.Current = Cursors.Default
             ClientPara.sStatus = "就绪"
         End Try
+        If bError Then
+            Return False
+        End If
 
         If iReturnID < 0 Then
             objMsg.PMsgIDFromXml(iReturnID)
@@ -247,10 +271,14 @@ Partial Public Class ClientData
 
         Catch ex As Exception
             bError = True
+            objMsg.PMsgString(ex.Message)
         Finally
             Cursor.Current = Cursors.Default
             ClientPara.sStatus = "就绪"
         End Try
+        If bError Then
+            Return False
+        End If
 
         If iReturnID < 0 Then
             ' The message for the negative code is followed by any text the save put in sMsg.
@@ -328,10 +356,14 @@ Partial Public Class ClientData
 
         Catch ex As Exception
             bError = True
+            objMsg.PMsgString(ex.Message)
         Finally
             Cursor.Current = Cursors.Default
             ClientPara.sStatus = "就绪"
         End Try
+        If bError Then
+            Return False
+        End If
 
         If iReturnID < 0 Then
             objMsg.PMsgString(objMsg.PReadMsgXml(iReturnID) + sMsg)
@@ -468,10 +500,14 @@ Partial Public Class ClientData
 
         Catch ex As Exception
             bError = True
+            objMsg.PMsgString(ex.Message)
         Finally
             Cursor.Current = Cursors.Default
             ClientPara.sStatus = "就绪"
         End Try
+        If bError Then
+            Return False
+        End If
 
         If iReturnID < 0 Then
             objMsg.PMsgString(objMsg.PReadMsgXml(iReturnID) + sMsg)
@@ -545,6 +581,7 @@ Partial Public Class ClientData
             PDelByCondition = objDeleLogic.PDelete(sTablename, sDeleteCondition, iDALPara)
         Catch Ex As Exception
             bError = True
+            PDelByCondition = False
             bOK = False
         Finally
             Cursor.Current = Cursors.Default
@@ -576,6 +613,7 @@ Partial Public Class ClientData
             PDelByConditionNoMsn = objDeleLogic.PDelete(sTablename, sDeleteCondition, iDALPara)
         Catch Ex As Exception
             bError = True
+            PDelByConditionNoMsn = False
             bOK = False
         Finally
             Cursor.Current = Cursors.Default
@@ -604,10 +642,14 @@ Partial Public Class ClientData
 
         Catch ex As Exception
             bError = True
+            objMsg.PMsgString(ex.Message)
         Finally
             Cursor.Current = Cursors.Default
             ClientPara.sStatus = "就绪"
         End Try
+        If bError Then
+            Return False
+        End If
 
         ' Zero and positive results both count as success; the function then returns its preset
         ' True.
