@@ -25,6 +25,8 @@ Partial Public Class ClientData
             ierr = objTransBill.PDeleteBill(sTablename, iDeleID, iDALPara)
         Catch exp As Exception
             bCheckOK = False
+            objMsg.PMsgString(exp.Message)
+            Return False
         Finally
             ' Finally restores the normal cursor and the ready status even when the call throws.
             Cursor.Current = Cursors.Default
@@ -59,6 +61,8 @@ Partial Public Class ClientData
             ierr = objTransBill.PCompleteBill(sTablename, iDeleID, iDALPara)
         Catch exp As Exception
             bUnlock = True
+            objMsg.PMsgString(exp.Message)
+            Return False
         Finally
             Cursor.Current = Cursors.Default
             ClientPara.sStatus = "就绪"
@@ -90,6 +94,8 @@ Partial Public Class ClientData
             ierr = objTransBill.PCancelBill(sTablename, iDeleID, iDALPara)
         Catch exp As Exception
             bUnlock = True
+            objMsg.PMsgString(exp.Message)
+            Return False
         Finally
             Cursor.Current = Cursors.Default
             ClientPara.sStatus = "就绪"
@@ -126,6 +132,8 @@ Partial Public Class ClientData
             ierr = objTransOnlyBill.PCancelOnlyBill(sTablename, iDeleID, iDALPara)
         Catch exp As Exception
             bUnlock = True
+            objMsg.PMsgString(exp.Message)
+            Return False
         Finally
             Cursor.Current = Cursors.Default
             ClientPara.sStatus = "就绪"
