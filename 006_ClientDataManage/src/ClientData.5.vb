@@ -133,6 +133,8 @@ Partial Public Class ClientData
             iCount = objTransBill.PBatchCheckBill(myDataset, iDALPara, iType)
         Catch ex As Exception
             j = True
+            objMsg.PMsgString(ex.Message)
+            Return False
         Finally
             System.Windows.Forms.Cursor.Current = Cursors.Default
             sStatus = "就绪"
@@ -273,6 +275,7 @@ Partial Public Class ClientData
     End Sub
     Public Function PGetOnlineUseSign() As Boolean
         SystemPara.bNetUse = objTransXml.PGetOnlineUseSign
+        PGetOnlineUseSign = SystemPara.bNetUse
     End Function
     Public Sub PBackUpDataBaseByOnLine()
         Dim myPACK() As Byte
