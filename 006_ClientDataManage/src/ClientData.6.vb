@@ -42,6 +42,7 @@ Partial Public Class ClientData
             Next
 
         Catch e As Exception
+            objMsg.PMsgString(e.Message)
 
         Finally
             oStatusForm.Close()
@@ -161,7 +162,10 @@ Partial Public Class ClientData
             End If
 
         Catch ex As Exception
-
+            If Not oStatusForm Is Nothing Then
+                oStatusForm.Close()
+            End If
+            Cursor.Current = Cursors.Default
 
         Finally
 
@@ -287,6 +291,7 @@ Partial Public Class ClientData
                 iResult = objTransData.PUpdateImportMultiUnitCode(oExcelDS, sErrItem1, sErrItem2, iDALPara)
             End If
         Catch ex As Exception
+            objMsg.PMsgString(ex.Message)
         Finally
             If Not oStatusForm Is Nothing Then
                 oStatusForm.Close()
@@ -367,7 +372,7 @@ Partial Public Class ClientData
             ClientPara.sStatus = "正在连接到数据库......"
             objTransBasic.PRunSelectCmdNoReturn(sCmd, iDALPara)
         Catch ex
-
+            objMsg.PMsgString(ex.Message)
             RetDataSet = Nothing
         Finally
             Cursor.Current = Cursors.Default
@@ -386,14 +391,18 @@ Partial Public Class ClientData
 
                 If dExpenses <> 0 And ClientPara.bExpenses Then
                     oSumDecTemp = myGridView.Table.Compute("Sum(JGridQty)", "")  '获取货品的数量
-                    If Not IsDBNull(oSumDecTemp) Then
+                    If Not IsDBNull(oSumDecTemp) AndAlso CDec(oSumDecTemp) <> 0 Then
                         dUnitExpenses = CDec(Format(dExpenses / CDec(oSumDecTemp), ClientPara.sPriceDecBit))
+                        Dim iLastRow As Integer = myGridView.Count - 1
+                        Do While iLastRow > 0 AndAlso myGridView.Item(iLastRow).Row.Item("JGoodsID") = 0
+                            iLastRow -= 1
+                        Loop
                         For lRow = 0 To myGridView.Count - 1
                             oRow = myGridView.Item(lRow).Row
                             If oRow.Item("JGoodsID") = 0 Then
                                 Continue For
                             End If
-                            If lRow = myGridView.Count - 1 Then
+                            If lRow = iLastRow Then
                                 oRow.Item("JSharedFeeAmt") = dExpenses - dSumExpenses
                             Else
                                 oRow.Item("JSharedFeeAmt") = Format(oRow.Item("JGridQty") * dUnitExpenses, sFormat)
@@ -519,6 +528,7 @@ Partial Public Class ClientData
         Dim iRetVal As Integer
 
         PGetReturnBySale = PDecompressDataSet(objQueryData.PCalculateReturnBySale(iSupClientID, iBillType, dInSelectAmt, sOldIOBillID, dClrDate, dEndDate, iRetID, iDALPara, True))
+        iRetVal = iRetID
         If Not SystemLogic.PDSHasRows(PGetReturnBySale) Then
             PGetReturnBySale = Nothing
         End If
@@ -535,6 +545,7 @@ Partial Public Class ClientData
             ClientPara.sStatus = "正在连接到数据库......"
             RetDataSet = PDecompressDataSet(objQueryData.PCalculateReturnByJoin(iSupClientID, iSettleType, iContractBillID, dClrDate, iRetVal, iDALPara, True))
         Catch ex As Exception
+            RetDataSet = Nothing
         Finally
             Cursor.Current = Cursors.Default
             ClientPara.sStatus = "就绪"
@@ -552,6 +563,7 @@ Partial Public Class ClientData
             ClientPara.sStatus = "正在连接到数据库......"
             RetDataSet = objTransData.PGetPresentDS(iPresentJBillID, iTimesID, iDALPara)
         Catch ex As Exception
+            RetDataSet = Nothing
         Finally
             Cursor.Current = Cursors.Default
             ClientPara.sStatus = "就绪"
@@ -584,7 +596,9 @@ Partial Public Class ClientData
             Cursor.Current = Cursors.Default
             ClientPara.sStatus = "就绪"
         End Try
-        If iCount < 0 Then
+        If bError Then
+            PInsertDataFromExcel = False
+        ElseIf iCount < 0 Then
             objMsg.PMsgIDFromXml(iCount)
             PInsertDataFromExcel = False
         Else
