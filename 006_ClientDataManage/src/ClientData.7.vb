@@ -101,6 +101,8 @@ Partial Public Class ClientData
             ClientPara.sStatus = "正在连接到数据库......"
             iTemp = objTransData.PCheckMemberCardReplace(iJID, ClientPara.iUserID, iDALPara)
         Catch exp As Exception
+            objMsg.PMsgString(exp.Message)
+            Return -25005
 
         Finally
 
@@ -138,6 +140,7 @@ Partial Public Class ClientData
             myStr = objTransData.PChkGoodsCodeMultiUnique(myGoodsDS, myMunlitDS, iDALPara)
 
         Catch exp As Exception
+            Throw
 
         End Try
         Return myStr
