@@ -14,6 +14,7 @@ Partial Public Class ClientData
     Dim sysFunction As SystemShare.sysFunction
     Dim sRetTemp As String
     Private Shared bIsThreadDone As Boolean = False
+    Private Shared ReadOnly oSelectLock As New Object()
 
     Public Sub PChkFileVersion(ByVal iFuncID As Integer)
         Dim sNewVer As String
@@ -48,6 +49,7 @@ Partial Public Class ClientData
                         oStatusForm.Close()
                         Cursor.Current = Cursors.Default
                     Catch ex As Exception
+                        objMsg.PMsgIDFromXml(25207)
                     Finally
                         Dim sProcessName As String
                         Select Case iFuncID
@@ -288,6 +290,7 @@ Partial Public Class ClientData
                 sStatus = "正在连接到数据库......"
                 oAllSchDS = objQueryData.PIniSchDataSet(iDALPara)
             Catch ex As Exception
+                oAllSchDS = Nothing
                 bIsConnErr = False
             Finally
                 Cursor.Current = Cursors.Default
@@ -315,9 +318,7 @@ Partial Public Class ClientData
         End Try
     End Sub
     Public Function PSelect(ByVal sVTableName As String, ByVal sVSelectCondition As String) As DataSet
-        Do While bIsThreadDone
-            Threading.Thread.Sleep(20)
-        Loop
+        SyncLock oSelectLock
         Dim bIsConnErr As Boolean
         Do While True
             Try
@@ -341,6 +342,7 @@ Partial Public Class ClientData
             Exit Do
         Loop
         Return RetDataSet
+        End SyncLock
     End Function
     Public Shared Function PDecompressPosDataSet(ByVal bRecByte() As Byte) As DataSet
         Dim objDataSet As DataSet = Nothing
