@@ -29,6 +29,9 @@ Partial Public Class ClientData
             ErrRes = objTransData.PUpdate(UpDataSet, iDALPara, iOperationID)
         Catch e As Exception
             Err = True
+            objMsg.PMsgString(e.Message)
+            PUpdateNotChk = False
+            Exit Function
         Finally
             System.Windows.Forms.Cursor.Current = Cursors.Default
             sStatus = "就绪"
@@ -122,7 +125,7 @@ Partial Public Class ClientData
                                                 '开票类型
                                             ElseIf Col.ColumnName = "JSharedAmt" Then
                                                 '如果是JSharedAmt则不处理
-                                                GoTo UpdateCheckExit
+                                                Continue For
                                             ElseIf Row.Item(Col.ColumnName) = 0 Then
                                                 PUpdateChk = False
                                                 GoTo UpdateCheckExit
@@ -177,6 +180,9 @@ UpdateCheckExit:
             ErrRes = objTransData.PUpdate(UpDataSet, iDALPara, 0)
         Catch e As Exception
             Err = True
+            objMsg.PMsgString(e.Message)
+            PUpdate = False
+            Exit Function
         Finally
             System.Windows.Forms.Cursor.Current = Cursors.Default
             sStatus = "就绪"
@@ -234,6 +240,9 @@ UpdateCheckExit:
             ErrRes = objTransData.PUpdate2(UpDataSet1, UpDataSet2, iDALPara)
         Catch e As Exception
             Err = True
+            objMsg.PMsgString(e.Message)
+            PUpdate2 = False
+            Exit Function
         Finally
             System.Windows.Forms.Cursor.Current = Cursors.Default
             sStatus = "就绪"
@@ -289,6 +298,9 @@ UpdateCheckExit:
             ErrRes = objTransData.PUpdate3(UpDataSet1, UpDataSet2, UpDataSet3, iDALPara)
         Catch e As Exception
             Err = True
+            objMsg.PMsgString(e.Message)
+            PUpdate3 = False
+            Exit Function
         Finally
             System.Windows.Forms.Cursor.Current = Cursors.Default
             sStatus = "就绪"
@@ -333,6 +345,9 @@ UpdateCheckExit:
             ErrRes = objTransData.PUpdate4(UpDataSet1, UpDataSet2, UpDataSet3, UpDataSet4, iDALPara, UpDataSet5)
         Catch e As Exception
             Err = True
+            objMsg.PMsgString(e.Message)
+            PUpdate4 = False
+            Exit Function
         Finally
             System.Windows.Forms.Cursor.Current = Cursors.Default
             sStatus = "就绪"
@@ -365,9 +380,11 @@ UpdateCheckExit:
             myUpdateSaleDataset = PFindNewDatset("TPerSalePresentBill")
             ' The caller's table is renamed to match the target set, so Merge maps its rows.
             ' Columns the target lacks are dropped by MissingSchemaAction.Ignore. The caller's
-            ' table keeps the new name.
+            ' table gets its original name back after the merge.
+            Dim sOldTableName As String = UpDataSet1.Tables(0).TableName
             UpDataSet1.Tables(0).TableName = "TPerSalePresentBill"
             myUpdateSaleDataset.Merge(UpDataSet1, False, MissingSchemaAction.Ignore)
+            UpDataSet1.Tables(0).TableName = sOldTableName
             PReBuildDS(myUpdateSaleDataset, 0)
             PReBuildDS(UpDataSet2, 0)
             '开始处理
@@ -376,6 +393,9 @@ UpdateCheckExit:
             myUpdateSaleDataset.Tables(0).TableName = "VPerSalePresentBill"
         Catch e As Exception
             Err = True
+            objMsg.PMsgString(e.Message)
+            PUpdatePerSalePer = False
+            Exit Function
         Finally
             System.Windows.Forms.Cursor.Current = Cursors.Default
             sStatus = "就绪"
