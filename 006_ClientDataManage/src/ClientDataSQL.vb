@@ -24,6 +24,7 @@ Partial Public Class ClientData
                 End If
             End If
         Catch ex As Exception
+            PSelectGoodsByProductCode = Nothing
         Finally
             Cursor.Current = Cursors.Default
             ClientPara.sStatus = "就绪"
@@ -241,6 +242,7 @@ Partial Public Class ClientData
 
         Catch ex As Exception
             RetDataSet = Nothing
+            objMsg.PMsgString(ex.Message)
         Finally
             ' 加载后将光标恢复到默认值
             Cursor.Current = Cursors.Default
@@ -306,6 +308,7 @@ Partial Public Class ClientData
             ClientPara.sStatus = "正在连接到数据库......"
             RetDataSet = PDecompressDataSet(objTransData.PSelectGoodsByAttCode(sAttCode, iDeptID, iStockID, iFuncID, iDALPara, ClientPara.iDeptID, True))
         Catch ex As Exception
+            RetDataSet = Nothing
         Finally
             ' 加载后将光标恢复到默认值
             Cursor.Current = Cursors.Default
@@ -322,6 +325,7 @@ Partial Public Class ClientData
             ClientPara.sStatus = "正在连接到数据库......"
             RetDataSet = PDecompressDataSet(objTransData.PSelectGoodsByAttCode(sAttCode, iDALPara, ClientPara.iDeptID, True))
         Catch ex As Exception
+            RetDataSet = Nothing
         Finally
             ' 加载后将光标恢复到默认值
             Cursor.Current = Cursors.Default
@@ -350,10 +354,7 @@ Partial Public Class ClientData
 
     Public Function PRunSelectCmd(ByVal sSqlCreStr As String) As DataSet
         'run select command
-        While bIsThreadDone   '但这个线程运行时,就睡
-            Thread.Sleep(20)
-        End While
-        bIsThreadDone = True '有线程访问,把标志设为true
+        SyncLock oSelectLock '与PSelect同一把锁,一次只让一个线程访问
         Try
             ' 在处理大量数据时显示等待光标
             Cursor.Current = Cursors.WaitCursor
@@ -365,9 +366,9 @@ Partial Public Class ClientData
             ' 加载后将光标恢复到默认值
             Cursor.Current = Cursors.Default
             ClientPara.sStatus = "就绪"
-            bIsThreadDone = False  '后续的线程,或被睡的线程将会访问,把标志设为FALSE
         End Try
         Return RetDataSet
+        End SyncLock
     End Function
 
 
@@ -471,6 +472,9 @@ Partial Public Class ClientData
 
         End If
 
+        If ClientPara.oAllSchDS Is Nothing Then
+            Return PFindSchDatset
+        End If
         RetDR = ClientPara.oAllSchDS.Tables(0).Select("tablename ='" & sSafeName & "'")
         If RetDR.Length > 0 Then
             PFindSchDatset = New DataSet
