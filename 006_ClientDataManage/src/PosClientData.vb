@@ -1036,7 +1036,7 @@ pricecheck:
         oGoodsRow = oTempDataSet.Tables("TGoodsClassDisc").Select(sSelCon, "JDeptID desc")
         If oGoodsRow.Length > 0 Then
             oGoodsMainRow("JGridPrice") = oGoodsMainRow("JGridPrice") * oGoodsRow(0)("JDiscRate")
-            oGoodsMainRow("JTempPrice") = oGoodsMainRow("JGridPrice") * oGoodsRow(0)("JDiscRate")
+            oGoodsMainRow("JTempPrice") = oGoodsMainRow("JGridPrice")
             oGoodsMainRow("JPriceAttID") = 10
             If oGoodsRow(0)("JMemberJoin") = False Then
                 Return (True)
@@ -2191,13 +2191,13 @@ pricecheck:
                     If oPosDataSet.Tables.Contains("VAuxGoodsStock") Then
                         oPosDataSet.Tables("VAuxGoodsStock").TableName = "TAuxGoodsStock"
                         If objAccess.PRunSqlCmd("delete from TAuxGoodsStock") Then
-                            PUpdateXmlAndAddID(oPosDataSet.Tables("TAuxGoodsStock"))
+                            If Not PUpdateXmlAndAddID(oPosDataSet.Tables("TAuxGoodsStock")) Then bRet = False
                         End If
                     End If
 
                     If oPosDataSet.Tables.Contains("TSupClientGoodsPrice") Then
                         If objAccess.PRunSqlCmd("delete from TSupClientGoodsPrice") Then
-                            PUpdateXmlAndAddID(oPosDataSet.Tables("TSupClientGoodsPrice"))
+                            If Not PUpdateXmlAndAddID(oPosDataSet.Tables("TSupClientGoodsPrice")) Then bRet = False
                         End If
                     End If
                 End If
@@ -2218,12 +2218,14 @@ pricecheck:
     End Function
     Private Function PWriteNewBinFile(ByRef bWritenByte() As Byte, ByVal sFilePath As String) As Boolean
         Try
-            Dim oFileStreamNew As New System.IO.FileStream(sFilePath, IO.FileMode.Create)
-            Dim oBinaryWriter As New System.IO.BinaryWriter(oFileStreamNew)
+            Using oFileStreamNew As New System.IO.FileStream(sFilePath, IO.FileMode.Create)
+                Using oBinaryWriter As New System.IO.BinaryWriter(oFileStreamNew)
 
-            oBinaryWriter.Write(bWritenByte)
-            oBinaryWriter.Close()
-            oFileStreamNew.Close()
+                    oBinaryWriter.Write(bWritenByte)
+                    oBinaryWriter.Close()
+                    oFileStreamNew.Close()
+                End Using
+            End Using
 
             PWriteNewBinFile = True
         Catch ex As Exception
@@ -2233,21 +2235,24 @@ pricecheck:
     Private Function PReadBinFileToDs(ByVal sFilePath As String) As DataSet
         Dim ds As DataSet = Nothing
         Try
-            Dim oFileStreamOld As New System.IO.FileStream(sFilePath, IO.FileMode.Open)
-            Dim oBinaryReader As New System.IO.BinaryReader(oFileStreamOld)
-            Dim bReadBytes() As Byte = oBinaryReader.ReadBytes(oFileStreamOld.Length - 1)
-            ds = ClientData.PDecompressPosDataSet(bReadBytes)
-            oBinaryReader.Close()
-            oFileStreamOld.Close()
+            Using oFileStreamOld As New System.IO.FileStream(sFilePath, IO.FileMode.Open)
+                Using oBinaryReader As New System.IO.BinaryReader(oFileStreamOld)
+                    Dim bReadBytes() As Byte = oBinaryReader.ReadBytes(oFileStreamOld.Length)
+                    ds = ClientData.PDecompressPosDataSet(bReadBytes)
+                    oBinaryReader.Close()
+                    oFileStreamOld.Close()
+                End Using
+            End Using
 
         Catch ex As Exception
         End Try
 
         If ds Is Nothing Then
             Try
-                Dim oFileStreamOld As New System.IO.FileStream(sFilePath, IO.FileMode.Open)
-                ds = objSystemLogic.DeCompressStreamToObject(oFileStreamOld)
-                oFileStreamOld.Close()
+                Using oFileStreamOld As New System.IO.FileStream(sFilePath, IO.FileMode.Open)
+                    ds = objSystemLogic.DeCompressStreamToObject(oFileStreamOld)
+                    oFileStreamOld.Close()
+                End Using
 
             Catch ex As Exception
                 System.Windows.Forms.MessageBox.Show(ex.ToString, "解压出错", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
@@ -2317,6 +2322,7 @@ pricecheck:
             sSql = "delete from TeamCode where (year(JBillDate)*10000 + month(JBillDate)*100 + day(JBillDate))<> " & _
                         (Now.Year * 10000 + Now.Month * 100 + Now.Day)
             If objAccess.PRunSqlCmd(sSql) Then
+                Return True
             End If
         Catch ex As Exception
             Return False
