@@ -131,7 +131,7 @@ Public Class LoginSoftWare
 
                 ''''设置连接配置信息
                 Dim iReadUnitID As String
-                Dim sOrgUnitID As System.IO.StreamReader
+                Dim sOrgUnitID As System.IO.StreamReader = Nothing
                 Dim s4 As String
                 Select Case iFunctionID
                     Case 0
@@ -168,6 +168,10 @@ Public Class LoginSoftWare
                             objmsg.PMsgIDFromXml(60159)
                             iReturn = -1
                             Exit Select
+                        Finally
+                            If sOrgUnitID IsNot Nothing Then
+                                sOrgUnitID.Close()
+                            End If
                         End Try
                         If SystemShare.SystemPara.iNetTryID > 0 Then
                             SystemShare.ServerMangBasic.iUnitID = 1000012965
@@ -228,7 +232,7 @@ Public Class LoginSoftWare
         Dim iReturn As Int32 = 1
         Dim iAccPamID As Int32
         Dim oDSPosParaMerge As DataSet 'posParaMerge
-        Dim oSRPosPara As System.IO.StreamReader
+        Dim oSRPosPara As System.IO.StreamReader = Nothing
         Select Case iFuncID
 
             Case 0, 80013
@@ -283,11 +287,16 @@ Public Class LoginSoftWare
 
             Case 80008 ''''POS登录
 
-                oSRPosPara = New System.IO.StreamReader(System.Windows.Forms.Application.StartupPath & "\PosPara.dat")
-                ClientDataManage.ClientPara.iMachineID = oSRPosPara.ReadLine
-                iAccPamID = oSRPosPara.ReadLine
-                ClientDataManage.ClientPara.iAccID = iAccPamID
-                oSRPosPara.Close()
+                Try
+                    oSRPosPara = New System.IO.StreamReader(System.Windows.Forms.Application.StartupPath & "\PosPara.dat")
+                    ClientDataManage.ClientPara.iMachineID = oSRPosPara.ReadLine
+                    iAccPamID = oSRPosPara.ReadLine
+                    ClientDataManage.ClientPara.iAccID = iAccPamID
+                Finally
+                    If oSRPosPara IsNot Nothing Then
+                        oSRPosPara.Close()
+                    End If
+                End Try
                 ClientDataManage.BasicClientData.iDALPara(0) = iAccPamID
                 iReturn = PChkMachine(iFuncID)
                 If iReturn < 0 Then
@@ -427,7 +436,7 @@ Public Class LoginSoftWare
 
     Private Sub PCusField()
         Dim oCusFieldDS As DataSet
-        If SystemShare.SystemPara.iVerID / 10 = 6 Then
+        If Int(SystemShare.SystemPara.iVerID / 10) = 6 Then
             oCusFieldDS = objClientData.PSelectByOrderFields("TCustomFieldsName", " * ", " where JFieldName <> 'JColorID'", "")
         Else
             oCusFieldDS = objClientData.PSelectByOrderFields("TCustomFieldsName", " * ", "", "")
