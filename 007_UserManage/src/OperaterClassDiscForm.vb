@@ -84,11 +84,16 @@ Public Class OperaterClassDiscForm
                 PBindFlexGrid()
             End If
         Else
-            ' The previous cashier's rows are saved, with no message, before objDataSet is
-            ' replaced for the new cashier.
+            ' The previous cashier's rows are saved, with no message, when all rates are in range,
+            ' before objDataSet is replaced for the new cashier.
             If objDataSet IsNot Nothing Then
                 If objDataSet.Tables(0).Rows.Count > 0 Then
-                    PSaveobjDataSet(False)
+                    Dim drError() As DataRow = objDataSet.Tables(0).Select("JWholeDiscRate <0 or JWholeDiscRate >1 or JSingleDiscRate <0 or JSingleDiscRate >1")
+                    If drError.Length > 0 Then
+                        MsgBox(drError(0)("JClassCode") & "  " & drError(0)("JClassName") & "  折扣率超出范围，未保存！")
+                    Else
+                        PSaveobjDataSet(False)
+                    End If
                 End If
             End If
 
@@ -217,8 +222,10 @@ Public Class OperaterClassDiscForm
                 End If
 
 
-                PSaveobjDataSet(True)
-                Me.Close()
+                If objClientData.PUpdate(objDataSet) Then
+                    objMsg.PMsgIDFromXml(CStr(60020))
+                    Me.Close()
+                End If
 
             Case "PExcel"  '输出到Excel
                 Dim ctlCount(2) As Control
