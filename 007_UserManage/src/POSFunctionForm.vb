@@ -74,11 +74,10 @@ Public Class POSFunctionForm
         ' first on load. Rows with JOperationID 35050 or 35051 are filtered out, so the form
         ' neither shows nor changes them.
         sVTableName = sTableName
-        ' The group list leaves out 20035 and 30672, so for a user group chkOriginalIntegral and
-        ' chkNewMemberCard always load unchecked.
+        ' The group list and the user list load the same function IDs.
         If sTableName = "TUserGroupFunc" Then
             sVSelectCondition = " Where JFunctionID in (1901,20002,20003,20006,20007,20008,20009,20010,20011, " & _
-            "20012,20013,20014,61804,61805,20024,20025,20026,30680,30690,30761,31203,30625,61904,61910,61901,61911,61909,20027,20028,1903,30333,30334,61902,20030,20055,61914,30335,30336)" & _
+            "20012,20013,20014,61804,61805,20024,20025,20026,30680,30690,30761,31203,30625,61904,61910,61901,61911,61909,20027,20028,1903,30333,30334,61902,20030,20035,30672,20055,61914,30335,30336)" & _
             " and (JOperationID  not in (35050,35051)) and JusergroupID =" & iUserID
         Else
             sVSelectCondition = " Where JFunctionID in (1901,20002,20003,20006,20007,20008,20009,20010,20011, " & _
@@ -557,6 +556,7 @@ Public Class POSFunctionForm
         ' Both card discount rates are always written, even when unchanged. 30336 is written only
         ' when chkModifyAmt is ticked; otherwise an existing row keeps its value.
         PJDiscRate(20027, Trim(txtJDiscRate.Text))
+        PJgdueInputInt(txtInPutCardValue)
         PJDiscRate(20028, Trim(txtInPutCardValue.Text))
         If chkModifyAmt.Checked = True Then
             PJDiscRate(30336, Trim(txtMinimumDisc.Text))
