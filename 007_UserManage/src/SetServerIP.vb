@@ -43,13 +43,14 @@ Public Class SetServerIP
                 SendKeys.Send("{Tab}")
                 Return True
             Case Else
+                Return MyBase.ProcessCmdKey(msg, keyData)
         End Select
     End Function
 
     Private Sub PWriteHTTPAdress()
-        If txtHttpAdress.Text = "" Then
+        If Trim(txtHttpAdress.Text) = "" Then
             objMsg.PMsgIDFromXml(60637)
-        ElseIf txtHttpPort.Text = "" Then
+        ElseIf Trim(txtHttpPort.Text) = "" Then
             objMsg.PMsgIDFromXml(60638)
         Else
             sHTTPAdress = Trim(Me.txtHttpAdress.Text)
