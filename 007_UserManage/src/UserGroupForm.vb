@@ -58,8 +58,14 @@ Public Class UserGroupForm
             If cmbDS.Tables(0).Rows.Count > 0 Then
                 oFindRow = cmbDS.Tables(0).Select("JID = " & objRow("JParentGroupID"))
                 ' Setting Text on the drop-down list selects the matching item, which refreshes
-                ' iCmbSeleID and iIdentityID to the current parent.
-                cmbJParentGroupID.Text = oFindRow(0)("JGroupName")
+                ' iCmbSeleID and iIdentityID to the current parent. A parent missing from the list
+                ' keeps the stored values until another group is picked.
+                If oFindRow.Length > 0 Then
+                    cmbJParentGroupID.Text = oFindRow(0)("JGroupName")
+                Else
+                    iCmbSeleID = iModifyParentID
+                    iIdentityID = objRow("JIdentityID")
+                End If
             End If
 
             ' A group that is its own parent is a top-level group and cannot be edited here.
