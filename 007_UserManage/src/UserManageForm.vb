@@ -116,7 +116,7 @@ Public Class UserManageForm : Inherits UIUser
         ' third column takes sNodeText, the text of the selected tree node.
         If objClientData.PDelete(80103, "JID", "TUser", iUserID) Then
             LsvUser.Items.Clear()
-            sSeleCon = " Where JUserGroupID = " & iUserGroupID
+            sSeleCon = " Where JUserGroupID = " & iSendGroupID
             listBoxDS = objClientData.PSelect("TUser", sSeleCon)
             If listBoxDS.Tables(0).Rows.Count > 0 Then
                 bUserExist = True
@@ -153,9 +153,9 @@ Public Class UserManageForm : Inherits UIUser
         oUserGroupForm.iOperationID = 35010
         oUserGroupForm.iFunctionID = iFunctionID
         oUserGroupForm.ShowDialog()
-        ' Here iVerID 10 is checked before iFunctionID and bMemSys, so in that version the 80115
-        ' and bMemSys filters are not applied after adding a group.
-        If SystemPara.iVerID = 10 Then
+        ' Here iVerID 10 is checked first only outside 80115 and bMemSys, so those filters still
+        ' apply after adding a group.
+        If SystemPara.iVerID = 10 And iFunctionID <> 80115 And Not bMemSys Then
             listDataSet = objClientData.PSelect("TUserGroup", " where JID not in (3,10) Order By JID")
         Else
             Select Case iFunctionID
@@ -187,7 +187,11 @@ Public Class UserManageForm : Inherits UIUser
             Exit Sub
         End If
         If objClientData.PDelete(80101, "JID", "TUserGroup", iUserGroupID) Then
-            If SystemPara.iVerID = 10 Then
+            If iFunctionID = 80115 Then
+                listDataSet = objClientData.PSelect("TUserGroup", " where JID not in (3,4,5,7,8) Order By JID")
+            ElseIf bMemSys Then
+                listDataSet = objClientData.PSelect("TUserGroup", " where JID in (1,6) Order By JID")
+            ElseIf SystemPara.iVerID = 10 Then
                 listDataSet = objClientData.PSelect("TUserGroup", " where JID not in (3,10) Order By JID")
             Else
                 listDataSet = objClientData.PSelect("TUserGroup", " Order By JID")
@@ -223,7 +227,7 @@ Public Class UserManageForm : Inherits UIUser
         End If
         ' The row is found by matching the node text against JGroupName, so group names must be
         ' unique for the right row to come back.
-        Dim row1 As DataRow() = listDataSet.Tables(0).Select("JGroupName= '" & trvUserGroup.SelectedNode.Text & "'")
+        Dim row1 As DataRow() = listDataSet.Tables(0).Select("JGroupName= '" & trvUserGroup.SelectedNode.Text.Replace("'", "''") & "'")
         If row1.Length > 0 Then
             ' Identity 6 shows the POS group menu, 7 the POS sub-account menu, and any other value
             ' the plain group menu.
@@ -236,7 +240,7 @@ Public Class UserManageForm : Inherits UIUser
             End If
         End If
         sNodeText = trvUserGroup.SelectedNode.Text
-        Dim Row As DataRow() = listDataSet.Tables(0).Select("JGroupName = '" & sNodeText & "'")
+        Dim Row As DataRow() = listDataSet.Tables(0).Select("JGroupName = '" & sNodeText.Replace("'", "''") & "'")
         If Row.Length > 0 Then
             listRow = Row(0)
             iUserGroupID = CInt(listRow("JID"))
@@ -332,7 +336,7 @@ Public Class UserManageForm : Inherits UIUser
         If listDataSet.Tables("TUserGroup").Rows.Count = 0 Then
             Exit Sub
         End If
-        Dim row1 As DataRow() = listDataSet.Tables(0).Select("JGroupName= '" & trvUserGroup.SelectedNode.Text & "'")
+        Dim row1 As DataRow() = listDataSet.Tables(0).Select("JGroupName= '" & trvUserGroup.SelectedNode.Text.Replace("'", "''") & "'")
 
         If row1.Length > 0 Then
             If row1(0)("JIdentityID") = 6 Then
@@ -344,7 +348,7 @@ Public Class UserManageForm : Inherits UIUser
             End If
         End If
         sNodeText = trvUserGroup.SelectedNode.Text
-        Dim Row As DataRow() = listDataSet.Tables(0).Select("JGroupName = '" & sNodeText & "'")
+        Dim Row As DataRow() = listDataSet.Tables(0).Select("JGroupName = '" & sNodeText.Replace("'", "''") & "'")
         If Row.Length > 0 Then
             listRow = Row(0)
             iUserGroupID = CInt(listRow("JID"))
@@ -573,7 +577,7 @@ Public Class UserManageForm : Inherits UIUser
             ' the lookup returns without changing the menu further.
             MenuVisible(2)
             Try
-                Dim Row As DataRow() = listDataSet.Tables(0).Select("JGroupName= '" & trvUserGroup.SelectedNode.Text & "'")
+                Dim Row As DataRow() = listDataSet.Tables(0).Select("JGroupName= '" & trvUserGroup.SelectedNode.Text.Replace("'", "''") & "'")
                 If Row.Length > 0 Then
                     If Row(0)("JIdentityID") = 6 Then '判断收款员
                         MenuVisible(3)
@@ -622,7 +626,7 @@ Public Class UserManageForm : Inherits UIUser
                 If listDataSet Is Nothing Then
                     Exit Sub
                 End If
-                Dim oRows As DataRow() = listDataSet.Tables(0).Select("JGroupName= '" & trvUserGroup.SelectedNode.Text & "'")
+                Dim oRows As DataRow() = listDataSet.Tables(0).Select("JGroupName= '" & trvUserGroup.SelectedNode.Text.Replace("'", "''") & "'")
                 If oRows.Length > 0 Then
                     If oRows(0)("JIdentityID") = 6 Then '判断收款员
                         MenuVisible(3)
@@ -781,8 +785,8 @@ Public Class UserManageForm : Inherits UIUser
 
     Private Sub mnuOpQueryPopedom_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpQueryPopedom.Click
         ' OwnedForms counts both query-permission windows. With any owned form open and this one
-        ' created, the existing window is brought forward instead of opening a second.
-        If Me.OwnedForms.Length > 0 And Not ofrmUserSupClient Is Nothing Then
+        ' still open, the existing window is brought forward instead of opening a second.
+        If Me.OwnedForms.Length > 0 And Not ofrmUserSupClient Is Nothing AndAlso Not ofrmUserSupClient.IsDisposed Then
             ofrmUserSupClient.Activate()
             Return
         End If
@@ -815,6 +819,10 @@ Public Class UserManageForm : Inherits UIUser
 
     Private Sub mnuBatchUserGroupPower_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBatchUserGroupPower.Click
         ' iGroupPID is the group's JIdentityID. Zero means no group is selected, and 1 is refused.
+        If iUserGroupID = 0 Then
+            objMsg.PMsgIDFromXml(60062)
+            Exit Sub
+        End If
         Select Case iGroupPID
             Case 0 : objMsg.PMsgIDFromXml(60062)
             Case 1 : objMsg.PMsgIDFromXml(60066)
@@ -846,6 +854,10 @@ Public Class UserManageForm : Inherits UIUser
     End Sub
 
     Private Sub mnuTreeBatchUserGroupPOSPower_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTreeBatchUserGroupPOSPower.Click
+        If iUserGroupID = 0 Then
+            objMsg.PMsgIDFromXml(60062)
+            Exit Sub
+        End If
         Select Case iGroupPID
             Case 0 : objMsg.PMsgIDFromXml(60062)
             Case 1 : objMsg.PMsgIDFromXml(60066)
@@ -870,7 +882,7 @@ Public Class UserManageForm : Inherits UIUser
     Private ofrmUserGoods As frmUserSupClient   '设置货品查询权限
 
     Private Sub mnuUserGoods_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuUserGoods.Click
-        If Me.OwnedForms.Length > 0 And Not ofrmUserGoods Is Nothing Then
+        If Me.OwnedForms.Length > 0 And Not ofrmUserGoods Is Nothing AndAlso Not ofrmUserGoods.IsDisposed Then
             ofrmUserGoods.Activate()
             Return
         End If
