@@ -535,7 +535,7 @@ Public Class PopedomControl
             PMenuChange(61916, "美容卡消费明细表", oDS)
             PMenuChange(20001, "美容前台参数设置", oDS)
             PMenuChange(20015, "前台营业记录日结", oDS)
-            PMenuChange(85015, "调拨(&amp;I)", oDS)
+            PMenuChange(85015, "调拨(&I)", oDS)
             PMenuChange(61901, "营业记录单据", oDS)
             PMenuChange(190399, "美容卡换卡", oDS)
             iFuncID = New Integer() {120399, 110399, 130399, 20018, 1203, 1103, 1303, 85018}
