@@ -24,11 +24,12 @@ Public Class frmChooseGrid
         ' LinearGradientBrush throws on an empty rectangle, so painting the gradient is skipped
         ' while the form has no client area, for example when minimized.
         If Me.ClientRectangle <> New System.Drawing.Rectangle(0, 0, 0, 0) And Me.ClientSize.Width > 0 And Me.ClientSize.Height > 0 Then
-            e.Graphics.FillRectangle( _
-                New System.Drawing.Drawing2D.LinearGradientBrush(Me.ClientRectangle, _
+            Using oBrush As New System.Drawing.Drawing2D.LinearGradientBrush(Me.ClientRectangle, _
                     Color.FromArgb(252, 252, 254), _
                     SystemColors.Control, _
-                    45.0F), Me.ClientRectangle)
+                    45.0F)
+                e.Graphics.FillRectangle(oBrush, Me.ClientRectangle)
+            End Using
         End If
 
     End Sub
