@@ -198,7 +198,7 @@ Public Property NotForField() As Boolean
     Protected Overrides Sub OnEnabledChanged(ByVal e As System.EventArgs)
         MyBase.OnEnabledChanged(e)
         If Enabled Then
-            Button1.Visible = True
+            Button1.Visible = bButton
         Else
             Button1.Visible = False
         End If
@@ -208,7 +208,7 @@ Public Property NotForField() As Boolean
         If Me.ReadOnly Then
             Button1.Visible = False
         Else
-            Button1.Visible = True
+            Button1.Visible = bButton
         End If
     End Sub
     Private Sub uscTextBox_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.GotFocus
@@ -273,8 +273,12 @@ Public Property NotForField() As Boolean
         Dim g As Graphics = e.Graphics
 
         Dim vImg As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(uscTextBox))
-        g.FillRectangle(New SolidBrush(Me.BackColor), Button1.ClientRectangle)
-        g.DrawImage(CType(vImg.GetObject("BkgImage"), System.Drawing.Image), CInt((Button1.ClientSize.Width - 14) / 2), CInt((Button1.ClientSize.Height - 14) / 2), 14, 14)
+        Using br As New SolidBrush(Me.BackColor)
+            g.FillRectangle(br, Button1.ClientRectangle)
+        End Using
+        Using img As System.Drawing.Image = CType(vImg.GetObject("BkgImage"), System.Drawing.Image)
+            g.DrawImage(img, CInt((Button1.ClientSize.Width - 14) / 2), CInt((Button1.ClientSize.Height - 14) / 2), 14, 14)
+        End Using
     End Sub
 
 End Class
