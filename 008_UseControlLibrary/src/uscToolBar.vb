@@ -22,6 +22,12 @@ Public Class uscToolBar
             Return Me.tlbUISupport.Buttons
         End Get
         Set(ByVal Value As System.Windows.Forms.ToolBar.ToolBarButtonCollection)
+            If Not Value Is Nothing AndAlso Not Value Is Me.tlbUISupport.Buttons Then
+                Dim aButtons(Value.Count - 1) As System.Windows.Forms.ToolBarButton
+                CType(Value, System.Collections.ICollection).CopyTo(aButtons, 0)
+                Me.tlbUISupport.Buttons.Clear()
+                Me.tlbUISupport.Buttons.AddRange(aButtons)
+            End If
             oButtonsList = Me.tlbUISupport.Buttons
         End Set
     End Property
