@@ -80,8 +80,9 @@ Partial Public Class uscTreeview
         Dim oParentDR() As DataRow
         If sParentField Is Nothing Then sParentField = ""
         If sRootText Is Nothing Then sRootText = ""
+        Dim oRootNode As System.Windows.Forms.TreeNode = Nothing
         If sRootText <> "" Then
-            Me.Nodes.Add(sRootText)
+            oRootNode = Me.Nodes.Add(sRootText)
         End If
         ' With no parent column, every row becomes a top-level node with no children. Otherwise
         ' only rows whose parent value is 0 start the tree.
@@ -109,8 +110,8 @@ Partial Public Class uscTreeview
                 PAddChiledNode(oTreeNode)
             End If
             If sRootText <> "" Then
-                ' The root added above is assumed to be the first node in the control.
-                Me.Nodes(0).Nodes.Add(oTreeNode)
+                ' Rows go under the root added above.
+                oRootNode.Nodes.Add(oTreeNode)
             Else : Me.Nodes.Add(oTreeNode)
             End If
         Next
