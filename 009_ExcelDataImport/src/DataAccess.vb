@@ -45,6 +45,7 @@ Public Class DataAccess
         DS_GoodsClass = New DataSet
         DS_AuxiClass = New DataSet
         Try
+            objTrans = Nothing
             objConnection.ConnectionString = PGetSQLUserAndPw(sDBName)
             objConnection.Open()
             objTrans = objConnection.BeginTransaction
@@ -57,22 +58,22 @@ Public Class DataAccess
                     Dim rows As DataRow() = MyUpDataSet.Tables(0).Select("", "", DataViewRowState.Added)
                     Dim myRow As DataRow
                     For Each myRow In rows
-                        Dim rowsSelect As DataRow() = DS_Supplier.Tables(0).Select("JSupClientCode ='" & myRow("JSupClientCode1") & "'")
+                        Dim rowsSelect As DataRow() = DS_Supplier.Tables(0).Select("JSupClientCode ='" & myRow("JSupClientCode1").ToString().Replace("'", "''") & "'")
                         If rowsSelect.Length > 0 Then
                             myRow("JSupClientID") = rowsSelect(0)("JID")
                         End If
-                        rowsSelect = DS_GoodsClass.Tables(0).Select("JClassCode ='" & myRow("JClassCode1") & "'")
+                        rowsSelect = DS_GoodsClass.Tables(0).Select("JClassCode ='" & myRow("JClassCode1").ToString().Replace("'", "''") & "'")
                         If rowsSelect.Length > 0 Then
                             myRow("JClassID") = rowsSelect(0)("JID")
                         End If
 
 
-                        rowsSelect = DS_AuxiClass.Tables(0).Select("JClassCode ='" & myRow("JAuxClassCode1") & "' and JFunctionID =30010")
+                        rowsSelect = DS_AuxiClass.Tables(0).Select("JClassCode ='" & myRow("JAuxClassCode1").ToString().Replace("'", "''") & "' and JFunctionID =30010")
                         If rowsSelect.Length > 0 Then
                             myRow("JAuxClassID1") = rowsSelect(0)("JID")
                         End If
 
-                        rowsSelect = DS_AuxiClass.Tables(0).Select("JClassCode ='" & myRow("JAuxClassCode2") & "' and JFunctionID =30030")
+                        rowsSelect = DS_AuxiClass.Tables(0).Select("JClassCode ='" & myRow("JAuxClassCode2").ToString().Replace("'", "''") & "' and JFunctionID =30030")
                         If rowsSelect.Length > 0 Then
                             myRow("JAuxClassID2") = rowsSelect(0)("JID")
                         End If
@@ -109,8 +110,8 @@ Public Class DataAccess
                     Dim rows As DataRow() = MyUpDataSet.Tables(0).Select("", "", DataViewRowState.Added)
                     Dim myRow As DataRow
                     For Each myRow In rows
-                        If rsTMemberCardClass.Tables(0).Select("JClassCode ='" & myRow("JClassCode2") & "'").Length > 0 Then
-                            Dim rowsSelect As DataRow() = rsTMemberCardClass.Tables(0).Select("JClassCode ='" & myRow("JClassCode2") & "'")
+                        If rsTMemberCardClass.Tables(0).Select("JClassCode ='" & myRow("JClassCode2").ToString().Replace("'", "''") & "'").Length > 0 Then
+                            Dim rowsSelect As DataRow() = rsTMemberCardClass.Tables(0).Select("JClassCode ='" & myRow("JClassCode2").ToString().Replace("'", "''") & "'")
                             myRow("JCardClassID") = rowsSelect(0)("JID")
                         End If
                         If myRow.Table.Columns.Contains("JSendOutDate") Then
@@ -174,14 +175,14 @@ Public Class DataAccess
 
                     Case 30020, 30040
                         Dim zRowsClassCode As DataRow()
-                        zRowsClassCode = DS_Group.Tables(0).Select("JClassCode = '" & myRow1("JClassCode") & "'")
+                        zRowsClassCode = DS_Group.Tables(0).Select("JClassCode = '" & myRow1("JClassCode").ToString().Replace("'", "''") & "'")
                         If zRowsClassCode.Length > 0 Then
                             Dim sGroupCode As String = zRowsClassCode(0)("JGroupCode")
                             Dim sGroupList() As String = sGroupCode.Split(";"c)
                             Dim zRowsSelect As DataRow()
                             For i = 0 To sGroupList.Length - 1
                                 If sGroupList(i) <> "" Then
-                                    zRowsSelect = DS_AuxiClass.Tables(0).Select("JClassCode = '" & sGroupList(i) & "' and JFunctionID =" & iFunctionID - 10)
+                                    zRowsSelect = DS_AuxiClass.Tables(0).Select("JClassCode = '" & sGroupList(i).Replace("'", "''") & "' and JFunctionID =" & iFunctionID - 10)
                                     If zRowsSelect.Length > 0 Then
                                         Dim ds_ClassRelation As DataSet = PSelectWithTrans("Select * from TClassRelation")
                                         Dim zClassRelation As DataRow()
@@ -204,7 +205,7 @@ Public Class DataAccess
             objTrans.Commit()
 
         Catch ex As Exception
-            objTrans.Rollback()
+            If Not objTrans Is Nothing Then objTrans.Rollback()
             MessageBox.Show(ex.ToString)
             iReturn = -25037
         Finally
@@ -274,6 +275,7 @@ Public Class DataAccess
             objDataAdapter.SelectCommand.ExecuteNonQuery()
             objDataAdapter.Fill(ds_Return)
         Catch ex As SqlException
+            MessageBox.Show(ex.ToString)
             ds_Return = Nothing
         Finally
             objConnection.Close()
@@ -285,6 +287,7 @@ Public Class DataAccess
         Dim dr As DataRow
         Dim sSql As String
         Try
+            objTrans = Nothing
             objConnection.ConnectionString = PGetSQLUserAndPw(sDBName)
             objConnection.Open()
             objTrans = objConnection.BeginTransaction
@@ -304,7 +307,7 @@ Public Class DataAccess
             PUpdate = 1
             objTrans.Commit()
         Catch ex As Exception
-            objTrans.Rollback()
+            If Not objTrans Is Nothing Then objTrans.Rollback()
             MessageBox.Show(ex.ToString)
             PUpdate = -1
             Throw ex
