@@ -17,9 +17,9 @@ Public Class ExcelOperate
         Try
             Dim connStr As String
             Dim sSQL As String
-            ' The match is case-sensitive, so any other name, including ".XLSX", opens through
-            ' Jet.
-            If sFilePathAndName.EndsWith(".xlsx") = True Then
+            ' The match ignores case, so ".XLSX" also opens through Ace; any other name opens
+            ' through Jet.
+            If sFilePathAndName.EndsWith(".xlsx", System.StringComparison.OrdinalIgnoreCase) = True Then
                 connStr = "Provider=Microsoft.Ace.OLEDB.12.0;Data Source=" & sFilePathAndName & ";Extended Properties=Excel 8.0"
             Else
                 connStr = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & sFilePathAndName & ";Extended Properties=Excel 8.0"
@@ -102,7 +102,7 @@ Public Class ExcelOperate
         Dim objRow As DataRow
         Dim Params() As String
         Try
-            If sFilePathAndName.EndsWith(".xlsx") = True Then
+            If sFilePathAndName.EndsWith(".xlsx", System.StringComparison.OrdinalIgnoreCase) = True Then
                 connStr = "Provider=Microsoft.Ace.OLEDB.12.0;Data Source=" & sFilePathAndName & ";Extended Properties=Excel 8.0"
             Else
                 connStr = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & sFilePathAndName & ";Extended Properties=Excel 8.0"
