@@ -59,7 +59,9 @@ Partial Public Class ImportBasicData
         ' LinearGradientBrush throws for a zero-size rectangle, as when the form is minimised, so
         ' the fill is skipped then.
         If ClientRectangle <> oEmptyRect Then
-            e.Graphics.FillRectangle(New System.Drawing.Drawing2D.LinearGradientBrush(Me.ClientRectangle, Color.FromArgb(252, 252, 254), Color.FromArgb(236, 233, 216), 45, False), Me.ClientRectangle)
+            Using oBrush As New System.Drawing.Drawing2D.LinearGradientBrush(Me.ClientRectangle, Color.FromArgb(252, 252, 254), Color.FromArgb(236, 233, 216), 45, False)
+                e.Graphics.FillRectangle(oBrush, Me.ClientRectangle)
+            End Using
         End If
     End Sub
 
@@ -448,7 +450,7 @@ Partial Public Class ImportBasicData
         ElseIf Me.pnlExcelPara.Visible Then
 
             '''如果上一步是excel参数 
-            If Me.txtStartToEnd.Text = "" Then
+            If Trim(Me.txtStartToEnd.Text) = "" Then
                 Select Case Me.iLanguage
                     Case 0
                         Me.sMsg = "标题及数据区域不能为空。"
