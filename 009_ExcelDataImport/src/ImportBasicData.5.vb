@@ -368,17 +368,21 @@ Partial Public Class ImportBasicData
         pnlBuildType.Visible = iVer <> 0
     End Sub
 
+    Private sCardClassAccount As String
+
     ''' <summary>
     ''' Sets JCardClassID on the row to the JID of the card class whose JClassCode equals the row's
     ''' JClassCode2. When there is no match, the row is left unchanged.
     ''' </summary>
     Private Sub PSetCardClassID(ByRef oRow As DataRow)
         Dim arrRow() As DataRow
-        ' The card class table is loaded once and reused for all later rows, even if another
-        ' database is selected afterwards. A failed load returns Nothing, so the next call tries
+        Dim sAccount As String = Convert.ToString(cmbSeleAccUnit.SelectedValue)
+        ' The card class table is loaded once and reused for later rows until another
+        ' database is selected. A failed load returns Nothing, so the next call tries
         ' again.
-        If oDSCardClass Is Nothing Then
+        If oDSCardClass Is Nothing OrElse sCardClassAccount <> sAccount Then
             oDSCardClass = oDataAccess.PSelectIntoDS(cmbSeleAccUnit.SelectedValue, "TMemberCardClass", "*", "")
+            sCardClassAccount = sAccount
         End If
         If oDSCardClass Is Nothing OrElse oDSCardClass.Tables.Count = 0 OrElse oDSCardClass.Tables(0).Rows.Count = 0 Then
             Exit Sub
