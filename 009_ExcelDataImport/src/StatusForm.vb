@@ -28,7 +28,9 @@ Public Class StatusForm
         ' A gradient brush cannot be built from an empty rectangle, for example while the form is
         ' minimized.
         If Not Me.ClientRectangle = rectEmpty Then
-            e.Graphics.FillRectangle(New LinearGradientBrush(Me.ClientRectangle, Color.FromArgb(252, 252, 254), Color.FromArgb(236, 233, 216), 45), Me.ClientRectangle)
+            Using brush As New LinearGradientBrush(Me.ClientRectangle, Color.FromArgb(252, 252, 254), Color.FromArgb(236, 233, 216), 45)
+                e.Graphics.FillRectangle(brush, Me.ClientRectangle)
+            End Using
         End If
     End Sub
 End Class
