@@ -73,6 +73,7 @@ Public Class frmTestSQL
                              Color.FromArgb(236, 233, 216), _
                              45)
             e.Graphics.FillRectangle(brush1, Me.ClientRectangle)
+            brush1.Dispose()
         End If
 
     End Sub
