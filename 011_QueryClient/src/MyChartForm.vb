@@ -78,6 +78,8 @@ Public Class MyChartForm
                         ' Val reads leading digits, so a text cell becomes 0 or a partial number
                         ' instead of raising.
                         iData(k) = Val(oCheckedDT.Rows(j)(k + 1))
+                    Else
+                        iData(k) = 0
                     End If
                 Catch ex As Exception
                     MsgBox("导入参数有误!图形无法显示!", MsgBoxStyle.SystemModal, "提示!")
@@ -194,7 +196,9 @@ Public Class MyChartForm
             nudRotation.Enabled = True
             ' Moving the selection re-runs chlCheck_SelectedIndexChanged, which rebuilds the chart
             ' data and labels.
-            chlCheck.SelectedIndex = 0
+            If chlCheck.Items.Count > 0 Then
+                chlCheck.SelectedIndex = 0
+            End If
             C1Chart1.ChartArea.PlotArea.View3D.Depth = Convert.ToInt32(nudDepth.Value)
             C1Chart1.ChartArea.PlotArea.View3D.Elevation = Convert.ToInt32(nudElev.Value)
             C1Chart1.ChartArea.PlotArea.View3D.Rotation = Convert.ToInt32(nudRotation.Value)
@@ -347,10 +351,14 @@ Public Class MyChartForm
         For i = 0 To sColForRemove.Count - 1
             oCheckedDT.Columns.Remove(sColForRemove(i))
         Next
-        ' Counts are only updated when at least two columns remain, one label and one value.
+        ' Counts follow the kept value columns; with fewer than two columns there is no value
+        ' column, so -1 gives empty arrays.
         If oCheckedDT.Columns.Count - 2 >= 0 Then
             iXCount = oCheckedDT.Columns.Count - 2
             iYcount = oCheckedDT.Columns.Count - 2
+        Else
+            iXCount = -1
+            iYcount = -1
         End If
 
     End Sub
