@@ -517,7 +517,9 @@ Partial Public Class TSReportOutputForm
                 End If
 
             Case 61204
-                If iTradeVer = 6 Then
+                If sGroupByID = "JClassID" Then
+                    Call PMulLevelStyle()
+                ElseIf iTradeVer = 6 Then
                     Select Case sGroupByID
                         Case "JGoodsID"
                             PGridAllowSort(True)
