@@ -32,10 +32,10 @@ Partial Public Class TSReportOutputForm
                     ofrmReportDetail.sJUnit = Me.thisGrid.Rows(rowOpen).Item("JUnit")
                     ofrmReportDetail.iJDeptID = Me.iJDeptID
                     ofrmReportDetail.iJStockID = Me.iJStockID
-                    ofrmReportDetail.iJGoodsID = Me.thisGrid.Rows(rowOpen).Item("JGoodsID")
                     If Me.thisGrid.Rows(rowOpen).Item("JGoodsID") Is Nothing Or IsDBNull(Me.thisGrid.Rows(rowOpen).Item("JGoodsID")) Then
                         Exit Try
                     End If
+                    ofrmReportDetail.iJGoodsID = Me.thisGrid.Rows(rowOpen).Item("JGoodsID")
                     ofrmReportDetail.iReportJID = "61801"
                     ofrmReportDetail.sJStockID = Me.thisGrid.Rows(rowOpen).Item("JStockName")
                     ofrmReportDetail.sVSelectCondition = " where year(JBillDate)*100+month(JBillDate) >= " + CStr(CDbl(Me.sJYear1) * 100 + CDbl(Me.sJMonth1)) + " and  " + "year(JBillDate)*100+month(JBillDate) <= " + CStr(CDbl(Me.sJYear2) * 100 + CDbl(Me.sJMonth2)) + " and JDeptID = " & Me.thisGrid.Rows(rowOpen).Item("JDeptID") & " and JStockID = " & Me.thisGrid.Rows(rowOpen).Item("JStockID") & " and JGoodsID = " & Me.thisGrid.Rows(rowOpen).Item("JGoodsID")
@@ -147,7 +147,7 @@ Partial Public Class TSReportOutputForm
                     End Select
 
 
-                Case 61801, 61501, 61502, 61506, 61516, 61601, 61602, 61705, 61208, 61209, 61210, 61104, 61402, 61404, 61519, 61811, 61812, 61815, 61816, 61818, 61521, 61214, 61215, 61703, 61704, 61707, 61312, 61313, 61524, 61309, 61307, 61308, 61302, 61303, 61311, 61312, 61304, 61314, 61324, 61826, 61834, 61782, 61783
+                Case 61801, 61501, 61502, 61506, 61516, 61601, 61602, 61705, 61208, 61209, 61210, 61104, 61402, 61404, 61519, 61811, 61812, 61815, 61816, 61818, 61521, 61214, 61215, 61703, 61704, 61707, 61312, 61313, 61524, 61309, 61307, 61308, 61303, 61311, 61312, 61304, 61314, 61324, 61826, 61834, 61782, 61783
 
                     Dim iJID, iJBillType As Integer
                     If Not (IsDBNull(thisGrid.Rows(rowOpen).Item("JID"))) Then
@@ -205,7 +205,7 @@ Partial Public Class TSReportOutputForm
                     Exit Try
 
                 Case 61836
-                    If thisGrid.Rows(rowOpen).Item(sGroupByID) Is Nothing Then
+                    If thisGrid.Rows(rowOpen).Item(sGroupByID) Is Nothing OrElse IsDBNull(thisGrid.Rows(rowOpen).Item(sGroupByID)) Then
                         Me.bIsbIsRowIDSubstantial = False
                     Else
                         Me.bIsbIsRowIDSubstantial = True
@@ -574,6 +574,7 @@ Partial Public Class TSReportOutputForm
                             ofrm订货统计.iFunctionID = iReportJID
                             ofrm订货统计.sVSelectCondition = sCol2
                             ofrm订货统计.ShowDialog()
+                            ofrm订货统计.Dispose()
 
                     End Select
                     Exit Try
@@ -807,6 +808,7 @@ Partial Public Class TSReportOutputForm
                     ofrm.iSendOperaID = MenuDisplayJID.AccDayBookD
                     ofrm.bAllowEdit = False
                     ofrm.ShowDialog()
+                    ofrm.Dispose()
                     Exit Try
 
                 Case 61925
