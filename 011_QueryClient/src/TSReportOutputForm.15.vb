@@ -26,7 +26,7 @@ Partial Public Class TSReportOutputForm
                             ' Row 0 is the fixed header row, so a data row must be selected.
                             If grdList.Row > 0 Then
                                 Dim iJID As Integer = CInt(grdList.Rows(grdList.Row)("JID"))
-                                Dim sOldMemo As String = CStr(grdList.Rows(grdList.Row)("JMemo"))
+                                Dim sOldMemo As String = Convert.ToString(grdList.Rows(grdList.Row)("JMemo"))
                                 If iJID > 0 Then
                                     Dim MyMaskPSW As New MaskPSW
                                     Dim strNewMemo As String
@@ -107,9 +107,10 @@ Partial Public Class TSReportOutputForm
                     oPrintPreview.iBeginPageNum = 0
                     oPrintPreview.iEndPageNum = 0
                     oPrintPreview.iPageBoundMethod = 0
-                    Dim MyPrintPreview As New CoolPrintPreviewDialog
-                    MyPrintPreview.Document = oPrintPreview.oReportPrintDocument
-                    MyPrintPreview.ShowDialog(Me)
+                    Using MyPrintPreview As New CoolPrintPreviewDialog
+                        MyPrintPreview.Document = oPrintPreview.oReportPrintDocument
+                        MyPrintPreview.ShowDialog(Me)
+                    End Using
                 Catch ex As Exception
                     ' Report 61805 gets its own failure message.
                     If iReportJID = 61805 Then
@@ -301,6 +302,7 @@ Partial Public Class TSReportOutputForm
                 Me.mnuColSetup_Click(Nothing, e)
             Case "PProduct"
                 '生产汇总表
+                Dim bOldCollect As Boolean = bIsCollect
                 Try
                     Cursor.Current = Cursors.WaitCursor
                     oStatusForm = New StatusForm
@@ -323,7 +325,13 @@ Partial Public Class TSReportOutputForm
                         grdList.AllowSorting = AllowSortingEnum.MultiColumn
                     End If
                 Catch ex As Exception
-                    Throw ex
+                    bIsCollect = bOldCollect
+                    If bOldCollect Then
+                        Me.tlbUISupport.Buttons(Me.tlbUISupport.Buttons.IndexOf(Me.tbbPProduct)).Text = "明细"
+                    Else
+                        Me.tlbUISupport.Buttons(Me.tlbUISupport.Buttons.IndexOf(Me.tbbPProduct)).Text = "汇总"
+                    End If
+                    objMsg.PMsgString(ex.ToString)
                 Finally
                     oStatusForm.Close()
                     Cursor.Current = Cursors.Default
