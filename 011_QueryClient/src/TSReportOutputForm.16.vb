@@ -45,6 +45,7 @@ Partial Public Class TSReportOutputForm
                         frm.dSumAmt = CDec(Format(dRetSum, sAmtFormating))
                         frm.objReportDS = dsSaveBill '设置要拷单的数据集
                         frm.ShowDialog(Me)
+                        frm.Dispose()
                         PGetReport()
                     End If
                 End If
@@ -84,8 +85,8 @@ Partial Public Class TSReportOutputForm
         Dim iLoop As Integer
         Dim iValueLoop As Integer
         iColumnCount = oReportDataSet.Tables(0).Columns.Count
-        Dim sColName(iColumnCount - 1) As String
-        Dim sColName2(iColumnCount - 1) As String
+        Dim sColName(iColumnCount) As String
+        Dim sColName2(iColumnCount) As String
         iValueLoop = 1
         For Each oDC In oReportDataSet.Tables(0).Columns
             If Not IsDBNull(grdList.Rows(1).Item(oDC.ColumnName)) Then
@@ -379,7 +380,7 @@ Partial Public Class TSReportOutputForm
                    "(select JDeptID, " & sTableName & ".JGoodsID,TGoods.JGoodsCode,TGoods.JGoodsName,TGoods.JModel,TGoods.JUnit,JStockQty=sum(" & sTableName & ".JStockQty) from " & sTableName & " " & _
                    "left outer join TGoods on TGoods.JID= " & sTableName & ".JGoodsID " & sVSelectCondition & _
                    " group by JDeptID,JGoodsID,JGoodsCode,JGoodsID,JGoodsCode,JGoodsName,JModel,JUnit having sum(JStockQty)>0) as VStockSum " & _
-                   "left outer join (select TStockIOGrid.JGoodsID,JGridQty=sum(case TStockIOBill.JBillType when 1199 then -TStockIOGrid.JGridQty else TStockIOGrid.JGridQty end) " & _
+                   "left outer join (select JDeptID,TStockIOGrid.JGoodsID,JGridQty=sum(case TStockIOBill.JBillType when 1199 then -TStockIOGrid.JGridQty else TStockIOGrid.JGridQty end) " & _
                    "from TStockIOBill  left outer join  " & _
                    "(select JID, JBillID, JGoodsID,  JGridQty=case when JMultiUnitID>0 then JGridQty*JTransRate else JGridQty end, JGridAmt,  JGridPrice=case when JMultiUnitID>0 and JTransRate>0  then JGridPrice/JTransRate else JGridPrice end  ,  " & _
                    "JOldPrice, JCostPrice, JTaxRate,  JDiscRate, JUseID, JUseBillType, JMemo, JClrPrice, JOrderID, JBatchCode, JProductiveDaten,  JExpirationDaten, JSharedFeeAmt, JStockOutQty, " & _
@@ -390,17 +391,17 @@ Partial Public Class TSReportOutputForm
                " and TStockIOBill.JBillType in (1201,1199,1206,1209) "
 
         sSqlText += sCon
-        sSqlText += " group by TStockIOGrid.JGoodsID) as VSaleSum on VSaleSum.JGoodsID=VStockSum.JGoodsID " & _
-                    "left outer join (select JGoodsID,JStockQty=sum(JStockQty) from " & sTableName & " " & _
+        sSqlText += " group by JDeptID,TStockIOGrid.JGoodsID) as VSaleSum on VSaleSum.JGoodsID=VStockSum.JGoodsID and VSaleSum.JDeptID=VStockSum.JDeptID " & _
+                    "left outer join (select JDeptID,JGoodsID,JStockQty=sum(JStockQty) from " & sTableName & " " & _
                     "left outer join TGoods on TGoods.JID = " & sTableName & ".JGoodsID "
 
         sCon = " where JYear = " & sJYear2 & " and JMonth = " & sJMonth2 & _
                 PGetAddCon()
         sSqlText += sCon
-        sSqlText += " group by JGoodsID) as VEndStock on VEndStock.JGoodsID=VStockSum.JGoodsID "
+        sSqlText += " group by JDeptID,JGoodsID) as VEndStock on VEndStock.JGoodsID=VStockSum.JGoodsID and VEndStock.JDeptID=VStockSum.JDeptID "
 
         sSqlText += " inner join TDepartment on TDepartment.JID = VStockSum.JDeptID where round(isnull(VSaleSum.JGridQty,0)/VStockSum.JStockQty,3) < " & (iSaleRatio / 100).ToString
-        sSqlText += " order by JDeptID,JGoodsCode "
+        sSqlText += " order by VStockSum.JDeptID,JGoodsCode "
 
     End Sub
 #End Region
