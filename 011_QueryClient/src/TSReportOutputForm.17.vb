@@ -39,9 +39,9 @@ Partial Public Class TSReportOutputForm
 
         '产品
         sSqlText = " if exists(select * from sysobjects where name='" & _
-                   sTempTableName & _
+                   sTmpTableName & _
                    "') drop table " & _
-                   sTempTableName
+                   sTmpTableName
         sGridDulStFields = "JYear,JMonth," & sTmpName & ",JOpenAmt,JCurrentInAmt,JCurrentOutAmt,JEndAmt"
         ' History rows create the work table and current-period rows are appended, so both sources
         ' must yield sGridDulStFields in the same order. sCondition follows each join, so it must
