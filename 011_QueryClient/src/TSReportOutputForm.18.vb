@@ -283,7 +283,11 @@ Partial Public Class TSReportOutputForm
         For Each oDR2 As DataRow In oDS.Tables(0).Rows
             strAccID = strAccID & "," & oDR2("JID")
         Next
-        strAccID = strAccID.Substring(1)
+        If strAccID.Length > 0 Then
+            strAccID = strAccID.Substring(1)
+        Else
+            strAccID = "null"
+        End If
 
         sFields = "JID=JAccID," & _
                     "sum(JDebitAmt) as JDebitAmt," & _
