@@ -142,7 +142,7 @@ Partial Public Class TSReportOutputForm
                                     "		JOpenCreditAmt=case JDCID when 1 then 0.0 when -1 then sum(JOpenAmt) end,JDebitQty=0,JDebitAmt=0,JCreditQty=0,JCreditAmt=0  from  " & _
                                     sOpenTableName & " where JAux3 > 0 And JYear * 100 + JMonth = " & iFirstYM.ToString & "  " & sAccID & _
                                         " group by JAccID,JAccCode,JAccName,JAux3,JDCID,JDCName,JDeptID  " & _
-                                        "union all select JAccID,JID=JAux3,JAccCode,JAccName,JDCName,JDCID,JDeptID,JOpenQty=0,JOpenAmt=0,JOpenDebitAmt=0,JOpenCreditAmt=0,JDebitQty=sum(JDebitQty),JDebitAmt=sum(JDebitAmt), " & _
+                                        "union all select JAccID,JAccCode,JAccName,JID=JAux3,JDCName,JDCID,JDeptID,JOpenQty=0,JOpenAmt=0,JOpenDebitAmt=0,JOpenCreditAmt=0,JDebitQty=sum(JDebitQty),JDebitAmt=sum(JDebitAmt), " & _
                                         "		JCreditQty=sum(JCreditQty),JCreditAmt=sum(JCreditAmt) " & _
                                         "	from " & sCurTableName & "	where	JAux3>0 and (JYear * 100 + JMonth between " & iFirstYM.ToString & " and " & iLastYM.ToString & ")  " & sAccID & _
                                         " group by JAccID,JAux3,JAccCode,JAccName,JDCName,JDCID,JDeptID) as TCruAcc  left outer join  	TIncomeExpenses on TCruAcc.JID=TIncomeExpenses.JID     " & _
