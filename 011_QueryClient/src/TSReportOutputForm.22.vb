@@ -57,7 +57,7 @@ Partial Public Class TSReportOutputForm
         End If
         oSaleTaxSetupDS = objClientData.PRunSelectCmd(sSqlText)
 
-        JSourceDateFormat = CDate(oDateFormat.PGetDate(iCurrentYear, iCurrentMonth, 1, ""))
+        JSourceDateFormat = CDate(oDateFormat.PGetDate(CInt(sJYear1), CInt(sJMonth1), 1, ""))
         ' Goods are collected from stock bills dated from one month before the first of the report
         ' month. These bills come from every department that shares this department's
         ' JIndieDeptID.
@@ -104,7 +104,7 @@ Partial Public Class TSReportOutputForm
                 iBillQty = iBillQty - oBillDS.Tables(0).Rows.Count
             End If
             If iBillQty > 0 And sGoodsIDList.Length > 0 Then
-                sSqlText = "select distinct top " & iBillQty.ToString & " JID from " & sBillTableName & " where (JBillDate between '" & JSourceDateFormat.ToString & "' and '" & (JSourceDateFormat.AddDays(1)).ToString & "')" & " and JDeptID = " & (iJDeptID).ToString & " and JGridType = 3001 and JGoodsID in (" & sGoodsIDList & ")"
+                sSqlText = "select distinct top " & iBillQty.ToString & " JID from " & sBillTableName & " where (JBillDate between '" & JSourceDateFormat.ToString & "' and '" & (JSourceDateFormat.AddDays(1)).ToString & "')" & " and JID not in (" & sBillIDStr & ")" & " and JDeptID = " & (iJDeptID).ToString & " and JGridType = 3001 and JGoodsID in (" & sGoodsIDList & ")"
                 oBillDS = objClientData.PRunSelectCmd(sSqlText)
                 For Each oRow In oBillDS.Tables(0).Rows
                     sBillIDStr = sBillIDStr & "," & oRow("JID")
