@@ -244,7 +244,7 @@ Partial Public Class TSReportOutputForm
 
         Dim objMinDateDS As DataSet
         objMinDateDS = objClientData.PRunSelectCmd("select top 1 JYear*100+JMonth   from(select  JYear,JMonth from TAccountAccHist " & _
-                                                " union all select  JYear,JMonth from TAccountAcc ) as a ")
+                                                " union all select  JYear,JMonth from TAccountAcc ) as a order by JYear*100+JMonth ")
 
         Dim iTempYM As Integer
         If objMinDateDS.Tables(0).Rows.Count > 0 Then
@@ -275,7 +275,7 @@ Partial Public Class TSReportOutputForm
         Dim htTemppTotal As New Hashtable
         Dim htTotal As New Hashtable
         ' htTotal holds the current month's totals and is reset after each monthly subtotal.
-        ' htTemppTotal is never reset, so it accumulates from the first row.
+        ' htTemppTotal is reset when the year changes, so it accumulates from the year's first row.
         For Each oColumn As DataColumn In oListDataSet.Tables(0).Columns
             If oColumn.ColumnName = "JDebitAmt" OrElse oColumn.ColumnName = "JCreditAmt" OrElse oColumn.ColumnName Like "JAccMutilCol_*Amt" Then
                 htTemppTotal.Add(oColumn.ColumnName, 0.0)
@@ -321,6 +321,11 @@ Partial Public Class TSReportOutputForm
                 objSubRow("JDebitAmt") = htTemppTotal("JDebitAmt")
                 objSubRow("JCreditAmt") = htTemppTotal("JCreditAmt")
                 oListDataSet.Tables(0).Rows.Add(objSubRow)
+                If Microsoft.VisualBasic.Strings.Left(sHaveYM, 4) <> Microsoft.VisualBasic.Strings.Left(CStr(objRow("JYear")), 4) Then
+                    For Each stName As String In sColName.Substring(0, sColName.Length - 1).Split(CChar(","))
+                        htTemppTotal(stName) = 0.0
+                    Next
+                End If
             End If
             For Each stName As String In sColName.Substring(0, sColName.Length - 1).Split(CChar(","))
                 htTemppTotal(stName) = htTemppTotal(stName) + IIf(IsDBNull(objRow(stName)), 0, objRow(stName))
