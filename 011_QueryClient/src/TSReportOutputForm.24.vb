@@ -60,7 +60,7 @@ Partial Public Class TSReportOutputForm
             End If
 
             If bAccDeptDoubleClick = True Then
-                If Not sPersonID Is DBNull.Value Then   '''部门未记帐
+                If iJDeptID > 0 Then   '''部门未记帐
                     sSeleCon3 = sSeleCon3 & " and JAuxDeptID=" & iJDeptID '''''部门
                     bAccDeptDoubleClick = False
                 End If
@@ -463,7 +463,7 @@ Partial Public Class TSReportOutputForm
                 drSelectI = dsSource.Tables(0).Select("JID=" & iAccID)
 
                 ''选定设置
-                If drSelect.Length > 0 Then
+                If drSelectI.Length > 0 Then
                     bFormLoad = True
                     cmbAccID.SelectedValue = iAccID
                 ElseIf iAccID = 0 Then
