@@ -43,7 +43,7 @@ Partial Public Class TSReportOutputForm : Inherits ClientShare.UIBrowseForm
             End If
 
             oReportAuxDS.Tables(0).TableName = sMyTableName
-            oAuxDS.Merge(oReportAuxDS.Tables(0).Select("", sMyOrderFields))
+            oAuxDS.Merge(oReportAuxDS.Tables(0).Select(""))
 
             ' Merging an empty row array creates no table. A query with no rows therefore leaves
             ' the grid showing its previous data, though iReportFormatID has already changed.
@@ -254,7 +254,6 @@ Partial Public Class TSReportOutputForm : Inherits ClientShare.UIBrowseForm
                         Else
                             newdr("JBalanceQty_" & sSizeName) = newdr("JBalanceQty_" & sSizeName) + drGoods("JBalanceQty")
                         End If
-                        newdr("JBalanceQty_" & sSizeName) = drGoods("JBalanceQty")
                         iBalanceQty = iBalanceQty + drGoods("JBalanceQty")
                         newdr("JCarryOutStatusTxt_" & sSizeName) = drGoods("JCarryOutStatusTxt")
                     End If
