@@ -67,7 +67,7 @@ Partial Public Class TSReportOutputForm
             End If
             objClientData.PRunSelectCmdNoReturn(sTemp)
             If iTradeVer = 1 And SystemShare.SystemPara.iVerID <> 110 Then
-                sTemp = " where year(JBillDate)*10000+month(JBillDate)*100+day(JBillDate) >=" & (FirstYear * 10000 + FirstMonth * 100 + 1).ToString & " and year(JBillDate)*10000+month(JBillDate)*100+day(JBillDate) <" & (FirstYear * 10000 + FirstMonth * 100 + FirstDay).ToString & "')" & sSelectCondition
+                sTemp = " where year(JBillDate)*10000+month(JBillDate)*100+day(JBillDate) >=" & (FirstYear * 10000 + FirstMonth * 100 + 1).ToString & " and year(JBillDate)*10000+month(JBillDate)*100+day(JBillDate) <" & (FirstYear * 10000 + FirstMonth * 100 + FirstDay).ToString & sSelectCondition
                 sTemp = "insert " & sTempTableName & " select JBillType,JOperType,JBillDate=year(JBillDate)*10000+month(JBillDate)*100+day(JBillDate), VServiceGoodsList.JDeptID,JStockID,JClassID,VServiceGoodsList.JGoodsID,JGoodsCode,JGoodsName,JModel,JUnit, JOpenQty=JCurrentInQty-JCurrentOutQty, JOpemAmt=JCurrentInAmt-round(JCurrentOutQty*isnull(VSaleCostPrice.JCostPrice,0),2), JCurrentInQty=0.0,JCurrentInAmt=0.0,JCurrentOutQty=0.0,JCurrentOutAmt=0.0, JStockQty=JCurrentInQty-JCurrentOutQty,JStockAmt=0.0 " & _
                     "from VServiceGoodsList left outer join VSaleCostPrice on VSaleCostPrice.JYear=year(VServiceGoodsList.JBillDate)  " & _
                     "and VSaleCostPrice.JMonth=month(VServiceGoodsList.JBillDate) and VSaleCostPrice.JDeptID=VServiceGoodsList.JDeptID " & _
@@ -91,7 +91,7 @@ Partial Public Class TSReportOutputForm
         objClientData.PRunSelectCmdNoReturn(sTemp)
 
         If iTradeVer = 1 And SystemShare.SystemPara.iVerID <> 110 Then
-            sTemp = " where year(JBillDate)*10000+month(JBillDate)*100+day(JBillDate) >=" & (FirstYear * 10000 + FirstMonth * 100 + FirstDay).ToString & " and year(JBillDate)*10000+month(JBillDate)*100+day(JBillDate) <=" & (FirstYear * 10000 + FirstMonth * 100 + LastDay).ToString & "')" & sSelectCondition
+            sTemp = " where year(JBillDate)*10000+month(JBillDate)*100+day(JBillDate) >=" & (FirstYear * 10000 + FirstMonth * 100 + FirstDay).ToString & " and year(JBillDate)*10000+month(JBillDate)*100+day(JBillDate) <=" & (LastYear * 10000 + LastMonth * 100 + LastDay).ToString & sSelectCondition
             sTemp = "insert " & sTempTableName & " select JBillType,JOperType,JBillDate=year(JBillDate)*10000+month(JBillDate)*100+day(JBillDate),VServiceGoodsList.JDeptID,JStockID,JClassID,VServiceGoodsList.JGoodsID,JGoodsCode,JGoodsName,JModel,JUnit,JOpenQty=0.0,JOpemAmt=0.0,JCurrentInQty,JCurrentInAmt,JCurrentOutQty, JCurrentOutAmt=0.0, JStockQty=JCurrentInQty-JCurrentOutQty,JStockAmt=0.0 " & _
                 "from VServiceGoodsList left outer join VSaleCostPrice on VSaleCostPrice.JYear=year(VServiceGoodsList.JBillDate)  " & _
                 "and VSaleCostPrice.JMonth=month(VServiceGoodsList.JBillDate) and VSaleCostPrice.JDeptID=VServiceGoodsList.JDeptID " & _
