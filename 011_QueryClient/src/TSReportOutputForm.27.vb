@@ -227,6 +227,13 @@ Partial Public Class TSReportOutputForm
             Next
 
         Catch ex As Exception
+            '出错时销毁临时表(如果已存在的话),再把错误交给调用者
+            Try
+                sSqlText = " if exists(select * from sysobjects where name='" & sTempTableName & "') drop table " & sTempTableName
+                objClientData.PRunSelectCmdNoReturn(sSqlText)
+            Catch
+            End Try
+            Throw
         End Try
 
     End Sub
