@@ -29,7 +29,7 @@ Partial Public Class TSReportOutputForm
         oDS = objClientData.PSelectByFields("TDeptPara", " JPara ", " where JDeptID = " & iJDeptID & " and JParaID = 7007 ")
         ' JPara of parameter 7007 for iJDeptID is read from the first row; any value above zero
         ' counts as true.
-        If oDS.Tables(0).Rows(0).Item("JPara") > 0 Then
+        If oDS.Tables(0).Rows.Count > 0 AndAlso oDS.Tables(0).Rows(0).Item("JPara") > 0 Then
             Return True
         End If
     End Function
