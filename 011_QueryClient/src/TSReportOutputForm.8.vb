@@ -167,6 +167,7 @@ Partial Public Class TSReportOutputForm
                             ' This removes the JCurOutQty template after its copies have been
                             ' inserted ahead of it.
                             oReportBodyDataSet.Tables(0).Rows.Remove(oReportBodyDataSet.Tables(0).Rows(iCurInQtyIndex))
+                            Continue Do
                         End If
                         Application.DoEvents()
                     Next
