@@ -189,6 +189,7 @@ Public Class frmBasicReport
                 oRectangle.Height = iW
         End Select
         oGraphics.FillRectangle(oSolidBrush, oRectangle)
+        oSolidBrush.Dispose()
     End Sub
     ''' <summary>
     ''' A double line is two one-pixel inner lines, one drawn a pixel above and one a pixel below
@@ -316,7 +317,7 @@ Public Class frmBasicReport
         Dim oSeleCellRange As CellRange = flgReport.Selection
         Dim oSetFont As Font = Nothing
         oSetFont = New Font( _
-            cmbFontName.SelectedText, _
+            cmbFontName.Text, _
             oSeleCellRange.Style.Font.Size, _
             oSeleCellRange.Style.Font.Unit _
             )
@@ -327,7 +328,7 @@ Public Class frmBasicReport
         Dim oSetFont As Font = Nothing
         oSetFont = New Font( _
             oSeleCellRange.Style.Font.Name, _
-            CType(cmbFontSize.SelectedText, Integer), _
+            CType(cmbFontSize.Text, Integer), _
             oSeleCellRange.Style.Font.Unit)
 
         oSeleCellRange.Style.Font = oSetFont
@@ -617,17 +618,23 @@ Public Class frmBasicReport
                 ' can put them back.
                 iFixColWidth = flgReport.Cols(0).WidthDisplay
                 iFixRowHeight = flgReport.Rows(0).HeightDisplay
-                PBeforePrint()
-                flgReport.PrintParameters.PrintPreviewDialog.Document = flgReport.PrintParameters.PrintDocument
-                flgReport.PrintParameters.PrintPreviewDialog.ShowDialog()
-                PAfterPrint(iFixRowHeight, iFixColWidth)
+                Try
+                    PBeforePrint()
+                    flgReport.PrintParameters.PrintPreviewDialog.Document = flgReport.PrintParameters.PrintDocument
+                    flgReport.PrintParameters.PrintPreviewDialog.ShowDialog()
+                Finally
+                    PAfterPrint(iFixRowHeight, iFixColWidth)
+                End Try
             Case "PPrint"
 
                 iFixColWidth = flgReport.Cols(0).WidthDisplay
                 iFixRowHeight = flgReport.Rows(0).HeightDisplay
-                PBeforePrint()
-                flgReport.PrintParameters.PrintDocument.Print()
-                PAfterPrint(iFixRowHeight, iFixColWidth)
+                Try
+                    PBeforePrint()
+                    flgReport.PrintParameters.PrintDocument.Print()
+                Finally
+                    PAfterPrint(iFixRowHeight, iFixColWidth)
+                End Try
             Case "PFormulaExplain"
                 ' Each click opens a new, modeless window.
                 Dim frmFormulaExplain As FormulaExplainForm = New FormulaExplainForm
