@@ -49,17 +49,23 @@ Public Class AboutSoftWare
                         ' lblSoftWareName and lblVerName stay hidden and only supply text. The
                         ' edition name is painted 32 px above lblJUserCode, at y = 135 - 32 = 103.
                         .DrawString(lblVerName.Text, font2, Brushes.White, Me.lblJUserCode.Left + 1, Me.lblJUserCode.Top - 32 + 1)
-                        .DrawString(lblVerName.Text, font2, New SolidBrush(Color.FromArgb(160, 0, 0, 0)), Me.lblJUserCode.Left, Me.lblJUserCode.Top - 32)
+                        Using shadowBrush As New SolidBrush(Color.FromArgb(160, 0, 0, 0))
+                            .DrawString(lblVerName.Text, font2, shadowBrush, Me.lblJUserCode.Left, Me.lblJUserCode.Top - 32)
+                        End Using
                         .TextRenderingHint = Drawing.Text.TextRenderingHint.SystemDefault
                     End With
 
                     Exit While
                 Catch ex As Exception
+                    font1.Dispose()
+                    font2.Dispose()
                     font1 = New Font("宋体", 18, FontStyle.Regular, GraphicsUnit.Point)
                     font2 = New Font("宋体", 12, FontStyle.Regular, GraphicsUnit.Point)
                 End Try
 
             End While
+            font1.Dispose()
+            font2.Dispose()
         End With
     End Sub
     Protected Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
@@ -83,10 +89,14 @@ Public Class AboutSoftWare
             My.Resources._48.PhysicalDimension.Height)
 
         g.CompositingQuality = CompositingQuality.GammaCorrected
-        g.DrawLine(New Pen(Color.FromArgb(216, 149, 0)), r.X, 64, r.Width, 64)
-        g.DrawLine(New Pen(Color.White), r.X, 65, r.Width, 65)
-        g.FillRectangle(New LinearGradientBrush(rHead, SystemColors.Control, Color.FromArgb(241, 239, 226), LinearGradientMode.Vertical), rHead)
-        g.FillRectangle(New LinearGradientBrush(rLine, Color.FromArgb(222, 213, 164), SystemColors.Control, LinearGradientMode.Vertical), rLine)
+        Using linePen As New Pen(Color.FromArgb(216, 149, 0)), whitePen As New Pen(Color.White), _
+              headBrush As New LinearGradientBrush(rHead, SystemColors.Control, Color.FromArgb(241, 239, 226), LinearGradientMode.Vertical), _
+              lineBrush As New LinearGradientBrush(rLine, Color.FromArgb(222, 213, 164), SystemColors.Control, LinearGradientMode.Vertical)
+            g.DrawLine(linePen, r.X, 64, r.Width, 64)
+            g.DrawLine(whitePen, r.X, 65, r.Width, 65)
+            g.FillRectangle(headBrush, rHead)
+            g.FillRectangle(lineBrush, rLine)
+        End Using
         ' The title image is drawn after the lines and fills, so only rows 0 to 63 are covered.
         g.DrawImageUnscaledAndClipped(My.Resources.titlebg, rTitle)
         g.DrawImageUnscaled(My.Resources._48, rIcon)
