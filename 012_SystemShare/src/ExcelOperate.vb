@@ -136,15 +136,17 @@ Public Class ExcelOperate
             ReDim sSheetName(dt.Rows.Count - 1)
             Dim i As Integer
             For Each dr In dt.Rows
-                If Mid(dr("TABLE_NAME"), 1, 1) = "'" Then
+                If Mid(dr("TABLE_NAME"), 1, 1) = "'" AndAlso CStr(dr("TABLE_NAME")).EndsWith("$'") Then
                     ' Quoted Jet table names look like 'Sheet 1$'. Dropping the leading quote and
                     ' the trailing "$'" gives Sheet 1; unquoted Sheet1$ loses only the "$".
                     sSheetName(i) = Mid(dr("TABLE_NAME"), 2, Len(dr("TABLE_NAME")) - 3)
-                Else
+                    i = i + 1
+                ElseIf CStr(dr("TABLE_NAME")).EndsWith("$") Then
                     sSheetName(i) = Mid(dr("TABLE_NAME"), 1, Len(dr("TABLE_NAME")) - 1)
+                    i = i + 1
                 End If
-                i = i + 1
             Next
+            ReDim Preserve sSheetName(i - 1)
         Catch ex As Exception
             sSheetName = Nothing
         Finally
@@ -216,29 +218,47 @@ Public Class ExcelOperate
 
         '操作Excel
         sLogic = New SystemLogic
-        ' The two snapshots must bracket the creation of the Excel object. Moving either one would
-        ' hide the new process or mistake an existing one for it.
-        ExcelBef = Process.GetProcessesByName("EXCEL")      '获取已打开Excel进程
-        oExcel = New Excel.ApplicationClass                '建立Excel对象
-        iExcel = Process.GetProcessesByName("EXCEL")        '获取此时Excel进程
-        iProcess = sLogic.PGetProcess(iExcel, ExcelBef)     '返回新打开的Excel进程
-        ' Save and Close then run without prompts, and opening the template does not ask about
-        ' external links.
-        oExcel.DisplayAlerts = False
-        oExcel.AskToUpdateLinks = False
-        oExcel.Visible = False                              '设置Excel不可见
-        obook = oExcel.Workbooks.Open(Application.StartupPath & "\Tmp\" & sExcelFileName & ".xls")       '打开指定Excel模板文件
-        oSheet = obook.Worksheets(1)                       '设置为表一
-        ' Report type 3 fills department summary rows and does not run PFillData. Other types
-        ' insert detail rows before the formula pass, so that pass sees the final layout.
-        If oExcelRow("JReportType") = 3 Then
-            PFillDataByReport3(oSheet, objDetailDS, iBeginYear, iBeginMonth, iEndYear, iEndMonth, sGroupByID)
-        Else
-            PFillDetailData(oSheet, objDetailDS)                 '用指定的数据填充含有明细行的Excel表
-            PFillData(oSheet, iBeginYear, iBeginMonth, iEndYear, iEndMonth) '用指定的数据填充Excel表
-        End If
+        oExcel = Nothing
+        iProcess = Nothing
+        Try
+            ' The two snapshots must bracket the creation of the Excel object. Moving either one would
+            ' hide the new process or mistake an existing one for it.
+            ExcelBef = Process.GetProcessesByName("EXCEL")      '获取已打开Excel进程
+            oExcel = New Excel.ApplicationClass                '建立Excel对象
+            iExcel = Process.GetProcessesByName("EXCEL")        '获取此时Excel进程
+            iProcess = sLogic.PGetProcess(iExcel, ExcelBef)     '返回新打开的Excel进程
+            ' Save and Close then run without prompts, and opening the template does not ask about
+            ' external links.
+            oExcel.DisplayAlerts = False
+            oExcel.AskToUpdateLinks = False
+            oExcel.Visible = False                              '设置Excel不可见
+            obook = oExcel.Workbooks.Open(Application.StartupPath & "\Tmp\" & sExcelFileName & ".xls")       '打开指定Excel模板文件
+            oSheet = obook.Worksheets(1)                       '设置为表一
+            ' Report type 3 fills department summary rows and does not run PFillData. Other types
+            ' insert detail rows before the formula pass, so that pass sees the final layout.
+            If oExcelRow("JReportType") = 3 Then
+                PFillDataByReport3(oSheet, objDetailDS, iBeginYear, iBeginMonth, iEndYear, iEndMonth, sGroupByID)
+            Else
+                PFillDetailData(oSheet, objDetailDS)                 '用指定的数据填充含有明细行的Excel表
+                PFillData(oSheet, iBeginYear, iBeginMonth, iEndYear, iEndMonth) '用指定的数据填充Excel表
+            End If
 
-        obook.Save()
+            obook.Save()
+        Catch ex As Exception
+            Try
+                If Not oExcel Is Nothing Then
+                    oExcel.Quit()
+                End If
+            Catch exQuit As Exception
+            End Try
+            If Not iProcess Is Nothing Then
+                iProcess.Kill()                                 '销毁新打开的Excel进程
+            End If
+            If IO.File.Exists(Application.StartupPath & "\Tmp\" & sExcelFileName & ".xls") Then
+                IO.File.Delete(Application.StartupPath & "\Tmp\" & sExcelFileName & ".xls")
+            End If
+            Throw
+        End Try
         ' In mode 2, Excel, the sheet, the process and the file in Tmp stay alive. The caller owns
         ' closing, killing and deleting them.
         If iReplaceType = 2 Then
