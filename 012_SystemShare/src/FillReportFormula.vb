@@ -59,6 +59,7 @@ Public Class FillReportFormula
                 oReportFormulaDRS = oFormulaDT.Select("JReprotFormula='" & sFormula & "'")
                 For j As Integer = 0 To oReportFormulaDRS.Length - 1
                     Dim oReportFormulaDR As DataRow = oReportFormulaDRS(j)
+                    If IsDBNull(oReportFormulaDR("JReprotFormulaValue")) Then Continue For
                     ' The whole formula is upper-cased by this replacement, which keeps it
                     ' consistent with the upper-cased keys.
                     oDR("JAmtFormula") = oDR("JAmtFormula").ToString.ToUpper.Replace(sFormula, oReportFormulaDR("JReprotFormulaValue"))
@@ -74,6 +75,7 @@ Public Class FillReportFormula
                 oReportFormulaDRS = oFormulaDT.Select("JReprotFormula='" & sFormula & "'")
                 For j As Integer = 0 To oReportFormulaDRS.Length - 1
                     Dim oReportFormulaDR As DataRow = oReportFormulaDRS(j)
+                    If IsDBNull(oReportFormulaDR("JReprotFormulaValue")) Then Continue For
                     oDR("JQtyFormula") = oDR("JQtyFormula").ToString.ToUpper.Replace(sFormula, oReportFormulaDR("JReprotFormulaValue"))
                 Next
             Next
@@ -106,11 +108,11 @@ Public Class FillReportFormula
             For i = 0 To oMatchs.Count - 1
                 Dim sReportName1 As String
 
-                sReportName1 = sFormul.ToUpper.Substring(4, oMatchs(i).Value.ToUpper.IndexOf(",") - 4)
+                sReportName1 = oMatchs(i).Value.ToUpper.Substring(4, oMatchs(i).Value.ToUpper.IndexOf(",") - 4)
                 sBeforePBB = sFormul.Substring(0, sFormul.Length - 1)
                 If sBillName = sReportName1 Or sBillName = "" Then
                 Else
-                    xls.Workbooks(1).Close()
+                    If xls.Workbooks.Count > 0 Then xls.Workbooks(1).Close()
                 End If
                 sBillName = sReportName1
             Next
@@ -123,7 +125,7 @@ Public Class FillReportFormula
 
     Public Sub PGetValueWithExcel()
         Dim oExcelOper As New ExcelOperate
-        Dim sRegexText As String = "[Pp][Bb][Bb]\(\w+,([Ss][Uu][Mm]\([a-zA-Z]+[1-9]\d*:[a-zA-Z]+[1-9]\d*\)|[^s\)])*\)+[\+\-\*\/]?[^PBB]*"
+        Dim sRegexText As String = "[Pp][Bb][Bb]\(\w+,([Ss][Uu][Mm]\([a-zA-Z]+[1-9]\d*:[a-zA-Z]+[1-9]\d*\)|[^s\)])*\)+[\+\-\*\/]?"
         Dim oRegex As Regex = New Regex(sRegexText)
 
         Dim arrList As New ArrayList
@@ -150,11 +152,10 @@ Public Class FillReportFormula
                     oRowDr = oReportFormulaRowDR
                     Dim oMyRange As String = xls.UsedRange.Address.Replace("$", "")
                     Dim spArr As String() = oMyRange.Split(":")
-                    ' Dropping one character leaves only the row number when the last used column
-                    ' is a single letter, e.g. "A1:H40" gives 40. Row 41 then serves as the
-                    ' scratch cell below the report's data.
-                    spArr(1) = spArr(1).Substring(1, spArr(1).Length - 1)
-                    Dim oTmpRange As Excel.Range = xls.Range("A" & CInt(spArr(1)) + 1)
+                    ' Dropping the column letters leaves only the row number, e.g. "A1:H40"
+                    ' gives 40. Row 41 then serves as the scratch cell below the report's data.
+                    spArr(spArr.Length - 1) = Regex.Replace(spArr(spArr.Length - 1), "^[A-Za-z]+", "")
+                    Dim oTmpRange As Excel.Range = xls.Range("A" & CInt(spArr(spArr.Length - 1)) + 1)
                     ' The text after the first comma, minus the closing bracket, becomes an Excel
                     ' formula. For example, "PBB(R01,SUM(B2:B5))" has its comma at index 7 and
                     ' length 19, so Substring(8, 10) gives "SUM(B2:B5)" and the cell receives
@@ -419,7 +420,7 @@ Public Class FillReportFormula
                 End If
             Next
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
