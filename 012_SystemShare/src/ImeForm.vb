@@ -21,8 +21,11 @@ Public Class ImeForm
     Public Declare Function ImmSimulateHotKey Lib "imm32.dll" ( _
       ByVal hwnd As IntPtr, ByVal lngHotkey As Int32) As Integer
 
+    Private Declare Function ImmReleaseContext Lib "imm32.dll" ( _
+       ByVal hwnd As IntPtr, ByVal himc As IntPtr) As Boolean
+
     Private Declare Auto Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal hProcess As HandleRef, _
-    ByVal dwMinimumWorkingSetSize As Long, ByVal dwMaximumWorkingSetSize As Long) As Boolean
+    ByVal dwMinimumWorkingSetSize As IntPtr, ByVal dwMaximumWorkingSetSize As IntPtr) As Boolean
     Dim iTmpHandle As IntPtr
     Dim bUseTheme As Boolean
     ''' <summary>
@@ -67,7 +70,9 @@ Public Class ImeForm
                 ' LinearGradientBrush throws on an empty rectangle, so a minimized or zero-size
                 ' client area is skipped.
                 If Me.ClientRectangle <> New Rectangle(0, 0, 0, 0) And Me.ClientSize.Width > 0 And Me.ClientSize.Height > 0 Then
-                    e.Graphics.FillRectangle(New System.Drawing.Drawing2D.LinearGradientBrush(ClientRectangle, Color.FromArgb(252, 252, 254), SystemColors.Control, 45.0F), ClientRectangle)
+                    Using gradientBrush As New System.Drawing.Drawing2D.LinearGradientBrush(ClientRectangle, Color.FromArgb(252, 252, 254), SystemColors.Control, 45.0F)
+                        e.Graphics.FillRectangle(gradientBrush, ClientRectangle)
+                    End Using
                 End If
             End If
         End If
@@ -98,6 +103,7 @@ Public Class ImeForm
         MyBase.OnActivated(e)
 
         Dim imeContext As IntPtr = Me.ImmGetContext(Me.Handle) ' Get IME hContext
+        Dim formContext As IntPtr = imeContext
         ' A context taken from a visible TextBox replaces the form's own context.
         If iTmpHandle.ToInt32 > 0 Then imeContext = iTmpHandle
         If Me.ImmGetOpenStatus(imeContext) Then
@@ -112,6 +118,7 @@ Public Class ImeForm
                 End If
             End If
         End If
+        If formContext <> IntPtr.Zero Then ImmReleaseContext(Me.Handle, formContext)
 
     End Sub
 
@@ -124,6 +131,6 @@ Public Class ImeForm
         GC.WaitForPendingFinalizers()
         ' Passing -1 for both sizes asks Windows to trim the process working set.
         SetProcessWorkingSetSize(New HandleRef(Diagnostics.Process.GetCurrentProcess(), _
-            Diagnostics.Process.GetCurrentProcess().Handle), -1, -1)
+            Diagnostics.Process.GetCurrentProcess().Handle), New IntPtr(-1), New IntPtr(-1))
     End Sub
 End Class
