@@ -62,6 +62,7 @@ Public Class LocalRegForm
                         PWritePosTxt()
                     End If
 
+                    RegLogic.bLocalReg = True
                 End If
 
                 objmsg.PMsgIDFromXml(25218)
