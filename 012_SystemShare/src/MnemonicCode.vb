@@ -50,7 +50,9 @@ Public Class MnemonicCode
         Dim oRow As DataRow
         For Each oRow In oBasicInfoDataTable.Rows
             ' Both tables must use the same code column name.
-            oRow(sMnemoniCodeColName) = PGetMnemonicCode(CStr(oRow(sChnColName)), oMnemoniCodeDataTable, sMnemoniCodeColName)
+            If Not IsDBNull(oRow(sChnColName)) Then
+                oRow(sMnemoniCodeColName) = PGetMnemonicCode(CStr(oRow(sChnColName)), oMnemoniCodeDataTable, sMnemoniCodeColName)
+            End If
         Next
 
     End Sub
