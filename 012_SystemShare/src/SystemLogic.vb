@@ -264,7 +264,7 @@ Public Class SystemLogic
         Return myRow
     End Function
     Public Function PGetRightNumber(ByRef strCode1 As String) As Integer
-        Dim byChr As Byte, i, iLen, iNumericVal As Integer
+        Dim byChr, i, iLen, iNumericVal As Integer
         Try
             iLen = Len(strCode1)
             For i = iLen To 1 Step -1
@@ -768,7 +768,7 @@ Next1:
         sReturn = "("
         For Each soRow In oDataTable.Rows
             If soRow.RowState <> DataRowState.Deleted Then
-                If Not soRow.Item(sColName) = "" Then
+                If Not Convert.ToString(soRow.Item(sColName)) = "" Then
                     sReturn = sReturn & "'" & Replace(Convert.ToString(soRow.Item(sColName)), "'", "''") & "',"
                 End If
             End If
@@ -1252,6 +1252,7 @@ Next1:
     Public Function CompressObjectToStream(ByVal OpenStream As System.IO.Stream, ByVal AnyObject As ISerializable) As System.IO.Stream
         Dim myCeflater As New ICSharpCode.SharpZipLib.Zip.Compression.Deflater(ICSharpCode.SharpZipLib.Zip.Compression.Deflater.BEST_COMPRESSION)
         Dim myStream As New ICSharpCode.SharpZipLib.Zip.Compression.Streams.DeflaterOutputStream(OpenStream, myCeflater)
+        myStream.IsStreamOwner = False
         Try
             Dim byData As Byte() = SerializeObject(AnyObject)
             myStream.Write(byData, 0, byData.Length)
@@ -1277,18 +1278,21 @@ Next1:
 
         Catch ex As Exception
             System.IO.File.Delete(sTagetFile)
+            Throw
         End Try
 
     End Sub
     Public Sub PUnZipSharpZipFile(ByVal sFilePath As String, ByVal oSteam As Stream, ByVal sFileName As String)
         Dim Ent As ICSharpCode.SharpZipLib.Zip.ZipEntry
         Dim zinstr As New ICSharpCode.SharpZipLib.Zip.ZipInputStream(oSteam)
+        Try
         Ent = zinstr.GetNextEntry
         While Not IsNothing(Ent)
 
             Dim dwSize As Integer = 4096
             Dim dwData(dwSize) As Byte   '这里是保存每次Read的字节
             Dim fout As System.IO.FileStream = System.IO.File.Create(sFilePath & "\" & sFileName)
+            Try
             While True
                 dwSize = zinstr.Read(dwData, 0, dwData.Length)
                 If dwSize > 0 Then
@@ -1297,11 +1301,15 @@ Next1:
                     Exit While
                 End If
             End While
+            Finally
             fout.Close()
+            End Try
             Ent = zinstr.GetNextEntry
 
         End While
+        Finally
         zinstr.Close()
+        End Try
     End Sub
     Public Sub PUnBZip2SharpZipFile(ByVal sFilePath As String, ByVal oSteam As Stream, ByVal sFileName As String)
         ICSharpCode.SharpZipLib.BZip2.BZip2.Decompress(oSteam, System.IO.File.Create(sFilePath & "\" & sFileName), True)
@@ -1827,12 +1835,12 @@ Next1:
     Shared Function PSetCustomField(ByVal s As String) As String
         If s.IndexOf("颜色") >= 0 And (s.IndexOf("尺码") >= 0) Then
             Dim sColsize, s1 As String
-            Dim ss As String() = s.Split("颜"c)
-            sColsize = ""
+            Dim ss As String() = s.Split(New String() {"颜色"}, StringSplitOptions.None)
+            sColsize = Nothing
             If ss.Length > 0 Then
                 For Each s1 In ss
                     If s1.Contains("尺码") Then s1 = s1.Replace("尺码", SystemLogic.sSize)
-                    If sColsize = "" Then
+                    If sColsize Is Nothing Then
                         sColsize = sColsize & s1
                     Else
                         sColsize = sColsize & SystemLogic.sColor & s1
@@ -1852,13 +1860,16 @@ Next1:
 
     End Function
     Public Shared Function PExcelVer() As Integer
-        Dim rgKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\", False)
         Dim rtnVersion As Integer
-        If Not rgKey.OpenSubKey("Excel.Application.11", False) Is Nothing Then
-            rtnVersion = 11
-        ElseIf Not rgKey.OpenSubKey("Excel.Application.12", False) Is Nothing Then
-            rtnVersion = 12
-        End If
+        Using rgKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\", False)
+            Using rgKey11 As Microsoft.Win32.RegistryKey = rgKey.OpenSubKey("Excel.Application.11", False), rgKey12 As Microsoft.Win32.RegistryKey = rgKey.OpenSubKey("Excel.Application.12", False)
+                If Not rgKey11 Is Nothing Then
+                    rtnVersion = 11
+                ElseIf Not rgKey12 Is Nothing Then
+                    rtnVersion = 12
+                End If
+            End Using
+        End Using
         Return rtnVersion
     End Function
     Public Sub PWriteErrorString(ByVal sEX As String)
