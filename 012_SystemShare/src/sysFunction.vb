@@ -122,8 +122,10 @@ Public Class sysFunction
     Public Shared Function PDownload(ByVal SavePath As String, ByVal sDownloadAdd As String) As Boolean
         Dim VURL As String = sDownloadAdd
         Dim VFileName As String = SavePath
-        Dim client As WebClient = New WebClient()
-        client.DownloadFile(VURL, VFileName)
+        Using client As WebClient = New WebClient()
+            client.DownloadFile(VURL, VFileName)
+        End Using
+        Return True
     End Function
 
     '密码编码
