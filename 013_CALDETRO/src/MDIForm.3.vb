@@ -20,7 +20,7 @@ Partial Public Class MDIForm
     Inherits SystemShare.ImeForm
 
     Private Sub PDisplayRecMsg(ByVal bChangeUser As Boolean)
-        rtxDisplay.AppendText(rtxDisplay.Text + sText)
+        rtxDisplay.AppendText(sText)
         rtxDisplay.Focus()
         rtxInput.Focus()
     End Sub
@@ -293,7 +293,7 @@ Partial Public Class MDIForm
     End Sub
     Private Sub PSetMDILoadValue()
         Dim frm As StatusForm = Nothing
-        ' Any error during loading is swallowed. The Finally block still closes the status window
+        ' Any error during loading is shown to the user. The Finally block still closes the status window
         ' and restores the cursor.
         Try
             frm = New StatusForm
@@ -316,8 +316,8 @@ Partial Public Class MDIForm
                      " Or (JUserID =" & ClientDataManage.ClientPara.iUserID & " and JFunctionID =80006  and JOperationID =35010) order by JFunctionID"
             ds = objClientData.PSelect("TUserFunc", sSql)
             dsGroup = objClientData.PSelect("VUserAndGroup", " Where JID =" & ClientDataManage.ClientPara.iUserID)
-            If Not dsGroup Is Nothing Then
-                ' Assumes the user has a row in VUserAndGroup. A user in group "店长组" gets group ID
+            If Not dsGroup Is Nothing AndAlso dsGroup.Tables(0).Rows.Count > 0 Then
+                ' Used only when the user has a row in VUserAndGroup. A user in group "店长组" gets group ID
                 ' 6 instead of the parent group ID.
                 iGroupID = dsGroup.Tables(0).Rows(0)("JParentGroupID")
                 If dsGroup.Tables(0).Rows(0)("JGroupName") = "店长组" Then
@@ -343,6 +343,7 @@ Partial Public Class MDIForm
             'add click event 2009－04－12
             PLblAddClickEvent()
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         Finally
             frm.Close()
             Cursor.Current = Cursors.Default
@@ -386,9 +387,9 @@ Partial Public Class MDIForm
         Me.AddOwnedForm(fm)
         fm.ShowInTaskbar = False
         fm.Tag = iFuncID
+        AddHandler fm.Closed, AddressOf oForm_Closed
         ' ShowDialog blocks, so the lines below run only after the dialog closes.
         fm.ShowDialog()
-        AddHandler fm.Closed, AddressOf oForm_Closed
         ' The period may have changed in the dialog, so the status bar panel is rebuilt from
         ' ClientPara.
         stbMDI.Panels(2).Text = "进销存期间：" & ClientDataManage.ClientPara.iCurYear & "年" & ClientDataManage.ClientPara.iCurMonth & "月"
