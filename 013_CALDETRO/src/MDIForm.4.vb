@@ -819,32 +819,15 @@ Partial Public Class MDIForm
         If ClientPara.iUserID > 0 Then
             sTerm = objClientData.PClientChkMsg(ClientPara.iUserID)
 
-            ' The control updates below run on this background thread, and turning the framework's
-            ' cross-thread check off is what stops them from throwing; it is a process-wide
+            ' This turns the framework's cross-thread check off; it is a process-wide
             ' switch, not one limited to this form.
             System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
 
             ' An empty result means no new message, so the controls, the display and the sound are
             ' left untouched on this poll.
             If sTerm <> "" Then
-                ' Sending is allowed only when iSendInformID is non-zero, the same rule PMsgInfrom
-                ' applies to the exchange form.
-                If ClientPara.iSendInformID = 0 Then
-                    rtxInput.Enabled = False
-                    btnPSend.Enabled = False
-                    cmbJUserID.Enabled = False
-                Else
-                    rtxInput.Enabled = True
-                    btnPSend.Enabled = True
-                    cmbJUserID.Enabled = True
-                End If
-
-                sText = sTerm
-
-                ' bChangeUser is passed once and cleared at once, so only the first display after
-                ' a user switch sees True.
-                PDisplayRecMsg(bChangeUser)
-                bChangeUser = False
+                ' The control updates and the display run on the UI thread.
+                Me.Invoke(New Action(Of String)(AddressOf PShowPolledMsg), sTerm)
 
                 ' Any failure while playing the sound is ignored so that it cannot end the worker
                 ' after the message was already shown.
@@ -860,6 +843,27 @@ Partial Public Class MDIForm
                 End Try
             End If
         End If
+    End Sub
+
+    Private Sub PShowPolledMsg(ByVal sTerm As String)
+        ' Sending is allowed only when iSendInformID is non-zero, the same rule PMsgInfrom
+        ' applies to the exchange form.
+        If ClientPara.iSendInformID = 0 Then
+            rtxInput.Enabled = False
+            btnPSend.Enabled = False
+            cmbJUserID.Enabled = False
+        Else
+            rtxInput.Enabled = True
+            btnPSend.Enabled = True
+            cmbJUserID.Enabled = True
+        End If
+
+        sText = sTerm
+
+        ' bChangeUser is passed once and cleared at once, so only the first display after
+        ' a user switch sees True.
+        PDisplayRecMsg(bChangeUser)
+        bChangeUser = False
     End Sub
 
 End Class
