@@ -15,7 +15,7 @@ Public Class AuditingTips
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
-        MyBase.OnResizeBegin(e)
+        MyBase.OnResize(e)
         ' The contents show only at full width. Any narrower size hides them.
         If Me.Width = Me.MaximumSize.Width Then
 
@@ -44,8 +44,10 @@ Public Class AuditingTips
 
             ' A black copy one pixel lower right under the white text gives the title a shadow.
             ' lblTitle itself stays hidden.
-            .DrawString(Me.lblTitle.Text, Me.lblTitle.Font, New SolidBrush(Color.FromArgb(255, 0, 0, 0)), New Point(11, 5))
-            .DrawString(Me.lblTitle.Text, Me.lblTitle.Font, New SolidBrush(Color.FromArgb(255, 255, 255, 255)), New Point(10, 4))
+            Using brShadow As New SolidBrush(Color.FromArgb(255, 0, 0, 0)), brText As New SolidBrush(Color.FromArgb(255, 255, 255, 255))
+                .DrawString(Me.lblTitle.Text, Me.lblTitle.Font, brShadow, New Point(11, 5))
+                .DrawString(Me.lblTitle.Text, Me.lblTitle.Font, brText, New Point(10, 4))
+            End Using
         End With
 
     End Sub
@@ -106,6 +108,7 @@ Public Class AuditingTips
                 If intStart = 0 Then Exit For
                 ' Find returns -1 when no "[" remains, so intStart is 0 only then. For "a[XS001]"
                 ' intStart is 2, "]" is at 7, and the code taken is "XS001".
+                If rtbMessage.Text.IndexOf("]", intStart) < 0 Then Exit For
                 strBillCode &= rtbMessage.Text.Substring(intStart, rtbMessage.Text.IndexOf("]", intStart) - intStart) & ";"
                 ' Moves intIndex onto the "]", so the loop's own step resumes just after it.
                 intIndex = intStart + rtbMessage.Text.IndexOf("]", intStart) - intStart
@@ -185,7 +188,7 @@ Public Class AuditingTips
 
         If cmbTrackBill.SelectedIndex > 0 Then
 
-            Dim drFindBill() As DataRow = dsBill.Tables(0).Select("JCode = " & cmbTrackBill.SelectedValue)
+            Dim drFindBill() As DataRow = {CType(cmbTrackBill.SelectedItem, DataRowView).Row}
 
             If drFindBill.Length > 0 Then
 
