@@ -354,7 +354,7 @@ Public Class BackForm
                     strFullClassName = CStr(ThisRow("JClassName"))
                     ' Names ending in 资料 lose those two characters on the label, so 客户资料 shows as
                     ' 客户.
-                    If Not Mid(strFullClassName, Len(strFullClassName) - 1) = "资料" Then
+                    If Not Strings.Right(strFullClassName, 2) = "资料" Then
                         lblMenu.Text = strFullClassName
                     Else
                         lblMenu.Text = Mid(strFullClassName, 1, Len(strFullClassName) - 2)
@@ -612,11 +612,12 @@ Public Class BackForm
         Select Case keyData
             Case Keys.Enter
 
-            ' Ctrl+S is passed to the message form as the value of Keys.S. The function returns
-            ' False, so the key still goes through normal processing.
+            ' Ctrl+S is passed to the message form as the value of Keys.S. The key then still goes
+            ' through normal processing.
             Case Keys.S Or Keys.Control
                 oMsgExchangeForm.PMyInvokeMethod(CInt(Keys.S))
         End Select
+        Return MyBase.ProcessCmdKey(msg, keyData)
     End Function
 #End Region
 
@@ -668,7 +669,7 @@ Public Class BackForm
         iNowXcount = CInt((iThisPnlWidth - iXStartPosition) / (140 + iXPoint))
         If iNowXcount < 1 Then iNowXcount = 1
 
-        If iNowXcount <> iXCount1 Then
+        If iNowXcount <> iXCount1 AndAlso oDeskTopMenuDS IsNot Nothing AndAlso oDeskTopMenuDS.Tables.Count > 0 Then
             ' Raised around the re-layout because the current table already has JXPoint/JYPoint.
             ' It is cleared afterwards so a fresh table from PLoadMenuDS gets its columns added.
             iIsMoved = 1
@@ -692,7 +693,7 @@ Public Class BackForm
         iNowXcount = CInt((iThisPnlWidth - iXStartPosition) / (140 + iXPoint2))
         If iNowXcount < 1 Then iNowXcount = 1
 
-        If iNowXcount <> iXCount2 Then
+        If iNowXcount <> iXCount2 AndAlso oDeskTopDataDS IsNot Nothing AndAlso oDeskTopDataDS.Tables.Count > 0 Then
             iIsMoved = 1
             PMenuOrientation(2)
             PSetDeskTopMenu(2)
