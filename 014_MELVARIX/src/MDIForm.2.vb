@@ -304,7 +304,7 @@ Partial Public Class MDIForm
                 End If
             End If
         Catch ex As Exception
-            ex.ToString()
+            MessageBox.Show(ex.Message)
         End Try
         ' The Return paths above skip this. An exception caught in the Try does not, so empty
         ' menus are still pruned.
@@ -415,9 +415,8 @@ ReStart:
             Dim dsTemp As DataSet
             Dim iGroupId As Integer
             dsTemp = objClientData.PSelect("VUserAndGroup", " Where JID =" & ClientPara.iUserID)
-            If dsTemp Is Nothing = False Then
-                ' Rows(0) throws if the user has no row in VUserAndGroup. The outer Catch then
-                ' skips the home form entirely.
+            If dsTemp Is Nothing = False AndAlso dsTemp.Tables(0).Rows.Count > 0 Then
+                ' With no row in VUserAndGroup the group stays 0 and the home form still loads.
                 iGroupId = dsTemp.Tables(0).Rows(0).Item("JParentGroupID")
                 ' The store manager group always maps to group id 6, whatever its stored parent
                 ' group.
@@ -474,7 +473,7 @@ ReStart:
                 oLoadForm.BackForm_Load(Me, Nothing)
             End If
         Catch ex As Exception
-            ex.ToString()
+            MessageBox.Show(ex.Message)
         Finally
             oLoadStatus.Close()
             Cursor.Current = Cursors.Default
