@@ -595,6 +595,7 @@ Partial Public Class MDIForm
     Private Sub PImageDeSign()
         Dim frmImage As New BasicEdit.SoftWareImageForm
         frmImage.ShowDialog()
+        frmImage.Dispose()
     End Sub
 
     Private Sub PSendSMMessage(ByVal iFuncID As Integer)
