@@ -298,7 +298,7 @@ Partial Public Class MDIForm
                     ' So each grid table must be cleared before its bill table, or the
                     ' subqueries would match nothing and the detail rows would be left behind.
                     sBillId = "select JID from TPosBill where year(JBillDate)=" + ClientDataManage.ClientPara.iCurYear.ToString + "  and  month(JBillDate)>= " + ClientDataManage.ClientPara.iCurMonth.ToString
-                    sHist = " select JBillID from TPosBillHist where year(JBillDate)= " + ClientDataManage.ClientPara.iCurYear.ToString + " and month(JBillDate)=" + ClientDataManage.ClientPara.iCurMonth.ToString
+                    sHist = " select JBillID from TPosBillHist where year(JBillDate)= " + ClientDataManage.ClientPara.iCurYear.ToString + " and month(JBillDate)>=" + ClientDataManage.ClientPara.iCurMonth.ToString
                     ' All six deletes go to the server as one command text, in this order:
                     ' live grids, live bills, history grids, history bills.
                     sSql = " delete from TPosGrid where JBillID in   ( " & sBillId & " )  delete from TPosCollectGrid where JBillID in   ( " & sBillId & " )  delete  from TPosBill where year(JBillDate)=  " + ClientDataManage.ClientPara.iCurYear.ToString + " and  month(JBillDate)>=" + ClientDataManage.ClientPara.iCurMonth.ToString + _
@@ -383,33 +383,7 @@ Partial Public Class MDIForm
             If ClientDataManage.ClientPara.iUserID > 0 Then
                 sText = objClientData.PClientChkMsg(ClientDataManage.ClientPara.iUserID)
                 If sText <> "" Then
-                    oMsgExchangeForm = MsgExchangeForm.getMyInstance
-                    ' Sending controls follow the same rule as in PMsgInfrom: an iSendInformID
-                    ' of 0 makes the panel receive-only.
-                    If ClientDataManage.ClientPara.iSendInformID = 0 Then
-                        oMsgExchangeForm.rtxInput.Enabled = False
-                        oMsgExchangeForm.btnPSend.Enabled = False
-                        oMsgExchangeForm.cmbJUserID.Enabled = False
-                    Else
-                        oMsgExchangeForm.rtxInput.Enabled = True
-                        oMsgExchangeForm.btnPSend.Enabled = True
-                        oMsgExchangeForm.cmbJUserID.Enabled = True
-                    End If
-                    oMsgExchangeForm.sText = sText
-                    oMsgExchangeForm.PDisplayRecMsg(bChangeUser)
-                    ' Opens the message area only if it is hidden. It takes 35% of pnl2Fill,
-                    ' so a 1000-pixel panel gives a 350-pixel message column.
-                    If Not oBackForm.bMsgFormShow Then
-                        oBackForm.pnl3TopRightRight.Width = CInt(oBackForm.pnl2Fill.Width * 0.35)
-                        oBackForm.Splitter1.Visible = True
-                        oBackForm.Splitter3.Visible = True
-                        oBackForm.bMsgFormShow = True
-
-                        oBackForm.Splitter1_SplitterMoved(Nothing, Nothing)
-                    End If
-
-                    ' bChangeUser only affects the first display after a user switch.
-                    bChangeUser = False
+                    Me.Invoke(New ShowRecMsgHandler(AddressOf PShowRecMsg), sText)
 
                     Dim SoundFile As String
                     Dim i As Integer
@@ -437,6 +411,38 @@ Partial Public Class MDIForm
     ''' </summary>
     Public Shared Sub PWriteDaily()
         objClientData.PWriteDailyBook(1, ClientDataManage.ClientPara.iDeptID, ClientDataManage.ClientPara.iUserID)
+    End Sub
+
+    Private Delegate Sub ShowRecMsgHandler(ByVal sText As String)
+
+    Private Sub PShowRecMsg(ByVal sText As String)
+        oMsgExchangeForm = MsgExchangeForm.getMyInstance
+        ' Sending controls follow the same rule as in PMsgInfrom: an iSendInformID
+        ' of 0 makes the panel receive-only.
+        If ClientDataManage.ClientPara.iSendInformID = 0 Then
+            oMsgExchangeForm.rtxInput.Enabled = False
+            oMsgExchangeForm.btnPSend.Enabled = False
+            oMsgExchangeForm.cmbJUserID.Enabled = False
+        Else
+            oMsgExchangeForm.rtxInput.Enabled = True
+            oMsgExchangeForm.btnPSend.Enabled = True
+            oMsgExchangeForm.cmbJUserID.Enabled = True
+        End If
+        oMsgExchangeForm.sText = sText
+        oMsgExchangeForm.PDisplayRecMsg(bChangeUser)
+        ' Opens the message area only if it is hidden. It takes 35% of pnl2Fill,
+        ' so a 1000-pixel panel gives a 350-pixel message column.
+        If Not oBackForm.bMsgFormShow Then
+            oBackForm.pnl3TopRightRight.Width = CInt(oBackForm.pnl2Fill.Width * 0.35)
+            oBackForm.Splitter1.Visible = True
+            oBackForm.Splitter3.Visible = True
+            oBackForm.bMsgFormShow = True
+
+            oBackForm.Splitter1_SplitterMoved(Nothing, Nothing)
+        End If
+
+        ' bChangeUser only affects the first display after a user switch.
+        bChangeUser = False
     End Sub
 
     Private Sub bwSendMsg_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bwSendMsg.RunWorkerCompleted
