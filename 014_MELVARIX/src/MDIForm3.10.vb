@@ -314,11 +314,11 @@ Partial Public Class MDIForm3
     Private Sub bsiWindowForm_LinkDeleted(ByVal sender As Object, ByVal e As DevExpress.XtraBars.LinkEventArgs) Handles bsiWindowForm.LinkDeleted
         Dim cap As String
 
-        ' Mid(cap, 3) drops the leading "&" and one digit and keeps the rest. For example, "&3
-        ' Sales" now at index 5 becomes "&2  Sales".
+        ' Mid(cap, InStr(cap, "  ")) drops the leading "&" and the number and keeps the rest. For
+        ' example, "&3  Sales" now at index 5 becomes "&2  Sales".
         For i As Integer = 4 To bsiWindowForm.ItemLinks.Count - 1
             cap = bsiWindowForm.ItemLinks.Item(i).Item.Caption
-            cap = Mid(cap, 3)
+            cap = Mid(cap, InStr(cap, "  "))
             bsiWindowForm.ItemLinks.Item(i).Item.Caption = "&" & CStr(i - 3) & cap
         Next
 
@@ -404,25 +404,8 @@ Partial Public Class MDIForm3
         If ClientPara.iUserID > 0 Then
             sTextTemp = objClientData.PClientChkMsg(ClientPara.iUserID)
             If sTextTemp <> "" Then
-                ' An iSendInformID of 0 disables the reply controls. Any other value enables them.
-                If ClientPara.iSendInformID = 0 Then
-                    With Me
-                        .rtxInput.Enabled = False
-                        .btnPSend.Enabled = False
-                        .cmbJUserID.Enabled = False
-                    End With
-                Else
-                    With Me
-                        .rtxInput.Enabled = True
-                        .btnPSend.Enabled = True
-                        .cmbJUserID.Enabled = True
-                    End With
-                End If
                 sText = sTextTemp
-                PDisplayRecMsg(bChangeUser)
-                ' Reset after display, so only the first message after a user change gets that
-                ' flag.
-                bChangeUser = False
+                Me.Invoke(New MethodInvoker(AddressOf PShowRecMsg))
 
                 Try
                     Dim sFileName As String = (System.Windows.Forms.Application.StartupPath + "\BELL.WAV")
@@ -439,6 +422,27 @@ Partial Public Class MDIForm3
             End If
         End If
 
+    End Sub
+
+    Private Sub PShowRecMsg()
+        ' An iSendInformID of 0 disables the reply controls. Any other value enables them.
+        If ClientPara.iSendInformID = 0 Then
+            With Me
+                .rtxInput.Enabled = False
+                .btnPSend.Enabled = False
+                .cmbJUserID.Enabled = False
+            End With
+        Else
+            With Me
+                .rtxInput.Enabled = True
+                .btnPSend.Enabled = True
+                .cmbJUserID.Enabled = True
+            End With
+        End If
+        PDisplayRecMsg(bChangeUser)
+        ' Reset after display, so only the first message after a user change gets that
+        ' flag.
+        bChangeUser = False
     End Sub
 
     Private Sub bwSendMes_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bwSendMes.RunWorkerCompleted
