@@ -241,8 +241,9 @@ Partial Public Class MDIForm3
             ' Colour and size are applied even when a user switch was cancelled.
             ClientLogic.PCustomField(Me, ClientPara.sColor, ClientPara.sSize)
         Catch objE As Exception
-            objE.ToString()
+            MessageBox.Show(objE.Message)
             Me.Close()
+            Exit Sub
         End Try
 
 
