@@ -9,6 +9,7 @@ Partial Public Class MDIForm3
     Inherits ImeForm
 
 #Region "窗体变量定义"
+    Private oReplenishCMenu As System.Windows.Forms.ContextMenuStrip
 #End Region
 
     Private Function PDispTitleNameByVer(ByVal iUserRegCode As Integer, ByVal sTitleName As String) As String
@@ -100,9 +101,9 @@ Partial Public Class MDIForm3
             oThreadDaily = New System.Threading.Thread(AddressOf MDIForm3.PWriteDaily)
             oThreadDaily.Start()
             dsAdmin = objClientData.PSelect("VUserAndGroup", " Where JID =" & ClientPara.iUserID)
-            If Not dsAdmin Is Nothing Then
-                ' This assumes the user row exists. With no rows, the exception jumps to Catch and
-                ' every menu load below is skipped.
+            If Not dsAdmin Is Nothing AndAlso dsAdmin.Tables(0).Rows.Count > 0 Then
+                ' With no user row, the admin level is left unset and the menu loads below still
+                ' run.
                 iAdmin = dsAdmin.Tables(0).Rows(0)("JParentGroupID")
                 ' Members of 店长组 get level 6 whatever their parent group is.
                 If dsAdmin.Tables(0).Rows(0)("JGroupName") = "店长组" Then
@@ -117,7 +118,7 @@ Partial Public Class MDIForm3
 
             PLoadMenuDS(iTrvFunID)
         Catch ex As Exception
-            ex.ToString()
+            MessageBox.Show(ex.Message)
         Finally
             ' SF is created first inside Try, so Finally closes the status form even when loading
             ' fails.
@@ -319,7 +320,9 @@ Partial Public Class MDIForm3
         Dim myItem As System.Windows.Forms.ToolStripItem
 
         Dim myPoint As System.Drawing.Point
+        If Not oReplenishCMenu Is Nothing Then oReplenishCMenu.Dispose()
         myMenu = New System.Windows.Forms.ContextMenuStrip
+        oReplenishCMenu = myMenu
         ' The aggregate and merge replenishment options are left out of the EDITION_VER_FRZX2
         ' edition (iVerID 60, the edition PShowLsvDeskTop hides gathering for).
         If SystemPara.iVerID <> EDITION_VER_FRZX2 Then
