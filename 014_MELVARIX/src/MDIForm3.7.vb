@@ -498,6 +498,7 @@ Partial Public Class MDIForm3
             ' at once.
             Dim ofrm As New CheckProdCodeForm
             ofrm.ShowDialog()
+            ofrm.Dispose()
         Else
             objmsg.PMsgIDFromXml(60091)
         End If
