@@ -23,7 +23,7 @@ Partial Public Class MDIForm3
                 ' For example, with current month 5 this selects bills from months 5 to 12 of the
                 ' current year.
                 sNowMonth = "select JID from TPosBill where year(JBillDate)=" & ClientDataManage.ClientPara.iCurYear & "  and  month(JBillDate)>= " & ClientDataManage.ClientPara.iCurMonth
-                sNextMonth = " select JBillID from TPosBillHist where year(JBillDate)= " & ClientDataManage.ClientPara.iCurYear & " and month(JBillDate)=" & ClientDataManage.ClientPara.iCurMonth
+                sNextMonth = " select JBillID from TPosBillHist where year(JBillDate)= " & ClientDataManage.ClientPara.iCurYear & " and month(JBillDate)>=" & ClientDataManage.ClientPara.iCurMonth
                 ' Child grid rows are deleted before their bills because the subqueries look up
                 ' bill IDs in TPosBill and TPosBillHist. If the bills went first, those subqueries
                 ' would find nothing and the grid rows would stay behind. Keep this order.
