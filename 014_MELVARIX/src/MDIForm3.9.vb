@@ -78,7 +78,7 @@ Partial Public Class MDIForm3
             sUserID = Nothing '每次选择时的群发消息用户为空
             ' Matches on either the user code or the name, and the box is then rewritten to the
             ' name.
-            oRowFind = oUserDS.Tables(0).Select("JUserCode = '" & Trim(cmbJUserID.Text) & "' or JUserName = '" & Trim(cmbJUserID.Text) & "' ")
+            oRowFind = oUserDS.Tables(0).Select("JUserCode = '" & Replace(Trim(cmbJUserID.Text), "'", "''") & "' or JUserName = '" & Replace(Trim(cmbJUserID.Text), "'", "''") & "' ")
             If oRowFind Is Nothing Then
                 iUserID = oUserDS.Tables(0).Rows(0)("JID")
                 cmbJUserID.Text = oUserDS.Tables(0).Rows(0)("JUserName")
@@ -182,8 +182,10 @@ Partial Public Class MDIForm3
                     ' Goes through the handler by name, so renaming btnPSend_Click fails at run
                     ' time, not at compile time.
                     PInvokeMethod(Me, "btnPSend_Click")
+                    Return True
                 End If
         End Select
+        Return MyBase.ProcessCmdKey(msg, keyData)
     End Function
 
     ''' <summary>
