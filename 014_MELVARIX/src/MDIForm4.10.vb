@@ -23,8 +23,8 @@ Partial Public Class MDIForm4
     Private Sub bsSendMsg_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bsSendMsg.DoWork
         Dim strMess As String = ""
         Dim i As Integer
-        ' DoWork runs on a worker thread, so this lets the control updates below run without the
-        ' cross-thread exception.
+        ' DoWork runs on a worker thread; the control updates below are marshaled to the UI
+        ' thread through Invoke.
         Control.CheckForIllegalCrossThreadCalls = False
         If BasicClientData.sHttpAdress <> "127.0.0.1" Then
             ' Without a positive user ID strMess stays empty, so nothing is shown and no sound
@@ -33,20 +33,7 @@ Partial Public Class MDIForm4
                 strMess = objClientData.PClientChkMsg(ClientPara.iUserID)
             End If
             If strMess <> "" Then
-                ' A zero iSendInformID disables the reply controls; any other value enables them.
-                If ClientPara.iSendInformID = 0 Then
-                    rtxInput.Enabled = False
-                    btnPSend.Enabled = False
-                    cmbJUserID.Enabled = False
-                Else
-                    rtxInput.Enabled = True
-                    btnPSend.Enabled = True
-                    cmbJUserID.Enabled = True
-                End If
-                sText = strMess
-                PDisplayRecMsg(bChangeUser)
-                ' The flag only affects the first display after it is set.
-                bChangeUser = False
+                Me.Invoke(New Action(Of String)(AddressOf PShowRecMsg), strMess)
                 Dim path As String
                 Try
                     path = Application.StartupPath + "\BELL.WAV"
@@ -62,14 +49,32 @@ Partial Public Class MDIForm4
         End If
     End Sub
 
+    Private Sub PShowRecMsg(ByVal strMess As String)
+        ' A zero iSendInformID disables the reply controls; any other value enables them.
+        If ClientPara.iSendInformID = 0 Then
+            rtxInput.Enabled = False
+            btnPSend.Enabled = False
+            cmbJUserID.Enabled = False
+        Else
+            rtxInput.Enabled = True
+            btnPSend.Enabled = True
+            cmbJUserID.Enabled = True
+        End If
+        sText = strMess
+        PDisplayRecMsg(bChangeUser)
+        ' The flag only affects the first display after it is set.
+        bChangeUser = False
+    End Sub
+
 
     Private Sub bsSendMsg_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bsSendMsg.RunWorkerCompleted
 
     End Sub
 
     Private Sub btnQuery_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnQuery.Click
-        Dim OBJFORM As New QueryMsg
-        OBJFORM.ShowDialog()
+        Using OBJFORM As New QueryMsg
+            OBJFORM.ShowDialog()
+        End Using
     End Sub
 
 End Class
