@@ -45,8 +45,9 @@ Partial Public Class MDIForm4
     End Sub
     Private Sub TrvDoubleClick(ByVal trv As TreeNode)
         Dim oRows As DataRow()
+        If trv.Tag Is Nothing Then Return
         oRows = oDS.Tables(0).Select("JParentID =" & trv.Tag)
-        If oRows.Length = 0 And Not trv.Tag Is Nothing Then
+        If oRows.Length = 0 Then
             ' These three nodes are recognised by their text and opened under the pseudo IDs 80057
             ' to 80059, not their Tag.
             Select Case trv.Text
@@ -122,7 +123,7 @@ Partial Public Class MDIForm4
             End If
         End If
         '结束数据连接
-        If Not objClientData Is Nothing Then objClientData.PDescUser()
+        If Not e.Cancel AndAlso Not objClientData Is Nothing Then objClientData.PDescUser()
     End Sub
 
     Private Sub PSetMDILoadValue()
@@ -237,11 +238,12 @@ Partial Public Class MDIForm4
 
             ElseIf iIndex = 1302 Then
                 Dim oWBillForm As New BasicEdit.WarningBillForm
-                oWBillForm.MdiParent = Me
+                oWBillForm.Owner = Me
                 If Not oWBillForm Is Nothing Then
                     oWBillForm.Activate()
                     ' This is modal, so any later warning rows wait until it closes.
                     oWBillForm.ShowDialog()
+                    oWBillForm.Dispose()
                 End If
             End If
 
@@ -295,5 +297,6 @@ Partial Public Class MDIForm4
         oQueryForm.iFunctionID = iFunID
         oQueryForm.iBillFunctionID = iFunID
         oQueryForm.ShowDialog()
+        oQueryForm.Dispose()
     End Sub
 End Class
