@@ -164,6 +164,7 @@ Partial Public Class MDIForm4
                     Me.PShowChildForm(objInvntTableForm, iFuncID)
                 End If
             End If
+            objInvntBill.Dispose()
         Else
             objmsg.PMsgIDFromXml(60091)
         End If
