@@ -334,18 +334,18 @@ Partial Public Class MDIForm4
         If objClientData.PChkPower(iFuncID, 35010) = True Then
             Dim oUser As New UIUser
 
-            ' Label click handlers are detached before the open-form check. They stay detached
-            ' even when the shift change is refused.
-            For Each oBoxItem In oStartLsvForm.pnlMemFacture.Controls
-                If Mid(oBoxItem.Name, 1, 3) = "lbl" Then
-                    RemoveHandler oBoxItem.Click, AddressOf lbl_Click
-                End If
-            Next
+            ' Label click handlers are detached only after the open-form check passes, so they
+            ' stay attached when the shift change is refused.
             '检测是否有窗体实例化了
             If UISupportForm.PFindInstance > 0 Or UIUser.PFindInstance > 0 Then
                 objmsg.PMsgIDFromXml(60128)  '还有相关窗体未关闭，不能换班！
                 Exit Sub
             End If
+            For Each oBoxItem In oStartLsvForm.pnlMemFacture.Controls
+                If Mid(oBoxItem.Name, 1, 3) = "lbl" Then
+                    RemoveHandler oBoxItem.Click, AddressOf lbl_Click
+                End If
+            Next
 
             '记日记帐
             objClientData.PWriteDailyBook(ClientDataManage.EnumDailyAction.ReplaceUser, ClientPara.iDeptID, ClientPara.iUserID) '换班
@@ -456,10 +456,10 @@ Partial Public Class MDIForm4
                     ' of the same year.
                     strSql = "select JID from TPosBill where year(JBillDate)=" & ClientPara.iCurYear & "  and  " & _
                              "month(JBillDate)>= " & ClientPara.iCurMonth   '当月数据
-                    ' The history subquery matches only the current month. The history bill delete
-                    ' at the end of the batch uses the current month and later.
+                    ' The history subquery matches the current month and later, like the history
+                    ' bill delete at the end of the batch.
                     strSql1 = " select JBillID from TPosBillHist where year(JBillDate)= " & ClientPara.iCurYear & _
-                             " and month(JBillDate)=" & ClientPara.iCurMonth
+                             " and month(JBillDate)>=" & ClientPara.iCurMonth
                     ' Detail rows are deleted before their bills because each detail delete finds
                     ' its bill IDs through a subquery on the bill table. Deleting the bills first
                     ' would leave those detail rows behind. All six statements go to the server as
@@ -544,6 +544,7 @@ Partial Public Class MDIForm4
                         oFrmGroupSend = New ClientShare.frmGroupSend
                         oFrmGroupSend.ShowDialog()
                         sUserID = oFrmGroupSend.UserID
+                        oFrmGroupSend.Dispose()
                         If sUserID Is Nothing Then
 
                             iUserID = oUserDS.Tables(0).Rows(0)("JID")
@@ -596,7 +597,7 @@ Partial Public Class MDIForm4
 
     '发送消息
     Private Sub PDisplayRecMsg(ByVal bChangeUser As Boolean)
-        rtxDisplay.AppendText(rtxDisplay.Text + sText)
+        rtxDisplay.AppendText(sText)
 
         '聚焦 
         rtxDisplay.Focus()
@@ -634,10 +635,8 @@ Partial Public Class MDIForm4
 
     '回车更新
     Protected Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Message, ByVal keyData As System.Windows.Forms.Keys) As Boolean
-        ' blnReturn is never set, so the function always returns False. The key stays unhandled,
-        ' so Enter still reaches the focused box as a newline.
-        Dim blnReturn As Boolean
-
+        ' Every key except a sent Ctrl+S goes to the base handling, so Enter still reaches the
+        ' focused box as a newline.
         Select Case keyData
             'CASE enter,改变成发送键+CTRL可正常
             Case Keys.Enter
@@ -649,9 +648,10 @@ Partial Public Class MDIForm4
                     Exit Select
                 Else
                     PInvokeMethod(Me, "btnPSend_Click")
+                    Return True
                 End If
         End Select
-        Return blnReturn
+        Return MyBase.ProcessCmdKey(msg, keyData)
     End Function
 
 
