@@ -56,6 +56,7 @@ Partial Public Class MDIForm5
             ' iFunctionID is set.
             Frm = frmExcelSet
             Frm.ShowDialog()
+            Frm.Dispose()
         Else
             Call objmsg.PMsgIDFromXml(60091)
         End If
@@ -185,6 +186,7 @@ Partial Public Class MDIForm5
             ' iFunID passed in.
             frmCustomFieldsName.iFunctionID = 30186
             frmCustomFieldsName.ShowDialog()
+            frmCustomFieldsName.Dispose()
         Else
             Call objmsg.PMsgIDFromXml(60091)
         End If
@@ -529,6 +531,7 @@ Partial Public Class MDIForm5
         Dim frmImageDesign As New BasicEdit.SoftWareImageForm
 
         frmImageDesign.ShowDialog()
+        frmImageDesign.Dispose()
     End Sub
 #Region "发送短信"
     Private Sub PSendSMMessage(ByVal iFunID As Integer)
