@@ -244,6 +244,7 @@ Partial Public Class MDIForm5
             objProperty2.ShowDialog()
             Dim dr As DataRow
             dr = objProperty2.oReturnRow
+            objProperty2.Dispose()
             If Not dr Is Nothing Then
                 If UISupportForm.GetInstance(iFunID) = True Then
                     Dim Frm14 As New BasicEdit.InventTableForm
