@@ -534,7 +534,7 @@ Partial Public Class MDIForm5
                     StrSel1 = "select JID from TPosBill where year(JBillDate)=" + ClientPara.iCurYear.ToString + "  and  month(JBillDate)>= " + ClientPara.iCurMonth.ToString
                     ' StrSel2 feeds the two history child deletes the same way StrSel1 feeds the
                     ' TPosBill ones.
-                    StrSel2 = " select JBillID from TPosBillHist where year(JBillDate)= " + ClientPara.iCurYear.ToString + " and month(JBillDate)=" + ClientPara.iCurMonth.ToString
+                    StrSel2 = " select JBillID from TPosBillHist where year(JBillDate)= " + ClientPara.iCurYear.ToString + " and month(JBillDate)>=" + ClientPara.iCurMonth.ToString
                     ' All six deletes go to the server as one batch. Each child grid table is
                     ' cleared before its bill table because the IN subqueries read the bill table;
                     ' deleting TPosBill or TPosBillHist first would leave their grid rows behind.
@@ -566,6 +566,7 @@ Partial Public Class MDIForm5
         ' The DataSet is reset first, so an early exit leaves an empty one rather than the rows
         ' from an earlier load.
         oDeskTopReportDS = New DataSet
+        lsvReport.Items.Clear()
         ' With no allowed IDs the query would have an empty IN list, so it is skipped.
         If sCurrentArray Is Nothing Or sCurrentArray = "" Then Exit Sub
         '加载常用功能列表 
