@@ -60,6 +60,7 @@ Partial Public Class MDIForm5
         ' throws if that character is not numeric.
         ofrmSetDesk.iVersionID = CInt(Microsoft.VisualBasic.Right(AboutSoftWare.iUserRegCode, 1))
         ofrmSetDesk.ShowDialog()
+        ofrmSetDesk.Dispose()
 
 
         If iSaved > 0 Then
@@ -87,6 +88,7 @@ Partial Public Class MDIForm5
         ofrmSetDesk.oPopedomForm = oPopedomForm
         ofrmSetDesk.iVersionID = CInt(Microsoft.VisualBasic.Right(AboutSoftWare.iUserRegCode, 1))
         ofrmSetDesk.ShowDialog()
+        ofrmSetDesk.Dispose()
 
 
         If iSaved > 0 Then
@@ -103,8 +105,9 @@ Partial Public Class MDIForm5
         PGetShowDesktopPopedom(1)
 
         ' An empty sCurrentArray would produce "in ()", so the query is skipped and oDeskTopMenuDS
-        ' keeps its previous value.
+        ' is emptied, so no earlier user's entries stay.
         If sCurrentArray Is Nothing OrElse sCurrentArray.Length = 0 Then
+            oDeskTopMenuDS = Nothing
         Else
             ' The IN list is split over two arguments. sCurrentArray supplies the IDs and the last
             ' argument supplies the closing parenthesis. JClassName is an empty placeholder
@@ -285,14 +288,14 @@ Partial Public Class MDIForm5
 
             Dim oTopLv As New DataSet
             PGetShowDesktopPopedom(2)
-            ' Without a permission list nothing is queried, and lsvInfo keeps its current items.
+            ' Without a permission list nothing is queried, and lsvInfo is left empty.
+            lsvInfo.Items.Clear()
             If sCurrentArray Is Nothing OrElse sCurrentArray.Length = 0 Then
                 Exit Sub
             End If
 
             oTopLv = objClientData.PSelectByOrderFields("TCustomDesksTop", "convert(varchar,'') as JClassName,JFunctionID,JOrderID", " where JUserID =" + ClientPara.iUserID.ToString + "and JCustomType = 2 and JFunctionID in (" + sCurrentArray, ") order by JOrderID")
 
-            lsvInfo.Items.Clear()
             If Not oTopLv Is Nothing Then
                 If Not oTopLv.Tables.Count = 0 Then
 
@@ -315,7 +318,7 @@ Partial Public Class MDIForm5
                 End If
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -343,6 +346,7 @@ Partial Public Class MDIForm5
                         oFrmGroupSend = New frmGroupSend
                         oFrmGroupSend.ShowDialog()
                         sUserID = oFrmGroupSend.UserID
+                        oFrmGroupSend.Dispose()
                         If sUserID Is Nothing Then
                             Me.iUserID = oUserDS.Tables(0).Rows(0)("JID")
                             Me.cmbJUserID.Text = oUserDS.Tables(0).Rows(0)("JUserName")
@@ -387,7 +391,7 @@ Partial Public Class MDIForm5
     Private Sub PDisplayRecMsg(ByVal bChangeUser As Boolean)
 
 
-        rtxDisplay.AppendText(rtxDisplay.Text + sText)
+        rtxDisplay.AppendText(sText)
         rtxDisplay.Focus()
         rtxInput.Focus()
     End Sub
@@ -422,8 +426,8 @@ Partial Public Class MDIForm5
     Protected Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Message, ByVal keyData As System.Windows.Forms.Keys) As Boolean
         Select Case (keyData)
             Case Keys.Enter
-            ' Plain Enter is left alone. The function returns False in every case, so the key is
-            ' still passed on for normal handling, such as a new line in rtxInput.
+            ' Plain Enter is left alone. Every key except a sent Ctrl+Enter goes to the base
+            ' handling, such as a new line in rtxInput.
             Case (Keys.Control Or Keys.Enter)
                 If ClientPara.iSendInformID = 0 Then
 
@@ -431,8 +435,10 @@ Partial Public Class MDIForm5
                     ' Goes through the named handler so that Ctrl+Enter sends exactly as the
                     ' button does.
                     PInvokeMethod(Me, "btnPSend_Click")
+                    Return True
                 End If
         End Select
+        Return MyBase.ProcessCmdKey(msg, keyData)
     End Function
 
     Private Sub PUpMsgTxt()
@@ -579,6 +585,7 @@ Partial Public Class MDIForm5
         ofrmSetDesk.oPopedomForm = oPopedomForm
         ofrmSetDesk.iVersionID = CInt(Microsoft.VisualBasic.Right(AboutSoftWare.iUserRegCode, 1))
         ofrmSetDesk.ShowDialog()
+        ofrmSetDesk.Dispose()
 
 
         If iSaved > 0 Then
