@@ -401,8 +401,8 @@ Partial Class MDIForm5
         PWindowFormMax(e.Item.Tag)
     End Sub
     ''' <summary>
-    ''' Renumbers the window entries after one is removed. Mid(caption, 3) drops the first two
-    ''' characters, the "&amp;" and one digit. For example, "&amp;2  Sales" becomes "  Sales" and
+    ''' Renumbers the window entries after one is removed. Mid from the first space drops the
+    ''' "&amp;" and all of its digits. For example, "&amp;2  Sales" becomes "  Sales" and
     ''' then "&amp;1  Sales", so the two spaces survive.
     ''' </summary>
     Private Sub bsiWindowForm_LinkDeleted(ByVal sender As Object, ByVal e As DevExpress.XtraBars.LinkEventArgs) Handles bsiWindowForm.LinkDeleted
@@ -410,7 +410,7 @@ Partial Class MDIForm5
         Dim sMenuText As String
         For iLoop = 4 To bsiWindowForm.ItemLinks.Count - 1
             sMenuText = bsiWindowForm.ItemLinks(iLoop).Item.Caption
-            sMenuText = Mid(sMenuText, 3)
+            sMenuText = Mid(sMenuText, InStr(sMenuText, " "))
             bsiWindowForm.ItemLinks(iLoop).Item.Caption = "&" & CStr(iLoop - 3) & sMenuText
         Next
         If bsiWindowForm.ItemLinks.Count > 4 Then
@@ -565,6 +565,7 @@ Partial Class MDIForm5
                 ' File.Copy overwrites clientlogo.bmp; otherwise the copy fails with an
                 ' IOException. The panel must already have a background image here.
                 pnlLinkLabel.BackgroundImage.Dispose()
+                pnlLinkLabel.BackgroundImage = Nothing
                 System.IO.File.Copy(ptOpenDia1.FileName, System.Windows.Forms.Application.StartupPath & "\clientlogo.bmp", True)
                 pnlLinkLabel.BackgroundImage = System.Drawing.Image.FromFile(System.Windows.Forms.Application.StartupPath & "\clientlogo.bmp")
                 ' Once a custom logo is shown, the title and its link label are hidden.
@@ -590,22 +591,7 @@ Partial Class MDIForm5
                 ' An empty result means no new message: no controls change and no bell plays.
                 If sChkMsgResult <> "" Then
 
-                    ' When iSendInformID is 0, the reply input, send button and recipient list are
-                    ' disabled.
-                    If ClientDataManage.ClientPara.iSendInformID = 0 Then
-                        rtxInput.Enabled = False
-                        btnPSend.Enabled = False
-                        cmbJUserID.Enabled = False
-                    Else
-                        rtxInput.Enabled = True
-                        btnPSend.Enabled = True
-                        cmbJUserID.Enabled = True
-                    End If
-                    sText = sChkMsgResult
-                    ' The flag is cleared after use, so a user change affects only the next
-                    ' displayed message.
-                    PDisplayRecMsg(bChangeUser)
-                    bChangeUser = False
+                    Me.Invoke(New Action(Of String)(AddressOf PShowChkMsg), sChkMsgResult)
                     '播放声音
                     Try
                         sBellFileName = System.Windows.Forms.Application.StartupPath & "\BELL.WAV"
@@ -624,6 +610,25 @@ Partial Class MDIForm5
         End If
     End Sub
 
+    Private Sub PShowChkMsg(ByVal sChkMsgResult As String)
+        ' When iSendInformID is 0, the reply input, send button and recipient list are
+        ' disabled.
+        If ClientDataManage.ClientPara.iSendInformID = 0 Then
+            rtxInput.Enabled = False
+            btnPSend.Enabled = False
+            cmbJUserID.Enabled = False
+        Else
+            rtxInput.Enabled = True
+            btnPSend.Enabled = True
+            cmbJUserID.Enabled = True
+        End If
+        sText = sChkMsgResult
+        ' The flag is cleared after use, so a user change affects only the next
+        ' displayed message.
+        PDisplayRecMsg(bChangeUser)
+        bChangeUser = False
+    End Sub
+
     Private Sub bwSendMsg_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bwSendMsg.RunWorkerCompleted
 
     End Sub
@@ -631,6 +636,7 @@ Partial Class MDIForm5
     Private Sub btnQuery_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnQuery.Click
         Dim oDlgQueryMsg As New ClientShare.QueryMsg
         oDlgQueryMsg.ShowDialog()
+        oDlgQueryMsg.Dispose()
     End Sub
 
 End Class
