@@ -60,6 +60,7 @@ Partial Public Class MDIForm5
                     frmFrom.iFunctionID = 31201
                     frmFrom.iChooseID = 1
                     frmFrom.ShowDialog()
+                    frmFrom.Dispose()
                 End If
             ElseIf iFunctionID = 1302 Then '超时加班自动发送工作流警告单据
 
@@ -67,6 +68,7 @@ Partial Public Class MDIForm5
                 If Not frmBillFrom Is Nothing Then
                     frmBillFrom.Activate()
                     frmBillFrom.ShowDialog()
+                    frmBillFrom.Dispose()
 
                 End If
             End If
@@ -127,6 +129,7 @@ Partial Public Class MDIForm5
         ' Both IDs take the same value.
         frmFrom.iBillFunctionID = iFunID
         frmFrom.ShowDialog()
+        frmFrom.Dispose()
     End Sub
 
 
