@@ -44,6 +44,9 @@ Public Partial Class Manual
         lblImg1.Visible = False
         lblImg2.Visible = False
         rtbManual.Text = ""
+        For iOld As Integer = pnlTitel.Controls.Count - 1 To 0 Step -1
+            pnlTitel.Controls(iOld).Dispose()
+        Next
         pnlTitel.Controls.Clear()
         Select Case iFunID
             Case 85003
