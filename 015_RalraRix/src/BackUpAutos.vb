@@ -67,13 +67,17 @@ Public Class BackUpAutos
             oMsgShow.PMsgIDFromXml("60457")
             Exit Sub
         End If
+        If txtPassword.Text.Trim <> txtPassword2.Text.Trim Then
+            Call txtPassword2_Leave(sender, e)
+            Exit Sub
+        End If
         Me.row("JBackUpType") = Me.cmbJBackUpType.SelectedIndex
         Me.row("JBackUpDays") = Me.nudJBackUpDays.Value
         Me.row("JBackUpHour") = Me.nudJBackUpHour.Value
         Me.row("JBackUpPath") = Trim(Me.txtPath.Text)
         ' Saving always sets the last backup time to now, even though no backup has run.
         Me.row("JLastBackUpTime") = Now
-        ' Only the first box is stored; txtPassword2_Leave checks that the two boxes match.
+        ' Only the first box is stored; the two boxes are checked to match above.
         Me.row("JBackupPassword") = sysFunction.PSetPassNumber(Me.txtPassword.Text.Trim)
         Me.oDS.WriteXml(Application.StartupPath + "\SAdminCon.xml", XmlWriteMode.WriteSchema)
         Me.Close()
