@@ -73,6 +73,7 @@ Public Class BackupAccountForm
         Dim strPassNumber As String
         Dim formStatus As SystemShare.StatusForm
         Dim thread As Threading.Thread
+        If _threaddoing Then Exit Sub
         '2010.02.08新加代码
         If Not (iOperationID = 3 Or iOperationID = 2 Or iOperationID = 4) Then
             If sFilePathName = "" Then
