@@ -29,11 +29,16 @@ Partial Public Class CreateAccountForm
         chkNotModifyBill.Enabled = True
 
         pnlUseQC.Visible = False
+        pnlClothing.Visible = False
+        pnlElect.Visible = False
+        If Not TbcAcc.TabPages.Contains(tbpPara3) Then
+            TbcAcc.TabPages.Add(tbpPara3)
+        End If
         Select Case cmbVer.SelectedIndex
             Case 0
                 iVerID = EM_VER.EM_GeneralVer
-                ' No branch here adds tbpPara3 back. Once an edition that removes it has been
-                ' chosen, switching to 1, 2 or 3 leaves it absent.
+                ' The top of this handler adds tbpPara3 back. Editions that do not use it
+                ' remove it again here.
                 If TbcAcc.TabPages.Contains(tbpPara3) Then
                     TbcAcc.TabPages.Remove(tbpPara3)
                 End If
