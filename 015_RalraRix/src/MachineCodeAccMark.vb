@@ -65,6 +65,11 @@ Public Class MachineCodeAccMark
                         End If
                     Next
                 Next
+            ElseIf MySelectRow.Length = 0 Then
+                Dim k As Integer
+                For k = 0 To chdlstAccountSetID.Items.Count - 1
+                    chdlstAccountSetID.SetItemCheckState(k, CheckState.Unchecked)
+                Next
             End If
         End If
     End Sub
@@ -92,6 +97,12 @@ Public Class MachineCodeAccMark
                 txtJMachineID.Clear()
                 Exit Sub
             End Try
+            If Not oTempMachineTB Is Nothing AndAlso oTempMachineTB.Select("JMachineID=" & Math.Abs(CInt(Trim(txtJMachineID.Text)))).Length > 0 Then
+                c.PMsgIDFromXml(60538) '已经存在，请重新输入！
+                txtJMachineID.Clear()
+                txtJMachineID.Focus()
+                Exit Sub
+            End If
             Try
                 ' The row goes into both oMachineDS, which is what gets saved, and oTempMachineTB,
                 ' which is what the list shows, so the two stay in step.
@@ -122,7 +133,7 @@ Public Class MachineCodeAccMark
         If sButtonTag = "PDelete" Then
             ' iJMachineID stays 0 until a workstation has been shown, so deletion needs a prior
             ' selection.
-            If oMachineDV.Count > 0 And iJMachineID > 0 Then
+            If Not oMachineDV Is Nothing AndAlso oMachineDV.Count > 0 And iJMachineID > 0 Then
                 Dim MySelectRow() As DataRow = oMachineDS.Tables(0).Select("JMachineID=" & iJMachineID)
                 If Not MySelectRow.Length = 0 And lstMachineID.SelectedIndex >= 0 Then
                     If c.PMsgAskIDFromXmlBybtn2(60241) = True Then '要删除该工作站吗？
@@ -133,6 +144,7 @@ Public Class MachineCodeAccMark
                         For r = 0 To MySelectRow.Length - 1
                             MySelectRow(r).Delete()
                         Next
+                        iJMachineID = 0
                         Call checklstAccSet()
                     End If
                 End If
