@@ -41,7 +41,7 @@ Public Class MachineCodeMark
         tlbMachineIDMark.Focus()
         Select Case e.Button.Tag.ToString
             Case "PDelete"
-                If oMachineDV.Count > 0 Then
+                If Not oMachineDV Is Nothing AndAlso oMachineDV.Count > 0 Then
                     If oComponent.PMsgAskIDFromXmlBybtn2(CType(60241, String)) Then
                         oMachineDV.Item(lstMachineID.SelectedIndex).Delete()
                     End If
