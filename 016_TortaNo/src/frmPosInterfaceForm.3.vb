@@ -33,6 +33,7 @@ Partial Public Class frmPosInterfaceForm
             Dim oSR As New System.IO.StreamReader(Application.StartupPath + "\AStationPara.dat")
             Dim sCurVer As String
             sCurVer = oSR.ReadLine()
+            oSR.Close()
             ' Mid from position Len(s) returns the last character, so only a first line ending in
             ' "2" changes the title.
             If Mid(sCurVer, Len(sCurVer)) = "2" Then
@@ -208,8 +209,8 @@ Partial Public Class frmPosInterfaceForm
                     cmbJTakeMethod.DataSource = oDS.Tables(0)
                     cmbJTakeMethod.DisplayMember = "JClassName"
                     cmbJTakeMethod.ValueMember = "JID"
+                    cmbJTakeMethod.SelectedIndex = 0
                 End If
-                cmbJTakeMethod.SelectedIndex = 0
             End If
             PGetStockName()
 
@@ -361,7 +362,7 @@ Partial Public Class frmPosInterfaceForm
             st5 = str(5).Split("/")
             sWeather(2) = Microsoft.VisualBasic.Right(str(6), 2) + "," + str(7)
             sWeather(0) = st5(0).Trim
-            sWeather(1) = st5(1).Trim
+            If st5.Length > 1 Then sWeather(1) = st5(1).Trim
         Else
             ' The second service is asked only when the first returned nothing or threw.
             Dim ws As New Weather2.Service()
@@ -377,7 +378,7 @@ Partial Public Class frmPosInterfaceForm
                 st5 = str(3).Split("~")
                 sWeather(2) = str(2) + "," + str(4)
                 sWeather(0) = st5(0) + "℃"
-                sWeather(1) = st5(1).Trim
+                If st5.Length > 1 Then sWeather(1) = st5(1).Trim
             End If
         End If
     End Sub
