@@ -211,10 +211,10 @@ Public Class frmSaveCardCollect
                         Exit Sub
                     Else
                         ' A type 2 card closes the dialog at once with this single payment. The
-                        ' running totals and the placeholder row are not touched.
+                        ' amount still due is not updated and no new placeholder row is added.
                         If oRow("JCardType") = 2 Then   '只处理储值卡收款，其他类型暂不处理
                             bOk = True
-                            dCollCardAmt = dInputAmt
+                            dCollCardAmt = dCollCardAmt + dInputAmt
                             oCurViewRow("JCollectAmt") = Format(dInputAmt, sAmtFormat)
                             oCurViewRow("JSaveCardID") = oRow("JID")
                             oCurViewRow("JCreditCardNO") = Trim(txtJCardNOTxt.Text)
@@ -412,12 +412,13 @@ Public Class frmSaveCardCollect
                     txtJCardNOTxt.Text = arrICCardStr(0)
                     dIcCardBalanceAmt = arrICCardStr(2)
                     frmEventSupport.bIcCard = True
+                    PGetCardByCode()
                 End If
             Case CardTypeEnum.IC_Mifar
                 Dim sICCardNO As String = Nothing
                 Dim dBalance As Decimal = 0
-                ' A Mifare read looks the card up at once. The other readers only fill the box,
-                ' and the lookup runs when the box is left.
+                ' A Mifare read looks the card up at once, as do the other readers after filling
+                ' the box.
                 Dim iret As Integer = oMWICCard.PReaderICCard(sICCardNO, dBalance)
                 If iret = 0 Then
                     txtJCardNOTxt.Text = sICCardNO
@@ -431,6 +432,7 @@ Public Class frmSaveCardCollect
                 If oOperateM2.PReadCard > 0 Then
                     sCardNo = oOperateM2.PReadCard
                     txtJCardNOTxt.Text = sCardNo
+                    PGetCardByCode()
                 End If
         End Select
         txtPw.Focus()
