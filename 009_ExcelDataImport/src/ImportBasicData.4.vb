@@ -242,11 +242,14 @@ Partial Public Class ImportBasicData
         End If
     End Sub
 
+    Private sBrandAccount As String
+
     Private Sub PSetGoodsBrand(ByVal oNewRow As DataRow, ByVal oSourceRow As DataRow)
         ' The brand table is loaded on first use and kept for later rows and later imports on this
-        ' form.
-        If oBrandDS Is Nothing Then
+        ' form until another database is selected.
+        If oBrandDS Is Nothing OrElse sBrandAccount <> Convert.ToString(cmbSeleAccUnit.SelectedValue) Then
             oBrandDS = oDataAccess.PSelectIntoDS(cmbSeleAccUnit.SelectedValue, "TBrand", "JID,JClassCode", "")
+            sBrandAccount = Convert.ToString(cmbSeleAccUnit.SelectedValue)
         End If
         ' The sheet's JBrandID column holds a brand code, which is looked up in JClassCode. If no
         ' brand matches, the column keeps what the generic copy wrote.
