@@ -115,13 +115,15 @@ Public Class ExcelOperate
             For Each objRow In OleDbSchemaTable.Rows
                 ' Quoted names such as "'My Sheet$'" lose the quotes and the "$", giving "My
                 ' Sheet"; "Sheet1$" gives "Sheet1".
-                If Mid(objRow("TABLE_NAME"), 1, 1) = "'" Then
+                If Mid(objRow("TABLE_NAME"), 1, 1) = "'" AndAlso CStr(objRow("TABLE_NAME")).EndsWith("$'") Then
                     Params(i) = Mid(objRow("TABLE_NAME"), 2, Len(objRow("TABLE_NAME")) - 3)
-                Else
+                    i += 1
+                ElseIf CStr(objRow("TABLE_NAME")).EndsWith("$") Then
                     Params(i) = Mid(objRow("TABLE_NAME"), 1, Len(objRow("TABLE_NAME")) - 1)
+                    i += 1
                 End If
-                i += 1
             Next
+            ReDim Preserve Params(i - 1)
             PGetWholeSheetName = Params
         Catch ex As Exception
             PGetWholeSheetName = Nothing
