@@ -38,6 +38,7 @@ Partial Public Class MDIForm4
             Dim uExcelStyleForm As New BasicEdit.frmExcelStyle
             uExcelStyleForm.iFunctionID = iFuncID
             uExcelStyleForm.ShowDialog()
+            uExcelStyleForm.Dispose()
         Else
             objmsg.PMsgIDFromXml(60091)
         End If
@@ -48,6 +49,7 @@ Partial Public Class MDIForm4
 
             uCustomFieldsNameForm.iFunctionID = 30186
             uCustomFieldsNameForm.ShowDialog()
+            uCustomFieldsNameForm.Dispose()
 
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -326,6 +328,7 @@ Partial Public Class MDIForm4
     Private Sub PImageDeSign()
         Dim SoftmageForm As New SoftWareImageForm
         SoftmageForm.ShowDialog()
+        SoftmageForm.Dispose()
     End Sub
 
     Private Sub PSendSMMessage(ByVal iFuncID As Integer)
