@@ -512,7 +512,7 @@ Partial Class MDIForm5
         '修改销售前台中的功能:修改父功能项的文本
         oPopedomForm.PMenuChange(20001, "美容前台参数设置", oDS)
         oPopedomForm.PMenuChange(20015, "前台营业记录日结", oDS)
-        oPopedomForm.PMenuChange(85015, "调拨(&amp;I)", oDS)
+        oPopedomForm.PMenuChange(85015, "调拨(&I)", oDS)
         oPopedomForm.PMenuChange(61901, "营业记录单据", oDS)
         oPopedomForm.PMenuChange(190399, "美容卡换卡", oDS)
 
