@@ -48,7 +48,9 @@ Public Class UserLoginForm
 
         If Not Me.DesignMode Then
             If iFunctionID <> 80001 Then
-                e.Graphics.DrawImage(Global.UserManage.My.Resources.logback, Me.ClientRectangle)
+                Using oBack As System.Drawing.Bitmap = Global.UserManage.My.Resources.logback
+                    e.Graphics.DrawImage(oBack, Me.ClientRectangle)
+                End Using
             Else
                 ''客户端不显示图片背景
                 Dim oRectA As New System.Drawing.Rectangle(0, 0, 0, 0)
@@ -57,7 +59,9 @@ Public Class UserLoginForm
                 If Me.ClientRectangle <> oRectA And Me.ClientSize.Width > 0 And Me.ClientSize.Height > 0 Then
 
                     Me.pnlUIUser.BackColor = Color.Transparent
-                    e.Graphics.FillRectangle(New Drawing2D.LinearGradientBrush(Me.ClientRectangle, System.Drawing.Color.FromArgb(252, 252, 254), SystemColors.Control, 45.0F), Me.ClientRectangle)
+                    Using oBrush As New Drawing2D.LinearGradientBrush(Me.ClientRectangle, System.Drawing.Color.FromArgb(252, 252, 254), SystemColors.Control, 45.0F)
+                        e.Graphics.FillRectangle(oBrush, Me.ClientRectangle)
+                    End Using
 
                 End If
 
@@ -590,11 +594,15 @@ Public Class UserLoginForm
 
         If iFunctionID = 80008 Then
             ' Only the second line of PosPara.dat is used. A missing file or a non-numeric line
-            ' throws out of this Leave handler, because there is no Try here.
+            ' throws out of this Leave handler, because there is no Catch here; the file is closed.
             sr = New System.IO.StreamReader(System.Windows.Forms.Application.StartupPath & "\PosPara.dat")
-            Dim iDatMode As Integer = CInt(sr.ReadLine)
-            iDatMode = CInt(sr.ReadLine)
-            sr.Close()
+            Dim iDatMode As Integer
+            Try
+                iDatMode = CInt(sr.ReadLine)
+                iDatMode = CInt(sr.ReadLine)
+            Finally
+                sr.Close()
+            End Try
             ClientDataManage.BasicClientData.iDALPara(0) = iDatMode
 
             ''若是单机版
