@@ -685,6 +685,7 @@ Partial Public Class MDIForm
             ' A new modal window is created on each call, with no GetInstance check.
             Dim fCheckProdCode As New CheckProdCodeForm
             fCheckProdCode.ShowDialog()
+            fCheckProdCode.Dispose()
         Else
             '无此权限
             objmsg.PMsgIDFromXml(60091)
