@@ -1659,6 +1659,7 @@ LoopFirstDeptTable:
         End If
         sCondition = " Where JID = " & iJid
         CurDS = PSelectIntoDataset(sVTN, sCondition)
+        If CurDS.Tables(0).Rows.Count = 0 Then Return -25004
         If CurDS.Tables(0).Rows(0).Item("JChkrID") > 0 Then '已审核的单据不允许取消，提示
             Return -25235
         End If

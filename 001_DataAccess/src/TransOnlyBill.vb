@@ -76,6 +76,7 @@ Public Class TransOnlyBill
 
         sCondition = " Where JID = " & iJid
         ds = PSelectIntoDataset(sVTN, sCondition)
+        If ds.Tables(0).Rows.Count = 0 Then Return -25004
         Me.iBillType = ds.Tables(0).Rows(0)("JBillType")
         ds.Tables(0).Rows(0)("JUseID") = -1
 
