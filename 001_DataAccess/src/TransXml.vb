@@ -83,7 +83,7 @@ Public Class TransXml
 
 
         Catch ex As Exception
-
+            oSystemLogic.PWriteErrorString(ex.ToString)
         End Try
 
         Return oReturnValue
@@ -251,6 +251,11 @@ ppevar11:
     '           :WtDataSet,DataSet which will write to xml file
     '------------------------------------------------
     Public Sub PWriteXml(ByVal sFileName As String, ByVal WtDataSet As DataSet) Implements ITransXml.PWriteXml
+        PWriteXmlFile(sFileName, WtDataSet)
+    End Sub
+
+    ' As PWriteXml, but returns False when the file could not be written.
+    Private Function PWriteXmlFile(ByVal sFileName As String, ByVal WtDataSet As DataSet) As Boolean
         While True
             SyncLock oWaitLock
                 If bWait = False Then
@@ -265,13 +270,14 @@ ppevar11:
             Dim sPath As String = Application.StartupPath & "\" & sFileName
             If Not PIsUnderFolder(Application.StartupPath, sPath) Then Throw New UnauthorizedAccessException(sFileName)
             WtDataSet.WriteXml(sPath, XmlWriteMode.WriteSchema)
+            Return True
         Catch ex As Exception
-
+            Return False
         Finally
             bWait = False
         End Try
 
-    End Sub
+    End Function
 
     '------------------------------------------------
     'Name          :Function PSelectFromSrvXml(ByVal sFileName As String,ByVal sCondition As String) As DataSet
@@ -316,7 +322,7 @@ ppevar11:
             '存取XML档
             ReadDataSet = PReadXml(sFileName)
             ReadDataSet.Merge(UpDataSet)
-            PWriteXml(sFileName, ReadDataSet)
+            PUpdateSrvXml = PWriteXmlFile(sFileName, ReadDataSet)
         Catch ex As Exception
             PUpdateSrvXml = False
             iDBID = -25007
@@ -344,6 +350,7 @@ ppevar11:
             oMiddleLayerPara = New MiddleLayerPara
             Return oMiddleLayerPara.PGetTableIDDS()
         Else
+            Return True
         End If
 
     End Function
