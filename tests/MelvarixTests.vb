@@ -68,4 +68,41 @@ Public Class MelvarixTests
         f.Dispose()
     End Sub
 
+    Private Shared Function PCall(ByVal o As Object, ByVal sName As String, ByVal ParamArray args() As Object) As Object
+        Return o.GetType().GetMethod(sName, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(o, args)
+    End Function
+
+    ' MDIForm3's window menu with eleven windows open: closing the first renumbers the others by their whole
+    ' number (LinkDeleted), so "&11  W11" becomes "&10  W11".
+    <Fact>
+    Public Sub Mdi3WindowMenuRenumbersTwoDigitEntries()
+        Dim f As New MELVARIX.MDIForm3
+        Dim lForms = Enumerable.Range(1, 11).Select(Function(i) New Form With {.Text = "W" & i}).ToList
+        For i = 0 To 10 : PCall(f, "PShowChildForm", lForms(i), i + 1) : Next
+        lForms(0).Close()
+        Dim oLinks = CType(GetType(MELVARIX.MDIForm3).GetField("_bsiWindowForm", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f), DevExpress.XtraBars.BarSubItem).ItemLinks
+        Assert.Equal(Enumerable.Range(1, 10).Select(Function(k) "&" & k & "  W" & (k + 1)),
+                     Enumerable.Range(4, oLinks.Count - 4).Select(Function(k) oLinks(k).Item.Caption))
+        lForms.ForEach(Sub(x) x.Dispose()) : f.Dispose()
+    End Sub
+
+    ' MDIForm5's message panel: each received message is appended once, not after a copy of the history.
+    <Fact>
+    Public Sub Mdi5ReceivedMessageAppendedOnce()
+        Dim f As New MELVARIX.MDIForm5
+        f.sText = "A" : PCall(f, "PDisplayRecMsg", False)
+        f.sText = "B" : PCall(f, "PDisplayRecMsg", False)
+        Assert.Equal("AB", f.rtxDisplay.Text)
+        f.Dispose()
+    End Sub
+
+    ' A user with no desktop functions (PLoadMenuDS leaves the menu DataSet without tables) moves the splitter or
+    ' closes the message panel: the desktop is not laid out again, and nothing throws.
+    <Fact>
+    Public Sub BackFormWithoutDesktopFunctionsSplitterMoves()
+        Using f As New MELVARIX.BackForm
+            f.Splitter1_SplitterMoved(Nothing, Nothing)
+        End Using
+    End Sub
+
 End Class

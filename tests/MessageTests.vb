@@ -195,4 +195,31 @@ Public Class MessageTests
         Assert.Equal({"picture 40", "该货品没有照片。"}, oShown.ToArray)
     End Sub
 
+    ' 删除本月以后数据 (MDIForm5's PDeleteNowMonth, answered Yes, by user 1 in 2024/3): a history bill of a later month
+    ' goes with its detail rows.
+    <Fact>
+    Public Sub MonthDeleteTakesLaterHistoryDetailRows()
+        Assert.True(iCreate = 1, sError)
+        PExecute("INSERT TPosBillHist (JBillID,JBillDate) VALUES (99504,'2024-04-10') INSERT TPosGridHist (JBillID,JGoodsID) VALUES (99504,1)")
+        MELVARIX.MDIForm5.objClientData = ClientShare.UISupportForm.objClientData
+        Dim oShown As New List(Of String)
+        PRunWithModals(oShown, Sub()
+                                   Dim oYes As New Windows.Forms.Timer With {.Interval = 300}
+                                   AddHandler oYes.Tick, Sub()
+                                                             For Each m In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(x) x.Modal).ToArray
+                                                                 m.DialogResult = Windows.Forms.DialogResult.Yes
+                                                             Next
+                                                         End Sub
+                                   oYes.Start()
+                                   Using f As New MELVARIX.MDIForm5 : PCall(f, "PDeleteNowMonth") : End Using
+                                   oYes.Stop()
+                               End Sub)
+        Using c As New Data.SqlClient.SqlConnection("data source=127.0.0.1," & oServer.iPort & ";initial Catalog=MELVARIX9950;user id=sa;password=sa")
+            c.Open()
+            Using cmd As New Data.SqlClient.SqlCommand("SELECT COUNT(*) FROM TPosGridHist WHERE JBillID = 99504", c)
+                Assert.Equal(0, CInt(cmd.ExecuteScalar()))
+            End Using
+        End Using
+    End Sub
+
 End Class
