@@ -29,6 +29,12 @@ Public Class QueryClientTests
             Assert.Equal("151.50", PCall(f, "PGetCellResult", "=PSUM(B2:C3)"))
             Assert.Equal("资产", PCall(f, "PGetCellResult", "资产"))
             Assert.Equal("=PPLUS(B2)x", PCall(f, "PGetCellResult", "=PPLUS(B2)x"))
+            ' 字号下拉框：选中 12，所选格的字体改为 12 号
+            Dim r = CType(GetType(QueryClient.frmBasicReport).GetProperty("flgReport", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), C1.Win.C1FlexGrid.C1FlexGrid)
+            r.Rows.Count = 3 : r.Cols.Count = 3 : r.Row = 1 : r.Col = 1
+            r.Selection.Style = r.Styles.Add("Font12")
+            CType(f.Controls.Find("cmbFontSize", True).Single(), Windows.Forms.ComboBox).SelectedItem = "12"
+            Assert.Equal(12.0F, r.Selection.Style.Font.Size)
         End Using
     End Sub
 
@@ -262,6 +268,33 @@ Public Class QueryClientFamilyTests
         Assert.Equal(3D, PValue(PLoad(61834, "VInventBillList"), "PY01", "JBillInAmt"))
         Dim t = PLoad(61801, "VGoodsIOSLedger")
         Assert.Equal({5D, 4D}, {PValue(t, "CG02", "JStockQty"), PValue(t, "XS01", "JStockQty")}) ' after 2 + 3 bought, after 1 sold
+    End Sub
+
+    ' 账务：科目汇总表 opened as CALDETRO opens it (MDIForm.4: bMemSys, the query dialog answered with March) in this
+    ' account set, which has no accounts yet (TAccount empty): no account rows, and no message
+    <Fact>
+    Public Sub AccountSummaryOfASetWithoutAccountsOpensEmpty()
+        Assert.True(iCreate = 1, sError)
+        Dim f As New QueryClient.TSReportOutputForm With {.iReportJID = 61754, .bMemSys = True}, lSeen As New List(Of String)
+        Using t As New Timer With {.Interval = 500}
+            AddHandler t.Tick, Sub()
+                                   For Each x In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal).ToArray
+                                       If TypeOf x Is QueryClient.TSReportQueryConditionForm Then
+                                           CType(x, QueryClient.TSReportQueryConditionForm).PSetCondition(#3/1/2024#, #3/31/2024#)
+                                           x.DialogResult = DialogResult.OK
+                                       Else
+                                           lSeen.Add(String.Join(" ", x.Controls.Cast(Of Control).Select(Function(c) c.Text)))
+                                           x.Close()
+                                       End If
+                                   Next
+                               End Sub
+            t.Start()
+            f.Show()
+        End Using
+        Using f
+            Assert.Empty(lSeen)
+            Assert.Empty(PTable(f).Rows)
+        End Using
     End Sub
 
     ' 零售：零售货品年销售汇总表 lists the retail bill's goods line once, though the bill was paid by two settlements

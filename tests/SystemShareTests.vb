@@ -18,6 +18,12 @@ Public Class SystemShareTests
         Dim o As New MnemonicCode
         Assert.Equal("abZW字x", o.PGetMnemonicCode("ab中文字x", t, "JMnemonicCode"))
         Assert.Equal(" where JChnChar in ('中','文')", o.PGetChnCharCon("ab中文"))
+        ' a batch (AccountSet's upgrade of TSupClient) goes on past a row whose name is null
+        Dim b As New DataTable
+        b.Columns.Add("JSupClientName") : b.Columns.Add("JMnemonicCode")
+        b.Rows.Add(DBNull.Value) : b.Rows.Add("中文")
+        o.PSetMnemonicCodeByBatch(b, "JSupClientName", t, "JMnemonicCode")
+        Assert.Equal("ZW", b.Rows(1)("JMnemonicCode"))
     End Sub
 
     <Fact>

@@ -87,6 +87,10 @@ Public Class UserManageTests
                         Assert.Equal(If(s = "0", 7, 1), ClientPara.iMachineID)
                     End Sub)
             Next
+            ' an account line that is not a number: the log-in fails, and PosPara.dat is not left open
+            IO.File.WriteAllText(IO.Path.Combine(sDir, "PosPara.dat"), "7" & vbCrLf & "abc" & vbCrLf)
+            Assert.Throws(Of InvalidCastException)(Function() New LoginSoftWare().PGetDataByFunctinID(80008, 0, "", ""))
+            IO.File.Open(IO.Path.Combine(sDir, "PosPara.dat"), IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None).Dispose()
         Finally
             SystemPara.iNetTryID = 0
             IO.File.Delete(IO.Path.Combine(sDir, "PosPara.dat")) : IO.File.Delete(IO.Path.Combine(sDir, "PBasicData.dat"))
