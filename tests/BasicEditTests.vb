@@ -84,6 +84,18 @@ Public Class BasicEditTests
             r("JID") = DBNull.Value : r("JClassCode") = "0199" : r("JClassName") = "测试门店" : r("JParentID") = 1 : r("JDeptType") = 0
             Assert.True(CBool(PRun(f, "PSave")))
             Assert.Equal(1, PSelect("TDepartment", " where JClassName = '测试门店'").Rows.Count)
+            ' A top-level department (type 0, no parent) is saved too: the search for its independent department ends.
+            f = New BasicEdit.BasicSortForm With {.iFunctionID = 30100}
+            PRun(f, "PLoadData")
+            t = PData(f, "objDataSet")
+            t.Rows.Add(t.NewRow)
+            t.Rows(t.Rows.Count - 1).ItemArray = t.Rows(0).ItemArray
+            r = t.Rows(t.Rows.Count - 1)
+            r("JID") = DBNull.Value : r("JClassCode") = "0299" : r("JClassName") = "测试顶层部门" : r("JParentID") = 0 : r("JDeptType") = 0
+            Dim oSave = Threading.Tasks.Task.Run(Function() CBool(PRun(f, "PSave")))
+            Assert.True(oSave.Wait(60000), "the save did not return")
+            Assert.True(oSave.Result)
+            Assert.Equal(1, PSelect("TDepartment", " where JClassName = '测试顶层部门'").Rows.Count)
         End Using
     End Sub
 

@@ -6,16 +6,17 @@ Imports NPOI.HSSF.UserModel
 ' the account set) and 009's (the wizard).
 Public Class ExcelImportTests
 
-    ' Sheet "Goods": a title row, the captions in row 2, two goods; and an empty sheet with a space in its name.
+    ' Sheet "Goods": a title row, the captions in row 2, two goods (their class code, column D, holds an apostrophe); and
+    ' an empty sheet with a space in its name.
     Private Shared Function PWorkbook() As String
         Dim b As New HSSFWorkbook
         Dim s = b.CreateSheet("Goods")
         b.CreateSheet("My Sheet")
         s.CreateRow(0).CreateCell(0).SetCellValue("货品资料")
-        Dim aRows = {New Object() {"JGoodsCode", "JGoodsName", "JPointSalePrice"}, New Object() {"G01", "苹果", 2.5}, New Object() {"G02", "梨", 3.0}}
+        Dim aRows = {New Object() {"JGoodsCode", "JGoodsName", "JPointSalePrice", "JClassCode"}, New Object() {"G01", "苹果", 2.5, "A'1"}, New Object() {"G02", "梨", 3.0, "A'1"}}
         For i = 0 To aRows.Length - 1
             Dim r = s.CreateRow(i + 1)
-            For j = 0 To 2
+            For j = 0 To 3
                 If TypeOf aRows(i)(j) Is String Then r.CreateCell(j).SetCellValue(CStr(aRows(i)(j))) Else r.CreateCell(j).SetCellValue(CDbl(aRows(i)(j)))
             Next
         Next
@@ -46,7 +47,7 @@ Public Class ExcelImportTests
     End Sub
 
     ' 015 账套管理 → 导入Excel基础资料 as a user goes through it: account set, goods, workbook, sheet and
-    ' range, code/name/price matched; the goods land in the account set (9961).
+    ' range, code/name/price and the class code (one with an apostrophe) matched; the goods land in the account set (9961).
     <Fact>
     Public Sub ServerImportPutsTheGoodsIntoTheAccountSet()
         Dim oServer = TestServer.PStartStandIn(), sError = "", iAcc = 9961
@@ -69,11 +70,12 @@ Public Class ExcelImportTests
             bNext()
             Assert.Equal({"My Sheet", "Goods"}, CType(c("cmbSheetName"), Windows.Forms.ComboBox).Items.Cast(Of String))
             CType(c("cmbSheetName"), Windows.Forms.ComboBox).SelectedItem = "Goods"
-            c("txtStartToEnd").Text = "A2:C4"
+            c("txtStartToEnd").Text = "A2:D4"
             bNext()
             For Each sField In {"JGoodsCode", "JGoodsName", "JPointSalePrice"}
                 CType(c(sField), Windows.Forms.ComboBox).SelectedItem = sField
             Next
+            CType(c("JClassCode1"), Windows.Forms.ComboBox).SelectedItem = "JClassCode"
             oTimer.Start()
             bNext()
             Using s As New Data.SqlClient.SqlConnection("data source=127.0.0.1," & oServer.iPort & ";initial Catalog=MELVARIX" & iAcc & ";user id=sa;password=sa")

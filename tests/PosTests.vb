@@ -220,6 +220,28 @@ Public Class PosTests
         Assert.Equal(0, PRunSql("select * from TPosCollectGrid where JBillID = " & t.Rows(0)("JID").ToString).Rows.Count) ' cash: the bill amount less the collection rows
     End Sub
 
+    ' 输入 on a till of the colour-size edition (TSystemPara 41018 = 60; Load checks 一码到底 there): a goods with colours
+    ' that is out of use (JNoUse 1) is not sold by its pinyin code, its message closed.
+    <Fact>
+    Public Sub DisabledGoodsNotSoldByItsPinyinCode()
+        Assert.True(iCreate = 1, sError)
+        PRunSql("update TSystemPara set JPara = 60 where JID = 41018")
+        If PRunSql("select * from TGoods where JGoodsCode = 'P09'").Rows.Count = 0 Then PRunSql("insert into TGoods (JGoodsCode, JGoodsName, JUnit, JPointSalePrice, JPYCode, JNoUse, JAuxClassID1) values ('P09', '停用衬衫', '件', 9, 'TYCS', 1, 1)")
+        Dim oTimer = PMessageCloser()
+        Try
+            Using f = PSalesForm("15")
+                CType(f.GetType().GetProperty("rdbOneKey", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), Windows.Forms.RadioButton).Checked = True
+                PKeys(f, "TYCS", Windows.Forms.Keys.Enter)
+                Assert.Equal(0, f.oDSGrid.Tables(0).Rows.Count)
+            End Using
+        Finally
+            oTimer.Stop()
+            PRunSql("update TSystemPara set JPara = 20 where JID = 41018")
+            Call New ClientData().PSelect("TSystemPara", " where JID = 41018")
+        End Try
+        Assert.Equal(1, iSeen)
+    End Sub
+
     ' 收款员日报表 61904 through 011's loading (the query dialog's condition for today): a sale rung up and uploaded
     ' by cashier c3 shows as c3's cash for the day (the other tests' bills of today are user 2's).
     <Fact>
