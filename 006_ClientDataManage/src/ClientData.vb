@@ -13,7 +13,6 @@ Partial Public Class ClientData
     Dim oSystemLogic As New SystemLogic()
     Dim sysFunction As SystemShare.sysFunction
     Dim sRetTemp As String
-    Private Shared bIsThreadDone As Boolean = False
     Private Shared ReadOnly oSelectLock As New Object()
 
     Public Sub PChkFileVersion(ByVal iFuncID As Integer)
@@ -323,7 +322,6 @@ Partial Public Class ClientData
         Do While True
             Try
                 bIsConnErr = True
-                bIsThreadDone = True
                 Cursor.Current = Cursors.WaitCursor
                 sStatus = "正在连接到数据库......"
                 RetDataSet = PDecompressDataSet(objTransBasic.PSelectIntoDataset1(sVTableName, sVSelectCondition, iDALPara, True))
@@ -333,7 +331,6 @@ Partial Public Class ClientData
             Finally
                 Cursor.Current = Cursors.Default
                 sStatus = "就绪"
-                bIsThreadDone = False
             End Try
             If RetDataSet Is Nothing Then
                 If objMsg.PMsgReTryConnect(bIsConnErr) Then Continue Do
