@@ -387,8 +387,7 @@ Partial Public Class AccountSet
         objDataAdapter.SelectCommand.Transaction = objTrans
 
         ' Returns the first column of the first row. With no row, Nothing converts to 0.
-        Dim iReturnID As Integer = objDataAdapter.SelectCommand.ExecuteScalar
-        Return iReturnID
+        Return objDataAdapter.SelectCommand.ExecuteScalar
     End Function
     '##############################################################################################
     '

@@ -20,39 +20,39 @@ Partial Public Class AccountSet
         Me.PRunTransCmd(SCmd)
         If Me.PSelectDSWithTrans("sysobjects", " where name = 'TPosCollectGrid'").Tables(0).Rows.Count <= 0 Then
             'TPosCollectGrid
-            Dim iCmdstr As String
+            Dim sCmdstr As String
             ' Each row records one payment method used on one bill and the amount collected.
             ' JBillID and JSettlementID default to 0 rather than null.
-            iCmdstr = "CREATE TABLE TPosCollectGrid(" & _
+            sCmdstr = "CREATE TABLE TPosCollectGrid(" & _
                     " JID int IDENTITY(1,1), " & _
                     " JBillID int DEFAULT 0,  " & _
                     " JSettlementID int DEFAULT 0," & _
                     " JCollectAmt decimal(18,6) DEFAULT 0  PRIMARY KEY(JID)" & _
                     ")"
-            Me.PRunTransCmd(iCmdstr)
+            Me.PRunTransCmd(sCmdstr)
             'End TPosCollectGrid
         End If
         If Me.PSelectDSWithTrans("sysobjects", " where name = 'TPosCollectGridHist'").Tables(0).Rows.Count <= 0 Then
             'TPosCollectGridHist
-            Dim iCmdstr As String
+            Dim sCmdstr As String
             ' This has the same layout as TPosCollectGrid. VPosCollectGather and VPosSettlement
             ' read both tables together.
-            iCmdstr = "CREATE TABLE TPosCollectGridHist(" & _
+            sCmdstr = "CREATE TABLE TPosCollectGridHist(" & _
                     " JID int IDENTITY(1,1), " & _
                     " JBillID int DEFAULT 0,  " & _
                     " JSettlementID int DEFAULT 0," & _
                     " JCollectAmt decimal(18,6) DEFAULT 0  " & _
                     " PRIMARY KEY(JID)" & _
                     ")"
-            Me.PRunTransCmd(iCmdstr)
+            Me.PRunTransCmd(sCmdstr)
             'End TPosCollectGridHist
         End If
         If Me.PSelectDSWithTrans("sysobjects", " where name = 'TOrderGridAux'").Tables(0).Rows.Count <= 0 Then
             'TOrderGridAux
-            Dim iCmdstr As String
+            Dim sCmdstr As String
             ' Size and colour detail per order line is stored here, keyed by bill and goods.
             ' JAuxQty and JAuxChkrQty keep six decimal places to match the other quantity columns.
-            iCmdstr = "CREATE TABLE TOrderGridAux( " & _
+            sCmdstr = "CREATE TABLE TOrderGridAux( " & _
                     " JID int IDENTITY(1,1)," & _
                     " JBillID int DEFAULT 0, " & _
                     " JGoodsID int DEFAULT 0,  " & _
@@ -62,7 +62,7 @@ Partial Public Class AccountSet
                     " JAuxChkrQty decimal(18,6) DEFAULT 0,  " & _
                     " PRIMARY KEY(JID)" & _
                     ")"
-            Me.PRunTransCmd(iCmdstr)
+            Me.PRunTransCmd(sCmdstr)
             'End TOrderGridAux
         End If
         ' Each of 1301, 1302 and 1303 receives the same pair of entries at 43 and 45.

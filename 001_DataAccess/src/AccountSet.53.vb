@@ -603,7 +603,7 @@ Partial Public Class AccountSet
         ds2 = PSelectDSWithTrans("TMnemonicCode", " * ", "")
         ' The batch call fills JPyCode inside the loaded table from each JSupClientName. The
         ' database is untouched until the update below.
-        MnemonicCode.PSetMnemonicCodeByBatch(DirectCast(ds3.Tables(0), DataTable), "JSupClientName", DirectCast(ds2.Tables(0), DataTable), "JPyCode")
+        MnemonicCode.PSetMnemonicCodeByBatch(ds3.Tables(0), "JSupClientName", ds2.Tables(0), "JPyCode")
         ' Writes the changed rows back to TSupClient with the same column list they were read
         ' with.
         PUpDateTableByTrans(ds3, "TSupClient", "JID,JSupClientName,JPyCode", "")

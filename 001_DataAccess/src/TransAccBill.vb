@@ -214,7 +214,7 @@ Public Class TransAccBill
     ''' become 0. Rows already marked Deleted are skipped. Always returns True.
     ''' </summary>
     Private Function PDeleteNullRow(ByRef myDataTable As DataTable) As Boolean
-        Dim iReturnValue As Boolean = True
+        Dim bReturnValue As Boolean = True
         Dim oRow As DataRow
 
         For Each oRow In myDataTable.Select()
@@ -230,7 +230,7 @@ Public Class TransAccBill
                 oRow("JCreditAmt") = 0
             End If
         Next
-        Return iReturnValue
+        Return bReturnValue
     End Function
 #End Region
 

@@ -43,7 +43,7 @@ Partial Public Class TransBasic
                     ' price is not discounted again.
                     oGridRow("JIsPresent") = 3
                     oGridRow("JDiscRate") = 1
-                ElseIf oBillRow("JGridType") = 3003 Then
+                ElseIf oBillRow("JGridType") = eGridType.CheckGrid Then
                     ' Tax-exclusive price is derived from the promotional tax price, e.g. 11.30 /
                     ' (1 + 0.13) = 10.00, shown with two decimals and thousand separators rather
                     ' than sPriceBit.
@@ -218,7 +218,7 @@ Partial Public Class TransBasic
                     oGridRow("JGridPrice") = Format(oRetPriceRow.Item(sName), sPriceBit)
                     oGridRow("JTaxGridPrice") = oRetPriceRow.Item(sName)
                 End If
-            ElseIf oBillRow.Item("JGridType") = 3003 Then
+            ElseIf oBillRow.Item("JGridType") = eGridType.CheckGrid Then
                 If iCludingTaxID = 1 Then
                     ' The tax-exclusive price is the tax price divided by (1 + rate), e.g. 113 /
                     ' 1.13 = 100.

@@ -597,7 +597,7 @@ Public Class TransBill
             End If
 
             PUpdateDS4(UpDataSet4)
-            PUseInform(UpDataSet1.Tables(0).Rows(0), 35010)
+            PUseInform(UpDataSet1.Tables(0).Rows(0), EnumBillOP.ADD)
             Dim sVTN As String = UpDataSet1.Tables(0).TableName
 
             If sVTN = "TMemberCardIssueBill" Then PUpdateTMemberCardUseDeptID(1, UpDataSet1.Tables(0).Rows(0), UpDataSet2.Tables(0))
@@ -640,7 +640,7 @@ Public Class TransBill
     ''' <param name="UpDataSet2"></param>
     ''' <returns></returns>
     ''' <remarks>必须在事务开始之后调用</remarks>
-    Private Function PAutoUpdateAddBill(ByVal UpDataSet1 As DataSet, ByVal UpDataSet2 As DataSet, ByVal UpDataSet3 As DataSet, Optional ByVal iOperationID As Integer = 35010) As Integer
+    Private Function PAutoUpdateAddBill(ByVal UpDataSet1 As DataSet, ByVal UpDataSet2 As DataSet, ByVal UpDataSet3 As DataSet, Optional ByVal iOperationID As Integer = EnumBillOP.ADD) As Integer
         ''先检查单号字段
         Dim iBillNum, iMyBillNum, iDeptID, iMyBillType, iYear, iMonth As Integer
         Dim sCurBilliNum, sCurBilliCode As String
@@ -779,7 +779,7 @@ Public Class TransBill
                         End If
                     Next
                     MyTempDS.Tables(0).Rows(0)("JBillAmt") = oSystemLogic.PSum(GridMainDS.Tables(0).DefaultView, "JGridAmt")
-                    PAutoUpdateAddBill(MyTempDS, GridMainDS, GridRefDS, 35010)
+                    PAutoUpdateAddBill(MyTempDS, GridMainDS, GridRefDS, EnumBillOP.ADD)
                     '''清除主分录辅助表，继续循环生单
                     oSystemLogic.PClearRows(RowNewMain, 0)
                     GridMainDS.Tables(0).Clear() ''清空分表，
@@ -905,7 +905,7 @@ Public Class TransBill
                     Next
                     GridDS.Tables(0).Rows(0).Item("JBillAmt") = oSystemLogic.PSum(GridMainDS.Tables(0).DefaultView, "JGridAmt")
                     If GridMainDS.Tables(0).Rows.Count > 0 Then
-                        PAutoUpdateAddBill(GridDS, GridMainDS, Nothing, 35010)
+                        PAutoUpdateAddBill(GridDS, GridMainDS, Nothing, EnumBillOP.ADD)
                         iReturn += 1
                     End If
                     '''清除主分录，继续循环生单
@@ -1010,7 +1010,7 @@ Public Class TransBill
                     Next
                     oTOrderDS.Tables(0).Rows(0).Item("JBillAmt") = oSystemLogic.PSum(oTVOGrdDS.Tables(0).DefaultView, "JGridAmt")
                     If oTVOGrdDS.Tables(0).Rows.Count > 0 Then
-                        PAutoUpdateAddBill(oTOrderDS, oTVOGrdDS, oTOGridAxsuDS, 35010)
+                        PAutoUpdateAddBill(oTOrderDS, oTVOGrdDS, oTOGridAxsuDS, EnumBillOP.ADD)
                         iReturn += 1
                         oSystemLogic.PSetArrayRowToDel(oBuildDS.Tables(0).Select("JSupClientID=" & rowCloneBuild.Item("JSupClientID"), "", DataViewRowState.CurrentRows))
                     End If
@@ -1123,7 +1123,7 @@ Public Class TransBill
                         Next
 
                         If oVOrderGridDS.Tables(0).Rows.Count > 0 Then
-                            PAutoUpdateAddBill(oTOrderBillDS, oVOrderGridDS, Nothing, 35010)
+                            PAutoUpdateAddBill(oTOrderBillDS, oVOrderGridDS, Nothing, EnumBillOP.ADD)
                             iReturn += 1
                         End If
                         oSystemLogic.PClearRows(RowNewGrid1, 0)
@@ -1227,7 +1227,7 @@ Public Class TransBill
                 End If
                 If oTVOGrdDS.Tables(0).Rows.Count > 0 Then
                     RowNewMain.Item("JBillAmt") = oSystemLogic.PGetGridSum(oTVOGrdDS.Tables(0), "Sum(JGridAmt)")
-                    PAutoUpdateAddBill(oTOrderDS, oTVOGrdDS, oTOGridAxsuDS, 35010)
+                    PAutoUpdateAddBill(oTOrderDS, oTVOGrdDS, oTOGridAxsuDS, EnumBillOP.ADD)
                     iReturn += 1
                 End If
                 oSystemLogic.PClearRows(RowNewMain, 0)
@@ -1474,7 +1474,7 @@ LoopFirstDeptTable:
                     End If
 
                     If oVOrderGridDS.Tables(0).Rows.Count > 0 Then
-                        PAutoUpdateAddBill(oTOrderBillDS, oVOrderGridDS, Nothing, 35010)
+                        PAutoUpdateAddBill(oTOrderBillDS, oVOrderGridDS, Nothing, EnumBillOP.ADD)
                         iReturn = iReturn + 1
                     End If
                     oSystemLogic.PClearRows(RowNewGrid1, 0)
@@ -1573,7 +1573,7 @@ LoopFirstDeptTable:
 
                     Next
                     MyTempDS.Tables(0).Rows(0).Item("JBillAmt") = oSystemLogic.PSum(GridMainDS.Tables(0).DefaultView, "JGridAmt")
-                    PAutoUpdateAddBill(MyTempDS, GridMainDS, Nothing, 35010)
+                    PAutoUpdateAddBill(MyTempDS, GridMainDS, Nothing, EnumBillOP.ADD)
                     '''清除单据分录，继续循环生单
                     oSystemLogic.PClearRows(RowNewMain, 0)
                     GridMainDS.Tables(0).Clear()

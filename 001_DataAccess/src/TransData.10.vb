@@ -413,12 +413,12 @@ Partial Public Class TransData
             '创建文件流(指定读取文件名、读取文件模式、文件的访问权限)
             Dim fs As System.IO.FileStream = New System.IO.FileStream(sPath & ".zip", IO.FileMode.Open, IO.FileAccess.Read)
             '获取文件长度
-            Dim iReturnOfFunc As Integer = fs.Length
-            iTotalByte = iReturnOfFunc
+            Dim iFileLength As Integer = fs.Length
+            iTotalByte = iFileLength
             '创建二进制读取器
             Dim BinaryReader As New IO.BinaryReader(fs)
             'BinaryReader.ReadBytes()方法可以按照指定的大小把整个二进制文件读取为一个二进制数组
-            Buf = BinaryReader.ReadBytes(iReturnOfFunc)
+            Buf = BinaryReader.ReadBytes(iFileLength)
             BinaryReader.Close()
             fs.Close()
         Catch ex As Exception

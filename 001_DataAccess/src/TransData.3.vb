@@ -11,7 +11,7 @@ Partial Public Class TransData
     ''' </summary>
     Private Sub PUpdateTAuxTMultiUnit(ByVal sJUnit As String, ByVal oTMultiUnitDS As DataSet)
         Dim dRate As Decimal = 1
-        Dim iCurrDSIndex As Decimal
+        Dim dUnitCount As Decimal
         Dim sJMultiUnit As String = ""
         Dim oTAuxMultiUnit As DataSet
         Dim oNewRow As DataRow
@@ -26,8 +26,8 @@ Partial Public Class TransData
                     ' Each unit's count is the largest rate divided by that unit's own rate,
                     ' rounded to one decimal. A rate of 0 throws here, and the caller then rolls
                     ' back. Example: base unit pc, box at 12 and pack at 6 give "1box=2pack=12pc".
-                    iCurrDSIndex = Math.Round(dRate / oRow.Item("JTransRate"), 1)
-                    sJMultiUnit &= iCurrDSIndex & oRow.Item("JUnit") & "="
+                    dUnitCount = Math.Round(dRate / oRow.Item("JTransRate"), 1)
+                    sJMultiUnit &= dUnitCount & oRow.Item("JUnit") & "="
                 Next
             End If
         End If
