@@ -408,7 +408,7 @@ Partial Public Class ClientData
         Dim bError As Boolean
         Dim sRetBillCode As String
         Dim bl As Boolean = False
-        Dim bplbIsBackwranhouse As Boolean = False
+        Dim bChkrID As Boolean = False
         Dim myForm As New SystemShare.PromptForm
         Dim newForm As SystemShare.PromptForm
         Dim bl1 As Boolean = True
@@ -418,7 +418,7 @@ Partial Public Class ClientData
         myForm.ShowDialog()
         If myForm.bOK Then
             ' The prompt's check box value is passed to the service as the third argument.
-            bplbIsBackwranhouse = myForm.bChkrID
+            bChkrID = myForm.bChkrID
         Else
             ' Cancelling the prompt returns True, so it is not treated as a failure.
             Return bl1
@@ -428,7 +428,7 @@ Partial Public Class ClientData
             oStatusForm = New SystemShare.StatusForm
             oStatusForm.Show("系统正在自动补货......", Nothing)
             Cursor.Current = Cursors.WaitCursor
-            iRet = objTransBill.PAutobuildRepairBill(ClientPara.iUserID, iDALPara, bplbIsBackwranhouse)
+            iRet = objTransBill.PAutobuildRepairBill(ClientPara.iUserID, iDALPara, bChkrID)
         Catch ex As Exception
             bError = True
             objMsg.PMsgString(ex.Message)

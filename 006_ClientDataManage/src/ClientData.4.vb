@@ -448,17 +448,13 @@ Partial Public Class ClientData
     Public Function PClearMemberIntegral(ByVal iDeptID As Integer) As Boolean
         ' Returns the data layer's result unchanged; there is no prompt or wait cursor here, so
         ' any confirmation is left to the caller.
-        Dim ierr As Boolean = False
-        ierr = objTransData.PClearMemberIntegral(iDeptID, iDALPara)
-        Return ierr
+        Return objTransData.PClearMemberIntegral(iDeptID, iDALPara)
     End Function
     '清空某些条件会员卡的积分不会累计到会员等级上 20080713
     Public Function PClearCardIntegral(ByVal sCondition() As String, _
                                        ByVal iDeptID As Integer, _
                                        ByVal iUserID As Integer) As Boolean
-        Dim ierr As Boolean = False
-        ierr = objTransData.PClearCardIntegral(sCondition, iDeptID, iDALPara, iUserID)
-        Return ierr
+        Return objTransData.PClearCardIntegral(sCondition, iDeptID, iDALPara, iUserID)
     End Function
 
     Public Function PPosDayClear() As Boolean

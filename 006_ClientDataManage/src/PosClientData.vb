@@ -486,15 +486,15 @@ Public Class PosClientData
         Dim oGoodsRow(0) As DataRow
         Dim bPriceExist As Boolean
         oGoodsMainRow = objSystemLogic.PBiuldVPosGridDS.Tables(0).NewRow
-        Dim sNeedPrice As Integer
+        Dim iMultiUnitID As Integer
 
-        sNeedPrice = 0
+        iMultiUnitID = 0
 
         sSelCon = "JGoodsCode = '" & PQuoteFilterValue(sGoodsCode) & "'"
         oGoodsRow = oTempDataSet.Tables("TGoods").Select(sSelCon)
         If oGoodsRow.Length > 0 Then
             iPGoodsID = oGoodsRow(0)("JID")
-            PRecGoodsDetail(oGoodsMainRow, oGoodsRow, sNeedPrice)
+            PRecGoodsDetail(oGoodsMainRow, oGoodsRow, iMultiUnitID)
             oGoodsMainRow("JPriceAttID") = 7
         Else
             oGoodsMainRow = Nothing : Exit Function
@@ -513,19 +513,19 @@ Public Class PosClientData
         Dim bPriceExist As Boolean
         Dim aryGoodsCode(2) As String
         Dim sMoreCodeAux, sSizeCode As String
-        Dim bColorCodeBit As Integer
+        Dim iAuxCodeBit As Integer
         aryGoodsCode(0) = ""
         sSelCon = ""
         sMoreCodeAux = ""
         sSizeCode = ""
-        bColorCodeBit = ClientPara.iColorBitID + ClientPara.iSizeBitID
+        iAuxCodeBit = ClientPara.iColorBitID + ClientPara.iSizeBitID
         Dim iGoodsCodeBit, iColorCodeBit, iSizeCodeBit As Integer
         iGoodsCodeBit = sGoodsCode.Length
 
         oGoodsMainRow = objSystemLogic.PBiuldVPosGridDS.Tables(0).NewRow
 
-        If iGoodsCodeBit > bColorCodeBit Then
-            aryGoodsCode(0) = Microsoft.VisualBasic.Left(sCode, iGoodsCodeBit - bColorCodeBit)
+        If iGoodsCodeBit > iAuxCodeBit Then
+            aryGoodsCode(0) = Microsoft.VisualBasic.Left(sCode, iGoodsCodeBit - iAuxCodeBit)
         Else
             aryGoodsCode(0) = ""
         End If
@@ -1104,12 +1104,12 @@ pricecheck:
                     Dim dVipLevelRate As Decimal = 1.0
                     Dim odrs0() As DataRow
                     odrs0 = ClientPara.oPosDataDS.Tables("CMembercardIntegralBalance").Select("JMemberCardID =" & iMemberCareID)
-                    Dim iConsumeAmt As Decimal
+                    Dim dConsumeAmt As Decimal
                     If odrs0.Length > 0 Then
-                        iConsumeAmt = odrs0(0)("JYearCustomAmt")
+                        dConsumeAmt = odrs0(0)("JYearCustomAmt")
                     End If
                     Dim ordrs() As DataRow
-                    ordrs = ClientPara.oPosDataDS.Tables("TMemCardConsumeDisc").Select("JTotalConsumeAmt <" & iConsumeAmt, " JTotalConsumeAmt desc")
+                    ordrs = ClientPara.oPosDataDS.Tables("TMemCardConsumeDisc").Select("JTotalConsumeAmt <" & dConsumeAmt, " JTotalConsumeAmt desc")
                     If ordrs.Length > 0 Then
 
                         dVipLevelRate = ordrs(0)("JDiscount")
@@ -1171,12 +1171,12 @@ pricecheck:
                         Dim dVipLevelRate As Decimal = 1.0
                         Dim odrs0() As DataRow
                         odrs0 = ClientPara.oPosDataDS.Tables("CMembercardIntegralBalance").Select("JMemberCardID =" & iMemberCareID)
-                        Dim iConsumeAmt As Decimal
+                        Dim dConsumeAmt As Decimal
                         If odrs0.Length > 0 Then
-                            iConsumeAmt = odrs0(0)("JYearCustomAmt")
+                            dConsumeAmt = odrs0(0)("JYearCustomAmt")
                         End If
                         Dim ordrs() As DataRow
-                        ordrs = ClientPara.oPosDataDS.Tables("TMemCardConsumeDisc").Select("JTotalConsumeAmt <" & iConsumeAmt, " JTotalConsumeAmt desc")
+                        ordrs = ClientPara.oPosDataDS.Tables("TMemCardConsumeDisc").Select("JTotalConsumeAmt <" & dConsumeAmt, " JTotalConsumeAmt desc")
                         If ordrs.Length > 0 Then
 
                             dVipLevelRate = ordrs(0)("JDiscount")
@@ -1255,12 +1255,12 @@ pricecheck:
                     Dim dVipLevelRate As Decimal = 1.0
                     Dim odrs0() As DataRow
                     odrs0 = ClientPara.oPosDataDS.Tables("CMembercardIntegralBalance").Select("JMemberCardID =" & iMemberCareID)
-                    Dim iConsumeAmt As Decimal
+                    Dim dConsumeAmt As Decimal
                     If odrs0.Length > 0 Then
-                        iConsumeAmt = odrs0(0)("JYearCustomAmt")
+                        dConsumeAmt = odrs0(0)("JYearCustomAmt")
                     End If
                     Dim ordrs() As DataRow
-                    ordrs = ClientPara.oPosDataDS.Tables("TMemCardConsumeDisc").Select("JTotalConsumeAmt <" & iConsumeAmt, " JTotalConsumeAmt desc")
+                    ordrs = ClientPara.oPosDataDS.Tables("TMemCardConsumeDisc").Select("JTotalConsumeAmt <" & dConsumeAmt, " JTotalConsumeAmt desc")
                     If ordrs.Length > 0 Then
                         dVipLevelRate = ordrs(0)("JDiscount")
                     End If
@@ -1318,12 +1318,12 @@ pricecheck:
                         Dim dVipLevelRate As Decimal = 1.0
                         Dim odrs0() As DataRow
                         odrs0 = ClientPara.oPosDataDS.Tables("CMembercardIntegralBalance").Select("JMemberCardID =" & iMemberCareID)
-                        Dim iConsumeAmt As Decimal
+                        Dim dConsumeAmt As Decimal
                         If odrs0.Length > 0 Then
-                            iConsumeAmt = odrs0(0)("JYearCustomAmt")
+                            dConsumeAmt = odrs0(0)("JYearCustomAmt")
                         End If
                         Dim ordrs() As DataRow
-                        ordrs = ClientPara.oPosDataDS.Tables("TMemCardConsumeDisc").Select("JTotalConsumeAmt <" & iConsumeAmt, " JTotalConsumeAmt desc")
+                        ordrs = ClientPara.oPosDataDS.Tables("TMemCardConsumeDisc").Select("JTotalConsumeAmt <" & dConsumeAmt, " JTotalConsumeAmt desc")
                         If ordrs.Length > 0 Then
                             dVipLevelRate = ordrs(0)("JDiscount")
                         End If

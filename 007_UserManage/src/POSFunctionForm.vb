@@ -13,7 +13,7 @@ Public Class POSFunctionForm
     Public iUserID As Integer '用户ID
     Public sUserName As String  '用户名
     Public sTableName As String '用户关联表名
-    Private sIdxTxChange As String '售卡折扣
+    Private sOldDiscRate As String '售卡折扣
 
     '初始化窗体
     Private Sub POSFunction_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -653,14 +653,14 @@ Public Class POSFunctionForm
     '售卡折扣计算
     Private Sub txtJDiscRate_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtJDiscRate.Leave
         ' Validation runs only when the text changed since the box got focus.
-        If Not sIdxTxChange = Trim(txtJDiscRate.Text) Then
+        If Not sOldDiscRate = Trim(txtJDiscRate.Text) Then
             PJgdueInputInt(txtJDiscRate)
         End If
     End Sub
 
     '取售卡钱箱打折数值
     Private Sub txtJDiscRate_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtJDiscRate.GotFocus
-        sIdxTxChange = Trim(txtJDiscRate.Text)
+        sOldDiscRate = Trim(txtJDiscRate.Text)
     End Sub
 
     '全选全消

@@ -128,16 +128,16 @@ Public Class UIUser
     ''' </summary>
     Protected Function PSetUserPower(ByVal iNewGroupID As Integer, ByVal sTName As String, ByVal iPowerID As Integer) As DataSet
         Dim i As Integer
-        Dim DSgfo As DataSet '相当于ADO的RecordSet
+        Dim DSGroupFunc As DataSet '相当于ADO的RecordSet
         ' This local hides the class field objRow, so the field is left untouched here.
         Dim objRow As DataRow '用于存放内存数据表中的行
 
-        DSgfo = objClientData.PSelect("TUserGroupFunc", " Where JUserGroupID = " & iNewGroupID)
+        DSGroupFunc = objClientData.PSelect("TUserGroupFunc", " Where JUserGroupID = " & iNewGroupID)
         PSetUserPower = objClientData.PBuildDataSet(sTName)
-        For i = 0 To DSgfo.Tables(0).Rows.Count - 1
+        For i = 0 To DSGroupFunc.Tables(0).Rows.Count - 1
             objRow = objSystemLogic.PInsertRows(PSetUserPower) '定位
-            objRow.Item("JFunctionID") = DSgfo.Tables(0).Rows(i).Item("JFunctionID")
-            objRow.Item("JOperationID") = DSgfo.Tables(0).Rows(i).Item("JOperationID")
+            objRow.Item("JFunctionID") = DSGroupFunc.Tables(0).Rows(i).Item("JFunctionID")
+            objRow.Item("JOperationID") = DSGroupFunc.Tables(0).Rows(i).Item("JOperationID")
         Next i
 
     End Function

@@ -16,9 +16,7 @@ Public Function PChkConnect() As Boolean
 
     ' The method does no work beyond returning True. A successful call is itself the proof
     ' that the service can be reached.
-    Dim bReturn As Boolean = True
-
-    Return bReturn
+    Return True
 
 End Function
 #End Region

@@ -219,15 +219,13 @@ Public Class SystemLogic
     Public Function PIntTo26Chr(ByVal myInt As Integer) As String
         myInt = myInt - 1000
         Dim ch3, ch2, ch1 As Char
-        Dim str As String
         ch1 = Chr(myInt Mod 26 + 65)
         myInt = Int(myInt / 26)
         ch2 = Chr(myInt Mod 26 + 65)
         myInt = Int(myInt / 26)
         ch3 = Chr(myInt Mod 26 + 65)
         myInt = Int(myInt / 26)
-        str = ch3 & ch2 & ch1
-        Return str
+        Return ch3 & ch2 & ch1
     End Function
     Public Function PCutStrByCharLen(ByVal sMyStr As String, ByVal iLen As Integer) As String
         Dim iStrLen, iCharLen As Integer
@@ -503,17 +501,17 @@ Next1:
     End Function
     Dim mtx As System.Threading.Mutex
     Public Function PChkProc(ByVal sName As String, ByVal bIsServer As Boolean) As Boolean
-        Dim bNvNe As Boolean
-        bNvNe = True
+        Dim bCreatedNew As Boolean
+        bCreatedNew = True
         Try
             If bIsServer Then
-                mtx = New System.Threading.Mutex(False, sName, bNvNe)
+                mtx = New System.Threading.Mutex(False, sName, bCreatedNew)
             Else
             End If
         Catch ex As Exception
-            bNvNe = False
+            bCreatedNew = False
         End Try
-        PChkProc = (bNvNe = False)
+        PChkProc = (bCreatedNew = False)
     End Function
     Public Function PStringToByte(ByVal sText As String) As Byte()
         Dim byBuff() As Byte = Nothing
@@ -1498,20 +1496,20 @@ Next1:
 
     End Sub
     Public Function PGetGridSum(ByVal myDT As DataTable, ByVal sExpresstion As String) As Decimal
-        Dim iSum As Object
-        iSum = myDT.Compute(sExpresstion, "")
-        If IsDBNull(iSum) Then
-            iSum = 0
+        Dim oSum As Object
+        oSum = myDT.Compute(sExpresstion, "")
+        If IsDBNull(oSum) Then
+            oSum = 0
         End If
-        Return CDec(iSum)
+        Return CDec(oSum)
     End Function
     Public Function PGetGridSum(ByVal myDT As DataTable, ByVal sExpresstion As String, ByVal sConStr As String) As Decimal
-        Dim iSum As Object
-        iSum = myDT.Compute(sExpresstion, sConStr)
-        If IsDBNull(iSum) Then
-            iSum = 0
+        Dim oSum As Object
+        oSum = myDT.Compute(sExpresstion, sConStr)
+        If IsDBNull(oSum) Then
+            oSum = 0
         End If
-        Return CDec(iSum)
+        Return CDec(oSum)
     End Function
     Public Function PGetGridSumForArray(ByVal oArray As Array, ByVal sColName As String, Optional ByVal sSign As String = "+") As Decimal
         Dim i As Integer

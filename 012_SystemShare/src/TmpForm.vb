@@ -11,7 +11,7 @@ Public Class TmpForm
                 objrow = objDs.Tables(0).Rows(0)
                 If Not objrow("JPhoto") Is System.DBNull.Value Then
                     Dim ms As New System.IO.MemoryStream(CType(objrow("JPhoto"), Byte()), True)
-                    Using img As System.Drawing.Image = System.Drawing.Image.FromStream(CType(ms, System.IO.Stream))
+                    Using img As System.Drawing.Image = System.Drawing.Image.FromStream(ms)
                         Me.ptbJPhoto.Image = New System.Drawing.Bitmap(img)
                     End Using
                     ms.Close()

@@ -55,7 +55,6 @@ Public Class sysFunction
 
     Public Shared Function PSetSysTime(ByVal iYear As Integer, ByVal iMonth As Integer, ByVal iDay As Integer, ByVal iHour As Integer, ByVal iMinute As Integer, ByVal iSec As Integer) As Boolean
         Dim st As SYSTEMTIME
-        Dim bRet As Boolean
         st = New SYSTEMTIME()
         st.wYear = CType(iYear, Short)
         st.wMonth = CType(iMonth, Short)
@@ -65,9 +64,7 @@ Public Class sysFunction
         st.wMinute = CType(iMinute, Short)
         st.wSecond = CType(iSec, Short)
 
-        bRet = sysFunction.SetLocalTime(st)
-
-        Return bRet
+        Return sysFunction.SetLocalTime(st)
 
     End Function
 
@@ -77,8 +74,7 @@ Public Class sysFunction
         Dim arrIP() As IPAddress = ipEntry.AddressList
 
         Dim i As Integer = arrIP.Length
-        Dim sIP As String = arrIP(i - 1).ToString()
-        Return sIP
+        Return arrIP(i - 1).ToString()
     End Function
 
     Public Shared Function PGetMacCode(ByVal iFuncID As Integer) As Integer
