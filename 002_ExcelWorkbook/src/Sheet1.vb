@@ -344,7 +344,7 @@ OUT:
         Rows("1:65536", Missing.Value).hidden = False
 
         Dim iRows As Integer = Sheet.UsedRange.Rows.Count + Sheet.UsedRange.Row + 1
-        Dim iColumn As String = PGetColumnText(Sheet.UsedRange.Columns.Count + Sheet.UsedRange.Column + 1)
+        Dim sColumn As String = PGetColumnText(Sheet.UsedRange.Columns.Count + Sheet.UsedRange.Column + 1)
     End Sub
     Private Function PIsInsertDataRow(ByVal SaveUI As Boolean, ByRef Cancel As Boolean) As Boolean
         Dim bIsSave As Boolean = True
@@ -433,15 +433,15 @@ OUT:
         ' right. For a used range of B1:F20 this is column 2 + 5 = 7, which is "G". A marker that
         ' is already outside the used range is re-added in its own cell.
         If Sheet.UsedRange.Column + Sheet.UsedRange.Columns.Count - 1 >= oDataRowRange.Column Then
-            Dim iDataRowEndColumn As String = PGetColumnText(Sheet.UsedRange.Column + Sheet.UsedRange.Columns.Count)
-            Dim oDataRowNewRange As Excel.Range = Sheet.Range(iDataRowEndColumn & oDataRowRange.Row, Missing.Value)
+            Dim sDataRowEndColumn As String = PGetColumnText(Sheet.UsedRange.Column + Sheet.UsedRange.Columns.Count)
+            Dim oDataRowNewRange As Excel.Range = Sheet.Range(sDataRowEndColumn & oDataRowRange.Row, Missing.Value)
             commentDataRow = oDataRowNewRange.AddComment(sInsertDataRow)
             commentDataRow.Visible = True
             commentDataRow.Shape.Width = 74.25
             commentDataRow.Shape.Height() = 12
             If Not oTitleRange Is Nothing Then
                 If oTitleRange.Column <> oDataRowNewRange.Column Then
-                    Dim oTitleRowNewRange As Excel.Range = Sheet.Range(iDataRowEndColumn & oTitleRange.Row, Missing.Value)
+                    Dim oTitleRowNewRange As Excel.Range = Sheet.Range(sDataRowEndColumn & oTitleRange.Row, Missing.Value)
                     commentTitle = oTitleRowNewRange.AddComment(sInsertTitleRow)
                     commentTitle.Visible = True
                     commentTitle.Shape.Width = 74.25

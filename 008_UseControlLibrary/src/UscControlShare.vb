@@ -13,7 +13,7 @@ Public Class UscControlShare
         PRunCmd = objClientData.PRunSelectCmd(sSqlCmd)
     End Function
     Public Sub PSeleColName(ByVal oControl As Object)
-        Dim oRow As DataSet
+        Dim oDS As DataSet
         Dim sSqlCmd As String
         Dim bAppCon As Boolean
         If oControl.text <> "" Then
@@ -24,10 +24,10 @@ Public Class UscControlShare
                 sSqlCmd = "select * from " & oControl.uTableName & " where " & oControl.uCodeField & "='" & Replace(CStr(oControl.text), "'", "''") & "'"
             End If
 
-            oRow = PRunCmd(sSqlCmd)
-            If oRow.Tables(0).Rows.Count > 0 Then
-                oControl.text = oRow.Tables(0).Rows(0).Item(oControl.uNameField)
-                oControl.uValue = oRow.Tables(0).Rows(0).Item(oControl.uColName)
+            oDS = PRunCmd(sSqlCmd)
+            If oDS.Tables(0).Rows.Count > 0 Then
+                oControl.text = oDS.Tables(0).Rows(0).Item(oControl.uNameField)
+                oControl.uValue = oDS.Tables(0).Rows(0).Item(oControl.uColName)
                 oControl.IsPass = True
             Else
                 oControl.text = ""
@@ -35,9 +35,9 @@ Public Class UscControlShare
             End If
         ElseIf oControl.uValue > 0 Then
             sSqlCmd = "select * from " & oControl.uTableName & " where JID=" & oControl.uValue
-            oRow = PRunCmd(sSqlCmd)
-            If oRow.Tables(0).Rows.Count > 0 Then
-                oControl.text = oRow.Tables(0).Rows(0).Item(oControl.uNameField)
+            oDS = PRunCmd(sSqlCmd)
+            If oDS.Tables(0).Rows.Count > 0 Then
+                oControl.text = oDS.Tables(0).Rows(0).Item(oControl.uNameField)
                 oControl.IsPass = True
             Else
                 oControl.text = ""

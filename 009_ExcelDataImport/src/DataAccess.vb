@@ -444,9 +444,7 @@ Public Class DataAccess
             Case 1, 11, 111, 112
                 '把传进来的 DataSet 的第一个表加入 MyDataSet 的一行
                 objRow = MyDataSet.Tables(0).NewRow()
-                Dim tempRow As DataRow
-                tempRow = myUpDataSet.Tables(sVTableName).Rows(0)
-                objRow.ItemArray = tempRow.ItemArray
+                objRow.ItemArray = myUpDataSet.Tables(sVTableName).Rows(0).ItemArray
                 MyDataSet.Tables(0).Rows.Add(objRow)
                 If Me.iUpdateType = 11 Then
                     objRow.Item("JID") = iVID
@@ -454,9 +452,7 @@ Public Class DataAccess
             Case 2
                 '把传进来的 DataSet 的第一个表行的东西，加入 MyDataSet 的一行
                 objRow = MyDataSet.Tables(sVTableName).Rows(0)
-                Dim tempRow As DataRow
-                tempRow = myUpDataSet.Tables(sVTableName).Rows(0)
-                objRow.ItemArray = tempRow.ItemArray
+                objRow.ItemArray = myUpDataSet.Tables(sVTableName).Rows(0).ItemArray
             Case 32
                 MyDataSet.Merge(myUpDataSet, False, MissingSchemaAction.Ignore)
                 For Each objRow In MyDataSet.Tables(0).Rows

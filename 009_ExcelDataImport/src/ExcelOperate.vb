@@ -30,34 +30,34 @@ Public Class ExcelOperate
             Dim k As Integer
             Dim startArrangeNum As Integer
             Dim endArrangeNum As Integer
-            Dim endRownum As Integer
-            Dim endRownumPartTwo As Integer
+            Dim iStartRow As Integer
+            Dim iEndRow As Integer
             Dim tempRow As DataRow
             ' Columns are taken as single letters, so the column count is the letter distance plus
             ' one: "A2:D10" gives 'd' minus 'a', 3, so 4 columns.
             startArrangeNum = Asc(StrConv(Mid(sStartToEnd, 1, 1), VbStrConv.Lowercase))
             iStart = sStartToEnd.IndexOf(":")
             endArrangeNum = Asc(StrConv(Mid(sStartToEnd, iStart + 2, 1), VbStrConv.Lowercase))
-            Dim endArrange As String
-            endArrange = Mid(sStartToEnd, 1, iStart)
-            endArrange = Trim(endArrange)
-            Dim endArrangeAlpha As String
-            endArrangeAlpha = Mid(endArrange, 1, 1)
+            Dim sStartCell As String
+            sStartCell = Mid(sStartToEnd, 1, iStart)
+            sStartCell = Trim(sStartCell)
+            Dim sStartColLetter As String
+            sStartColLetter = Mid(sStartCell, 1, 1)
             ' The rest after the letter must be a row number, "A2" gives 2. Text that is not a
             ' number throws and falls to the Catch.
-            endRownum = CInt(Mid(endArrange, 2))
-            Dim endArrangePartTwo As String
-            Dim endArrangePartTwoAlpha As String
-            endArrangePartTwo = Mid(sStartToEnd, iStart + 2)
-            endArrangePartTwo = Trim(endArrangePartTwo)
-            endArrangePartTwoAlpha = Mid(endArrangePartTwo, 1, 1)
-            endRownumPartTwo = CInt(Mid(endArrangePartTwo, 2))
+            iStartRow = CInt(Mid(sStartCell, 2))
+            Dim sEndCell As String
+            Dim sEndColLetter As String
+            sEndCell = Mid(sStartToEnd, iStart + 2)
+            sEndCell = Trim(sEndCell)
+            sEndColLetter = Mid(sEndCell, 1, 1)
+            iEndRow = CInt(Mid(sEndCell, 2))
             Conn.ConnectionString = connStr
             Conn.Open()
             ' The provider treats the first row of a queried range as column names, so this
             ' two-row query yields the captions from the start row. For "A2:D10" it reads A2:D3
             ' and takes the captions from row 2.
-            sStartToEnd = endArrangeAlpha & endRownum.ToString & ":" & endArrangePartTwoAlpha & (endRownum + 1).ToString
+            sStartToEnd = sStartColLetter & iStartRow.ToString & ":" & sEndColLetter & (iStartRow + 1).ToString
             sSQL = "SELECT * FROM [" & sSheetName & "$" & sStartToEnd & "]"
             myOleDbDataAdapter = New OleDbDataAdapter(sSQL, Conn)
             myDSet = New DataSet
@@ -65,10 +65,10 @@ Public Class ExcelOperate
             For i = 0 To endArrangeNum - startArrangeNum  ' 多少列
                 resultDTable.Columns.Add(myDSetPartTwo.Tables(0).Columns(i).Caption)
             Next
-            For j = endRownum To endRownumPartTwo - 1  '多少行
+            For j = iStartRow To iEndRow - 1  '多少行
                 ' Each query spans rows j and j+1; row j becomes the header and row j+1 the single
                 ' data row. For "A2:D10" this imports rows 3 through 10, 8 rows in all.
-                sStartToEnd = endArrangeAlpha & j.ToString & ":" & endArrangePartTwoAlpha & (j + 1).ToString
+                sStartToEnd = sStartColLetter & j.ToString & ":" & sEndColLetter & (j + 1).ToString
                 sSQL = "SELECT * FROM [" & sSheetName & "$" & sStartToEnd & "]"
                 myOleDbDataAdapter = New OleDbDataAdapter(sSQL, Conn)
                 myDSet = New DataSet

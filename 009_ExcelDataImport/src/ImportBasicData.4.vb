@@ -5,14 +5,14 @@ Partial Public Class ImportBasicData
 
     Private Sub PImputDataOperate()
         Dim iResult As Integer
-        Dim oVBSave As StatusForm = Nothing
+        Dim oStatusForm As StatusForm = Nothing
         ' An empty sheet skips the whole import and falls through to the failure message with code
         ' -60385.
         If oImportDataSet.Tables(0).Rows.Count = 0 Then
             iResult = -60385
         Else
             Try
-                oVBSave = New StatusForm
+                oStatusForm = New StatusForm
                 ' This local hides the sMsg field, so the status text never leaks into the result
                 ' message below. If iLanguage is outside 0 to 2, the status window gets an empty
                 ' string.
@@ -27,8 +27,8 @@ Partial Public Class ImportBasicData
                     Case 2
                         sMsg = "Importing Data"
                 End Select
-                oVBSave.iLanguage = iLanguage
-                oVBSave.Show(sMsg)
+                oStatusForm.iLanguage = iLanguage
+                oStatusForm.Show(sMsg)
                 Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 
                 ' The condition limits which existing rows are loaded. Tables shared by several
@@ -100,7 +100,7 @@ Partial Public Class ImportBasicData
                     Dim oAuxValueDS As DataSet = oDataAccess.PSelectIntoDS(cmbSeleAccUnit.SelectedValue, "tgoodsauxatt", "*", sWhereValue)
                     Dim oClassCodeRows(), oClasBasicRows() As DataRow
                     Dim iClassID, iBasicID As Integer
-                    Dim oClassID As DataRow
+                    Dim oNewRow As DataRow
                     For Each oImportRow As DataRow In oImportDataSet.Tables(0).Rows
                         ' Single quotes are doubled so a code containing an apostrophe does not
                         ' break the DataTable filter expression.
@@ -117,12 +117,12 @@ Partial Public Class ImportBasicData
                         Else
                             iBasicID = 0
                         End If
-                        oClassID = oTargetDataSet.Tables(0).NewRow
-                        oClassID("JClassID") = iClassID
-                        oClassID("JBasicID") = iBasicID
+                        oNewRow = oTargetDataSet.Tables(0).NewRow
+                        oNewRow("JClassID") = iClassID
+                        oNewRow("JBasicID") = iBasicID
                         ' Every sheet row adds a row in this branch, without checking for existing
                         ' rows.
-                        oTargetDataSet.Tables(0).Rows.Add(oClassID)
+                        oTargetDataSet.Tables(0).Rows.Add(oNewRow)
                     Next
 
                 ElseIf cmbSeleStock.SelectedValue = 12 Then
@@ -189,8 +189,8 @@ Partial Public Class ImportBasicData
                 MessageBox.Show(ex.ToString)
                 iResult = -25037
             Finally
-                If Not (oVBSave Is Nothing) Then
-                    oVBSave.Close()
+                If Not (oStatusForm Is Nothing) Then
+                    oStatusForm.Close()
                 End If
                 Cursor.Current = Cursors.Default
             End Try

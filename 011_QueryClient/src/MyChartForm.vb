@@ -99,7 +99,7 @@ Public Class MyChartForm
         Dim iSum As Integer
         Dim iRow As Integer
         Dim iCol As Integer
-        Dim iInteger As Integer
+        Dim iPointValue As Integer
         Dim iPercent As Single
         Dim strTemp As String
 
@@ -120,7 +120,7 @@ Public Class MyChartForm
 
                 For iCol = 0 To C1Chart1.ChartGroups(0).ChartData.SeriesList.Count - 1
                     With C1Chart1
-                        iInteger = C1Chart1.ChartGroups(0).ChartData.SeriesList.Item(iCol).Y.Item(iRow)
+                        iPointValue = C1Chart1.ChartGroups(0).ChartData.SeriesList.Item(iCol).Y.Item(iRow)
 
                         Dim chartLabel As C1.Win.C1Chart.Label
                         chartLabel = .ChartLabels.LabelsCollection.AddNewLabel()
@@ -135,14 +135,14 @@ Public Class MyChartForm
                         If strTemp = "XYPlot" Then
                             chartLabel.AttachMethodData.PointIndex = iRow
                             chartLabel.AttachMethodData.SeriesIndex = iCol
-                            chartLabel.Text = iInteger
+                            chartLabel.Text = iPointValue
                             chartLabel.Compass = C1.Win.C1Chart.LabelCompassEnum.North
                             chartLabel.Offset = 3
                             chartLabel.Connected = False
                         ElseIf strTemp = "Bar" Then
                             chartLabel.AttachMethodData.PointIndex = iRow
                             chartLabel.AttachMethodData.SeriesIndex = iCol
-                            chartLabel.Text = iInteger
+                            chartLabel.Text = iPointValue
                             chartLabel.Compass = C1.Win.C1Chart.LabelCompassEnum.South
                             chartLabel.Offset = 1
                             chartLabel.Connected = False
@@ -150,7 +150,7 @@ Public Class MyChartForm
                             ' VB "/" on Integers gives a floating result, so a zero total yields
                             ' no divide-by-zero exception. Example: series values 30, 50 and 20 at
                             ' one point give labels 30.00%, 50.00% and 20.00%.
-                            iPercent = iInteger / iSum
+                            iPercent = iPointValue / iSum
                             chartLabel.AttachMethodData.PointIndex = iRow
                             chartLabel.AttachMethodData.SeriesIndex = iCol
                             chartLabel.Text = Format(iPercent * 100, "##,##0.00") + "%"

@@ -140,11 +140,11 @@ Partial Public Class TSReportOutputForm
     End Sub
 
     ''' <summary>
-    ''' iTatalColName is a column index, not a name, and it is used as the tree column.
+    ''' iTreeCol is the index of the column that shows the tree.
     ''' </summary>
-    Private Sub PSingleLevelStyle(ByVal iTatalColName As Integer)
+    Private Sub PSingleLevelStyle(ByVal iTreeCol As Integer)
         Dim iAllColCount As Integer = thisGrid.Cols.Count
-        thisGrid.Tree.Column = iTatalColName
+        thisGrid.Tree.Column = iTreeCol
         thisGrid.Tree.Style = C1.Win.C1FlexGrid.TreeStyleFlags.None
         thisGrid.Subtotal(C1.Win.C1FlexGrid.AggregateEnum.Clear)
 
@@ -190,10 +190,10 @@ Partial Public Class TSReportOutputForm
 
     End Sub
 
-    Private Sub PMultiTotalStyle(ByVal iTatalColName As Integer, Optional ByVal sGroupTxt As String = "汇总", Optional ByVal sTotalTxt As String = "总计")
+    Private Sub PMultiTotalStyle(ByVal iTreeCol As Integer, Optional ByVal sGroupTxt As String = "汇总", Optional ByVal sTotalTxt As String = "总计")
 
         Dim iAllColCount As Integer = thisGrid.Cols.Count
-        thisGrid.Tree.Column = iTatalColName
+        thisGrid.Tree.Column = iTreeCol
         thisGrid.Tree.Style = C1.Win.C1FlexGrid.TreeStyleFlags.None
 
         For iAllCol As Integer = 0 To iAllColCount - 1

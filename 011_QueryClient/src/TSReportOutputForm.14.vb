@@ -206,12 +206,12 @@ Partial Public Class TSReportOutputForm
 
                 Case 61836
                     If thisGrid.Rows(rowOpen).Item(sGroupByID) Is Nothing OrElse IsDBNull(thisGrid.Rows(rowOpen).Item(sGroupByID)) Then
-                        Me.bIsbIsRowIDSubstantial = False
+                        Me.bIsRowIDSubstantial = False
                     Else
-                        Me.bIsbIsRowIDSubstantial = True
+                        Me.bIsRowIDSubstantial = True
                     End If
 
-                    If Me.bIsbIsRowIDSubstantial Then
+                    If Me.bIsRowIDSubstantial Then
                         ofrmReportDetail.iReportJID = 61837 '月收货单据明细帐
                         ofrmReportDetail.sJDeptID = Me.sJDeptID
                         ofrmReportDetail.sJStockID = Me.sJStockID
@@ -266,17 +266,17 @@ Partial Public Class TSReportOutputForm
                         End If
                     End If
                     If thisGrid.Rows(rowOpen).Item(sGroupByID) Is Nothing Then
-                        Me.bIsbIsRowIDSubstantial = False
+                        Me.bIsRowIDSubstantial = False
                     Else
-                        Me.bIsbIsRowIDSubstantial = True
+                        Me.bIsRowIDSubstantial = True
                     End If
                     If (iReportJID = 61204 Or iReportJID = 61227) And sGroupByID = "JSupplierID" Then
                         If thisGrid.Rows(rowOpen).Item("JSupplyType") = 1 Then
-                            Me.bIsbIsRowIDSubstantial = False
+                            Me.bIsRowIDSubstantial = False
                         End If
                     End If
 
-                    If Me.bIsbIsRowIDSubstantial Then
+                    If Me.bIsRowIDSubstantial Then
                         ofrmReportDetail.sJDeptID = Me.sJDeptID
                         ofrmReportDetail.sJSupClientID = Me.sJSupClientID
                         ofrmReportDetail.sMaxDeptCon = Me.sMaxDeptCon
@@ -338,8 +338,8 @@ Partial Public Class TSReportOutputForm
 
                     End If
                 Case 61509, 61609
-                    Me.bIsbIsRowIDSubstantial = oDataAnalyse.PIsSubstantial(thisGrid.Rows(rowOpen).Item("JDeptID"))
-                    If Me.bIsbIsRowIDSubstantial Then
+                    Me.bIsRowIDSubstantial = oDataAnalyse.PIsSubstantial(thisGrid.Rows(rowOpen).Item("JDeptID"))
+                    If Me.bIsRowIDSubstantial Then
                         Select Case iReportJID
                             Case 61509
                                 ofrmReportDetail.iReportJID = 61517
@@ -362,8 +362,8 @@ Partial Public Class TSReportOutputForm
                     If ((iTradeVer = 6) AndAlso (sGroupByID = "JGoodsID" OrElse sGroupByID = "JSupClientJGoodsID" OrElse sGroupByID = "JSeasonID")) Then
                         Exit Try
                     End If
-                    Me.bIsbIsRowIDSubstantial = oDataAnalyse.PIsSubstantial(thisGrid.Rows(rowOpen).Item(sGroupByID))
-                    If Me.bIsbIsRowIDSubstantial Then
+                    Me.bIsRowIDSubstantial = oDataAnalyse.PIsSubstantial(thisGrid.Rows(rowOpen).Item(sGroupByID))
+                    If Me.bIsRowIDSubstantial Then
                         ofrmReportDetail.sJDeptID = Me.sJDeptID
                         ofrmReportDetail.sJSupClientID = Me.sJSupClientID
                         ofrmReportDetail.iReportJID = 61104
@@ -507,8 +507,8 @@ Partial Public Class TSReportOutputForm
                         Case 6
                             If sGroupByID = "JDeptID" Then
                                 '库存分布表为单个商品时有效
-                                Me.bIsbIsRowIDSubstantial = oDataAnalyse.PIsSubstantial(thisGrid.Rows(rowOpen).Item("JGoodsID"))
-                                If Not Me.bIsbIsRowIDSubstantial Then
+                                Me.bIsRowIDSubstantial = oDataAnalyse.PIsSubstantial(thisGrid.Rows(rowOpen).Item("JGoodsID"))
+                                If Not Me.bIsRowIDSubstantial Then
                                     Exit Try
                                 End If
                             Else
@@ -550,8 +550,8 @@ Partial Public Class TSReportOutputForm
                             ofrmAuxAttGridForm.ShowDialog()
                         Case 3, 9
                             Dim ofrm订货统计 As Object = UIBasicForm.PNewObject("BasicEdit.ProductCodeQueryForm")
-                            Me.bIsbIsRowIDSubstantial = oDataAnalyse.PIsSubstantial(thisGrid.Rows(rowOpen).Item("JGoodsID"))
-                            If Not Me.bIsbIsRowIDSubstantial Then
+                            Me.bIsRowIDSubstantial = oDataAnalyse.PIsSubstantial(thisGrid.Rows(rowOpen).Item("JGoodsID"))
+                            If Not Me.bIsRowIDSubstantial Then
                                 Exit Try
                             End If
                             Dim sColName As String = Me.thisGrid.Cols(Me.thisGrid.Col).Name
@@ -601,11 +601,11 @@ Partial Public Class TSReportOutputForm
 
                 Case 61701, 61702
                     If sGroupByName = "rdbJBillDate" Then
-                        Me.bIsbIsRowIDSubstantial = oDataAnalyse.PIsSubstantial(thisGrid.Rows(rowOpen).Item("JBillDate"))
+                        Me.bIsRowIDSubstantial = oDataAnalyse.PIsSubstantial(thisGrid.Rows(rowOpen).Item("JBillDate"))
                     Else
-                        Me.bIsbIsRowIDSubstantial = oDataAnalyse.PIsSubstantial(thisGrid.Rows(rowOpen).Item(sGroupByID))
+                        Me.bIsRowIDSubstantial = oDataAnalyse.PIsSubstantial(thisGrid.Rows(rowOpen).Item(sGroupByID))
                     End If
-                    If Me.bIsbIsRowIDSubstantial Then
+                    If Me.bIsRowIDSubstantial Then
                         ofrmReportDetail.sJDeptID = Me.sJDeptID
                         Select Case iReportJID
                             Case 61701
@@ -637,8 +637,8 @@ Partial Public Class TSReportOutputForm
                     ofrmReportDetail.sVSelectCondition = Me.sVSelectCondition & " and JGoodsID=" & iJGoodsID
 
                 Case 61223 ' 打开日退货单据
-                    Me.bIsbIsRowIDSubstantial = oDataAnalyse.PIsSubstantial(thisGrid.Rows(rowOpen).Item("JBillDate"))
-                    If Not Me.bIsbIsRowIDSubstantial Then
+                    Me.bIsRowIDSubstantial = oDataAnalyse.PIsSubstantial(thisGrid.Rows(rowOpen).Item("JBillDate"))
+                    If Not Me.bIsRowIDSubstantial Then
                         Exit Try
                     End If
                     ofrmReportDetail.iJDeptID = Me.iJDeptID
@@ -647,12 +647,12 @@ Partial Public Class TSReportOutputForm
                     ofrmReportDetail.sJBillDate1 = thisGrid.Rows(rowOpen).Item("JBillDate")
                     ofrmReportDetail.iReportJID = 61224 '退货日单据
                 Case 61222 '供应商退货明细帐
-                    Me.bIsbIsRowIDSubstantial = oDataAnalyse.PIsSubstantial(thisGrid.Rows(rowOpen).Item("JSupClientID"))
-                    If Not Me.bIsbIsRowIDSubstantial Then
+                    Me.bIsRowIDSubstantial = oDataAnalyse.PIsSubstantial(thisGrid.Rows(rowOpen).Item("JSupClientID"))
+                    If Not Me.bIsRowIDSubstantial Then
                         Exit Try
                     End If
-                    Me.bIsbIsRowIDSubstantial = oDataAnalyse.PIsSubstantial(thisGrid.Rows(rowOpen).Item("JGoodsID"))
-                    If Not Me.bIsbIsRowIDSubstantial Then
+                    Me.bIsRowIDSubstantial = oDataAnalyse.PIsSubstantial(thisGrid.Rows(rowOpen).Item("JGoodsID"))
+                    If Not Me.bIsRowIDSubstantial Then
                         Exit Try
                     End If
                     Dim sColName = Me.thisGrid.Cols(Me.thisGrid.Col).Name

@@ -16,14 +16,11 @@ Partial Public Class TSReportOutputForm
 
     '功能： 部长会统计
     Private Function PGetClientBillAnalyse() As DataSet
-        Dim otherDataSet As DataSet
-
         If sJMachineID <> "全部" Then
             sVSelectCondition &= " and JMachineID=" & sJMachineID
         End If
         sSqlText = " exec CPClientBillAnalyse  '" & sVSelectCondition & "'"
-        otherDataSet = objClientData.PRunSelectCmd(sSqlText)
-        Return otherDataSet
+        Return objClientData.PRunSelectCmd(sSqlText)
 
     End Function
     '功能： 部长会日提成

@@ -262,9 +262,7 @@ Partial Public Class TSReportOutputForm
         ' For 202303 this passes jyear=2023 and jmonth=3. The year slice uses iFirstYM's length,
         ' so both values are taken to have six digits.
         objAccountGatherDS = objClientData.PRunSelectCmd("exec CAccAccountGather  'where jyear=" & CInt(iTempYM.ToString.Substring(0, iFirstYM.ToString.Length - 2)) & " and jmonth=" & CInt(Microsoft.VisualBasic.Strings.Right(iTempYM, 2)) & " and VGather.jdeptid=" & iJDeptID & sCondition1 & "','" & sNoMakerBill & "'")
-        Dim objReturnDataSet As DataSet
-        objReturnDataSet = PInitobjGeneralDS(objAccountGatherDS)
-        Return objReturnDataSet
+        Return PInitobjGeneralDS(objAccountGatherDS)
     End Function
     Private Sub PAddAccMutilCol(ByVal oListDataSet As DataSet)
         For Each objAccRow As DataRow In objAccDS.Tables(0).Rows

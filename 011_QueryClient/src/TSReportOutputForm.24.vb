@@ -572,8 +572,7 @@ Finish:
         End If
 
         dsSource = objClientData.PSelectByFields("TAccount", "JID,JParentID", sSeleCon1)
-        Dim sSeleCon As String = " and JAccID in (" & oTreeRelation.PTreeID(dsSource.Tables(0), iMyAccID, iMyAccLevelID) & ")"
-        Return sSeleCon
+        Return " and JAccID in (" & oTreeRelation.PTreeID(dsSource.Tables(0), iMyAccID, iMyAccLevelID) & ")"
     End Function
 
     Protected Function PGetAccCon(ByVal iMyDeptID As Integer, ByVal iMyAccClassID As Integer, ByVal iMyAccID As Integer, ByVal iMyAccLevelID As Integer) As String
@@ -599,8 +598,7 @@ Finish:
 
         ' PTreeID expands the chosen account into the id list built from the JID and JParentID
         ' pairs.
-        Dim sSeleCon As String = " and JAccID in (" & oTreeRelation.PTreeID(dsSource.Tables(0), iMyAccID, iMyAccLevelID) & ")"
-        Return sSeleCon
+        Return " and JAccID in (" & oTreeRelation.PTreeID(dsSource.Tables(0), iMyAccID, iMyAccLevelID) & ")"
     End Function
 
     Protected Function PGetDeptCon(ByVal iMyDeptType As Integer, ByVal iMyDeptID As Integer) As String

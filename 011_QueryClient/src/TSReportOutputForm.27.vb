@@ -16,11 +16,7 @@ Partial Public Class TSReportOutputForm
 
 
     Private Function PGetGoodsDailyGenLedgerByFirstIn(ByVal sMyFirstDate As String, ByVal sMyLastDate As String, ByVal iMyDeptID As Integer, ByVal iMyStockID As Integer, ByVal iMyClassID As Integer, ByVal iMyGoodsID As Integer) As DataSet
-        Dim sSelectCondition As String
-        Dim oGoodsDailyGenLedgerDataSet As DataSet
-        sSelectCondition = sVSelectCondition
-        oGoodsDailyGenLedgerDataSet = objClientData.PGetGoodsDailyGenLedgerByFirstIn(sMyFirstDate, sMyLastDate, sSelectCondition)
-        Return oGoodsDailyGenLedgerDataSet
+        Return objClientData.PGetGoodsDailyGenLedgerByFirstIn(sMyFirstDate, sMyLastDate, sVSelectCondition)
     End Function
     Private Sub cmbDeptID_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbDeptID.SelectedIndexChanged
         If bFormLoad Then
@@ -239,12 +235,12 @@ Partial Public Class TSReportOutputForm
     End Sub
 
     Private Function PGetColSumAmt(ByVal oDataTable As DataTable, ByVal sColName As String, ByVal sFilter As String) As Decimal
-        Dim iTotalAmt As Object
-        iTotalAmt = oDataTable.Compute("sum(" & sColName & ")", sFilter)
-        If IsDBNull(iTotalAmt) Then
-            iTotalAmt = 0
+        Dim oTotalAmt As Object
+        oTotalAmt = oDataTable.Compute("sum(" & sColName & ")", sFilter)
+        If IsDBNull(oTotalAmt) Then
+            oTotalAmt = 0
         End If
-        Return CDec(iTotalAmt)
+        Return CDec(oTotalAmt)
     End Function
 
 
@@ -294,26 +290,26 @@ Partial Public Class TSReportOutputForm
 
     Private Sub PAddReportRowColSum(ByRef oRecReportDS As DataSet)
         Dim sColName As String = vbNullString
-        Dim iPosSettleID As String = vbNullString
+        Dim sPosSettleID As String = vbNullString
         Dim dictPosSettle As New System.Collections.Specialized.ListDictionary
-        Dim dType As DataColumn
+        Dim oColumn As DataColumn
         Dim dRow As DataRow
         Dim decSumColAmt As Decimal
         Dim enumtor As System.Collections.IDictionaryEnumerator
         If iReportJID = 61316 Then '应收
             For Each dRow In oReportDataSet.Tables(0).Rows
                 If oReportDataSet.Tables(0).Columns.Contains("JC_PosSettleID") Then
-                    iPosSettleID = dRow("JC_PosSettleID")
+                    sPosSettleID = dRow("JC_PosSettleID")
                 ElseIf oReportDataSet.Tables(0).Columns.Contains("JF_PosSettleID") Then
-                    iPosSettleID = dRow("JF_PosSettleID")
+                    sPosSettleID = dRow("JF_PosSettleID")
                 ElseIf oReportDataSet.Tables(0).Columns.Contains("JG_PosSettleID") Then
-                    iPosSettleID = dRow("JG_PosSettleID")
+                    sPosSettleID = dRow("JG_PosSettleID")
                 ElseIf oReportDataSet.Tables(0).Columns.Contains("JS_PosSettleID") Then
-                    iPosSettleID = dRow("JS_PosSettleID")
+                    sPosSettleID = dRow("JS_PosSettleID")
                 End If
 
-                If Not dictPosSettle.Contains(iPosSettleID) Then
-                    dictPosSettle.Add(iPosSettleID, "JPosSettle_" & iPosSettleID)
+                If Not dictPosSettle.Contains(sPosSettleID) Then
+                    dictPosSettle.Add(sPosSettleID, "JPosSettle_" & sPosSettleID)
                 End If
             Next
 
@@ -345,26 +341,26 @@ Partial Public Class TSReportOutputForm
             Next
 
         ElseIf iReportJID = 61317 Then '付款
-            For Each dType In oReportDataSet.Tables(0).Columns
-                If dType.ColumnName Like "JC_PosSettle_*" Then
-                    iPosSettleID = Mid(dType.ColumnName, 14, Len(dType.ColumnName) - 13)
-                    If Not dictPosSettle.Contains(iPosSettleID) Then
-                        dictPosSettle.Add(iPosSettleID, "JPosSettle_" & iPosSettleID)
+            For Each oColumn In oReportDataSet.Tables(0).Columns
+                If oColumn.ColumnName Like "JC_PosSettle_*" Then
+                    sPosSettleID = Mid(oColumn.ColumnName, 14, Len(oColumn.ColumnName) - 13)
+                    If Not dictPosSettle.Contains(sPosSettleID) Then
+                        dictPosSettle.Add(sPosSettleID, "JPosSettle_" & sPosSettleID)
                     End If
-                ElseIf dType.ColumnName Like "JF_PosSettle_*" Then
-                    iPosSettleID = Mid(dType.ColumnName, 14, Len(dType.ColumnName) - 13)
-                    If Not dictPosSettle.Contains(iPosSettleID) Then
-                        dictPosSettle.Add(iPosSettleID, "JPosSettle_" & iPosSettleID)
+                ElseIf oColumn.ColumnName Like "JF_PosSettle_*" Then
+                    sPosSettleID = Mid(oColumn.ColumnName, 14, Len(oColumn.ColumnName) - 13)
+                    If Not dictPosSettle.Contains(sPosSettleID) Then
+                        dictPosSettle.Add(sPosSettleID, "JPosSettle_" & sPosSettleID)
                     End If
-                ElseIf dType.ColumnName Like "JG_PosSettle_*" Then
-                    iPosSettleID = Mid(dType.ColumnName, 14, Len(dType.ColumnName) - 13)
-                    If Not dictPosSettle.Contains(iPosSettleID) Then
-                        dictPosSettle.Add(iPosSettleID, "JPosSettle_" & iPosSettleID)
+                ElseIf oColumn.ColumnName Like "JG_PosSettle_*" Then
+                    sPosSettleID = Mid(oColumn.ColumnName, 14, Len(oColumn.ColumnName) - 13)
+                    If Not dictPosSettle.Contains(sPosSettleID) Then
+                        dictPosSettle.Add(sPosSettleID, "JPosSettle_" & sPosSettleID)
                     End If
-                ElseIf dType.ColumnName Like "JS_PosSettle_*" Then
-                    iPosSettleID = Mid(dType.ColumnName, 14, Len(dType.ColumnName) - 13)
-                    If Not dictPosSettle.Contains(iPosSettleID) Then
-                        dictPosSettle.Add(iPosSettleID, "JPosSettle_" & iPosSettleID)
+                ElseIf oColumn.ColumnName Like "JS_PosSettle_*" Then
+                    sPosSettleID = Mid(oColumn.ColumnName, 14, Len(oColumn.ColumnName) - 13)
+                    If Not dictPosSettle.Contains(sPosSettleID) Then
+                        dictPosSettle.Add(sPosSettleID, "JPosSettle_" & sPosSettleID)
                     End If
                 End If
             Next
@@ -376,14 +372,14 @@ Partial Public Class TSReportOutputForm
             Loop
 
             For Each dRow In oRecReportDS.Tables(0).Rows
-                For Each dType In oReportDataSet.Tables(0).Columns
-                    If dType.ColumnName Like "JC_PosSettle_*" Or dType.ColumnName Like "JF_PosSettle_*" Or dType.ColumnName Like "JG_PosSettle_*" Or dType.ColumnName Like "JS_PosSettle_*" Then
-                        iPosSettleID = Mid(dType.ColumnName, 14, Len(dType.ColumnName) - 13)
-                        sColName = "JPosSettle_" & iPosSettleID
+                For Each oColumn In oReportDataSet.Tables(0).Columns
+                    If oColumn.ColumnName Like "JC_PosSettle_*" Or oColumn.ColumnName Like "JF_PosSettle_*" Or oColumn.ColumnName Like "JG_PosSettle_*" Or oColumn.ColumnName Like "JS_PosSettle_*" Then
+                        sPosSettleID = Mid(oColumn.ColumnName, 14, Len(oColumn.ColumnName) - 13)
+                        sColName = "JPosSettle_" & sPosSettleID
                         If IsDBNull(dRow(sColName)) Then
                             dRow(sColName) = 0
                         End If
-                        dRow(sColName) += dRow(dType.ColumnName)
+                        dRow(sColName) += dRow(oColumn.ColumnName)
                     End If
                 Next
             Next

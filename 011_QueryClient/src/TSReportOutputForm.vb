@@ -128,7 +128,7 @@ Partial Public Class TSReportOutputForm
 
 
     Private sTempColName As String
-    Private bIsbIsRowIDSubstantial As Boolean
+    Private bIsRowIDSubstantial As Boolean
     Private thisGrid As C1.Win.C1FlexGrid.C1FlexGrid
     ''' <summary>
     ''' The quantity and price formats are likewise taken once, at construction.

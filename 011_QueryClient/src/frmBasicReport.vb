@@ -290,24 +290,24 @@ Public Class frmBasicReport
     End Sub
     Private Sub tlbFont_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles tlbFont.ButtonClick
         Dim sButtonName As String
-        Dim iBozzle As Integer
+        Dim iIsFormatButton As Integer
         sButtonName = e.Button.Tag.ToString
         Select Case sButtonName
             Case "PBold", "PItalic", "PUnderLine"
-                iBozzle = 1
+                iIsFormatButton = 1
             Case Else
-                iBozzle = 0
+                iIsFormatButton = 0
         End Select
-        If iBozzle Then
+        If iIsFormatButton Then
             PSetTextAlign(CStr(e.Button.Tag).Substring(1))
         Else
             Select Case sButtonName
                 Case "PLeftCenter", "PCenterCenter", "PRightCenter"
-                    iBozzle = 1
+                    iIsFormatButton = 1
                 Case Else
-                    iBozzle = 0
+                    iIsFormatButton = 0
             End Select
-            If iBozzle Then
+            If iIsFormatButton Then
                 PSetTextAlign(CStr(e.Button.Tag).Substring(1))
             End If
         End If
@@ -556,12 +556,12 @@ Public Class frmBasicReport
     End Sub
     Private Sub txtRowHeight_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtRowHeight.Leave
         txtRowHeight.Text = txtRowHeight.Text.Trim
-        Dim iHeight As Decimal
+        Dim dHeight As Decimal
         Dim iR As Integer
         Dim oSeleCellRange As CellRange = flgReport.Selection
         If IsNumeric(txtRowHeight.Text) Then
-            iHeight = Math.Round(CType(txtRowHeight.Text, Decimal), 1)
-            txtRowHeight.Text = iHeight.ToString
+            dHeight = Math.Round(CType(txtRowHeight.Text, Decimal), 1)
+            txtRowHeight.Text = dHeight.ToString
         Else
             ' A non-number puts back the current height of the first selected row and leaves the
             ' grid unchanged.
@@ -571,17 +571,17 @@ Public Class frmBasicReport
         For iR = oSeleCellRange.r1 To oSeleCellRange.r2
             ' The typed value is rounded to 0.1 mm and then to whole display units. Example: 7.3
             ' mm gives 29.2, stored as 29, which reads back as 7.2 because 7.25 rounds to even.
-            flgReport.Rows(iR).HeightDisplay = Convert.ToInt32(iHeight * Me.iPointPerMm)
+            flgReport.Rows(iR).HeightDisplay = Convert.ToInt32(dHeight * Me.iPointPerMm)
         Next
     End Sub
     Private Sub txtColWidth_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtColWidth.Leave
         txtColWidth.Text = txtColWidth.Text.Trim
-        Dim iWidth As Decimal
+        Dim dWidth As Decimal
         Dim iC As Integer
         Dim oSeleCellRange As CellRange = flgReport.Selection
         If IsNumeric(txtColWidth.Text) Then
-            iWidth = Math.Round(CType(txtColWidth.Text, Decimal), 1)
-            txtColWidth.Text = iWidth.ToString
+            dWidth = Math.Round(CType(txtColWidth.Text, Decimal), 1)
+            txtColWidth.Text = dWidth.ToString
         Else
             ' A non-number puts back the current width of the first selected column and leaves the
             ' grid unchanged.
@@ -589,7 +589,7 @@ Public Class frmBasicReport
             Exit Sub
         End If
         For iC = oSeleCellRange.c1 To oSeleCellRange.c2
-            flgReport.Cols(iC).WidthDisplay = Convert.ToInt32(iWidth * Me.iPointPerMm)
+            flgReport.Cols(iC).WidthDisplay = Convert.ToInt32(dWidth * Me.iPointPerMm)
         Next
     End Sub
     Private Sub flgReport_AfterResizeRow(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles flgReport.AfterResizeRow
