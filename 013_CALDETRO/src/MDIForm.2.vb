@@ -179,11 +179,9 @@ Partial Public Class MDIForm
         PDoubleClickByLsv(lsvDeskTop)
     End Sub
     Private Sub PDoubleClickByLsv(ByVal olsv As ListView)
-        Dim istrText As String
         If olsv.SelectedItems.Count > 0 Then
             ' These three captions map to fixed function IDs whatever the item's Tag holds.
-            istrText = olsv.SelectedItems(0).Text
-            Select Case istrText
+            Select Case olsv.SelectedItems(0).Text
                 Case "部门资料"
                     PEventInterface(80057)
                 Case "直拨采购单"

@@ -130,7 +130,7 @@ Partial Public Class MDIForm
     Private Sub PUpMsgTxt()
         Dim drData As DataRow
         Dim drNew As DataRow
-        Dim sUserIDInt As String
+        Dim sRecipientID As String
         ' Blank or whitespace-only input sends nothing.
         If Trim(rtxInput.Text) = "" Then
             Return
@@ -161,10 +161,10 @@ Partial Public Class MDIForm
                 ' With 900 and no selection in sUserID, no rows are added and the update runs on
                 ' an empty set.
                 If Not sUserID Is Nothing Then
-                    For Each sUserIDInt In sUserID
+                    For Each sRecipientID In sUserID
                         drNew = objSystemLogic.PInsertRows(oUpInfoDS)
                         objSystemLogic.PClearRows(drNew, 0)
-                        drNew("JUserID") = sUserIDInt
+                        drNew("JUserID") = sRecipientID
                         drNew("JSenderID") = ClientDataManage.ClientPara.iUserID
                         drNew("JText") = rtxInput.Text
                         drNew("JsenderDate") = Microsoft.VisualBasic.Strings.Format(Now(), "yyyy-MM-dd HH:mm:ss")

@@ -316,9 +316,7 @@ Partial Public Class MDIForm
             ' The status bar is updated only when closing succeeds, and it reads the current
             ' period only after the call.
             If oAccData.PCloseBooks Then
-                Dim stbpnl As StatusBarPanel
-                stbpnl = stbMDI.Panels(2)
-                stbpnl.Text = "进销存期间：" & ClientPara.iCurYear & "年" & ClientPara.iCurMonth & "月"
+                stbMDI.Panels(2).Text = "进销存期间：" & ClientPara.iCurYear & "年" & ClientPara.iCurMonth & "月"
             End If
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -330,9 +328,7 @@ Partial Public Class MDIForm
             ' As with closing, the status bar changes only when reopening the previous period
             ' succeeds.
             If oAccData.PBackCloseBooks Then
-                Dim stbpnl As StatusBarPanel
-                stbpnl = stbMDI.Panels(2)
-                stbpnl.Text = "进销存期间：" & ClientPara.iCurYear & "年" & ClientPara.iCurMonth & "月"
+                stbMDI.Panels(2).Text = "进销存期间：" & ClientPara.iCurYear & "年" & ClientPara.iCurMonth & "月"
             End If
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -388,12 +384,10 @@ Partial Public Class MDIForm
 
 
     Private Sub mnuUserReport_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuUserReport.Click
-        Dim oForm As Form
         Dim oUserReport As New QueryClient.AccReportForm
-        oForm = oUserReport
-        ' oForm was just assigned a new form, so this test is always true.
-        If Not (oForm Is Nothing) Then
-            oForm.Activate()
+        ' oUserReport was just created, so this test is always true.
+        If Not (oUserReport Is Nothing) Then
+            oUserReport.Activate()
         End If
         ' Each click opens a new report form: it is shown under ID 0 with no name lookup.
         PShowChildForm(oUserReport, 0)
@@ -537,12 +531,6 @@ Partial Public Class MDIForm
         End If
         oMsgExchangeForm.PLoad()
 
-        Dim iWidthSrc, iHeightSrc As Integer
-        iWidthSrc = Screen.PrimaryScreen.Bounds.Width
-        iHeightSrc = Screen.PrimaryScreen.Bounds.Height
-        If iWidthSrc > 800 And iHeightSrc > 600 Then
-        Else
-        End If
         ' The message display is cleared only on the first call; iAddMsgPnl counts the calls after
         ' that.
         If iAddMsgPnl < 1 Then
@@ -576,14 +564,12 @@ Partial Public Class MDIForm
         PMsgInfrom()
     End Sub
     '判断InnerMdi窗体中是否已经打开新窗口，如果已打开则激活之
-    Private Function PShowHider(ByVal sFuncID As Integer) As Boolean
+    Private Function PShowHider(ByVal iFuncID As Integer) As Boolean
         ' Forms are found by Name, which is why every opener sets Name to the function ID; a match
         ' is restored to normal size, activated, and no second copy is made.
         Dim iIndex As Integer = 0
-        Dim iStartIndex As Integer = 0
-        Dim iEndIndex As Integer = Me.MdiChildren.Length - 1
-        For iIndex = iStartIndex To iEndIndex
-            If Me.MdiChildren(iIndex).Name = CStr(sFuncID) Then
+        For iIndex = 0 To Me.MdiChildren.Length - 1
+            If Me.MdiChildren(iIndex).Name = CStr(iFuncID) Then
                 Me.MdiChildren(iIndex).WindowState = FormWindowState.Normal
                 Me.MdiChildren(iIndex).Activate()
                 Return True

@@ -208,8 +208,8 @@ Partial Public Class MDIForm
 
             ' Detaching both handlers means the worker no longer references this form's
             ' methods once it is done.
-            RemoveHandler DirectCast(sender, System.ComponentModel.BackgroundWorker).DoWork, AddressOf Me.PGetErrLog
-            RemoveHandler DirectCast(sender, System.ComponentModel.BackgroundWorker).RunWorkerCompleted, AddressOf Me.PGetLogDone
+            RemoveHandler bgWorker.DoWork, AddressOf Me.PGetErrLog
+            RemoveHandler bgWorker.RunWorkerCompleted, AddressOf Me.PGetLogDone
         End Using
         GC.Collect()
     End Sub
