@@ -395,7 +395,7 @@ Public Class BackForm
     Private Sub PMenuOrientation(ByVal iCustomType As Integer)
         Dim iValue, iRowsnum, iPonit As Integer
         Dim ThisRow As DataRow
-        Dim dblYPosition As Decimal
+        Dim decRowsPerColumn As Decimal
 
         Dim my_ds As New DataSet
 
@@ -442,8 +442,8 @@ Public Class BackForm
         iYCount = CInt(iRowsnum / iXCount0)
         ' Together with the next line this turns iYCount into the ceiling of rows over columns. 5
         ' icons in 2 columns give 2.5, and CInt gives 2, so the count is raised to 3.
-        dblYPosition = CDec(iRowsnum / iXCount0)
-        If dblYPosition > iYCount Then iYCount = iYCount + 1
+        decRowsPerColumn = CDec(iRowsnum / iXCount0)
+        If decRowsPerColumn > iYCount Then iYCount = iYCount + 1
 
 
         If iIsMoved < 1 Then
@@ -627,9 +627,7 @@ Public Class BackForm
     ''' </summary>
     Private Shared iInstanceID(32) As Integer
     Public Shared Function GetInstance(ByVal myInstanceID As Integer) As Boolean
-        Dim bExistEqualValue As Boolean
-        bExistEqualValue = SystemLogic.PAddIntToArray(myInstanceID, iInstanceID)
-        Return bExistEqualValue
+        Return SystemLogic.PAddIntToArray(myInstanceID, iInstanceID)
     End Function
 
 #End Region

@@ -27,12 +27,12 @@ Partial Public Class MDIForm
 
         ' The 35010 passed to PChkPower is also stored as iOperationID on the form, so change both
         ' together.
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim frmorder As BasicEdit.AutoRepairBill
                 frmorder = New BasicEdit.AutoRepairBill
                 frmorder.iFunctionID = iFunID
-                frmorder.iOperationID = 35010
+                frmorder.iOperationID = CommonMethod.EnumOprNo.iQuery
                 frmorder.Show()
             End If
         Else
@@ -44,9 +44,9 @@ Partial Public Class MDIForm
     Private Sub PShowReCalPosIntegral(ByVal iFuncID As Integer)
         ' A denied user gets no message here. The dialog is modal, so there is no GetInstance
         ' check.
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             Dim mypos As New ReCalPOSBillIntegral
-            mypos.iOperationID = 35010
+            mypos.iOperationID = CommonMethod.EnumOprNo.iQuery
             mypos.ShowDialog()
         End If
     End Sub
@@ -54,11 +54,11 @@ Partial Public Class MDIForm
     '会员积分调整处理
     Private Sub PShowMemberIntegral(ByVal iFuncID As Integer)
         ' A denied user gets no message here.
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim myFrom As MemberIntegralChangeForm
                 myFrom = New MemberIntegralChangeForm
-                myFrom.iOperationID = 35010
+                myFrom.iOperationID = CommonMethod.EnumOprNo.iQuery
                 myFrom.iFunctionID = iFuncID
                 myFrom.Show()
             End If
@@ -67,7 +67,7 @@ Partial Public Class MDIForm
 
     'PDA采集
     Private Sub PShowPDACollect(ByVal iOperID As Integer)
-        If objClientData.PChkPower(iOperID, 35010) Then
+        If objClientData.PChkPower(iOperID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iOperID) Then
                 Dim frmColl As BasicEdit.PDACollect = New BasicEdit.PDACollect
                 ' The form is owned, not an MDI child. It floats over the main window and is
@@ -79,14 +79,14 @@ Partial Public Class MDIForm
     End Sub
 
     Private Sub PSMFormat(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim mynewForm As New BasicEdit.SMFormat
                 ' Name is the Integer function ID converted to text. It matches the key given to
                 ' GetInstance above, so the two must change together.
                 mynewForm.Name = iFunID
                 mynewForm.iFunctionID = iFunID
-                mynewForm.iOperationID = 35010
+                mynewForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 mynewForm.Show()
             End If
         Else
@@ -95,12 +95,12 @@ Partial Public Class MDIForm
     End Sub
 
     Private Sub PRlEect(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim mynewForm As New BasicEdit.RlElectWeight
                 mynewForm.Name = iFunID
                 mynewForm.iFunctionID = iFunID
-                mynewForm.iOperationID = 35010
+                mynewForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 mynewForm.Show()
             End If
         Else
@@ -109,12 +109,12 @@ Partial Public Class MDIForm
     End Sub
 
     Private Sub PSetMemberAuto(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim mynewForm As New SetMemberLevel
                 mynewForm.Name = iFunID
                 mynewForm.iFunctionID = iFunID
-                mynewForm.iOperationID = 35010
+                mynewForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 mynewForm.Show()
             End If
         Else
@@ -124,7 +124,7 @@ Partial Public Class MDIForm
 
     '货品价格查看 ，做到MDI窗体
     Private Sub PShowGoodsInfo(ByVal iOperID As Integer)
-        If objClientData.PChkPower(iOperID, 35010) Then
+        If objClientData.PChkPower(iOperID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iOperID) Then
                 Dim frmcoll As ClientShare.GoodsInfo = New ClientShare.GoodsInfo
                 Me.AddOwnedForm(frmcoll)
@@ -156,7 +156,7 @@ Partial Public Class MDIForm
     ''' so only one can be open from here.
     ''' </summary>
     Private Sub PSetIncomeExcelBill(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             Dim myfrmBill As New TInComeExcelBillSet
             myfrmBill.iFunctionID = iFuncID
             ' Kept off the taskbar because it is a modal child of the main window.
@@ -168,7 +168,7 @@ Partial Public Class MDIForm
     End Sub
 
     Private Sub PSetExcelBill(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             Dim myfrmbill As New BasicEdit.frmExcelStyle
             myfrmbill.iFunctionID = iFuncID
             myfrmbill.ShowDialog()
@@ -178,7 +178,7 @@ Partial Public Class MDIForm
     End Sub
 
     Private Sub PSetExcelReport(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim myfrmbill As New BasicEdit.ExcelReport
                 myfrmbill.iFunctionID = iFuncID
@@ -190,7 +190,7 @@ Partial Public Class MDIForm
     End Sub
 
     Private Sub PSetExcelRecord(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim myfrmbill As New BasicEdit.BillBrowseForm
                 myfrmbill.iFunctionID = iFuncID
@@ -205,7 +205,7 @@ Partial Public Class MDIForm
     End Sub
 
     Private Sub PSetGoodsSuitList(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             Dim myfrmBill As New BasicEdit.frmGoodsSuitList
             myfrmBill.iFunctionID = iFuncID
             myfrmBill.ShowInTaskbar = False
@@ -263,11 +263,11 @@ Partial Public Class MDIForm
     Private Sub PCodeReplace(ByVal iFuncID As Integer)
         Dim frmCodeRep As New CodeReplaceForm
 
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFuncID) Then
                 frmCodeRep = New CodeReplaceForm
                 frmCodeRep.Name = iFuncID
-                frmCodeRep.iOperationID = 35010
+                frmCodeRep.iOperationID = CommonMethod.EnumOprNo.iQuery
                 frmCodeRep.iFunctionID = iFuncID
                 ' MDI child, shown inside the main window.
                 frmCodeRep.MdiParent = Me
@@ -280,7 +280,7 @@ Partial Public Class MDIForm
 
     '部门，单位，单位类别，一级类别，二级类别，一般品质，等基本资料的维护窗体
     Private Sub PBasicSort(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim frmTest As New BasicEdit.BasicSortForm
                 frmTest.Name = iFunID
@@ -294,7 +294,7 @@ Partial Public Class MDIForm
     End Sub
 
     Private Sub PBasicSortForm(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim myform As New BasicSortForm
                 myform.Name = iFunID
@@ -308,12 +308,12 @@ Partial Public Class MDIForm
     End Sub
 
     Private Sub PSettlement(ByVal ifuncid As Integer)
-        If objClientData.PChkPower(ifuncid, 35010) Then
+        If objClientData.PChkPower(ifuncid, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(ifuncid) Then
                 Dim frmSettle As New SettlementForm
 
                 frmSettle.Name = ifuncid
-                frmSettle.iOperationID = 35010
+                frmSettle.iOperationID = CommonMethod.EnumOprNo.iQuery
                 frmSettle.iFunctionID = ifuncid
                 frmSettle.MdiParent = Me
                 frmSettle.Show()
@@ -337,13 +337,13 @@ Partial Public Class MDIForm
 
     Private Sub PCustomFieldsName()
         ' The function ID is fixed at 30186 for the rights check, the key, Name and iFunctionID.
-        If objClientData.PChkPower(30186, 35010) Then
+        If objClientData.PChkPower(30186, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(30186) Then
                 Dim mytest As New BasicEdit.CustomFieldsName
 
                 mytest.Name = 30186
-                mytest.iOperationID = 35010
-                mytest.iFunctionID = 30186
+                mytest.iOperationID = CommonMethod.EnumOprNo.iQuery
+                mytest.iFunctionID = CommonMethod.EnumFunNo.iCustomField
                 mytest.MdiParent = Me
                 mytest.Show()
             End If
@@ -353,12 +353,12 @@ Partial Public Class MDIForm
     End Sub
 
     Private Sub PMemberCardReplace(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim frmCodeRep As New MemberCardReplace
 
                 frmCodeRep.Name = iFuncID
-                frmCodeRep.iOperationID = 35010
+                frmCodeRep.iOperationID = CommonMethod.EnumOprNo.iQuery
                 frmCodeRep.iFunctionID = iFuncID
                 frmCodeRep.MdiParent = Me
                 frmCodeRep.Show()
@@ -369,11 +369,11 @@ Partial Public Class MDIForm
     End Sub
 
     Private Sub PShowSettlementBill(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim frmbill As New BasicEdit.SettleBill
                 frmbill.Name = iFuncID
-                frmbill.iOperationID = 35010
+                frmbill.iOperationID = CommonMethod.EnumOprNo.iQuery
                 frmbill.iFunctionID = iFuncID
                 frmbill.MdiParent = Me
                 frmbill.Show()
@@ -384,11 +384,11 @@ Partial Public Class MDIForm
     End Sub
 
     Private Sub PShowMarketRecordForm(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim myform As New BasicEdit.MarketRecord
                 myform.Name = iFuncID
-                myform.iOperationID = 35010
+                myform.iOperationID = CommonMethod.EnumOprNo.iQuery
                 myform.MdiParent = Me
                 myform.Show()
             End If
@@ -398,11 +398,11 @@ Partial Public Class MDIForm
     End Sub
 
     Private Sub PShowVerifyBillForm(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim myform As New BasicEdit.VerifyBillForm
                 myform.Name = iFuncID
-                myform.iOperationID = 35010
+                myform.iOperationID = CommonMethod.EnumOprNo.iQuery
                 myform.MdiParent = Me
                 myform.Show()
             End If
@@ -412,11 +412,11 @@ Partial Public Class MDIForm
     End Sub
 
     Private Sub PShowClrShiftForm(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim myform As New BasicEdit.ClrShiftForm
                 myform.Name = iFuncID
-                myform.iOperationID = 35010
+                myform.iOperationID = CommonMethod.EnumOprNo.iQuery
                 myform.MdiParent = Me
                 myform.Show()
             End If
@@ -447,7 +447,7 @@ Partial Public Class MDIForm
     Public Sub PUserMana(ByVal iFuncID As Integer)
         ' The iFuncID argument is ignored: rights, key and form always use 80105. The key goes to
         ' UIUser, not UISupportForm.
-        If objClientData.PChkPower(80105, 35010) Then
+        If objClientData.PChkPower(80105, CommonMethod.EnumOprNo.iQuery) Then
             If UIUser.GetInstance(80105) Then
                 Dim frmTest = New UserManageForm
                 frmTest.Name = 80105
@@ -462,7 +462,7 @@ Partial Public Class MDIForm
 
     '弹出单据浏览窗体
     Private Sub PUseChkBillBrowseForm(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             ' The key is iFuncID with "99" appended as text, so 1217 gives 121799. This keeps a
             ' browse window apart from an edit window that uses the plain function ID. CInt throws
             ' OverflowException once the joined number passes Integer.MaxValue, which happens for
@@ -487,13 +487,13 @@ Partial Public Class MDIForm
             Return
         End If
 
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim frmorder As BasicEdit.InOneAccBillForm
                 frmorder = New BasicEdit.InOneAccBillForm
                 frmorder.Name = iFunID
                 frmorder.MdiParent = Me
-                frmorder.iOperationID = 35010
+                frmorder.iOperationID = CommonMethod.EnumOprNo.iQuery
                 frmorder.iFunctionID = iFunID
                 frmorder.Show()
             End If
@@ -535,13 +535,13 @@ Partial Public Class MDIForm
             Return
         End If
 
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim frmorder As BasicEdit.InputInventQtyForm
                 frmorder = New BasicEdit.InputInventQtyForm
                 frmorder.Name = iFunID
                 frmorder.MdiParent = Me
-                frmorder.iOperationID = 35010
+                frmorder.iOperationID = CommonMethod.EnumOprNo.iQuery
                 frmorder.iFunctionID = iFunID
                 frmorder.Show()
             End If
@@ -553,7 +553,7 @@ Partial Public Class MDIForm
     Private Sub POpenSaveCardPutOutForm(ByVal iFuncID As Integer)
 
         '判断窗体是否已经打开
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             ' Key and Name both use iFuncID without the "99" suffix.
             If UISupportForm.GetInstance(iFuncID) Then
                 '卡业务办理
@@ -576,14 +576,14 @@ Partial Public Class MDIForm
             Return
         End If
 
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim frmorder As BasicEdit.QuotationBillForm
                 frmorder = New BasicEdit.QuotationBillForm
                 frmorder.Name = iFunID
                 frmorder.MdiParent = Me
                 frmorder.iFunctionID = iFunID
-                frmorder.iOperationID = 35010
+                frmorder.iOperationID = CommonMethod.EnumOprNo.iQuery
                 frmorder.Show()
             End If
         Else
@@ -599,12 +599,12 @@ Partial Public Class MDIForm
     End Sub
 
     Private Sub PSendSMMessage(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim frmSM As New BasicEdit.SMSend
                 frmSM.Name = iFuncID
                 frmSM.MdiParent = Me
-                frmSM.iOperationID = 35010
+                frmSM.iOperationID = CommonMethod.EnumOprNo.iQuery
                 frmSM.iFunctionID = iFuncID
                 frmSM.Show()
             End If
@@ -614,12 +614,12 @@ Partial Public Class MDIForm
     End Sub
 
     Private Sub PMessageAccount(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim frmSM As New BasicEdit.SMAccount
                 frmSM.Name = iFuncID
                 frmSM.MdiParent = Me
-                frmSM.iOperationID = 35010
+                frmSM.iOperationID = CommonMethod.EnumOprNo.iQuery
                 frmSM.iFunctionID = iFuncID
                 frmSM.Show()
             End If
@@ -629,7 +629,7 @@ Partial Public Class MDIForm
     End Sub
 
     Private Sub POpenBasicForm(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim myform As New BasicEdit.BasicSortForm
                 myform.Name = iFunID
@@ -646,7 +646,7 @@ Partial Public Class MDIForm
     ''' Rights are checked only against iFunID, never against iFunID + 1.
     ''' </summary>
     Private Sub POpenBasicFormByDept(ByVal iFunID As Integer, ByVal myChooseType As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             ' Type 1 opens under iFunID. Type 2 opens under iFunID + 1 for the key, Name and
             ' iFunctionID, so 5000 becomes 5001. Any other value opens nothing and shows no
             ' message.

@@ -16,7 +16,7 @@ Partial Public Class MDIForm
     Private Sub POpenTAuxClassForm(ByVal iFunID As Integer)
         ' The form is created only when PChkPower returns True. Otherwise message 60091 is
         ' shown and no form is created.
-        If objClientData.PChkPower(iFunID, CType(35010, UShort)) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim ofrm As New BasicEdit.TAuxClassForm
                 ' Name must stay the same string as the ID passed to GetInstance, because PD
@@ -76,7 +76,7 @@ Partial Public Class MDIForm
         End If
     End Sub
     Private Sub POpenSettlementForm(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, CType(35010, UShort)) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim ofrm As New BasicEdit.SettlementForm
                 ofrm.Name = CStr(iFuncID)
@@ -129,7 +129,7 @@ Partial Public Class MDIForm
         End If
     End Sub
     Private Sub POpenSetIntegralRuleForm(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, CType(35010, UShort)) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim ofrm As New BasicEdit.SetIntegralRuleForm
                 ofrm.Name = CStr(iFunID)
@@ -142,7 +142,7 @@ Partial Public Class MDIForm
         End If
     End Sub
     Private Sub PPayCollectAcc(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, CType(35010, UShort)) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim oform As New BasicEdit.PayCollectAccForm
                 oform.Name = CStr(iFuncID)
@@ -155,7 +155,7 @@ Partial Public Class MDIForm
         End If
     End Sub
     Private Sub POpenIniForm(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, CType(35010, UShort)) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim ofrm As New AccIniForm
 
@@ -176,7 +176,7 @@ Partial Public Class MDIForm
             Exit Sub
         End If
 
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim ofrm As New OrderBillForm
                 ofrm.Name = CStr(iFunID)
@@ -184,7 +184,7 @@ Partial Public Class MDIForm
                 ofrm.iFunctionID = iFunID
                 ' The form receives the same operation code that the permission was checked
                 ' against.
-                ofrm.iOperationID = 35010
+                ofrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 ofrm.Show()
             End If
         Else
@@ -196,12 +196,12 @@ Partial Public Class MDIForm
             objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim ofrm As New PurchSaleBillForm
                 ofrm.Name = CStr(iFunID)
                 ofrm.MdiParent = Me
-                ofrm.iOperationID = 35010
+                ofrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 ofrm.iFunctionID = iFunID
                 ofrm.Show()
             End If
@@ -228,12 +228,12 @@ Partial Public Class MDIForm
             objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim ofrm As New PurchSaleBillForm
                 ofrm.Name = CStr(iFunID)
                 ofrm.MdiParent = Me
-                ofrm.iOperationID = 35010
+                ofrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 ofrm.iFunctionID = iFunID
                 ofrm.Name = CStr(iFunID)
                 ' Set before Show so the value is already in place when the form loads.
@@ -250,14 +250,14 @@ Partial Public Class MDIForm
             Exit Sub
         End If
 
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 ' No MdiParent is set, so this form opens as a top-level window outside the
                 ' main window.
                 Dim ofrm As New CostAdjBill
                 ofrm.Name = CStr(iFunID)
                 ofrm.iFunctionID = iFunID
-                ofrm.iOperationID = 35010
+                ofrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 ofrm.Show()
             End If
         Else
@@ -269,13 +269,13 @@ Partial Public Class MDIForm
             objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim ofrm As New AdjBillForm
                 ofrm.Name = CStr(iFunID)
                 ofrm.MdiParent = Me
                 ofrm.iFunctionID = iFunID
-                ofrm.iOperationID = 35010
+                ofrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 ofrm.Show()
             End If
         Else
@@ -287,13 +287,13 @@ Partial Public Class MDIForm
             objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim ofrm As New ShareBill
                 ofrm.Name = CStr(iFunID)
                 ofrm.MdiParent = Me
                 ofrm.iFunctionID = iFunID
-                ofrm.iOperationID = 35010
+                ofrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 ofrm.Show()
             End If
         Else
@@ -306,13 +306,13 @@ Partial Public Class MDIForm
             objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim ofrm As New MoveBillForm
                 ofrm.Name = CStr(iFunID)
                 ofrm.MdiParent = Me
                 ofrm.iFunctionID = iFunID
-                ofrm.iOperationID = 35010
+                ofrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 ofrm.Show()
             End If
         Else
@@ -325,13 +325,13 @@ Partial Public Class MDIForm
             objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFuncID, CType(35010, UShort)) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim ofrm As New MoveOutInBillForm
                 ofrm.Name = CStr(iFuncID)
                 ofrm.MdiParent = Me
                 ofrm.iFunctionID = iFuncID
-                ofrm.iOperationID = 35010
+                ofrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 ofrm.Show()
             End If
         Else
@@ -343,7 +343,7 @@ Partial Public Class MDIForm
             objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFuncID, CType(35010, UShort)) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             ' This window is keyed by the fixed value 1104 whatever iFuncID is passed, while
             ' the form's function ID still comes from the caller.
             If UISupportForm.GetInstance(1104) Then
@@ -351,7 +351,7 @@ Partial Public Class MDIForm
                 ofrm.Name = CStr(1104)
                 ofrm.MdiParent = Me
                 ofrm.iFunctionID = iFuncID
-                ofrm.iOperationID = 35010
+                ofrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 ofrm.Show()
             End If
         Else
@@ -363,13 +363,13 @@ Partial Public Class MDIForm
             objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFuncID, CType(35010, UShort)) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim ofrm As New InventBillForm
                 ofrm.Name = CStr(iFuncID)
                 ofrm.MdiParent = Me
                 ofrm.iFunctionID = iFuncID
-                ofrm.iOperationID = 35010
+                ofrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 ofrm.Show()
             End If
         Else
@@ -381,13 +381,13 @@ Partial Public Class MDIForm
             objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFuncID, CType(35010, UShort)) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim ofrm As New ConstructionBillForm
                 ofrm.Name = CStr(iFuncID)
                 ofrm.MdiParent = Me
                 ofrm.iFunctionID = iFuncID
-                ofrm.iOperationID = 35010
+                ofrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 ofrm.Show()
             End If
         Else
@@ -401,13 +401,13 @@ Partial Public Class MDIForm
         End If
         ' iFuncID is not used. The permission check, the window key and the function ID are
         ' all fixed at 1403.
-        If objClientData.PChkPower(1403, CType(35010, UShort)) Then
+        If objClientData.PChkPower(1403, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(1403) Then
                 Dim ofrm As New InventTableForm
                 ofrm.Name = CStr(1403)
                 ofrm.MdiParent = Me
                 ofrm.iFunctionID = 1403
-                ofrm.iOperationID = 35010
+                ofrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 ofrm.Show()
             End If
         Else
@@ -423,7 +423,7 @@ Partial Public Class MDIForm
         End If
         ' Permission is checked on 1408, while the picker lists under 1403 and the opened form
         ' uses iFuncID.
-        If objClientData.PChkPower(1408, CType(35010, UShort)) Then
+        If objClientData.PChkPower(1408, CommonMethod.EnumOprNo.iQuery) Then
             Dim ofrmBrow As New BillBrowseForm
             ofrmBrow.iFunctionID = 1403
             ofrmBrow.iSeleType = 6
@@ -443,7 +443,7 @@ Partial Public Class MDIForm
                     ' The form is opened with operation 35020, not the 35010 checked above,
                     ' and with the chosen row's JID. DataRow.Item throws if the result has no
                     ' JID column.
-                    ofrm.iOperationID = 35020
+                    ofrm.iOperationID = CommonMethod.EnumOprNo.iUpdate
                     ofrm.iJVID = orw.Item("JID")
                     ofrm.Show()
                 End If
@@ -488,14 +488,14 @@ Partial Public Class MDIForm
 
     End Sub
     Private Sub PSurePurchOrderBillQty(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, CType(35010, UShort)) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             POpenBillBrowseForm(iFuncID, True)
         Else
             objmsg.PMsgIDFromXml(60091)
         End If
     End Sub
     Private Sub PChkFillUpBill(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, CType(35010, UShort)) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             POpenBillBrowseForm(iFuncID, True)
         Else
             objmsg.PMsgIDFromXml(60091)

@@ -152,7 +152,7 @@ Partial Public Class MDIForm
     Private Sub PToNextMonth(ByVal iFuncID As Integer)
         ' This permission check uses the fixed pair 80004 / 35010 rather than iFuncID with
         ' AccPowerType.iChk.
-        If objClientData.PChkPower(80004, 35010) = True Then
+        If objClientData.PChkPower(80004, CommonMethod.EnumOprNo.iQuery) = True Then
             If objClientData.PCarryOverToNextMonth() = True Then
                 ' The status bar is rewritten only when the carry-over succeeds, and it reads the
                 ' period after the call, so it shows the new month. The month is not zero-padded:

@@ -25,14 +25,14 @@ Partial Public Class MDIForm
     ''' </summary>
     Private Sub mnuSaveCardFillValue(ByVal iFuncID As Integer)
         Dim FillSaveCardValueForm As FillSaveCardValueForm
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             '判断是否已经已经在主窗体中打开了，如果已经打开则返回 
             If UISupportForm.GetInstance(iFuncID) = True Then
                 FillSaveCardValueForm = New FillSaveCardValueForm
                 FillSaveCardValueForm.Name = iFuncID
                 FillSaveCardValueForm.MdiParent = Me
                 FillSaveCardValueForm.iFunctionID = iFuncID
-                FillSaveCardValueForm.iOperationID = 35010
+                FillSaveCardValueForm.iOperationID = CommonMethod.EnumOprNo.iQuery
 
                 FillSaveCardValueForm.Show()
             End If
@@ -42,14 +42,14 @@ Partial Public Class MDIForm
     End Sub
     Private Sub mnuMemCardInOut(ByVal iFuncID As Integer)
         Dim SaveCardInOutForm As MemCardInOut
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             '判断是否已经已经在主窗体中打开了，如果已经打开则返回 
             If UISupportForm.GetInstance(iFuncID) = True Then
                 SaveCardInOutForm = New MemCardInOut
                 SaveCardInOutForm.Name = iFuncID
                 SaveCardInOutForm.MdiParent = Me
                 SaveCardInOutForm.iFunctionID = iFuncID
-                SaveCardInOutForm.iOperationID = 35010
+                SaveCardInOutForm.iOperationID = CommonMethod.EnumOprNo.iQuery
 
                 SaveCardInOutForm.Show()
             End If
@@ -59,13 +59,13 @@ Partial Public Class MDIForm
     End Sub
     Private Sub mnuWarningInform(ByVal iFuncID As Integer)
         Dim SaveCardInOutForm As WarningInform
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             '判断是否已经已经在主窗体中打开了，如果已经打开则返回
             If UISupportForm.GetInstance(iFuncID) = True Then
                 SaveCardInOutForm = New WarningInform
                 SaveCardInOutForm.Name = iFuncID
                 SaveCardInOutForm.MdiParent = Me
-                SaveCardInOutForm.iOperationID = 35010
+                SaveCardInOutForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 SaveCardInOutForm.iFunctionID = iFuncID
 
                 SaveCardInOutForm.Show()
@@ -76,7 +76,7 @@ Partial Public Class MDIForm
     End Sub
     Private Sub mnuGoodsSortDisc(ByVal iFuncID As Integer)
         Dim objForm As GoodsClassDiscForm
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
 
             '判断是否已经已经在主窗体中打开了，如果已经打开则返回
 
@@ -98,7 +98,7 @@ Partial Public Class MDIForm
     ''' </summary>
     Private Sub PReplacePassWord(ByVal iFuncID As Integer)
         Dim objForm As UserManage.UserCreateForm
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
 
             '判断是否已经已经在主窗体中打开了，如果已经打开则返回
 
@@ -132,8 +132,8 @@ Partial Public Class MDIForm
     ''' call; later calls only redo the splitter layout.
     ''' </summary>
     Public Sub PMsgInfrom()
-        Dim swidth As Integer
-        Dim sHeight As Integer
+        Dim iWidth As Integer
+        Dim iHeight As Integer
         oMsgExchangeForm = MsgExchangeForm.getMyInstance
         If ClientDataManage.ClientPara.iSendInformID = 0 Then
             oMsgExchangeForm.rtxInput.Enabled = False
@@ -147,11 +147,11 @@ Partial Public Class MDIForm
         oMsgExchangeForm.PLoad()
         oBackForm.oMsgExchangeForm = oMsgExchangeForm
 
-        swidth = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width
-        sHeight = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height
+        iWidth = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width
+        iHeight = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height
         ' Both screen dimensions must exceed 800x600 for the 0.33 ratio. For example, a
         ' 1200-pixel pnl0BasicFill gives a 396-pixel right panel, against 408 with 0.34.
-        If swidth > 800 And sHeight > 600 Then '分辨率1024*768
+        If iWidth > 800 And iHeight > 600 Then '分辨率1024*768
             oBackForm.pnl3TopRightRight.Width = CInt(oBackForm.pnl0BasicFill.Width * 0.33)
         Else
             oBackForm.pnl3TopRightRight.Width = CInt(oBackForm.pnl0BasicFill.Width * 0.34)
@@ -198,7 +198,7 @@ Partial Public Class MDIForm
     Private Sub PReplaceInput(ByVal iFuncID As Integer)
         Dim objForm As UserManage.UIUser
 
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             objForm = New UserManage.UIUser
             '判断是否已经已经在主窗体中打开了，如果已经打开则返回
             If UISupportForm.PFindInstance() > 0 Or UserManage.UIUser.PFindInstance() > 0 Then
@@ -227,7 +227,7 @@ Partial Public Class MDIForm
     ''' </summary>
     Private Sub PMemberGradeSystem()
         Dim objForm As BasicEdit.IntegralGradeForm
-        If objClientData.PChkPower(30052, 35010) Then
+        If objClientData.PChkPower(30052, CommonMethod.EnumOprNo.iQuery) Then
 
             '判断是否已经已经在主窗体中打开了，如果已经打开则返回
             If UISupportForm.GetInstance(30052) = True Then
@@ -247,7 +247,7 @@ Partial Public Class MDIForm
     ''' </summary>
     Private Sub PBarCodePrint()
         Dim objForm As BasicEdit.BarCodePrintForm
-        If objClientData.PChkPower(20040, 35010) Then
+        If objClientData.PChkPower(20040, CommonMethod.EnumOprNo.iQuery) Then
 
             '判断是否已经已经在主窗体中打开了，如果已经打开则返回
             If UISupportForm.GetInstance(20040) = True Then
@@ -263,7 +263,7 @@ Partial Public Class MDIForm
 
     Private Sub PShowInvoiceRegForm(ByVal iFuncID As Integer)
         Dim objForm As BasicEdit.InvoiceRegBillform
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
 
             '判断是否已经已经在主窗体中打开了，如果已经打开则返回
 
@@ -272,7 +272,7 @@ Partial Public Class MDIForm
 
                 objForm.Name = iFuncID
                 objForm.iFunctionID = iFuncID
-                objForm.iOperationID = 35010
+                objForm.iOperationID = CommonMethod.EnumOprNo.iQuery
 
                 objForm.MdiParent = Me
                 objForm.Show()
@@ -331,12 +331,12 @@ Partial Public Class MDIForm
             objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim objForm As New BasicEdit.PosAdjBill
                 objForm.Name = iFunID
                 objForm.MdiParent = Me
-                objForm.iOperationID = 35010
+                objForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 objForm.iFunctionID = iFunID
 
                 objForm.Show()
@@ -354,7 +354,7 @@ Partial Public Class MDIForm
     ''' </summary>
     Private Sub PShowGoodsRealize()
         Dim Form As BasicEdit.IntegralCash
-        If objClientData.PChkPower(30625, 35010) Then
+        If objClientData.PChkPower(30625, CommonMethod.EnumOprNo.iQuery) Then
             Form = New BasicEdit.IntegralCash
 
             Form.ShowInTaskbar = False
@@ -453,13 +453,13 @@ Partial Public Class MDIForm
     ''' </summary>
     Private Sub PSetBusCommission(ByVal iFunID As Integer)
         Dim Form As BasicEdit.SetBusCommission
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
 
             If UISupportForm.GetInstance(iFunID) = True Then
                 Form = New BasicEdit.SetBusCommission
                 Form.Name = iFunID
                 Form.iFunctionID = iFunID
-                Form.iOperationID = 35010
+                Form.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Form.Show()
             End If
         Else

@@ -190,12 +190,12 @@ Partial Public Class MDIForm3
     Private Sub PRlEect(ByVal iFunID As Integer)
         ' Needs permission 35010 on this function. The window is shown only when GetInstance
         ' returns True, and it is named after the function ID.
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim oReleaseCapacity As New BasicEdit.RlElectWeight
                 oReleaseCapacity.Name = CStr(iFunID)
                 oReleaseCapacity.iFunctionID = iFunID
-                oReleaseCapacity.iOperationID = 35010
+                oReleaseCapacity.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(oReleaseCapacity, iFunID)
             End If
         Else
@@ -207,12 +207,12 @@ Partial Public Class MDIForm3
     ''' </summary>
     Private Sub PSetMemberAuto(ByVal iFunID As Integer)
         ' Same permission check and naming as PRlEect.
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim oSetLevel As New BasicEdit.SetMemberLevel
                 oSetLevel.Name = CStr(iFunID)
                 oSetLevel.iFunctionID = iFunID
-                oSetLevel.iOperationID = 35010
+                oSetLevel.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(oSetLevel, iFunID)
             End If
         Else

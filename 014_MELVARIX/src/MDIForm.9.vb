@@ -35,19 +35,19 @@ Partial Public Class MDIForm
     ''' Brings forward the open child window whose Name equals the mapped function ID and returns
     ''' True; returns False when none matches.
     ''' </summary>
-    Private Function PShowHider(ByVal sFuncID As Integer) As Boolean
-        Select Case sFuncID
+    Private Function PShowHider(ByVal iFuncID As Integer) As Boolean
+        Select Case iFuncID
             Case 80057      '仓库查询
-                sFuncID = 30101
+                iFuncID = 30101
             Case 80058      '查客户
-                sFuncID = 1101
+                iFuncID = 1101
             Case 80059      '查供应商
-                sFuncID = 1201
+                iFuncID = 1201
             Case 1000, 20016, 20017, 20018, 20019, 31210, 31215      '快捷管理
-                sFuncID = sFuncID & 99
+                iFuncID = iFuncID & 99
         End Select
         For i As Integer = 0 To Me.MdiChildren.Length - 1
-            If Me.MdiChildren(i).Name = CStr(sFuncID) Then
+            If Me.MdiChildren(i).Name = CStr(iFuncID) Then
                 Me.MdiChildren(i).WindowState = FormWindowState.Normal
                 Me.MdiChildren(i).Activate()
                 Return True
@@ -83,7 +83,7 @@ Partial Public Class MDIForm
         If UISupportForm.GetInstance(iFunctionID) Then
             Dim ofrmUnion As New BasicEdit.SalePromotionBill
             ofrmUnion.Name = iFunctionID
-            ofrmUnion.iOperationID = 35010
+            ofrmUnion.iOperationID = CommonMethod.EnumOprNo.iQuery
             ofrmUnion.iFunctionID = iFunctionID
             ofrmUnion.MdiParent = Me
             ofrmUnion.Show()

@@ -468,7 +468,7 @@ Partial Public Class MDIForm3
 
     Private Sub PShowGoodsRealize()
         ' Without permission 30625/35010 only message 60091 is shown.
-        If objClientData.PChkPower(30625, 35010) = False Then
+        If objClientData.PChkPower(30625, CommonMethod.EnumOprNo.iQuery) = False Then
             objmsg.PMsgIDFromXml(60091)
             Exit Sub
         End If
@@ -490,10 +490,10 @@ Partial Public Class MDIForm3
     ''' </summary>
     Private Sub lsvWarning_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lsvWarning.DoubleClick
         Dim dr, dr2 As DataRow
-        Dim iFunctionID As String
-        iFunctionID = lsvWarning.SelectedItems.Item(0).Tag
+        Dim sFunctionID As String
+        sFunctionID = lsvWarning.SelectedItems.Item(0).Tag
 
-        Select Case iFunctionID
+        Select Case sFunctionID
             Case 30631
                 oWarningDS = objClientData.PSelectByFields _
                     ("TWarningInform", "JPreDays, JRefreshInterval", " Where JFunctionID = 30631 and JUserID =" & ClientPara.iUserID)

@@ -282,26 +282,26 @@ Partial Public Class MDIForm3
         End If
     End Sub
 
-    Private Function PShowHider(ByVal sFuncID As Integer) As Boolean
+    Private Function PShowHider(ByVal iFuncID As Integer) As Boolean
         Dim iAdd As Integer
         ' This maps a menu ID to the Name its child form uses. 80057 to 80059 open home pages. The
         ' listed IDs append 99, so 20016 becomes 2001699.
-        Select Case sFuncID
+        Select Case iFuncID
             Case 80057
-                sFuncID = 30101 '主页权限
+                iFuncID = 30101 '主页权限
             Case 80058
-                sFuncID = 1101 '主页权限
+                iFuncID = 1101 '主页权限
             Case 80059
-                sFuncID = 1201 '主页权限
+                iFuncID = 1201 '主页权限
             Case 1000, 20016, 20017, 20018, 20019, 31210, 31215
-                sFuncID = sFuncID & 99
+                iFuncID = iFuncID & 99
         End Select
 
 
         ' True means an open child was restored and activated; False tells the caller to create
         ' one.
         For iAdd = 0 To MdiChildren.Length - 1
-            If MdiChildren(iAdd).Name = CStr(sFuncID) Then
+            If MdiChildren(iAdd).Name = CStr(iFuncID) Then
                 MdiChildren(iAdd).WindowState = FormWindowState.Normal
                 MdiChildren(iAdd).Activate()
                 Return True
@@ -370,7 +370,7 @@ Partial Public Class MDIForm3
             ofrmUnion = New SalePromotionBill
             ' The Name is set to the function ID so PShowHider can find the open form by it.
             ofrmUnion.Name = iFunctionID
-            ofrmUnion.iOperationID = 35010
+            ofrmUnion.iOperationID = CommonMethod.EnumOprNo.iQuery
 
             ofrmUnion.iFunctionID = iFunctionID
             PShowChildForm(ofrmUnion, iFunctionID)
@@ -383,7 +383,7 @@ Partial Public Class MDIForm3
 
             ofrmUnion = New AutoSellBill
             ofrmUnion.Name = iFunctionID
-            ofrmUnion.iOperationID = 35010
+            ofrmUnion.iOperationID = CommonMethod.EnumOprNo.iQuery
 
             ofrmUnion.iFunctionID = iFunctionID
             PShowChildForm(ofrmUnion, iFunctionID)

@@ -66,7 +66,7 @@ Partial Public Class MDIForm3
     Private Sub POpenSetIntegralRuleForm(ByVal iFunID As Integer)
         ' Rights are checked before the single-instance check. A refused user gets message
         ' 60091 and no window.
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = False Then Return
             Dim IntReag As New BasicEdit.SetIntegralRuleForm
             IntReag.Name = iFunID
@@ -82,7 +82,7 @@ Partial Public Class MDIForm3
     ''' 资金调整
     ''' </summary>
     Private Sub PPayCollectAcc(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = False Then Return
             Dim PayColl As New BasicEdit.PayCollectAccForm
             PayColl.Name = iFunID
@@ -95,7 +95,7 @@ Partial Public Class MDIForm3
     End Sub
 
     Private Sub POpenIniForm(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = False Then Return
             Dim IntReag As New BasicEdit.AccIniForm
             IntReag.Name = iFunID
@@ -114,7 +114,7 @@ Partial Public Class MDIForm3
             objmsg.PMsgIDFromXml(60132)
             Return
         End If
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = False Then Return
             Dim OrderFrom As BasicEdit.OrderBillForm
 
@@ -125,7 +125,7 @@ Partial Public Class MDIForm3
             OrderFrom = New BasicEdit.OrderBillForm
             OrderFrom.Name = iFunID
             OrderFrom.iFunctionID = iFunID
-            OrderFrom.iOperationID = 35010
+            OrderFrom.iOperationID = CommonMethod.EnumOprNo.iQuery
             PShowChildForm(OrderFrom, iFunID)
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -137,13 +137,13 @@ Partial Public Class MDIForm3
             objmsg.PMsgIDFromXml(60132)
             Return
         End If
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = False Then Return
             Dim OrderFrom As BasicEdit.ProductOrderBill
             OrderFrom = New BasicEdit.ProductOrderBill
             OrderFrom.Name = iFunID
             OrderFrom.iFunctionID = iFunID
-            OrderFrom.iOperationID = 35010
+            OrderFrom.iOperationID = CommonMethod.EnumOprNo.iQuery
             PShowChildForm(OrderFrom, iFunID)
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -155,12 +155,12 @@ Partial Public Class MDIForm3
             objmsg.PMsgIDFromXml(60132)
             Return
         End If
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = False Then Return
             Dim BasAutorepair As New BasicEdit.AutoRepairBill
 
             BasAutorepair.iFunctionID = iFunID
-            BasAutorepair.iOperationID = 35010
+            BasAutorepair.iOperationID = CommonMethod.EnumOprNo.iQuery
             PShowChildForm(BasAutorepair, iFunID)
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -173,11 +173,11 @@ Partial Public Class MDIForm3
             objmsg.PMsgIDFromXml(60132)
             Return
         End If
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = False Then Return
             Dim BasPurchasefrm As New BasicEdit.PurchSaleBillForm
             BasPurchasefrm.Name = iFunID
-            BasPurchasefrm.iOperationID = 35010
+            BasPurchasefrm.iOperationID = CommonMethod.EnumOprNo.iQuery
             BasPurchasefrm.iFunctionID = iFunID
             PShowChildForm(BasPurchasefrm, iFunID)
         Else
@@ -194,11 +194,11 @@ Partial Public Class MDIForm3
             objmsg.PMsgIDFromXml(60132)
             Return
         End If
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = False Then Return
             Dim BasPurchasefrm As New BasicEdit.PurchSaleBillForm
             BasPurchasefrm.Name = iFunID
-            BasPurchasefrm.iOperationID = 35010
+            BasPurchasefrm.iOperationID = CommonMethod.EnumOprNo.iQuery
             BasPurchasefrm.iFunctionID = iFunID
             BasPurchasefrm.Name = iFunID
             BasPurchasefrm.iPurchSaleMethod = iMethod
@@ -213,12 +213,12 @@ Partial Public Class MDIForm3
             objmsg.PMsgIDFromXml(60132)
             Return
         End If
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = False Then Return
             Dim InveSheetFrm As New BasicEdit.CostAdjBill
             InveSheetFrm.Name = iFunID
             InveSheetFrm.iFunctionID = iFunID
-            InveSheetFrm.iOperationID = 35010
+            InveSheetFrm.iOperationID = CommonMethod.EnumOprNo.iQuery
             PShowChildForm(InveSheetFrm, iFunID)
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -231,12 +231,12 @@ Partial Public Class MDIForm3
             objmsg.PMsgIDFromXml(60132)
             Return
         End If
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = False Then Return
             Dim InveSheetFrm As New BasicEdit.AdjBillForm
             InveSheetFrm.Name = iFunID
             InveSheetFrm.iFunctionID = iFunID
-            InveSheetFrm.iOperationID = 35010
+            InveSheetFrm.iOperationID = CommonMethod.EnumOprNo.iQuery
             PShowChildForm(InveSheetFrm, iFunID)
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -249,12 +249,12 @@ Partial Public Class MDIForm3
             objmsg.PMsgIDFromXml(60132)
             Return
         End If
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = False Then Return
             Dim InveSheetFrm As New BasicEdit.ShareBill
             InveSheetFrm.Name = iFunID
             InveSheetFrm.iFunctionID = iFunID
-            InveSheetFrm.iOperationID = 35010
+            InveSheetFrm.iOperationID = CommonMethod.EnumOprNo.iQuery
             PShowChildForm(InveSheetFrm, iFunID)
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -267,12 +267,12 @@ Partial Public Class MDIForm3
             objmsg.PMsgIDFromXml(60132)
             Return
         End If
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = False Then Return
             Dim InveSheetFrm As New BasicEdit.MoveBillForm
             InveSheetFrm.Name = iFunID
             InveSheetFrm.iFunctionID = iFunID
-            InveSheetFrm.iOperationID = 35010
+            InveSheetFrm.iOperationID = CommonMethod.EnumOprNo.iQuery
             PShowChildForm(InveSheetFrm, iFunID)
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -283,12 +283,12 @@ Partial Public Class MDIForm3
             objmsg.PMsgIDFromXml(60132)
             Return
         End If
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             If ClientShare.UISupportForm.GetInstance(iFuncID) = False Then Return
             Dim MoveOutInBillFrm As New BasicEdit.MoveOutInBillForm
             MoveOutInBillFrm.Name = iFuncID
             MoveOutInBillFrm.iFunctionID = iFuncID
-            MoveOutInBillFrm.iOperationID = 35010
+            MoveOutInBillFrm.iOperationID = CommonMethod.EnumOprNo.iQuery
             PShowChildForm(MoveOutInBillFrm, iFuncID)
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -299,14 +299,14 @@ Partial Public Class MDIForm3
             objmsg.PMsgIDFromXml(60132)
             Return
         End If
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             ' The instance check and the form name always use 1104, whatever ID comes in. The
             ' rights check, the function ID and PShowChildForm use the passed ID.
             If ClientShare.UISupportForm.GetInstance(1104) = False Then Return
             Dim InveSheetFrm As New BasicEdit.InventBillForm
             InveSheetFrm.Name = 1104
             InveSheetFrm.iFunctionID = iFunID
-            InveSheetFrm.iOperationID = 35010
+            InveSheetFrm.iOperationID = CommonMethod.EnumOprNo.iQuery
             PShowChildForm(InveSheetFrm, iFunID)
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -318,12 +318,12 @@ Partial Public Class MDIForm3
             objmsg.PMsgIDFromXml(60132)
             Return
         End If
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = False Then Return
             Dim InveSheetFrm As New BasicEdit.InventBillForm
             InveSheetFrm.Name = iFunID
             InveSheetFrm.iFunctionID = iFunID
-            InveSheetFrm.iOperationID = 35010
+            InveSheetFrm.iOperationID = CommonMethod.EnumOprNo.iQuery
             PShowChildForm(InveSheetFrm, iFunID)
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -334,13 +334,13 @@ Partial Public Class MDIForm3
             objmsg.PMsgIDFromXml(60132)
             Return
         End If
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = False Then Return
             Dim ConstructionFrom As New BasicEdit.ConstructionBillForm
 
             ConstructionFrom.Name = iFunID
             ConstructionFrom.iFunctionID = iFunID
-            ConstructionFrom.iOperationID = 35010
+            ConstructionFrom.iOperationID = CommonMethod.EnumOprNo.iQuery
             PShowChildForm(ConstructionFrom, iFunID)
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -353,12 +353,12 @@ Partial Public Class MDIForm3
         End If
         ' Rights, the instance check, the name and the function ID are fixed to 1403. The
         ' passed ID reaches only PShowChildForm.
-        If objClientData.PChkPower(1403, 35010) Then
+        If objClientData.PChkPower(1403, CommonMethod.EnumOprNo.iQuery) Then
             If ClientShare.UISupportForm.GetInstance(1403) = False Then Return
             Dim AdjFrm As New BasicEdit.InventTableForm
             AdjFrm.Name = 1403
             AdjFrm.iFunctionID = 1403
-            AdjFrm.iOperationID = 35010
+            AdjFrm.iOperationID = CommonMethod.EnumOprNo.iQuery
             PShowChildForm(AdjFrm, iFunID)
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -372,7 +372,7 @@ Partial Public Class MDIForm3
         End If
         ' Rights are checked under 1408, while the picker lists records under 1403. The passed
         ' ID is used only for the window opened after a row is chosen.
-        If objClientData.PChkPower(1408, 35010) Then
+        If objClientData.PChkPower(1408, CommonMethod.EnumOprNo.iQuery) Then
             Dim BrowseForm As New BasicEdit.BillBrowseForm
             BrowseForm.iFunctionID = 1403
             BrowseForm.iSeleType = 6
@@ -390,7 +390,7 @@ Partial Public Class MDIForm3
                 AdjFrm.iFunctionID = iFunID
                 ' Unlike every other window here, this one opens with operation 35020 rather
                 ' than 35010.
-                AdjFrm.iOperationID = 35020
+                AdjFrm.iOperationID = CommonMethod.EnumOprNo.iUpdate
                 ' The chosen row must carry a non-null JID, because CInt on DBNull throws.
                 AdjFrm.iJVID = CInt(dr("JID"))
                 PShowChildForm(AdjFrm, iFunID)
@@ -442,7 +442,7 @@ Partial Public Class MDIForm3
     End Sub
 
     Private Sub PSurePurchOrderBillQty(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             ' Passing True selects the two-argument overload with the "99" key. The plain
             ' single-argument browse window is not used.
             POpenBillBrowseForm(iFuncID, True)
@@ -452,7 +452,7 @@ Partial Public Class MDIForm3
 
     End Sub
     Private Sub PChkFillUpBill(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             POpenBillBrowseForm(iFuncID, True)
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -503,11 +503,11 @@ Partial Public Class MDIForm3
         ' A zero iUseAccClrBillID opens PayCollectBillForm with bStandard set. Any other value
         ' opens PayCollectBillByAccForm, and bStandard is not set on it.
         If ClientDataManage.ClientPara.iUseAccClrBillID = 0 Then
-            If objClientData.PChkPower(iFunID, 35010) Then
+            If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
                 If ClientShare.UISupportForm.GetInstance(iFunID) = False Then Return
                 Dim PayColl As New BasicEdit.PayCollectBillForm
                 PayColl.Name = iFunID
-                PayColl.iOperationID = 35010
+                PayColl.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PayColl.iFunctionID = iFunID
                 PayColl.bStandard = True
                 PShowChildForm(PayColl, iFunID)
@@ -515,11 +515,11 @@ Partial Public Class MDIForm3
                 objmsg.PMsgIDFromXml(60091)
             End If
         Else
-            If objClientData.PChkPower(iFunID, 35010) Then
+            If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
                 If ClientShare.UISupportForm.GetInstance(iFunID) = False Then Return
                 Dim PayColl As New BasicEdit.PayCollectBillByAccForm
                 PayColl.Name = iFunID
-                PayColl.iOperationID = 35010
+                PayColl.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PayColl.iFunctionID = iFunID
                 PShowChildForm(PayColl, iFunID)
             Else
@@ -551,11 +551,11 @@ Partial Public Class MDIForm3
 #Region " 采购退货 "
     Private Sub PAutoPurchOrderByTime(ByVal iFunID As Integer)
         ' There is no period check here, so this window opens whatever iJStateID holds.
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = False Then Return
             Dim PurchOrderForm As New BasicEdit.AutoPurchOrderForm
             PurchOrderForm.Name = iFunID
-            PurchOrderForm.iOperationID = 35010
+            PurchOrderForm.iOperationID = CommonMethod.EnumOprNo.iQuery
             PurchOrderForm.iFunctionID = iFunID
             PShowChildForm(PurchOrderForm, iFunID)
         Else
@@ -573,12 +573,12 @@ Partial Public Class MDIForm3
             objmsg.PMsgIDFromXml(60132)
             Return
         End If
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = False Then Return
             Dim ContractBill As New BasicEdit.ContractBillForm
             ContractBill.Name = iFunID
             ContractBill.iFunctionID = iFunID
-            ContractBill.iOperationID = 35010
+            ContractBill.iOperationID = CommonMethod.EnumOprNo.iQuery
             PShowChildForm(ContractBill, iFunID)
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -590,7 +590,7 @@ Partial Public Class MDIForm3
     Private Sub PSupClientGoodsPrice(ByVal iFunID As Integer)
         ' Rights, the instance key, the name and the function ID are fixed to 20021. The
         ' passed ID reaches only PShowChildForm.
-        If objClientData.PChkPower(20021, 35010) Then
+        If objClientData.PChkPower(20021, CommonMethod.EnumOprNo.iQuery) Then
             If ClientShare.UISupportForm.GetInstance(20021) = False Then Return
             Dim PrintBillSet As New BasicEdit.SetSupClientPriceForm
             PrintBillSet.Name = 20021
@@ -616,7 +616,7 @@ Partial Public Class MDIForm3
     ''' </summary>
     Private Sub PToNextMonth(ByVal iFuncID As Integer)
         ' Rights are always checked under 80004, whatever iFuncID is passed.
-        If objClientData.PChkPower(80004, 35010) Then
+        If objClientData.PChkPower(80004, CommonMethod.EnumOprNo.iQuery) Then
             ' The caption is rebuilt only when the carry-over returns True. It reads iCurYear
             ' and iCurMonth after the call, so it shows the period the data has moved to.
             If objClientData.PCarryOverToNextMonth Then

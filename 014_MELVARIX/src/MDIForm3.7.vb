@@ -19,7 +19,7 @@ Partial Public Class MDIForm3
 
 
     Private Sub PToLastMonth(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             If objClientData.PBackCarryOverToLastMonth() = True Then
                 ' The period caption is rebuilt from ClientPara only when the rollback reports
                 ' success. On failure the caption keeps its old period.
@@ -34,7 +34,7 @@ Partial Public Class MDIForm3
     '显示日记帐 
     Private Sub PDailyBook(ByVal iFunID As Integer)
 
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             ' A new window is built only when GetInstance returns True. Otherwise no new form is
             ' created. The form name is set to the same function ID passed to GetInstance and
             ' PShowChildForm.
@@ -95,7 +95,7 @@ Partial Public Class MDIForm3
 
     '设置柜台信息：显示名称、设置快捷方式名 
     Public Sub PSetPosPara(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then '是否有子控件存在
                 Dim oSetPosParaForm As New BasicEdit.SetPosParaForm
                 oSetPosParaForm.Name = iFunID
@@ -108,7 +108,7 @@ Partial Public Class MDIForm3
     End Sub
     '重设成本价
     Public Sub PReSetCostPrice(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then '是否有子控件存在
                 Dim oSetPosParaForm As New BasicEdit.ReSetCostPrice
                 oSetPosParaForm.Name = iFunID
@@ -129,7 +129,7 @@ Partial Public Class MDIForm3
             Exit Sub
         End If
 
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             ' Day-end close is the only action here that asks for confirmation before acting. The
             ' server-close and auto-build actions below run as soon as the rights check passes.
             If objmsg.PMsgAskForYesOrNo(60930) Then
@@ -197,13 +197,13 @@ Partial Public Class MDIForm3
         End If
 
 
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim frmColourBill As New IncomeExpensesBillForm
                 frmColourBill.Name = iFunID
                 ' The operation ID given to the form matches the 35010 used in the rights check
                 ' above.
-                frmColourBill.iOperationID = 35010
+                frmColourBill.iOperationID = CommonMethod.EnumOprNo.iQuery
                 frmColourBill.iFunctionID = iFunID
                 PShowChildForm(frmColourBill, iFunID)
             End If
@@ -245,11 +245,11 @@ Partial Public Class MDIForm3
             Exit Sub
         End If
 
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim frmColourBill As New BankIOBillForm
                 frmColourBill.Name = iFunID
-                frmColourBill.iOperationID = 35010
+                frmColourBill.iOperationID = CommonMethod.EnumOprNo.iQuery
                 frmColourBill.iFunctionID = iFunID
                 PShowChildForm(frmColourBill, iFunID)
             End If
@@ -270,7 +270,7 @@ Partial Public Class MDIForm3
     '银行设置
     Private Sub PBank(ByVal iFunID As Integer)
 
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then '是否有子控件存在
                 Dim oBrowsLookupForm As New BankBrowseForm
                 oBrowsLookupForm.Name = iFunID
@@ -287,7 +287,7 @@ Partial Public Class MDIForm3
     End Sub
     '设置部门价
     Private Sub PSetDeptPrice(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then '是否有子控件存在
                 Dim oSetDeptPriceForm As New SetDeptPriceForm
                 oSetDeptPriceForm.Name = iFunID
@@ -342,12 +342,12 @@ Partial Public Class MDIForm3
     End Sub
     '设置进销存告警阀值
     Private Sub PSetInformTxt(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim oSetInformBasicForm As New SetInformBasicForm
                 oSetInformBasicForm.Name = iFunID
                 oSetInformBasicForm.iFunctionID = iFunID
-                oSetInformBasicForm.iOperationID = 35010
+                oSetInformBasicForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(oSetInformBasicForm, iFunID) '显示子控件  
             End If
         Else
@@ -356,7 +356,7 @@ Partial Public Class MDIForm3
     End Sub
     '关闭进销存服务
     Private Sub PCloseServer(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             ' The server is closed as soon as the rights check passes, with no confirmation asked.
             objClientData.PCloseRalraRix()
         Else
@@ -367,7 +367,7 @@ Partial Public Class MDIForm3
     End Sub
     '发送电子邮件
     Private Sub PSendMail(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             Dim oSendMail As SendMailForm
             ' The mail form comes from getMyInstance rather than New, so repeated calls reuse one
             ' instance. It is shown modally outside the child-window tracking.
@@ -381,12 +381,12 @@ Partial Public Class MDIForm3
     End Sub
     '每天每人销售与提成
     Private Sub PPerSalePerPresent(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim oPerSalePerPresentForm As New PerSalePerPresentForm
                 oPerSalePerPresentForm.Name = iFunID
                 oPerSalePerPresentForm.iFunctionID = iFunID  '功能编号
-                oPerSalePerPresentForm.iOperationID = 35010
+                oPerSalePerPresentForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 oPerSalePerPresentForm.bStandard = True
                 PShowChildForm(oPerSalePerPresentForm, iFunID) '显示子控件 
             End If
@@ -396,11 +396,11 @@ Partial Public Class MDIForm3
     End Sub
     '银行转账
     Private Sub PBankTransBill(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim frmColourBill As New BankTransBillForm
                 frmColourBill.Name = iFunID
-                frmColourBill.iOperationID = 35010
+                frmColourBill.iOperationID = CommonMethod.EnumOprNo.iQuery
                 frmColourBill.iFunctionID = iFunID
                 PShowChildForm(frmColourBill, iFunID)
             End If
@@ -422,14 +422,14 @@ Partial Public Class MDIForm3
     '往部门分配单
     Private Sub PDeptAllotOrder(ByVal iFunID As Integer)
 
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             ' The open-instance check and the form name use the fixed ID 30070, not iFunID. The
             ' rights check, iFunctionID and PShowChildForm use iFunID.
             If UISupportForm.GetInstance(30070) Then
                 Dim frmColourBill As New DeptAllotOrderForm
                 frmColourBill.Name = 30070
                 frmColourBill.iFunctionID = iFunID
-                frmColourBill.iOperationID = 35010
+                frmColourBill.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(frmColourBill, iFunID)
             End If
         Else
@@ -438,12 +438,12 @@ Partial Public Class MDIForm3
     End Sub
     '供应商代销期初
     Private Sub PPurcherPeriod(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim frmColourBill As New SupPurcherPeriodForm
                 frmColourBill.Name = iFunID
                 frmColourBill.iFunctionID = iFunID
-                frmColourBill.iOperationID = 35010
+                frmColourBill.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(frmColourBill, iFunID)
             End If
         Else
@@ -452,12 +452,12 @@ Partial Public Class MDIForm3
     End Sub
     '提成自动分摊
     Private Sub PAllotPara(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim oAutoAllot As New AutoAllotParaForm
                 oAutoAllot.Name = iFunID
                 oAutoAllot.iFunctionID = iFunID
-                oAutoAllot.iOperationID = 35010
+                oAutoAllot.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(oAutoAllot, iFunID)
             End If
         Else
@@ -467,7 +467,7 @@ Partial Public Class MDIForm3
     '自动补货份数
     '自动生成退货单
     Private Sub PAutoRepairGoods(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             ' The bill is built as soon as the rights check passes, with no confirmation.
             ' PAutoAllotGoods and PAutoBuildOrdGoods follow the same pattern.
             objClientData.PAutobuildRepairBill()
@@ -477,7 +477,7 @@ Partial Public Class MDIForm3
     End Sub
     '自动生成调拨单数据
     Private Sub PAutoAllotGoods(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             objClientData.PAutobuildAllotBill()
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -485,7 +485,7 @@ Partial Public Class MDIForm3
     End Sub
     '自动生成采购订单
     Private Sub PAutoBuildOrdGoods(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             objClientData.PAutoBuildPurchOrderBill()
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -493,7 +493,7 @@ Partial Public Class MDIForm3
     End Sub
     '--检查导入商品条码
     Private Sub mnuCheckProdCode(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             ' This form is shown modally with no open-instance check, so it cannot be opened twice
             ' at once.
             Dim ofrm As New CheckProdCodeForm
@@ -506,7 +506,7 @@ Partial Public Class MDIForm3
     End Sub
     '--售卡前的初始信息
     Private Sub mnuSaveCardIni(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim oSaveCardIniForm As New SaveCardIniForm
                 oSaveCardIniForm.Name = iFunID
@@ -519,12 +519,12 @@ Partial Public Class MDIForm3
     End Sub
     '定制卡售卡设置
     Private Sub mnuSaveCardFillValue(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim oFillSaveCardValue As New FillSaveCardValueForm
                 oFillSaveCardValue.Name = iFunID
                 oFillSaveCardValue.iFunctionID = iFunID
-                oFillSaveCardValue.iOperationID = 35010
+                oFillSaveCardValue.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(oFillSaveCardValue, iFunID)
             End If
         Else
@@ -534,11 +534,11 @@ Partial Public Class MDIForm3
 
     '进销存告警窗体
     Private Sub mnuWarningInform(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim oWarningInformForm As New WarningInform
                 oWarningInformForm.Name = iFunID
-                oWarningInformForm.iOperationID = 35010
+                oWarningInformForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 oWarningInformForm.iFunctionID = iFunID
                 PShowChildForm(oWarningInformForm, iFunID)
             End If
@@ -548,7 +548,7 @@ Partial Public Class MDIForm3
     End Sub
     '商品类别折扣
     Private Sub mnuGoodsSortDisc(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim oGoodsClassDiscForm As New GoodsClassDiscForm
                 oGoodsClassDiscForm.Name = iFunID
@@ -560,7 +560,7 @@ Partial Public Class MDIForm3
         End If
     End Sub
     Private Sub PReplacePassWord(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             ' This screen checks for an open instance through UIUser rather than UISupportForm. It
             ' then opens modally, not as a child window.
             If UIUser.GetInstance(iFuncID) Then
@@ -605,7 +605,7 @@ Partial Public Class MDIForm3
     End Sub
     '更换录入员
     Private Sub PReplaceInput(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             Dim oUser As New UIUser
             ' Switching the entry user is refused while any window tracked by UISupportForm or
             ' UIUser is still open. Those windows were opened under the current user, so they must
@@ -629,7 +629,7 @@ Partial Public Class MDIForm3
     Private Sub PMemberGradeSystem()
         ' The function ID is fixed at 30052 for the rights check, the instance check and the form
         ' name, so this routine takes no parameter.
-        If objClientData.PChkPower(30052, 35010) Then
+        If objClientData.PChkPower(30052, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(30052) Then
                 Dim frmIntegralGradeForm As New IntegralGradeForm
                 frmIntegralGradeForm.Name = 30052
@@ -644,7 +644,7 @@ Partial Public Class MDIForm3
     Private Sub PBarCodePrint()
         ' The function ID is fixed at 20040 for the rights check, the instance check and the form
         ' name.
-        If objClientData.PChkPower(20040, 35010) Then
+        If objClientData.PChkPower(20040, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(20040) Then
                 Dim ofrm As New BarCodePrintForm()
                 ofrm.Name = 20040
@@ -656,7 +656,7 @@ Partial Public Class MDIForm3
     End Sub
     '会员卡初始信息设置
     Private Sub mnuMemberCardIni(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim ofrm As New BasicEdit.MemberCardIniForm
                 ofrm.Name = iFunID
@@ -670,12 +670,12 @@ Partial Public Class MDIForm3
 
     '会员卡充值
     Private Sub mnuMemCardInOut(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim ofrm As New BasicEdit.MemCardInOut
                 ofrm.Name = iFunID
                 ofrm.iFunctionID = iFunID
-                ofrm.iOperationID = 35010
+                ofrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(ofrm, iFunID)
             End If
         Else
@@ -685,12 +685,12 @@ Partial Public Class MDIForm3
 
     '进销存入库登记
     Private Sub PShowInvoiceRegForm(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim ofrm As New InvoiceRegBillform
                 ofrm.Name = iFunID
                 ofrm.iFunctionID = iFunID
-                ofrm.iOperationID = 35010
+                ofrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(ofrm, iFunID)
             End If
         Else
@@ -700,12 +700,12 @@ Partial Public Class MDIForm3
     '业务员提成设置
 
     Private Sub PSetBusCommission(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) Then
                 Dim ofrm As New BasicEdit.SetBusCommission
                 ofrm.Name = iFunID
                 ofrm.iFunctionID = iFunID
-                ofrm.iOperationID = 35010
+                ofrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(ofrm, iFunID)
             End If
         Else

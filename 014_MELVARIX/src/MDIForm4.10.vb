@@ -8,12 +8,12 @@ Partial Public Class MDIForm4
     Inherits ImeForm
 
     Private Sub PSetGoods_Show(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             Dim objForm As New IntegralCash
             objForm.iFunID = 35020
             objForm.iFunctionID = iFuncID
             objForm.Name = iFuncID
-            objForm.iOperationID = 35010
+            objForm.iOperationID = CommonMethod.EnumOprNo.iQuery
             PShowChildForm(objForm, iFuncID)
         Else
             objmsg.PMsgIDFromXml(60091)

@@ -260,32 +260,32 @@ Partial Public Class MDIForm4
         End If
     End Sub
 
-    Private Function PShowHider(ByVal sFuncID As Integer) As Boolean
+    Private Function PShowHider(ByVal iFuncID As Integer) As Boolean
         ' The three pseudo IDs raised from the tree map to the function IDs their child forms are
         ' named by.
-        If sFuncID = 80057 Then
-            sFuncID = 30101
-        ElseIf sFuncID = 80058 Then
-            sFuncID = 1101
-        ElseIf sFuncID = 80059 Then
-            sFuncID = 1201
+        If iFuncID = 80057 Then
+            iFuncID = 30101
+        ElseIf iFuncID = 80058 Then
+            iFuncID = 1101
+        ElseIf iFuncID = 80059 Then
+            iFuncID = 1201
         Else
-            Select Case sFuncID
+            Select Case iFuncID
                 Case 1000, 20016, 20017, 20018, _
                     20019, 31210, 31215
                     ' This appends the digits 99, so 1000 becomes 100099. Child forms for these
                     ' functions are looked up under the longer name.
-                    sFuncID = sFuncID & 99
+                    iFuncID = iFuncID & 99
 
             End Select
         End If
 
-        For n_i4Index As Integer = 0 To MdiChildren.Length - 1
+        For i As Integer = 0 To MdiChildren.Length - 1
             ' The Name string is compared with the Integer ID, so a child form must be named with
             ' the plain function number to be found.
-            If Me.MdiChildren(n_i4Index).Name = sFuncID Then
-                Me.MdiChildren(n_i4Index).WindowState = FormWindowState.Normal '显示及放到最前面
-                Me.MdiChildren(n_i4Index).Activate()
+            If Me.MdiChildren(i).Name = iFuncID Then
+                Me.MdiChildren(i).WindowState = FormWindowState.Normal '显示及放到最前面
+                Me.MdiChildren(i).Activate()
                 Return True
             End If
         Next

@@ -12,7 +12,7 @@ Partial Public Class MDIForm4
 
     Private Sub PShowGoodsInfo(ByVal iOperID As System.Int32)
 
-        If objClientData.PChkPower(iOperID, 35010) = True Then
+        If objClientData.PChkPower(iOperID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iOperID) = True Then
                 Dim uGoodsInfo As New ClientShare.GoodsInfo()
                 Me.AddOwnedForm(uGoodsInfo)
@@ -24,7 +24,7 @@ Partial Public Class MDIForm4
 
     Private Sub PShowReal(ByVal iFuncID As Int32)
 
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             Dim objRealizePrizeForm As New BasicEdit.RealizePrizeForm
             objRealizePrizeForm.iFunctionID = iFuncID
             objRealizePrizeForm.ShowDialog()
@@ -34,7 +34,7 @@ Partial Public Class MDIForm4
     End Sub
     Private Sub PSetExcelBill(ByVal iFuncID As Int32)
 
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             Dim uExcelStyleForm As New BasicEdit.frmExcelStyle
             uExcelStyleForm.iFunctionID = iFuncID
             uExcelStyleForm.ShowDialog()
@@ -44,10 +44,10 @@ Partial Public Class MDIForm4
         End If
     End Sub
     Private Sub PCustomFieldsName(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             Dim uCustomFieldsNameForm As New BasicEdit.CustomFieldsName
 
-            uCustomFieldsNameForm.iFunctionID = 30186
+            uCustomFieldsNameForm.iFunctionID = CommonMethod.EnumFunNo.iCustomField
             uCustomFieldsNameForm.ShowDialog()
             uCustomFieldsNameForm.Dispose()
 
@@ -57,7 +57,7 @@ Partial Public Class MDIForm4
     End Sub
     Private Sub PBasicSort(ByVal iFunID As Integer)
 
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
 
             If UISupportForm.GetInstance(iFunID) = True Then
 
@@ -72,7 +72,7 @@ Partial Public Class MDIForm4
 
     End Sub
     Private Sub PBasicSortForm(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
 
                 Dim uBasicSort As New BasicSortForm
@@ -85,11 +85,11 @@ Partial Public Class MDIForm4
         End If
     End Sub
     Private Sub PSettlement(ByVal ifuncid As Integer)
-        If objClientData.PChkPower(ifuncid, 35010) = True Then
+        If objClientData.PChkPower(ifuncid, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(ifuncid) = True Then
                 Dim uSetmentForm As New SettlementForm
                 uSetmentForm.Name = ifuncid
-                uSetmentForm.iOperationID = 35010
+                uSetmentForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 uSetmentForm.iFunctionID = ifuncid
                 PShowChildForm(uSetmentForm, ifuncid)
             End If
@@ -100,11 +100,11 @@ Partial Public Class MDIForm4
     End Sub
 
     Private Sub PMemberCardReplace(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFuncID) = True Then
                 Dim uFrm As New MemberCardReplace
                 uFrm.Name = iFuncID
-                uFrm.iOperationID = 35010
+                uFrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 uFrm.iFunctionID = iFuncID
                 PShowChildForm(uFrm, iFuncID)
             End If
@@ -128,12 +128,12 @@ Partial Public Class MDIForm4
 
     End Sub
     Private Sub PShowCardReplace(ByVal iFuncID As Int32)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFuncID) Then
                 '会员卡遗失
                 Dim frmObj As New MemberCardReplace
                 frmObj.Name = iFuncID
-                frmObj.iOperationID = 35010
+                frmObj.iOperationID = CommonMethod.EnumOprNo.iQuery
 
                 frmObj.iFunctionID = iFuncID
                 PShowChildForm(frmObj, iFuncID)
@@ -144,11 +144,11 @@ Partial Public Class MDIForm4
         End If
     End Sub
     Private Sub PShowSettlementBill(ByVal iFuncID As Int32)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim frmObj As New SettleBill
                 frmObj.Name = iFuncID
-                frmObj.iOperationID = 35010
+                frmObj.iOperationID = CommonMethod.EnumOprNo.iQuery
 
                 frmObj.iFunctionID = iFuncID
                 PShowChildForm(frmObj, iFuncID)
@@ -159,11 +159,11 @@ Partial Public Class MDIForm4
         End If
     End Sub
     Private Sub PShowMarketRecordForm(ByVal iFuncID As Int32)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim frmObj As New MarketRecord
                 frmObj.Name = iFuncID
-                frmObj.iOperationID = 35010
+                frmObj.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(frmObj, iFuncID)
             End If
 
@@ -172,11 +172,11 @@ Partial Public Class MDIForm4
         End If
     End Sub
     Private Sub PShowVerifyBillForm(ByVal iFuncID As Int32)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim frmObj As New VerifyBillForm
                 frmObj.Name = iFuncID
-                frmObj.iOperationID = 35010
+                frmObj.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(frmObj, iFuncID)
             End If
 
@@ -185,11 +185,11 @@ Partial Public Class MDIForm4
         End If
     End Sub
     Private Sub PShowClrShiftForm(ByVal iFuncID As Int32)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim frmObj As New ClrShiftForm
                 frmObj.Name = iFuncID
-                frmObj.iOperationID = 35010
+                frmObj.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(frmObj, iFuncID)
             End If
 
@@ -212,7 +212,7 @@ Partial Public Class MDIForm4
     End Sub
 
     Public Sub PUserMana(ByVal iFuncID As Int32)
-        If objClientData.PChkPower(80105, 35010) = True Then
+        If objClientData.PChkPower(80105, CommonMethod.EnumOprNo.iQuery) = True Then
             If UserManage.UIUser.GetInstance(80105) = True Then
                 '用户权限
                 Dim objCata As New UserManage.UserManageForm
@@ -227,7 +227,7 @@ Partial Public Class MDIForm4
     End Sub
     Private Sub PUseChkBillBrowseForm(ByVal iFuncID As System.Int32)
 
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
 
             If UISupportForm.GetInstance(CType(CType(iFuncID, String) & 99, Integer)) = True Then
 
@@ -249,11 +249,11 @@ Partial Public Class MDIForm4
             Exit Sub
         End If
 
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim frmAcc As InOneAccBillForm = New InOneAccBillForm
                 frmAcc.Name = iFunID
-                frmAcc.iOperationID = 35010
+                frmAcc.iOperationID = CommonMethod.EnumOprNo.iQuery
                 frmAcc.iFunctionID = iFunID
                 PShowChildForm(frmAcc, iFunID)
             End If
@@ -281,11 +281,11 @@ Partial Public Class MDIForm4
             objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim fmInputInventory As InputInventQtyForm = New InputInventQtyForm
                 fmInputInventory.Name = iFunID
-                fmInputInventory.iOperationID = 35010
+                fmInputInventory.iOperationID = CommonMethod.EnumOprNo.iQuery
                 fmInputInventory.iFunctionID = iFunID
                 PShowChildForm(fmInputInventory, iFunID)
             End If
@@ -294,7 +294,7 @@ Partial Public Class MDIForm4
         End If
     End Sub
     Private Sub POpenSaveCardPutOutForm(ByVal iFuncID As Int32)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim fmObj As New SaveCardPutOutForm
                 fmObj.Name = iFuncID
@@ -313,12 +313,12 @@ Partial Public Class MDIForm4
             Exit Sub
         End If
 
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim objQuotation As QuotationBillForm = New QuotationBillForm
                 objQuotation.Name = iFunID
                 objQuotation.iFunctionID = iFunID
-                objQuotation.iOperationID = 35010
+                objQuotation.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(objQuotation, iFunID)
             End If
         Else
@@ -332,11 +332,11 @@ Partial Public Class MDIForm4
     End Sub
 
     Private Sub PSendSMMessage(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFuncID) = True Then
                 Dim fmSMSend As SMSend = New SMSend
                 fmSMSend.Name = iFuncID
-                fmSMSend.iOperationID = 35010
+                fmSMSend.iOperationID = CommonMethod.EnumOprNo.iQuery
                 fmSMSend.iFunctionID = iFuncID
                 PShowChildForm(fmSMSend, iFuncID)
             End If
@@ -346,11 +346,11 @@ Partial Public Class MDIForm4
     End Sub
 
     Private Sub PMessageAccount(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFuncID) = True Then
                 Dim fmSMAccount As SMAccount = New SMAccount
                 fmSMAccount.Name = iFuncID
-                fmSMAccount.iOperationID = 35010
+                fmSMAccount.iOperationID = CommonMethod.EnumOprNo.iQuery
                 fmSMAccount.iFunctionID = iFuncID
                 PShowChildForm(fmSMAccount, iFuncID)
             End If
@@ -360,7 +360,7 @@ Partial Public Class MDIForm4
     End Sub
 
     Private Sub POpenBasicForm(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
 
             If UISupportForm.GetInstance(iFunID) = True Then
 
@@ -375,7 +375,7 @@ Partial Public Class MDIForm4
     End Sub
 
     Private Sub POpenBasicFormByDept(ByVal iFunID As Integer, ByVal myChooseType As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
 
             If myChooseType = 1 Then
 
@@ -405,7 +405,7 @@ Partial Public Class MDIForm4
     End Sub
 
     Private Sub POpenTAuxClassForm(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
 
             If UISupportForm.GetInstance(iFunID) = True Then
 
@@ -460,7 +460,7 @@ Partial Public Class MDIForm4
         End If
     End Sub
     Private Sub POpenSettlementForm(ByVal iFuncID As Int32)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim fmSettlement As New SettlementForm
                 fmSettlement.Name = iFuncID
@@ -513,7 +513,7 @@ Partial Public Class MDIForm4
     End Sub
 
     Private Sub POpenSetIntegralRuleForm(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
 
             If UISupportForm.GetInstance(iFunID) = True Then
 
@@ -528,7 +528,7 @@ Partial Public Class MDIForm4
     End Sub
 
     Private Sub PPayCollectAcc(ByVal iFuncID As Int32)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFuncID) = True Then
                 Dim fmObj As New PayCollectAccForm
                 fmObj.Name = iFuncID
@@ -542,7 +542,7 @@ Partial Public Class MDIForm4
     End Sub
 
     Private Sub POpenIniForm(ByVal iFunID As Int32)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim fmAccIni As AccIniForm = New AccIniForm
                 fmAccIni.Name = iFunID
@@ -559,12 +559,12 @@ Partial Public Class MDIForm4
             Exit Sub
         End If
 
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim objForm As OrderBillForm = New OrderBillForm
                 objForm.Name = iFunID
                 objForm.iFunctionID = iFunID
-                objForm.iOperationID = 35010
+                objForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(objForm, iFunID)
             End If
         Else
@@ -579,11 +579,11 @@ Partial Public Class MDIForm4
             Exit Sub
         End If
 
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim objForm As PurchSaleBillForm = New PurchSaleBillForm
                 objForm.Name = iFunID
-                objForm.iOperationID = 35010
+                objForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 objForm.iFunctionID = iFunID
                 PShowChildForm(objForm, iFunID)
             End If
@@ -598,11 +598,11 @@ Partial Public Class MDIForm4
             Exit Sub
         End If
 
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim objForm As PurchSaleBillForm = New PurchSaleBillForm
                 objForm.Name = iFunID
-                objForm.iOperationID = 35010
+                objForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 objForm.iFunctionID = iFunID
                 objForm.Name = iFunID
                 objForm.iPurchSaleMethod = iMethod
@@ -619,12 +619,12 @@ Partial Public Class MDIForm4
             Exit Sub
         End If
 
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim objForm As AdjBillForm = New AdjBillForm
                 objForm.Name = iFunID
                 objForm.iFunctionID = iFunID
-                objForm.iOperationID = 35010
+                objForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(objForm, iFunID)
             End If
         Else

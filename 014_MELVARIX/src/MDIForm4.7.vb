@@ -24,14 +24,14 @@ Partial Public Class MDIForm4
         End If
         ' The same operation code is checked here and given to the form as iOperationID, so the
         ' rights check and the form agree on the operation.
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             ' A new window is built only when GetInstance returns True for this key. The same key
             ' is then given to the form as its Name.
             If UISupportForm.GetInstance(iFunID) Then
                 Dim objMoveBillForm As New MoveBillForm
                 objMoveBillForm.Name = iFunID
                 objMoveBillForm.iFunctionID = iFunID
-                objMoveBillForm.iOperationID = 35010
+                objMoveBillForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Me.PShowChildForm(objMoveBillForm, iFunID)
             End If
         Else
@@ -43,12 +43,12 @@ Partial Public Class MDIForm4
             objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim objMoveBillForm As New MoveOutInBillForm
                 objMoveBillForm.Name = iFuncID
                 objMoveBillForm.iFunctionID = iFuncID
-                objMoveBillForm.iOperationID = 35010
+                objMoveBillForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Me.PShowChildForm(objMoveBillForm, iFuncID)
             End If
         Else
@@ -61,7 +61,7 @@ Partial Public Class MDIForm4
             objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             ' The instance check and the form Name use the fixed key 1104, not iFuncID. Every
             ' function routed here therefore shares one window slot, while iFunctionID and
             ' PShowChildForm still get the caller's ID.
@@ -69,7 +69,7 @@ Partial Public Class MDIForm4
                 Dim objLongBillForm As New InventBillForm
                 objLongBillForm.Name = 1104
                 objLongBillForm.iFunctionID = iFuncID
-                objLongBillForm.iOperationID = 35010
+                objLongBillForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Me.PShowChildForm(objLongBillForm, iFuncID)
             End If
         Else
@@ -82,12 +82,12 @@ Partial Public Class MDIForm4
             objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim objLongBillForm As New InventBillForm
                 objLongBillForm.Name = iFuncID
                 objLongBillForm.iFunctionID = iFuncID
-                objLongBillForm.iOperationID = 35010
+                objLongBillForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Me.PShowChildForm(objLongBillForm, iFuncID)
             End If
         Else
@@ -100,12 +100,12 @@ Partial Public Class MDIForm4
             objmsg.PMsgIDFromXml(60132) '系统未完成，然后科目初始化，不能使用单据输入及以上功能；
             Exit Sub
         End If
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim objConstructionBillForm As New ConstructionBillForm
                 objConstructionBillForm.Name = iFuncID
                 objConstructionBillForm.iFunctionID = iFuncID
-                objConstructionBillForm.iOperationID = 35010
+                objConstructionBillForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Me.PShowChildForm(objConstructionBillForm, iFuncID)
             End If
         Else
@@ -123,12 +123,12 @@ Partial Public Class MDIForm4
         End If
         ' Rights, instance key, Name and iFunctionID all use 1403. iFuncID only reaches
         ' PShowChildForm.
-        If objClientData.PChkPower(1403, 35010) Then
+        If objClientData.PChkPower(1403, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(1403) Then
                 Dim objInvntTableForm As New InventTableForm
                 objInvntTableForm.Name = 1403
                 objInvntTableForm.iFunctionID = 1403
-                objInvntTableForm.iOperationID = 35010
+                objInvntTableForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Me.PShowChildForm(objInvntTableForm, iFuncID)
             End If
         Else
@@ -143,7 +143,7 @@ Partial Public Class MDIForm4
         End If
         ' Rights are checked on 1408, but the picker lists function 1403 bills. The chosen bill is
         ' then opened in InventTableForm with operation 35020 and its JID.
-        If objClientData.PChkPower(1408, 35010) Then
+        If objClientData.PChkPower(1408, CommonMethod.EnumOprNo.iQuery) Then
             Dim objInvntBill As New BillBrowseForm
             objInvntBill.iFunctionID = 1403
             objInvntBill.iSeleType = 6
@@ -159,7 +159,7 @@ Partial Public Class MDIForm4
                     Dim objInvntTableForm As New InventTableForm
                     objInvntTableForm.Name = iFuncID
                     objInvntTableForm.iFunctionID = iFuncID
-                    objInvntTableForm.iOperationID = 35020
+                    objInvntTableForm.iOperationID = CommonMethod.EnumOprNo.iUpdate
                     objInvntTableForm.iJVID = aiBillRow("JID")
                     Me.PShowChildForm(objInvntTableForm, iFuncID)
                 End If
@@ -210,7 +210,7 @@ Partial Public Class MDIForm4
 
 #Region "采购订单、销售订单、报价单、补货单、组装单，只能录入数量"
     Private Sub PSurePurchOrderBillQty(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             ' Picks the two-argument overload, whose window key ends in 99. There is no
             ' setup-state check on this path.
             Me.POpenBillBrowseForm(iFuncID, True)
@@ -219,7 +219,7 @@ Partial Public Class MDIForm4
         End If
     End Sub
     Private Sub PChkFillUpBill(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             Me.POpenBillBrowseForm(iFuncID, True)
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -272,11 +272,11 @@ Partial Public Class MDIForm4
         ' A nonzero iUseAccClrBillID switches entry to PayCollectBillByAccForm under the same
         ' window key and rights check.
         If ClientDataManage.ClientPara.iUseAccClrBillID = 0 Then
-            If objClientData.PChkPower(iFunID, 35010) Then
+            If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
                 If UISupportForm.GetInstance(iFunID) Then
                     Dim objPayCollectBill As New PayCollectBillForm
                     objPayCollectBill.Name = iFunID
-                    objPayCollectBill.iOperationID = 35010
+                    objPayCollectBill.iOperationID = CommonMethod.EnumOprNo.iQuery
                     objPayCollectBill.iFunctionID = iFunID
                     Me.PShowChildForm(objPayCollectBill, iFunID)
                 End If
@@ -284,11 +284,11 @@ Partial Public Class MDIForm4
                 objmsg.PMsgIDFromXml(60091)
             End If
         Else
-            If objClientData.PChkPower(iFunID, 35010) Then
+            If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
                 If UISupportForm.GetInstance(iFunID) Then
                     Dim objPayCollectBill As New PayCollectBillByAccForm
                     objPayCollectBill.Name = iFunID
-                    objPayCollectBill.iOperationID = 35010
+                    objPayCollectBill.iOperationID = CommonMethod.EnumOprNo.iQuery
                     objPayCollectBill.iFunctionID = iFunID
                     Me.PShowChildForm(objPayCollectBill, iFunID)
                 End If
@@ -325,11 +325,11 @@ Partial Public Class MDIForm4
 #Region "自动生成采购订单"
     ''根据时间自动生成采购订单
     Private Sub PAutoPurchOrderByTime(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim objAutoOrderForm As New AutoPurchOrderForm
                 objAutoOrderForm.Name = iFuncID
-                objAutoOrderForm.iOperationID = 35010
+                objAutoOrderForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 objAutoOrderForm.iFunctionID = iFuncID
                 Me.PShowChildForm(objAutoOrderForm, iFuncID)
             End If
@@ -347,12 +347,12 @@ Partial Public Class MDIForm4
             objmsg.PMsgIDFromXml(60132) '系统未完成，然后科目初始化，不能使用单据输入及以上功能；
             Exit Sub
         End If
-        If objClientData.PChkPower(iFunID, 35010) Then '具有权限
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then '具有权限
             If UISupportForm.GetInstance(iFunID) Then
                 Dim objPORD As New ContractBillForm
                 objPORD.Name = iFunID
                 objPORD.iFunctionID = iFunID
-                objPORD.iOperationID = 35010
+                objPORD.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Me.PShowChildForm(objPORD, iFunID)
             End If
         Else
@@ -363,7 +363,7 @@ Partial Public Class MDIForm4
     Private Sub PSupClientGoodsPrice(ByVal iFuncID As Integer)
         ' The fixed ID 20021 is used for rights, key, Name and function, whatever iFuncID is
         ' passed.
-        If objClientData.PChkPower(20021, 35010) Then '具有权限
+        If objClientData.PChkPower(20021, CommonMethod.EnumOprNo.iQuery) Then '具有权限
             If UISupportForm.GetInstance(20021) Then
                 Dim objForm As New SetSupClientPriceForm
                 objForm.Name = 20021
@@ -378,7 +378,7 @@ Partial Public Class MDIForm4
     Private Sub PToNextMonth(ByVal iFuncID As Integer)
         ' Carrying forward always checks rights on 80004, whatever iFuncID is passed. Carrying
         ' back checks the caller's iFuncID.
-        If objClientData.PChkPower(80004, 35010) Then '具有权限
+        If objClientData.PChkPower(80004, CommonMethod.EnumOprNo.iQuery) Then '具有权限
             If objClientData.PCarryOverToNextMonth Then
                 ' The caption is rebuilt from ClientPara after the carry-over returns True. It
                 ' relies on that call having moved iCurYear and iCurMonth. The month is not
@@ -394,7 +394,7 @@ Partial Public Class MDIForm4
     End Sub
 
     Private Sub PToLastMonth(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then '具有权限
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then '具有权限
             If objClientData.PBackCarryOverToLastMonth Then
                 Me.btiTime.Caption = "进销存期间：" & ClientPara.iCurYear & "年" & ClientPara.iCurMonth & "月"
             End If
@@ -407,7 +407,7 @@ Partial Public Class MDIForm4
 #End Region
 
     Private Sub PDailyBook(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then '具有权限
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then '具有权限
             If UISupportForm.GetInstance(iFuncID) Then
                 ' The form gets only its Name. No iFunctionID or iOperationID is set.
                 Dim ofrm As New ClientShare.DailyBookForm
@@ -458,7 +458,7 @@ Partial Public Class MDIForm4
     End Sub
 
     Public Sub PSetPosPara(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then '具有权限
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then '具有权限
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim ofrm As New SetPosParaForm
                 ofrm.Name = iFuncID
@@ -475,7 +475,7 @@ Partial Public Class MDIForm4
             objmsg.PMsgIDFromXml(60132) '系统未完成，然后科目初始化，不能使用单据输入及以上功能；
             Exit Sub
         End If
-        If objClientData.PChkPower(iFuncID, 35010) Then '具有权限
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then '具有权限
             ' Runs the day clear directly, with no window and no further prompt in this routine.
             objClientData.PPosDayClear()
         Else
@@ -498,7 +498,7 @@ Partial Public Class MDIForm4
         End If
     End Sub
     Public Sub PMemCardIntegralManage(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then '具有权限
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then '具有权限
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim objEmployeeBrowseForm As New EmployeeBrowseForm
                 objEmployeeBrowseForm.Name = iFuncID
@@ -534,12 +534,12 @@ Partial Public Class MDIForm4
             objmsg.PMsgIDFromXml(60132) '系统未完成，然后科目初始化，不能使用单据输入及以上功能；
             Exit Sub
         End If
-        If objClientData.PChkPower(iFunctionID, 35010) Then '具有权限
+        If objClientData.PChkPower(iFunctionID, CommonMethod.EnumOprNo.iQuery) Then '具有权限
             If UISupportForm.GetInstance(iFunctionID) Then
                 Dim objIncomeExpensesBillForm As IncomeExpensesBillForm
                 objIncomeExpensesBillForm = New IncomeExpensesBillForm
                 objIncomeExpensesBillForm.Name = iFunctionID
-                objIncomeExpensesBillForm.iOperationID = 35010
+                objIncomeExpensesBillForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 objIncomeExpensesBillForm.iFunctionID = iFunctionID
                 Me.PShowChildForm(objIncomeExpensesBillForm, iFunctionID)
             End If
@@ -577,12 +577,12 @@ Partial Public Class MDIForm4
             objmsg.PMsgIDFromXml(60132) '系统未完成，然后科目初始化，不能使用单据输入及以上功能；
             Exit Sub
         End If
-        If objClientData.PChkPower(iFuncID, 35010) Then '具有权限
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then '具有权限
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim objBankIOBillForm As BankIOBillForm
                 objBankIOBillForm = New BankIOBillForm
                 objBankIOBillForm.Name = iFuncID
-                objBankIOBillForm.iOperationID = 35010
+                objBankIOBillForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 objBankIOBillForm.iFunctionID = iFuncID
                 Me.PShowChildForm(objBankIOBillForm, iFuncID)
             End If
@@ -601,7 +601,7 @@ Partial Public Class MDIForm4
         End If
     End Sub
     Private Sub PBank(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then '具有权限
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then '具有权限
 
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim objBankBrowseForm As New BankBrowseForm
@@ -619,7 +619,7 @@ Partial Public Class MDIForm4
         End If
     End Sub
     Private Sub PSetDeptPrice(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then '具有权限
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then '具有权限
             If UISupportForm.GetInstance(iFuncID) Then
                 Dim ofrm As New SetDeptPriceForm
                 ofrm.Name = iFuncID

@@ -11,12 +11,12 @@ Partial Public Class MDIForm4
     Private Sub PSetInformTxt(ByVal iFuncID As Integer)
         ' Each screen is built only when the permission check passes and GetInstance returns True.
         ' The form Name is the function ID as text, and a refused permission shows 60091.
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFuncID) = True Then
                 Dim InformSet As New SetInformBasicForm
                 InformSet.Name = CType(iFuncID, String)
                 InformSet.iFunctionID = iFuncID
-                InformSet.iOperationID = 35010
+                InformSet.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(InformSet, iFuncID)
             End If
         Else
@@ -27,7 +27,7 @@ Partial Public Class MDIForm4
 
     '关闭收银服务器
     Private Sub PCloseServer(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             objClientData.PCloseRalraRix()
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -41,7 +41,7 @@ Partial Public Class MDIForm4
 
     '客户资料模拟发送邮件
     Private Sub PSendMail(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             Dim objFrm As BasicEdit.SendMailForm
             objFrm = BasicEdit.SendMailForm.getMyInstance
             objFrm.ShowDialog()
@@ -54,12 +54,12 @@ Partial Public Class MDIForm4
     '销售提成与提点方案设置
     Private Sub PPerSalePerPresent(ByVal iFuncID As Integer)
 
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFuncID) = True Then
                 Dim objFrm As New BasicEdit.PerSalePerPresentForm
                 objFrm.Name = CType(iFuncID, String)
                 objFrm.iFunctionID = iFuncID '销售提成与提点方案设置
-                objFrm.iOperationID = 35010
+                objFrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(objFrm, iFuncID)
 
             End If
@@ -71,12 +71,12 @@ Partial Public Class MDIForm4
 
     '银行往来单据
     Private Sub PBankTransBill(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFuncID) = True Then
                 Dim objFrm As New BasicEdit.BankTransBillForm
 
                 objFrm.Name = CType(iFuncID, String)
-                objFrm.iOperationID = 35010
+                objFrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 objFrm.iFunctionID = iFuncID '银行往来单据
                 PShowChildForm(objFrm, iFuncID)
             End If
@@ -103,7 +103,7 @@ Partial Public Class MDIForm4
 
     '部门调拨单
     Private Sub PDeptAllotOrder(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             ' The single-instance check and form name use the fixed ID 30070, not iFuncID.
             ' PShowChildForm still receives iFuncID.
             If UISupportForm.GetInstance(30070) = True Then
@@ -111,7 +111,7 @@ Partial Public Class MDIForm4
 
                 objFrm.Name = CType(30070, String)
                 objFrm.iFunctionID = iFuncID
-                objFrm.iOperationID = 35010
+                objFrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(objFrm, iFuncID)
             End If
         Else
@@ -119,12 +119,12 @@ Partial Public Class MDIForm4
         End If
     End Sub
     Private Sub PPurcherPeriod(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFuncID) = True Then
                 Dim objFrm As New BasicEdit.SupPurcherPeriodForm
                 objFrm.Name = CType(iFuncID, String)
                 objFrm.iFunctionID = iFuncID
-                objFrm.iOperationID = 35010
+                objFrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(objFrm, iFuncID)
 
             End If
@@ -134,12 +134,12 @@ Partial Public Class MDIForm4
     End Sub
 
     Private Sub PAllotPara(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFuncID) = True Then
                 Dim objFrm As New AutoAllotParaForm
                 objFrm.Name = CType(iFuncID, String)
                 objFrm.iFunctionID = iFuncID
-                objFrm.iOperationID = 35010
+                objFrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(objFrm, iFuncID)
             End If
         Else
@@ -149,7 +149,7 @@ Partial Public Class MDIForm4
 
     '自动生成要货单,
     Private Sub PAutoRepairGoods(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             objClientData.PAutobuildRepairBill()
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -157,7 +157,7 @@ Partial Public Class MDIForm4
     End Sub
     '自动生成部门调拨单
     Private Sub PAutoAllotGoods(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             objClientData.PAutobuildAllotBill()
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -165,7 +165,7 @@ Partial Public Class MDIForm4
     End Sub
     '自动生成进货单
     Private Sub PAutoBuildOrdGoods(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             objClientData.PAutoBuildPurchOrderBill()
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -174,7 +174,7 @@ Partial Public Class MDIForm4
 
     Private Sub mnuCheckProdCode(ByVal iFuncID As Integer)
         '校验物品编码
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             Dim objFrm As New BasicEdit.CheckProdCodeForm
             objFrm.ShowDialog()
         Else
@@ -186,7 +186,7 @@ Partial Public Class MDIForm4
     '新设置储值
     '注意对于手工保存期初余额写回去标识
     Private Sub mnuSaveCardIni(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFuncID) = True Then
                 Dim objCard As New BasicEdit.SaveCardIniForm
                 objCard.Name = CType(iFuncID, String)
@@ -201,12 +201,12 @@ Partial Public Class MDIForm4
 
     '选择储值卡
     Private Sub mnuSaveCardFillValue(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFuncID) = True Then
                 Dim objFrm As New BasicEdit.FillSaveCardValueForm
                 objFrm.Name = CType(iFuncID, String)
                 objFrm.iFunctionID = iFuncID
-                objFrm.iOperationID = 35010
+                objFrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(objFrm, iFuncID)
             End If
         Else
@@ -216,12 +216,12 @@ Partial Public Class MDIForm4
 
     '预警信息
     Private Sub mnuWarningInform(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFuncID) = True Then
                 Dim objFrm As New BasicEdit.WarningInform
                 objFrm.Name = CType(iFuncID, String)
                 objFrm.bMemSys = True
-                objFrm.iOperationID = 35010
+                objFrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 objFrm.iFunctionID = iFuncID
                 PShowChildForm(objFrm, iFuncID)
             End If
@@ -232,7 +232,7 @@ Partial Public Class MDIForm4
 
     '按分类设置折扣
     Private Sub mnuGoodsSortDisc(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFuncID) = True Then
                 Dim objFrm As New BasicEdit.GoodsClassDiscForm
                 objFrm.Name = CType(iFuncID, String)
@@ -247,7 +247,7 @@ Partial Public Class MDIForm4
     '密码更改
     Private Sub PReplacePassWord(ByVal iFuncID As Integer)
 
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             ' Password change is tracked through UIUser, not UISupportForm. It opens modally for
             ' the logged-in user.
             If UIUser.GetInstance(iFuncID) = True Then
@@ -331,7 +331,7 @@ Partial Public Class MDIForm4
 
         Dim oBoxItem As Control
 
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             Dim oUser As New UIUser
 
             ' Label click handlers are detached only after the open-form check passes, so they
@@ -363,7 +363,7 @@ Partial Public Class MDIForm4
     Private Sub PMemberGradeSystem()
 
         ' Permission, instance check and form name all use the fixed ID 30052.
-        If objClientData.PChkPower(30052, 35010) = True Then
+        If objClientData.PChkPower(30052, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(30052) = True Then
 
                 Dim objFrm As New BasicEdit.IntegralGradeForm
@@ -379,7 +379,7 @@ Partial Public Class MDIForm4
 
     Private Sub PBarCodePrint()
         '条码打印工具
-        If objClientData.PChkPower(20040, 35010) = True Then
+        If objClientData.PChkPower(20040, CommonMethod.EnumOprNo.iQuery) = True Then
 
             If UISupportForm.GetInstance(20040) = True Then
 
@@ -396,7 +396,7 @@ Partial Public Class MDIForm4
     '会员卡管理
     Private Sub mnuMemberCardIni(ByVal iFuncID As Integer)
 
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFuncID) = True Then
                 Dim objCard As New BasicEdit.MemberCardIniForm
                 objCard.Name = CType(iFuncID, String)
@@ -411,12 +411,12 @@ Partial Public Class MDIForm4
 
     Private Sub mnuMemCardInOut(ByVal iFuncID As Integer)
         '会员卡出入库
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFuncID) = True Then
                 Dim objFrm As New BasicEdit.MemCardInOut
                 objFrm.Name = CType(iFuncID, String)
                 objFrm.iFunctionID = iFuncID
-                objFrm.iOperationID = 35010
+                objFrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(objFrm, iFuncID)
 
             End If
@@ -427,12 +427,12 @@ Partial Public Class MDIForm4
 
     '发票归集单
     Private Sub PShowInvoiceRegForm(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFuncID) = True Then
                 Dim objFrm As New BasicEdit.InvoiceRegBillform
                 objFrm.Name = CType(iFuncID, String)
                 objFrm.iFunctionID = iFuncID
-                objFrm.iOperationID = 35010
+                objFrm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(objFrm, iFuncID)
             End If
         Else

@@ -557,11 +557,11 @@ Partial Public Class MDIForm4
     Private Sub PMerberConsume_Show(ByVal iFuncID As Integer)
         ' The form opens only if the user holds operation 35010 on this function; otherwise
         ' message 60091 is shown and nothing opens.
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             Dim oBasic As New BasicEdit.MerberConsume
             oBasic.Name = iFuncID
             oBasic.iFunctionID = iFuncID
-            oBasic.iOperationID = 35010
+            oBasic.iOperationID = CommonMethod.EnumOprNo.iQuery
             PShowChildForm(oBasic, iFuncID)
         Else
             objmsg.PMsgIDFromXml(60091)

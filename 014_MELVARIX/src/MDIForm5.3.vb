@@ -17,7 +17,7 @@ Partial Public Class MDIForm5
     Private Sub PShowPDACollect(ByVal iOperID As Integer)
         ' Unlike most openers here, a refused check shows no message, and the window is shown as
         ' an owned form instead of through PShowChildForm.
-        If objClientData.PChkPower(iOperID, 35010) = True Then
+        If objClientData.PChkPower(iOperID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iOperID) = True Then
                 Dim oChildForm As New BasicEdit.PDACollect
 
@@ -31,7 +31,7 @@ Partial Public Class MDIForm5
 
     Private Sub PShowGoodsInfo(ByVal iOperID As Integer)
         ' A refused check is silent here too, and the window is owned by this form.
-        If objClientData.PChkPower(iOperID, 35010) = True Then
+        If objClientData.PChkPower(iOperID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iOperID) = True Then
                 Dim oChildForm As New ClientShare.GoodsInfo
 
@@ -46,7 +46,7 @@ Partial Public Class MDIForm5
     Private Sub PSetExcelBill(ByVal iFuncID As Integer)
         ' There is no GetInstance test here. ShowDialog blocks this window until the dialog
         ' closes, so a second copy cannot be started from it meanwhile.
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             Dim frmExcelSet As New BasicEdit.frmExcelStyle
             Dim Frm As System.Windows.Forms.Form
 
@@ -70,13 +70,13 @@ Partial Public Class MDIForm5
     ''' is shown.
     ''' </summary>
     Private Sub PServiceAndRelation(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oChildCForm As New BasicEdit.ServiceProduct
                 ' Name takes the numeric ID as text, so 30120 becomes "30120", the same value
                 ' given to GetInstance.
                 oChildCForm.Name = iFunID
-                oChildCForm.iOperationID = 35010
+                oChildCForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 oChildCForm.iFunctionID = iFunID
                 Call PShowChildForm(oChildCForm, iFunID)
             End If
@@ -90,11 +90,11 @@ Partial Public Class MDIForm5
 #Region "基础资料直接维护"
 
     Private Sub POpenBasicSort(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oChildCForm As New BasicEdit.BasicSortForm
                 oChildCForm.Name = iFunID
-                oChildCForm.iOperationID = 35010
+                oChildCForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 oChildCForm.iFunctionID = iFunID
 
                 Call PShowChildForm(oChildCForm, iFunID)
@@ -107,7 +107,7 @@ Partial Public Class MDIForm5
 
 #Region "基础资料直接维护"
     Private Sub POpenEmployeeBrowse(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oChildCForm As New ClientShare.EmployeeBrowseForm
 
@@ -117,7 +117,7 @@ Partial Public Class MDIForm5
                 oChildCForm.oEmployeeForm = oChildCliForm
                 oChildCliForm.oServiceItem = oChildCForm
                 oChildCForm.Name = iFunID
-                oChildCForm.iOperationID = 35010
+                oChildCForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 oChildCForm.iFunctionID = iFunID
 
                 Call PShowChildForm(oChildCForm, iFunID)
@@ -137,12 +137,12 @@ Partial Public Class MDIForm5
     Private Sub PCodeReplace(ByVal iFuncID As Integer)
         Dim objForm As New BasicEdit.CodeReplaceForm
 
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFuncID) = True Then
 
                 objForm = New BasicEdit.CodeReplaceForm
                 objForm.Name = iFuncID
-                objForm.iOperationID = 35010
+                objForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 objForm.iFunctionID = iFuncID
 
                 Call PShowChildForm(objForm, iFuncID)
@@ -163,12 +163,12 @@ Partial Public Class MDIForm5
             Call objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oForm As New BasicEdit.PosAdjBill
 
                 oForm.Name = iFunID
-                oForm.iOperationID = 35010
+                oForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 oForm.iFunctionID = iFunID
                 Call PShowChildForm(oForm, iFunID)
             End If
@@ -180,11 +180,11 @@ Partial Public Class MDIForm5
 
 #Region "自定义成分设置"
     Private Sub PCustomFieldsName(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             Dim frmCustomFieldsName As New BasicEdit.CustomFieldsName
             ' The form always receives 30186 as its function ID, while the rights check uses the
             ' iFunID passed in.
-            frmCustomFieldsName.iFunctionID = 30186
+            frmCustomFieldsName.iFunctionID = CommonMethod.EnumFunNo.iCustomField
             frmCustomFieldsName.ShowDialog()
             frmCustomFieldsName.Dispose()
         Else
@@ -199,7 +199,7 @@ Partial Public Class MDIForm5
     ''' the ID.
     ''' </summary>
     Private Sub PBasicSort(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oChildCForm As New BasicEdit.BasicSortForm
                 oChildCForm.Name = iFunID
@@ -212,7 +212,7 @@ Partial Public Class MDIForm5
     End Sub
 
     Private Sub PBasicSortForm(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oChildCForm As New BasicEdit.BasicSortForm
                 oChildCForm.Name = iFunID
@@ -228,11 +228,11 @@ Partial Public Class MDIForm5
 #End Region
 #Region "费用调帐"
     Private Sub PSettlement(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oChildForm As New BasicEdit.SettlementForm
                 oChildForm.Name = iFunID
-                oChildForm.iOperationID = 35010
+                oChildForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 oChildForm.iFunctionID = iFunID
                 Call PShowChildForm(oChildForm, iFunID)
             End If
@@ -243,11 +243,11 @@ Partial Public Class MDIForm5
 #End Region
 #Region "会员卡置换"
     Private Sub PMemberCardReplace(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oChildForm As New BasicEdit.MemberCardReplace
                 oChildForm.Name = iFunID
-                oChildForm.iOperationID = 35010
+                oChildForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 oChildForm.iFunctionID = iFunID
                 Call PShowChildForm(oChildForm, iFunID)
             End If
@@ -279,11 +279,11 @@ Partial Public Class MDIForm5
 
 #Region "会员卡置换"
     Private Sub PShowCardReplace(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oChildForm As New BasicEdit.MemberCardReplace
                 oChildForm.Name = iFunID
-                oChildForm.iOperationID = 35010
+                oChildForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 oChildForm.iFunctionID = iFunID
                 Call PShowChildForm(oChildForm, iFunID)
             End If
@@ -295,11 +295,11 @@ Partial Public Class MDIForm5
 #End Region
 #Region "结算单"
     Private Sub PShowSettlementBill(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oChildForm As New BasicEdit.SettleBill
                 oChildForm.Name = iFunID
-                oChildForm.iOperationID = 35010
+                oChildForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 oChildForm.iFunctionID = iFunID
                 Call PShowChildForm(oChildForm, iFunID)
             End If
@@ -313,11 +313,11 @@ Partial Public Class MDIForm5
     ''' Only iOperationID is set here; iFunctionID keeps whatever value the form starts with.
     ''' </summary>
     Private Sub PShowMarketRecordForm(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oChildForm As New BasicEdit.MarketRecord
                 oChildForm.Name = iFunID
-                oChildForm.iOperationID = 35010
+                oChildForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Call PShowChildForm(oChildForm, iFunID)
             End If
         Else
@@ -327,11 +327,11 @@ Partial Public Class MDIForm5
 
 
     Private Sub PShowVerifyBillForm(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oChildForm As New BasicEdit.VerifyBillForm
                 oChildForm.Name = iFunID
-                oChildForm.iOperationID = 35010
+                oChildForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Call PShowChildForm(oChildForm, iFunID)
             End If
         Else
@@ -347,11 +347,11 @@ Partial Public Class MDIForm5
     ''' As with the market record form, iFunctionID is left unset and only iOperationID is assigned.
     ''' </summary>
     Private Sub PShowClrShiftForm(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oChildForm As New BasicEdit.ClrShiftForm
                 oChildForm.Name = iFunID
-                oChildForm.iOperationID = 35010
+                oChildForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Call PShowChildForm(oChildForm, iFunID)
             End If
         Else
@@ -385,7 +385,7 @@ Partial Public Class MDIForm5
 
 #Region "用户管理"
     Public Sub PUserMana(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
 
             If UserManage.UIUser.GetInstance(iFunID) = True Then
                 Dim oChildForm As New UserManage.UserManageForm
@@ -404,7 +404,7 @@ Partial Public Class MDIForm5
 
 #Region "验货单"
     Private Sub PUseChkBillBrowseForm(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             ' The & operator joins text, so an iFunID of 30120 gives the key 3012099, not 30219.
             ' That keeps this browse window apart from any window keyed by 30120 itself.
             If ClientShare.UISupportForm.GetInstance(iFunID & 99) = True Then
@@ -432,11 +432,11 @@ Partial Public Class MDIForm5
             Call objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oChildForm As New BasicEdit.InOneAccBillForm
                 oChildForm.Name = iFunID
-                oChildForm.iOperationID = 35010
+                oChildForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 oChildForm.iFunctionID = iFunID
                 Call PShowChildForm(oChildForm, iFunID)
             End If
@@ -473,11 +473,11 @@ Partial Public Class MDIForm5
             Call objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oChildForm As New BasicEdit.InputInventQtyForm
                 oChildForm.Name = iFunID
-                oChildForm.iOperationID = 35010
+                oChildForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 oChildForm.iFunctionID = iFunID
                 Call PShowChildForm(oChildForm, iFunID)
             End If
@@ -490,7 +490,7 @@ Partial Public Class MDIForm5
 
 #Region "储值卡发卡单"
     Private Sub POpenSaveCardPutOutForm(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oChildForm As New BasicEdit.SaveCardPutOutForm
                 oChildForm.Name = iFunID
@@ -511,12 +511,12 @@ Partial Public Class MDIForm5
             Call objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oChildForm As New BasicEdit.QuotationBillForm
                 oChildForm.Name = iFunID
                 oChildForm.iFunctionID = iFunID
-                oChildForm.iOperationID = 35010
+                oChildForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Call PShowChildForm(oChildForm, iFunID)
             End If
         Else
@@ -535,11 +535,11 @@ Partial Public Class MDIForm5
     End Sub
 #Region "发送短信"
     Private Sub PSendSMMessage(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oChildForm As New BasicEdit.SMSend
                 oChildForm.Name = iFunID
-                oChildForm.iOperationID = 35010
+                oChildForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 oChildForm.iFunctionID = iFunID
                 Call PShowChildForm(oChildForm, iFunID)
             End If
@@ -551,11 +551,11 @@ Partial Public Class MDIForm5
 
 #Region "短信查询"
     Private Sub PMessageAccount(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oChildForm As New BasicEdit.SMAccount
                 oChildForm.Name = iFunID
-                oChildForm.iOperationID = 35010
+                oChildForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 oChildForm.iFunctionID = iFunID
                 Call PShowChildForm(oChildForm, iFunID)
             End If
@@ -566,7 +566,7 @@ Partial Public Class MDIForm5
 #End Region
 #Region "部门资料"
     Private Sub POpenBasicForm(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oChildForm As New BasicEdit.BasicSortForm
                 oChildForm.Name = iFunID
@@ -579,7 +579,7 @@ Partial Public Class MDIForm5
     End Sub
 
     Private Sub POpenBasicFormByDept(ByVal iFunID As Integer, ByVal myChooseType As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             ' Only types 1 and 2 open a window. Any other value passes the rights check and then
             ' does nothing, without a message.
             If myChooseType = 1 Then
@@ -610,7 +610,7 @@ Partial Public Class MDIForm5
 
 #Region "辅助资料维护"
     Private Sub POpenTAuxClassForm(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oChildForm As New BasicEdit.TAuxClassForm
                 oChildForm.Name = iFunID
@@ -674,7 +674,7 @@ Partial Public Class MDIForm5
 #End Region
 
     Private Sub POpenSettlementForm(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oChildForm As New BasicEdit.SettlementForm
                 oChildForm.Name = iFunID
@@ -738,7 +738,7 @@ Partial Public Class MDIForm5
     End Sub
 #End Region
     Private Sub POpenSetIntegralRuleForm(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oChildForm As New BasicEdit.SetIntegralRuleForm
                 oChildForm.Name = iFunID
@@ -750,7 +750,7 @@ Partial Public Class MDIForm5
         End If
     End Sub
     Private Sub PPayCollectAcc(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oChildForm As New BasicEdit.PayCollectAccForm
                 oChildForm.Name = iFunID
@@ -764,7 +764,7 @@ Partial Public Class MDIForm5
     End Sub
 
     Private Sub POpenIniForm(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If ClientShare.UISupportForm.GetInstance(iFunID) = True Then
                 Dim oChildForm As New BasicEdit.AccIniForm
                 oChildForm.Name = iFunID

@@ -21,12 +21,12 @@ Partial Public Class MDIForm5
             Call objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim Frm As New OrderBillForm()
                 Frm.Name = iFunID
                 Frm.iFunctionID = iFunID
-                Frm.iOperationID = 35010
+                Frm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Call PShowChildForm(Frm, iFunID)
             End If
         Else
@@ -39,11 +39,11 @@ Partial Public Class MDIForm5
             Call objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim Frm As New PurchSaleBillForm()
                 Frm.Name = iFunID
-                Frm.iOperationID = 35010
+                Frm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Frm.iFunctionID = iFunID
                 Call PShowChildForm(Frm, iFunID)
             End If
@@ -57,11 +57,11 @@ Partial Public Class MDIForm5
             Call objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim Frm As New PurchSaleBillForm()
                 Frm.Name = iFunID
-                Frm.iOperationID = 35010
+                Frm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Frm.iFunctionID = iFunID
                 Frm.Name = iFunID
                 ' Same as POpenPurchSaleForm except that iMethod is passed on as iPurchSaleMethod.
@@ -78,12 +78,12 @@ Partial Public Class MDIForm5
             Call objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim Frm As New CostAdjBill()
                 Frm.Name = iFunID
                 Frm.iFunctionID = iFunID
-                Frm.iOperationID = 35010
+                Frm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Call PShowChildForm(Frm, iFunID)
             End If
         Else
@@ -96,12 +96,12 @@ Partial Public Class MDIForm5
             Call objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim Frm As New AdjBillForm()
                 Frm.Name = iFunID
                 Frm.iFunctionID = iFunID
-                Frm.iOperationID = 35010
+                Frm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Call PShowChildForm(Frm, iFunID)
             End If
         Else
@@ -114,12 +114,12 @@ Partial Public Class MDIForm5
             Call objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim Frm As New MoveBillForm()
                 Frm.Name = iFunID
                 Frm.iFunctionID = iFunID
-                Frm.iOperationID = 35010
+                Frm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Call PShowChildForm(Frm, iFunID)
             End If
         Else
@@ -132,12 +132,12 @@ Partial Public Class MDIForm5
             Call objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFuncID) = True Then
                 Dim Frm As New MoveOutInBillForm()
                 Frm.Name = iFuncID
                 Frm.iFunctionID = iFuncID
-                Frm.iOperationID = 35010
+                Frm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Call PShowChildForm(Frm, iFuncID)
             End If
         Else
@@ -150,14 +150,14 @@ Partial Public Class MDIForm5
             Call objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             ' The instance key and Name are fixed at 1104 whatever iFunID is passed. A second call
             ' with a different iFunID still finds the one window keyed 1104.
             If UISupportForm.GetInstance(CInt(1104)) = True Then
                 Dim Frm2 As New InventBillForm()
                 Frm2.Name = 1104 '溢出单
                 Frm2.iFunctionID = iFunID
-                Frm2.iOperationID = 35010
+                Frm2.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Call PShowChildForm(Frm2, iFunID)
             End If
         Else
@@ -174,13 +174,13 @@ Partial Public Class MDIForm5
             Call objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim Frm As New InventBillForm
                 Frm.Name = iFunID
 
                 Frm.iFunctionID = iFunID
-                Frm.iOperationID = 35010
+                Frm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Call PShowChildForm(Frm, iFunID)
             End If
         Else
@@ -194,12 +194,12 @@ Partial Public Class MDIForm5
             Call objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim Frm As New ConstructionBillForm
                 Frm.Name = iFunID
                 Frm.iFunctionID = iFunID
-                Frm.iOperationID = 35010
+                Frm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Call PShowChildForm(Frm, iFunID)
             End If
         Else
@@ -214,12 +214,12 @@ Partial Public Class MDIForm5
         End If
         ' Rights, instance key, Name and function ID are all fixed at 1403. iFunID only reaches
         ' PShowChildForm.
-        If objClientData.PChkPower(1403, 35010) = True Then '盘存编辑审核权限(盘存单的草稿重新编辑时，只需修改权限，在查看单据时修改)
+        If objClientData.PChkPower(1403, CommonMethod.EnumOprNo.iQuery) = True Then '盘存编辑审核权限(盘存单的草稿重新编辑时，只需修改权限，在查看单据时修改)
             If UISupportForm.GetInstance(1403) = True Then '盘存单编辑打开
                 Dim Frm14 As New BasicEdit.InventTableForm
                 Frm14.Name = 1403
                 Frm14.iFunctionID = 1403
-                Frm14.iOperationID = 35010
+                Frm14.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Call PShowChildForm(Frm14, iFunID)
             End If
         Else
@@ -234,7 +234,7 @@ Partial Public Class MDIForm5
         End If
         ' Rights are checked under 1408, but the picker browses function 1403, and the compare
         ' form is keyed by iFunID.
-        If objClientData.PChkPower(1408, 35010) = True Then '盘存单复制到盘存比较功能
+        If objClientData.PChkPower(1408, CommonMethod.EnumOprNo.iQuery) = True Then '盘存单复制到盘存比较功能
             Dim objProperty2 As New BasicEdit.BillBrowseForm()
             objProperty2.iFunctionID = 1403
             objProperty2.iSeleType = 6
@@ -250,7 +250,7 @@ Partial Public Class MDIForm5
                     Dim Frm14 As New BasicEdit.InventTableForm
                     Frm14.Name = iFunID
                     Frm14.iFunctionID = iFunID
-                    Frm14.iOperationID = 35020
+                    Frm14.iOperationID = CommonMethod.EnumOprNo.iUpdate
                     ' JID must be present and convertible to Integer, or CInt throws here. Compare
                     ' mode uses operation 35020, unlike the 35010 used elsewhere in this file.
                     Frm14.iJVID = CInt(dr.Item("JID"))
@@ -292,7 +292,7 @@ Partial Public Class MDIForm5
     End Sub
 
     Private Sub PSurePurchOrderBillQty(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             ' The True argument selects the overload whose window key ends in "99".
             Call POpenBillBrowseForm(iFuncID, True)
         Else
@@ -301,7 +301,7 @@ Partial Public Class MDIForm5
     End Sub
 
     Private Sub PChkFillUpBill(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             Call POpenBillBrowseForm(iFuncID, True)
         Else
             Call objmsg.PMsgIDFromXml(60091)
@@ -353,11 +353,11 @@ Partial Public Class MDIForm5
         ' A zero iUseAccClrBillID selects PayCollectBillForm in standard mode. Any other value
         ' selects PayCollectBillByAccForm. Both need the same 35010 right.
         If ClientDataManage.ClientPara.iUseAccClrBillID = 0 Then
-            If objClientData.PChkPower(iFunID, 35010) = True Then
+            If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
                 If UISupportForm.GetInstance(iFunID) = True Then
                     Dim Frm As New PayCollectBillForm()
                     Frm.Name = iFunID
-                    Frm.iOperationID = 35010
+                    Frm.iOperationID = CommonMethod.EnumOprNo.iQuery
                     Frm.iFunctionID = iFunID
                     Frm.bStandard = True
                     Call PShowChildForm(Frm, iFunID)
@@ -366,11 +366,11 @@ Partial Public Class MDIForm5
                 Call objmsg.PMsgIDFromXml(60091)
             End If
         Else
-            If objClientData.PChkPower(iFunID, 35010) = True Then
+            If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
                 If UISupportForm.GetInstance(iFunID) = True Then
                     Dim Frm As New PayCollectBillByAccForm()
                     Frm.Name = iFunID
-                    Frm.iOperationID = 35010
+                    Frm.iOperationID = CommonMethod.EnumOprNo.iQuery
                     Frm.iFunctionID = iFunID
                     Call PShowChildForm(Frm, iFunID)
                 End If
@@ -398,11 +398,11 @@ Partial Public Class MDIForm5
     End Sub
 
     Private Sub PAutoPurchOrderByTime(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim Frm As New BasicEdit.AutoPurchOrderForm()
                 Frm.Name = iFunID
-                Frm.iOperationID = 35010
+                Frm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Frm.iFunctionID = iFunID
                 Call PShowChildForm(Frm, iFunID)
             End If
@@ -417,12 +417,12 @@ Partial Public Class MDIForm5
             Call objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim Frm As New ContractBillForm
                 Frm.Name = iFunID
                 Frm.iFunctionID = iFunID
-                Frm.iOperationID = 35010
+                Frm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Call PShowChildForm(Frm, iFunID)
             End If
         Else
@@ -433,7 +433,7 @@ Partial Public Class MDIForm5
     Private Sub PSupClientGoodsPrice(ByVal iFunID As Integer) '供应商对商品的最低报价
         ' Rights, instance key and function ID are fixed at 20021. iFunID only reaches
         ' PShowChildForm.
-        If objClientData.PChkPower(20021, 35010) = True Then
+        If objClientData.PChkPower(20021, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(20021) = True Then
                 Dim Frm As New SetSupClientPriceForm
                 Frm.Name = 20021
@@ -451,7 +451,7 @@ Partial Public Class MDIForm5
 #Region "进销存数结转处理"
     Private Sub PToNextMonth(ByVal iFuncID As Integer)
         ' The right is checked under function 80004 whatever iFuncID is passed.
-        If objClientData.PChkPower(80004, 35010) = True Then
+        If objClientData.PChkPower(80004, CommonMethod.EnumOprNo.iQuery) = True Then
             If objClientData.PCarryOverToNextMonth() = True Then '结转下一月
                 ' The caption is rebuilt from iCurYear and iCurMonth after the carry-over call,
                 ' and only when it returns True. It therefore shows the period the call left
@@ -464,7 +464,7 @@ Partial Public Class MDIForm5
 
     End Sub
     Private Sub PToLastMonth(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             ' The caption changes only when the reverse carry-over returns True. On False it keeps
             ' the period already shown.
             If objClientData.PBackCarryOverToLastMonth() = True Then
@@ -481,7 +481,7 @@ Partial Public Class MDIForm5
 
     Private Sub PDailyBook(ByVal iFunID As Integer)
         '进销存日结
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 ' Only Name is set here. The form gets no function or operation ID from this
                 ' method.
@@ -544,7 +544,7 @@ Partial Public Class MDIForm5
 #Region "商场管理"
     ''' <summary>设置POS机参数</summary>
     Public Sub PSetPosPara(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim frmEmp As New SetPosParaForm
                 frmEmp.Name = iFunID
@@ -563,7 +563,7 @@ Partial Public Class MDIForm5
             Call objmsg.PMsgIDFromXml(60132)
             Exit Sub
         End If
-        If objClientData.PChkPower(iFuncID, 35010) = True Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) = True Then
             ' The clear runs as soon as the period and rights checks pass. No confirmation is
             ' asked here.
             objClientData.PPosDayClear()
@@ -625,11 +625,11 @@ Partial Public Class MDIForm5
             Exit Sub
         End If
 
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim Frm As New BasicEdit.IncomeExpensesBillForm()
                 Frm.Name = iFunID
-                Frm.iOperationID = 35010
+                Frm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 Frm.iFunctionID = iFunID
                 Call PShowChildForm(Frm, iFunID)
             End If

@@ -53,13 +53,13 @@ Partial Public Class MDIForm5
             Exit Sub
         End If
 
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             ' In every menu handler here the form is built only when GetInstance returns True.
             ' Name is set from the integer function ID, which is turned into text.
             If UISupportForm.GetInstance(iFunID) = True Then
                 FromBankBill = New BankIOBillForm
                 FromBankBill.Name = iFunID
-                FromBankBill.iOperationID = 35010
+                FromBankBill.iOperationID = CommonMethod.EnumOprNo.iQuery
                 FromBankBill.iFunctionID = iFunID
                 PShowChildForm(FromBankBill, iFunID)
             End If
@@ -82,7 +82,7 @@ Partial Public Class MDIForm5
 
     ' 记录银行账户
     Private Sub PBank(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim BrowseForm As New BankBrowseForm
                 BrowseForm.Name = iFunID
@@ -100,7 +100,7 @@ Partial Public Class MDIForm5
     End Sub
 
     Private Sub PSetDeptPrice(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim FromSetDeptPriceForm As New SetDeptPriceForm
                 FromSetDeptPriceForm.Name = iFunID
@@ -155,12 +155,12 @@ Partial Public Class MDIForm5
     End Sub
 
     Private Sub PSetInformTxt(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim BrowseForm As New SetInformBasicForm
                 BrowseForm.Name = iFunID
                 BrowseForm.iFunctionID = iFunID
-                BrowseForm.iOperationID = 35010
+                BrowseForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(BrowseForm, iFunID)
             End If
         Else
@@ -170,7 +170,7 @@ Partial Public Class MDIForm5
 
     '关闭系统服务
     Private Sub PCloseServer(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             objClientData.PCloseRalraRix()
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -183,7 +183,7 @@ Partial Public Class MDIForm5
     End Sub
 
     Private Sub PSendMail(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             Dim FromSendMail As SendMailForm
             ' A shared instance from getMyInstance is shown modally, not through PShowChildForm.
             FromSendMail = SendMailForm.getMyInstance
@@ -195,12 +195,12 @@ Partial Public Class MDIForm5
     End Sub
 
     Private Sub PPerSalePerPresent(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim FromPerSalePerPresentForm As New PerSalePerPresentForm
                 FromPerSalePerPresentForm.Name = iFunID
                 FromPerSalePerPresentForm.iFunctionID = iFunID
-                FromPerSalePerPresentForm.iOperationID = 35010
+                FromPerSalePerPresentForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 FromPerSalePerPresentForm.bStandard = True
                 PShowChildForm(FromPerSalePerPresentForm, iFunID)
             End If
@@ -210,11 +210,11 @@ Partial Public Class MDIForm5
     End Sub
 
     Private Sub PBankTransBill(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim FromBankTransBill As New BankTransBillForm
                 FromBankTransBill.Name = iFunID
-                FromBankTransBill.iOperationID = 35010
+                FromBankTransBill.iOperationID = CommonMethod.EnumOprNo.iQuery
                 FromBankTransBill.iFunctionID = iFunID
                 PShowChildForm(FromBankTransBill, iFunID)
             End If
@@ -236,7 +236,7 @@ Partial Public Class MDIForm5
 
     '部门分配
     Private Sub PDeptAllotOrder(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             ' The instance check and the form name use 30070, while the rights check and
             ' iFunctionID use iFunID. A second call with another iFunID therefore still finds the
             ' same instance.
@@ -244,7 +244,7 @@ Partial Public Class MDIForm5
                 Dim BrowseForm As New DeptAllotOrderForm
                 BrowseForm.Name = 30070
                 BrowseForm.iFunctionID = iFunID
-                BrowseForm.iOperationID = 35010
+                BrowseForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(BrowseForm, iFunID)
             End If
         Else
@@ -253,12 +253,12 @@ Partial Public Class MDIForm5
     End Sub
 
     Private Sub PPurcherPeriod(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim BrowseForm As New SupPurcherPeriodForm
                 BrowseForm.Name = iFunID
                 BrowseForm.iFunctionID = iFunID
-                BrowseForm.iOperationID = 35010
+                BrowseForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(BrowseForm, iFunID)
             End If
         Else
@@ -268,12 +268,12 @@ Partial Public Class MDIForm5
 
     '自动分配控制
     Private Sub PAllotPara(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim BrowseForm As New AutoAllotParaForm
                 BrowseForm.Name = iFunID
                 BrowseForm.iFunctionID = iFunID
-                BrowseForm.iOperationID = 35010
+                BrowseForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(BrowseForm, iFunID)
             End If
         Else
@@ -283,7 +283,7 @@ Partial Public Class MDIForm5
 
     '送货建议单
     Private Sub PAutoRepairGoods(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             objClientData.PAutobuildRepairBill()
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -291,7 +291,7 @@ Partial Public Class MDIForm5
     End Sub
 
     Private Sub PAutoAllotGoods(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             objClientData.PAutobuildAllotBill()
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -300,7 +300,7 @@ Partial Public Class MDIForm5
 
     '自动生成采购单
     Private Sub PAutoBuildOrdGoods(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             objClientData.PAutoBuildPurchOrderBill()
         Else
             objmsg.PMsgIDFromXml(60091)
@@ -309,7 +309,7 @@ Partial Public Class MDIForm5
 
     '货号核查
     Private Sub mnuCheckProdCode(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             Dim oCheckPCForm As CheckProdCodeForm
             oCheckPCForm = New CheckProdCodeForm
             oCheckPCForm.ShowDialog()
@@ -320,7 +320,7 @@ Partial Public Class MDIForm5
 
     '零售卡初始化
     Private Sub mnuSaveCardIni(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim BrowseForm As New SaveCardIniForm
                 BrowseForm.Name = iFunID
@@ -334,12 +334,12 @@ Partial Public Class MDIForm5
 
     '零售卡期初录入
     Private Sub mnuSaveCardFillValue(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim BrowseForm As New FillSaveCardValueForm
                 BrowseForm.Name = iFunID
                 BrowseForm.iFunctionID = iFunID
-                BrowseForm.iOperationID = 35010
+                BrowseForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(BrowseForm, iFunID)
             End If
         Else
@@ -349,11 +349,11 @@ Partial Public Class MDIForm5
 
     '预警事项设定
     Private Sub mnuWarningInform(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim BrowseForm As New WarningInform
                 BrowseForm.Name = iFunID
-                BrowseForm.iOperationID = 35010
+                BrowseForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 BrowseForm.iFunctionID = iFunID
                 PShowChildForm(BrowseForm, iFunID)
             End If
@@ -364,7 +364,7 @@ Partial Public Class MDIForm5
 
     '商品分类折扣
     Private Sub mnuGoodsSortDisc(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim BrowseForm As New GoodsClassDiscForm
                 BrowseForm.Name = iFunID
@@ -378,7 +378,7 @@ Partial Public Class MDIForm5
 
     '权限设置即更改密码
     Private Sub PReplacePassWord(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             ' The instance check goes through UIUser rather than UISupportForm, and the dialog is
             ' modal instead of an MDI child.
             If UIUser.GetInstance(iFuncID) = True Then
@@ -423,7 +423,7 @@ Partial Public Class MDIForm5
     End Sub
 
     Private Sub PReplaceInput(ByVal iFuncID As Integer)
-        If objClientData.PChkPower(iFuncID, 35010) Then
+        If objClientData.PChkPower(iFuncID, CommonMethod.EnumOprNo.iQuery) Then
             Dim frmInputUser As New UIUser
             ' The switch is refused while any UISupportForm or UIUser instance is still counted as
             ' open.
@@ -444,7 +444,7 @@ Partial Public Class MDIForm5
 
     Private Sub PMemberGradeSystem()
         ' The function ID is fixed at 30052 for the rights check, the instance check and the name.
-        If objClientData.PChkPower(30052, 35010) Then
+        If objClientData.PChkPower(30052, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(30052) = True Then
                 Dim frmGrade As New IntegralGradeForm
                 frmGrade.Name = 30052
@@ -458,7 +458,7 @@ Partial Public Class MDIForm5
     '条码打印
     Private Sub PBarCodePrint()
         ' The function ID is fixed at 20040 for the rights check, the instance check and the name.
-        If objClientData.PChkPower(20040, 35010) Then
+        If objClientData.PChkPower(20040, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(20040) = True Then
                 Dim frmPrint As New BarCodePrintForm
                 frmPrint.Name = 20040
@@ -471,7 +471,7 @@ Partial Public Class MDIForm5
 
     '会员卡初始化
     Private Sub mnuMemberCardIni(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim BrowseForm As New MemberCardIniForm
                 BrowseForm.Name = iFunID
@@ -485,12 +485,12 @@ Partial Public Class MDIForm5
 
     '会员卡录入充值
     Private Sub mnuMemCardInOut(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim BrowseForm As New MemCardInOut
                 BrowseForm.Name = iFunID
                 BrowseForm.iFunctionID = iFunID
-                BrowseForm.iOperationID = 35010
+                BrowseForm.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(BrowseForm, iFunID)
             End If
         Else
@@ -500,12 +500,12 @@ Partial Public Class MDIForm5
 
     '分配发货 显示
     Private Sub PShowInvoiceRegForm(ByVal iFunID As Integer)
-        If objClientData.PChkPower(iFunID, 35010) = True Then
+        If objClientData.PChkPower(iFunID, CommonMethod.EnumOprNo.iQuery) = True Then
             If UISupportForm.GetInstance(iFunID) = True Then
                 Dim FromBankTransBill As New InvoiceRegBillform
                 FromBankTransBill.Name = iFunID
                 FromBankTransBill.iFunctionID = iFunID
-                FromBankTransBill.iOperationID = 35010
+                FromBankTransBill.iOperationID = CommonMethod.EnumOprNo.iQuery
                 PShowChildForm(FromBankTransBill, iFunID)
             End If
         Else

@@ -620,15 +620,15 @@ Partial Public Class MDIForm5
     Private Sub PDoubleClickByLsv(ByVal olsv As ListView)
         If olsv.SelectedItems.Count > 0 Then
 
-            Dim objInfo As String = olsv.SelectedItems(0).Text
+            Dim sInfo As String = olsv.SelectedItems(0).Text
             ' These three captions open fixed function IDs instead of the item Tag, so renaming
             ' them changes which function opens.
-            If objInfo = "部门资料" Then
+            If sInfo = "部门资料" Then
                 Me.PEventInterface(80057)
 
-            ElseIf objInfo = "直拨采购单" Then
+            ElseIf sInfo = "直拨采购单" Then
                 Me.PEventInterface(80058)
-            ElseIf objInfo = "直拨销售单" Then
+            ElseIf sInfo = "直拨销售单" Then
                 Me.PEventInterface(80059)
 
 
@@ -654,7 +654,7 @@ Partial Public Class MDIForm5
         Dim iCount As Integer
         Dim iTopOneID(), i, iTopID As Integer
         Dim oTableNewData As DataSet = Nothing
-        Dim iTableOldDataNew As DataRow()
+        Dim oRows As DataRow()
         If oLvMunDS Is Nothing Then
             Exit Function
         Else
@@ -680,9 +680,9 @@ Partial Public Class MDIForm5
             ' Removal runs as a second pass because deleting rows inside the index loop above
             ' would shift the indexes it walks by.
             For i = 0 To iTopOneID.Length - 1
-                iTableOldDataNew = oTableNewData.Tables(0).Select("JFunctionID=" & iTopOneID(i))
-                If iTableOldDataNew.Length > 0 Then
-                    oTableNewData.Tables(0).Rows.Remove(iTableOldDataNew(0))
+                oRows = oTableNewData.Tables(0).Select("JFunctionID=" & iTopOneID(i))
+                If oRows.Length > 0 Then
+                    oTableNewData.Tables(0).Rows.Remove(oRows(0))
                 End If
             Next
 
@@ -697,16 +697,15 @@ Lin:    Return oTableNewData
         ' Climbs the JParentID links in oDS and returns the first ID whose parent is not itself a
         ' JID in oDS. Example: 1301 with parent 13, and 13 with parent 0 where oDS has no JID 0,
         ' gives 13. An ID missing from oDS is returned as it is, and an exception returns 0. iL
-        ' only carries the recursive result back up.
+        ' is only passed on unchanged to the recursive call.
         Try
-            Dim iTableOldDataNew As DataRow()
-            Dim iTableOldDataOld As DataRow()
-            iTableOldDataNew = oDS.Tables(0).Select("JID=" & iFuncID)
-            If iTableOldDataNew.Length > 0 Then
-                iTableOldDataOld = oDS.Tables(0).Select("JID=" & iTableOldDataNew(0)("JParentID"))
-                If iTableOldDataOld.Length > 0 Then
-                    iL = PFindTopMun(iTableOldDataOld(0)("JID"), iL)
-                    Return iL
+            Dim oRows As DataRow()
+            Dim oParentRows As DataRow()
+            oRows = oDS.Tables(0).Select("JID=" & iFuncID)
+            If oRows.Length > 0 Then
+                oParentRows = oDS.Tables(0).Select("JID=" & oRows(0)("JParentID"))
+                If oParentRows.Length > 0 Then
+                    Return PFindTopMun(oParentRows(0)("JID"), iL)
                 Else
                     Return iFuncID
                 End If

@@ -96,26 +96,26 @@ Partial Public Class MDIForm5
     ''' Brings forward the open child window whose Name equals the mapped function ID and returns
     ''' True; returns False when none matches.
     ''' </summary>
-    Private Function PShowHider(ByVal sFuncID As Integer) As Boolean
+    Private Function PShowHider(ByVal iFuncID As Integer) As Boolean
         Dim i As Integer
-        Select Case sFuncID
+        Select Case iFuncID
             Case 80057      '仓库查询
-                sFuncID = 30101
+                iFuncID = 30101
             Case 80058      '查客户
-                sFuncID = 1101
+                iFuncID = 1101
             Case 80059      '查供应商
-                sFuncID = 1201
+                iFuncID = 1201
 
             Case 1000, 20016, 20017, 20018, 20019, 31210, 31215      '快捷管理
                 ' Concatenation joins the digits 99 onto the ID, and the result converts back to
                 ' Integer, so 1000 becomes 100099 and 31210 becomes 3121099.
-                sFuncID = sFuncID & 99
+                iFuncID = iFuncID & 99
             Case Else
 
         End Select
 
         For i = 0 To Me.MdiChildren.Length - 1
-            If Me.MdiChildren(i).Name = CStr(sFuncID) Then
+            If Me.MdiChildren(i).Name = CStr(iFuncID) Then
                 Me.MdiChildren(i).WindowState = FormWindowState.Normal
                 Me.MdiChildren(i).Activate()
                 Return True
