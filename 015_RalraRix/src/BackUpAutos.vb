@@ -88,13 +88,13 @@ Public Class BackUpAutos
     End Sub
 
     Private Sub nudJBackUpDays_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles nudJBackUpDays.Leave
-        If CDec(Me.nudJBackUpDays.Value) < 0 Then
+        If Me.nudJBackUpDays.Value < 0 Then
             Me.nudJBackUpDays.Value = 1
         End If
     End Sub
 
     Private Sub nudJBackUpHour_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles nudJBackUpHour.Leave
-        If CDec(Me.nudJBackUpHour.Value) > 23 Or CDec(Me.nudJBackUpHour.Value) < 0 Then
+        If Me.nudJBackUpHour.Value > 23 Or Me.nudJBackUpHour.Value < 0 Then
             Me.nudJBackUpHour.Value = 10
         End If
     End Sub

@@ -201,14 +201,14 @@ Public Class BackupAccountForm
 
                 Else
                     If iOperationID = 4 Then '零售单据
-                        Dim iYearMon1, iYearMon2 As Integer
+                        Dim iEndYearMon, iBeginYearMon As Integer
                         ' Year * 100 + month turns a picked month into a YYYYMM integer. Month 7
                         ' of year Y becomes Y * 100 + 7, so later months always compare greater.
                         ' Days are ignored.
-                        iYearMon1 = (Me.dtpEnd.Value.Year * 100) + Me.dtpEnd.Value.Month
-                        iYearMon2 = (Me.dtpBegin.Value.Year * 100) + Me.dtpBegin.Value.Month
+                        iEndYearMon = (Me.dtpEnd.Value.Year * 100) + Me.dtpEnd.Value.Month
+                        iBeginYearMon = (Me.dtpBegin.Value.Year * 100) + Me.dtpBegin.Value.Month
 
-                        If iYearMon1 < iYearMon2 Then
+                        If iEndYearMon < iBeginYearMon Then
                             MsgBox("结束日期不能在开始日期之前。", MsgBoxStyle.Information, "提示")
                             Exit Sub
                         End If
@@ -300,14 +300,14 @@ Public Class BackupAccountForm
                     ' The backup file name is folder\<database name>_yyyyMMdd.TS.
                     sFilePathName = Me.fbdPath.SelectedPath & "\" & sTargetDBName & "_" & Format(Now, "yyyyMMdd") & ".TS"
                     '加入备份的数据库名
-                    Dim iLen, iCount As Integer
+                    Dim iLen, iLastSlash As Integer
                     iLen = sFilePathName.Length()
-                    iCount = sFilePathName.LastIndexOf("\")
-                    If iLen >= 0 And iCount >= 0 Then
+                    iLastSlash = sFilePathName.LastIndexOf("\")
+                    If iLen >= 0 And iLastSlash >= 0 Then
                         ' Takes the file name between the last backslash and a three-character
                         ' extension. For "C:\B\ab.TS": length 10, last backslash at index 4, so
                         ' Mid(s, 6, 2) gives "ab".
-                        sSourceDBName = Mid(sFilePathName, iCount + 2, iLen - 4 - iCount)
+                        sSourceDBName = Mid(sFilePathName, iLastSlash + 2, iLen - 4 - iLastSlash)
                     End If
                     '------------
                     Me.txtPath.Text = sFilePathName
@@ -331,11 +331,11 @@ Public Class BackupAccountForm
                 If Me.ofdPath.ShowDialog = DialogResult.OK Then
                     sFilePathName = Me.ofdPath.FileName
                     '加入恢复的数据库名
-                    Dim iLen, iCount As Integer
+                    Dim iLen, iLastSlash As Integer
                     iLen = sFilePathName.Length()
-                    iCount = sFilePathName.LastIndexOf("\")
-                    If iLen >= 0 And iCount >= 0 Then
-                        sSourceDBName = Mid(sFilePathName, iCount + 2, iLen - 4 - iCount)
+                    iLastSlash = sFilePathName.LastIndexOf("\")
+                    If iLen >= 0 And iLastSlash >= 0 Then
+                        sSourceDBName = Mid(sFilePathName, iLastSlash + 2, iLen - 4 - iLastSlash)
                     End If
                     Me.txtPath.Text = sFilePathName
 

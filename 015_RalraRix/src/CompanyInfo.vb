@@ -75,13 +75,12 @@ Public Class CompanyInfo
         PSetCompanyControl()
     End Sub
     Private Function PChkImagesPath() As Boolean
-        Dim blnReturn As Boolean = False
         ' An empty path is accepted as is and creates no subfolder.
         If txtImagesPath.Text.Trim = "" Then
             Return True
         End If
         If IO.Directory.Exists(txtImagesPath.Text.Trim) = False Then
-            Return blnReturn
+            Return False
         End If
         ' The small subfolder is created before the save runs, so it stays on disk even if the
         ' update later fails.
@@ -89,8 +88,7 @@ Public Class CompanyInfo
         Else
             IO.Directory.CreateDirectory(txtImagesPath.Text.Trim & "\small")
         End If
-        blnReturn = True
-        Return blnReturn
+        Return True
     End Function
 
     Private Sub btnPath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPath.Click

@@ -352,8 +352,8 @@ Partial Public Class CreateAccountForm
                         chkUsePYCode.Visible = True
                     End If
                 Case EM_AccPara.EM_AllowShortOfStock - CST_C_ADD
-                    Dim iDayIn As Integer = Convert.ToInt32(myRow.Item("JPara"))
-                    Select Case iDayIn
+                    Dim iParaValue As Integer = Convert.ToInt32(myRow.Item("JPara"))
+                    Select Case iParaValue
                         Case 0
                             cmbAllowShortStock.SelectedItem = "不允许"
                         Case 1
@@ -370,26 +370,26 @@ Partial Public Class CreateAccountForm
                     ' Selection is by exact item text, so these strings must match the combobox
                     ' items. A stored value with no branch here leaves the current selection
                     ' unchanged.
-                    Dim iDayIn As Integer = Convert.ToInt32(myRow.Item("JPara"))
-                    If iDayIn = EM_VER.EM_ITEleVer Then
+                    Dim iParaValue As Integer = Convert.ToInt32(myRow.Item("JPara"))
+                    If iParaValue = EM_VER.EM_ITEleVer Then
                         cmbVer.SelectedItem = "IT电子行业"
-                    ElseIf iDayIn = EM_VER.EM_GeneralVer Then
+                    ElseIf iParaValue = EM_VER.EM_GeneralVer Then
                         cmbVer.SelectedItem = "通用行业"
-                    ElseIf iDayIn = EM_VER.EM_PhoneComVer Then
+                    ElseIf iParaValue = EM_VER.EM_PhoneComVer Then
                         cmbVer.SelectedItem = "手机通讯行业"
-                    ElseIf iDayIn = EM_VER.EM_ClothingVer Then
+                    ElseIf iParaValue = EM_VER.EM_ClothingVer Then
                         cmbVer.SelectedItem = "服装鞋帽行业"
-                    ElseIf iDayIn = EM_VER.EM_FoodChemicaVer Then
+                    ElseIf iParaValue = EM_VER.EM_FoodChemicaVer Then
                         cmbVer.SelectedItem = "食品及化妆品行业"
-                    ElseIf iDayIn = EM_VER.EM_Supermaraket Then
+                    ElseIf iParaValue = EM_VER.EM_Supermaraket Then
                         cmbVer.SelectedItem = "超市便利店行业"
-                    ElseIf iDayIn = EM_VER.EM_JewelryVer Then
+                    ElseIf iParaValue = EM_VER.EM_JewelryVer Then
                         cmbVer.SelectedItem = "饰品及工艺品行业"
-                    ElseIf iDayIn = EM_VER.EM_Lock Then
+                    ElseIf iParaValue = EM_VER.EM_Lock Then
                         cmbVer.SelectedItem = "门锁行业"
-                    ElseIf iDayIn = EM_VER.EM_SmallGeneralVer Then
+                    ElseIf iParaValue = EM_VER.EM_SmallGeneralVer Then
                         cmbVer.SelectedItem = "美容行业"
-                    ElseIf iDayIn = 110 Then
+                    ElseIf iParaValue = 110 Then
                         cmbVer.SelectedItem = "餐饮行业"
                     End If
                     '行业版本
@@ -401,8 +401,8 @@ Partial Public Class CreateAccountForm
                 Case EM_AccPara.EM_UseGoodsClr - CST_C_ADD
                     chkUseGoodsClr.Checked = CBool(myRow.Item("JPara"))
                 Case EM_AccPara.EM_ClientCreditManage - CST_C_ADD
-                    Dim iDayIn As Integer = Convert.ToInt32(myRow.Item("JPara"))
-                    Select Case iDayIn
+                    Dim iParaValue As Integer = Convert.ToInt32(myRow.Item("JPara"))
+                    Select Case iParaValue
                         Case 0
                             cmbClientCreditManage.SelectedItem = "不使用"
                         Case 1
@@ -410,8 +410,8 @@ Partial Public Class CreateAccountForm
                     End Select
                     '客户信用度管理
                 Case EM_AccPara.EM_GoodsLowerestPriceManage - CST_C_ADD
-                    Dim iDayIn As Integer = Convert.ToInt32(myRow.Item("JPara"))
-                    Select Case iDayIn
+                    Dim iParaValue As Integer = Convert.ToInt32(myRow.Item("JPara"))
+                    Select Case iParaValue
                         Case 0
                             cmbGoodsLowerestPriceManage.SelectedItem = "不使用"
                         Case 1
@@ -420,16 +420,16 @@ Partial Public Class CreateAccountForm
                 Case EM_AccPara.EM_UseAllotBill - CST_C_ADD
                     chkUseAllotBill.Checked = CBool(myRow.Item("JPara"))
                 Case EM_AccPara.EM_CostMode - CST_C_ADD
-                    Dim iDayIn As Integer = Convert.ToInt32(myRow.Item("JPara"))
-                    Select Case iDayIn
+                    Dim iParaValue As Integer = Convert.ToInt32(myRow.Item("JPara"))
+                    Select Case iParaValue
                         Case 0
                             cmbCostMethod.SelectedItem = "全月平均法"
                         Case 1
                             cmbCostMethod.SelectedItem = "先进先出法"
                     End Select
                 Case EM_AccPara.EM_UseAccClrBill - CST_C_ADD
-                    Dim iDayIn As Integer = Convert.ToInt32(myRow.Item("JPara"))
-                    Select Case iDayIn
+                    Dim iParaValue As Integer = Convert.ToInt32(myRow.Item("JPara"))
+                    Select Case iParaValue
                         Case 0
                             cmbUseAccClrBill.SelectedItem = "否"
                         Case 1

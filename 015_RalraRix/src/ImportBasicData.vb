@@ -238,7 +238,7 @@ Public Class ImportBasicData
 
     End Sub
     Private Sub PImputDataOperate()
-        Dim oSourceDataRow() As DataRow
+        Dim oExistRows() As DataRow
         Dim i As Integer
         '-60385	从Excel里没有获取到合适的数据，请检查你的Excel数据区域是否合适!
         If Me.oImportDataSet.Tables(0).Rows.Count = 0 Then
@@ -251,9 +251,9 @@ Public Class ImportBasicData
                 oStatusForm.Show("正在导入数据......", Nothing)
                 Cursor.Current = Cursors.WaitCursor
                 '一个字段的排序
-                Dim oColClassSoFirstCID As DataColumn
+                Dim oColClassCode1 As DataColumn
                 '第二个字段的茹先
-                Dim oColClassSoSecondCID As DataColumn
+                Dim oColSupClientCode1 As DataColumn
                 '将导入的数据放入新的dataset内
                 '设置TBasicSort表的查询条件
                 Select Case iFunctionID
@@ -284,10 +284,10 @@ Public Class ImportBasicData
                 ' These two columns let the goods panel's JClassCode1 and JSupClientCode1 combos
                 ' match a target column by their exact name. Without them, the name-trimming rule
                 ' in PSetRowToRow would apply instead.
-                oColClassSoFirstCID = New DataColumn("JClassCode1")
-                oTargetDataSet.Tables(0).Columns.Add(oColClassSoFirstCID)
-                oColClassSoSecondCID = New DataColumn("JSupClientCode1")
-                oTargetDataSet.Tables(0).Columns.Add(oColClassSoSecondCID)
+                oColClassCode1 = New DataColumn("JClassCode1")
+                oTargetDataSet.Tables(0).Columns.Add(oColClassCode1)
+                oColSupClientCode1 = New DataColumn("JSupClientCode1")
+                oTargetDataSet.Tables(0).Columns.Add(oColSupClientCode1)
 L_Deal:
 
                 PSetColDefaultValue()
@@ -301,8 +301,8 @@ L_Deal:
                     ' quotes are doubled so a code like O'Neil does not break the Select filter.
                     ' The lookup uses sCodeCopy because the mapped code column was renamed to that
                     ' field name.
-                    oSourceDataRow = Me.oTargetDataSet.Tables(0).Select(sCodeCopy & "='" & Replace(oImportDataSet.Tables(0).Rows(i)(sCodeCopy).ToString, "'", "''") & "'")
-                    If oSourceDataRow.Length = 0 Then
+                    oExistRows = Me.oTargetDataSet.Tables(0).Select(sCodeCopy & "='" & Replace(oImportDataSet.Tables(0).Rows(i)(sCodeCopy).ToString, "'", "''") & "'")
+                    If oExistRows.Length = 0 Then
                         '不存在 相同的编码信息
                         PSetRowToRow(oImportDataSet.Tables(0).Rows(i))
                     End If
@@ -380,22 +380,22 @@ L_Deal:
                     End If
                     If Not IsDBNull(oSourceRow(oCBX.Name)) Then
 
-                        Dim sColTpyeName As String = oTargetDataSet.Tables(0).Columns(sTargetColName).DataType.Name
-                        If sColTpyeName = "Decimal" Then
+                        Dim sColTypeName As String = oTargetDataSet.Tables(0).Columns(sTargetColName).DataType.Name
+                        If sColTypeName = "Decimal" Then
                             ' Val reads leading digits and gives 0 for text, so "12abc" imports as
                             ' 12 and "abc" imports as 0.
                             oTargetRow(sTargetColName) = CDec(Val(oSourceRow(oCBX.Name)))
-                        ElseIf sColTpyeName = "Int32" Or sColTpyeName = "Boolean" Then
+                        ElseIf sColTypeName = "Int32" Or sColTypeName = "Boolean" Then
                             oTargetRow(sTargetColName) = CInt(Val(oSourceRow(oCBX.Name)))
-                        ElseIf sColTpyeName = "String" Then
+                        ElseIf sColTypeName = "String" Then
                             oTargetRow(sTargetColName) = Trim(oSourceRow(oCBX.Name))
-                        ElseIf sColTpyeName = "DateTime" Then
+                        ElseIf sColTypeName = "DateTime" Then
                             ' Only cells that are already dates are copied, with the time dropped.
                             ' Dates stored as text keep the column default, which is Now.
                             If oSourceRow(oCBX.Name).GetType.ToString = "System.DateTime" Then
                                 oTargetRow(sTargetColName) = Format(oSourceRow(oCBX.Name), "yyyy-MM-dd")
                             End If
-                        ElseIf sColTpyeName = "Byte[]" Then
+                        ElseIf sColTypeName = "Byte[]" Then
                             ' Binary columns are never filled from Excel.
                             oTargetRow(sTargetColName) = System.DBNull.Value
                         End If
@@ -427,7 +427,6 @@ L_Deal:
         Dim oControl As Control
         Dim oCBX As ComboBox
         Dim oArrSeleColumn As New ArrayList
-        Dim sTextValue As String
         Dim i As Integer
         PSetGoodsColName = True
         sExcelCode = ""
@@ -436,8 +435,7 @@ L_Deal:
             If oControl.GetType Is GetType(ComboBox) Then
                 oCBX = oControl
                 If oCBX.SelectedIndex > 0 Then
-                    sTextValue = oCBX.Name
-                    Select Case sTextValue
+                    Select Case oCBX.Name
                         Case "JGoodsCode", "JSupClientCode", "JEmpCode", "JClassCode"
                             sExcelCode = oCBX.Name
                         Case "JGoodsName", "JSupClientName", "JEmpName", "JClassName"
@@ -462,29 +460,29 @@ L_Deal:
     Private Function PExcelUnique() As Boolean
         PExcelUnique = True
         Dim i As Integer
-        Dim obj As Object
+        Dim oExcelCode As Object
         Dim oDataRow() As DataRow
         Dim ex As Exception
         Dim oExcelName As Object
         Try
             For i = 0 To Me.oImportDataSet.Tables(0).Rows.Count - 1
-                obj = Me.oImportDataSet.Tables(0).Rows(i)(sExcelCode)
+                oExcelCode = Me.oImportDataSet.Tables(0).Rows(i)(sExcelCode)
                 oExcelName = Me.oImportDataSet.Tables(0).Rows(i)(sExcelName)
                 ' Every row needs a non-blank code and name. The first empty one stops the whole
                 ' import with 60462.
-                If obj Is System.DBNull.Value Or oExcelName Is System.DBNull.Value Then
+                If oExcelCode Is System.DBNull.Value Or oExcelName Is System.DBNull.Value Then
                     objmsg.PMsgIDFromXml(60462)
                     Return False
                 End If
-                If Trim(obj) = "" Or Trim(oExcelName) = "" Then
+                If Trim(oExcelCode) = "" Or Trim(oExcelName) = "" Then
                     objmsg.PMsgIDFromXml(60462)
                     Return False
                 End If
-                oDataRow = Me.oImportDataSet.Tables(0).Select(sExcelCode & "='" & Replace(obj.ToString, "'", "''") & "'")
+                oDataRow = Me.oImportDataSet.Tables(0).Select(sExcelCode & "='" & Replace(oExcelCode.ToString, "'", "''") & "'")
                 ' More than one match means the code repeats inside the sheet itself. The first
                 ' repeated code is reported and nothing is imported.
                 If oDataRow.Length > 1 Then
-                    MsgBox("编码[" & obj & "]重复,请检查!", MsgBoxStyle.Information, "提示")
+                    MsgBox("编码[" & oExcelCode & "]重复,请检查!", MsgBoxStyle.Information, "提示")
                     Return False
                 End If
             Next

@@ -10,7 +10,7 @@ Public Class MobilePosFunction
     Private Sub MobilePosColName_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             PGetUserFunc()
-            PSetControlVale()
+            PSetControlValue()
         Catch ex As Exception
             MsgBox(ex.Message)
             Me.Close()
@@ -51,7 +51,7 @@ Public Class MobilePosFunction
 
 
     Private Sub btnPSure_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPSure.Click
-        PGetControlVale()
+        PGetControlValue()
         ' The form closes only when PUpdateDS returns 0 or more. On a negative result it stays
         ' open with the edits kept.
         If oServerData.PUpdateDS(oDSMPosFunc) >= 0 Then
@@ -63,7 +63,7 @@ Public Class MobilePosFunction
     Private Sub btnPCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPCancel.Click
         Me.Close()
     End Sub
-    Private Sub PGetControlVale()
+    Private Sub PGetControlValue()
         Dim Ctrl As Control
         ' This uses the same walk as PAllSel, so every panelled checkbox writes its state into
         ' oDSMPosFunc before saving.
@@ -79,7 +79,7 @@ Public Class MobilePosFunction
         Next
     End Sub
 
-    Private Sub PSetControlVale()
+    Private Sub PSetControlValue()
         Dim TmpRow As DataRow
         For Each TmpRow In oDSMPosFunc.Tables(0).Rows
             ' JFunctionID minus 2000 picks the checkbox, so 2002 is the goods code and 2020 is
@@ -128,7 +128,7 @@ Public Class MobilePosFunction
         Next
     End Sub
     ''' <summary>
-    ''' This name-to-ID map must stay in step with PSetControlVale. A new checkbox needs a case in
+    ''' This name-to-ID map must stay in step with PSetControlValue. A new checkbox needs a case in
     ''' both. An unlisted name leaves PosFunctionID at 0.
     ''' </summary>
     Private Sub PGetChkBoxValue(ByVal myChkBox As CheckBox)
@@ -191,11 +191,11 @@ Public Class MobilePosFunction
             Case "chkJStockQty"
                 PosFunctionID = 2020
         End Select
-        Dim OrgbAryRow As DataRow()
-        OrgbAryRow = oDSMPosFunc.Tables(0).Select("JFunctionID =" & PosFunctionID)
+        Dim oFindRows As DataRow()
+        oFindRows = oDSMPosFunc.Tables(0).Select("JFunctionID =" & PosFunctionID)
         If myChkBox.Checked Then
-            If OrgbAryRow.Length > 0 Then
-                OrgbAryRow(0)("JChkID") = 1
+            If oFindRows.Length > 0 Then
+                oFindRows(0)("JChkID") = 1
             Else
                 objRow = oSystemLogic.PInsertRows(oDSMPosFunc)
                 objRow("JFunctionID") = PosFunctionID
@@ -204,8 +204,8 @@ Public Class MobilePosFunction
         Else
             ' Unticking deletes the row instead of storing 0, so a missing row means not
             ' permitted. This removes every matching row, while ticking only updates the first.
-            If OrgbAryRow.Length > 0 Then '存在删除
-                oSystemLogic.PSetArrayRowToDel(OrgbAryRow)
+            If oFindRows.Length > 0 Then '存在删除
+                oSystemLogic.PSetArrayRowToDel(oFindRows)
             End If
         End If
     End Sub

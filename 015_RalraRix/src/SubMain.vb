@@ -11,7 +11,7 @@ Public Module SubMain
                 p.StartInfo = psi
                 p.Start()
             Finally
-                If p IsNot Nothing Then DirectCast(p, IDisposable).Dispose()
+                If p IsNot Nothing Then p.Dispose()
             End Try
         Else
             Application.EnableVisualStyles()

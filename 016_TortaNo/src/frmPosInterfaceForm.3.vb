@@ -21,9 +21,9 @@ Partial Public Class frmPosInterfaceForm
         End Try
 
         '先判断有无进程
-        Dim Proc As Boolean = objSystemLogic.PChkProc("TSPOS")
+        Dim bProcRunning As Boolean = objSystemLogic.PChkProc("TSPOS")
         ' Every early exit sets iStartStep to 10 before closing the form.
-        If Proc = True Then
+        If bProcRunning = True Then
             ClientDataManage.ClientPara.iStartStep = 10
             Me.Close()
             Exit Sub
@@ -73,8 +73,8 @@ Partial Public Class frmPosInterfaceForm
         End If
 
         '检查是否更新数据库
-        Dim frmPosDBUpGrade As New PosUpGrade
-        frmPosDBUpGrade.PUpgradePosDB(objSystemLogic.PRightStrToInt("2011.03.20110316"))
+        Dim oPosUpGrade As New PosUpGrade
+        oPosUpGrade.PUpgradePosDB(objSystemLogic.PRightStrToInt("2011.03.20110316"))
 
         ' These are copied only after login and the database connection have succeeded.
         iLoginMachineID = ClientPara.iMachineID
@@ -354,15 +354,15 @@ Partial Public Class frmPosInterfaceForm
         Catch ex As Exception
 
         End Try
-        Dim st5() As String
+        Dim arrTemperature() As String
         If Not str Is Nothing Then
             ' The first service returns values by position: str(5) holds the high and low
             ' separated by "/", and the description is the last two characters of str(6) plus
             ' str(7).
-            st5 = str(5).Split("/")
+            arrTemperature = str(5).Split("/")
             sWeather(2) = Microsoft.VisualBasic.Right(str(6), 2) + "," + str(7)
-            sWeather(0) = st5(0).Trim
-            If st5.Length > 1 Then sWeather(1) = st5(1).Trim
+            sWeather(0) = arrTemperature(0).Trim
+            If arrTemperature.Length > 1 Then sWeather(1) = arrTemperature(1).Trim
         Else
             ' The second service is asked only when the first returned nothing or threw.
             Dim ws As New Weather2.Service()
@@ -375,10 +375,10 @@ Partial Public Class frmPosInterfaceForm
             End Try
             If Not str Is Nothing Then
                 ' This service packs both temperatures in str(3), separated by "~".
-                st5 = str(3).Split("~")
+                arrTemperature = str(3).Split("~")
                 sWeather(2) = str(2) + "," + str(4)
-                sWeather(0) = st5(0) + "℃"
-                If st5.Length > 1 Then sWeather(1) = st5(1).Trim
+                sWeather(0) = arrTemperature(0) + "℃"
+                If arrTemperature.Length > 1 Then sWeather(1) = arrTemperature(1).Trim
             End If
         End If
     End Sub

@@ -96,12 +96,12 @@ Public Class frmSaveCardCollect
 
                 ' BeginYM and EndYM are both year*100+month, so the procedure covers the current
                 ' month only.
-                Dim oEndFillAmt As DataSet = frmEventSupport.objPosClientData.PRunSelectCmd("exec CMemberconsume @MachineCode='" & ClientDataManage.BasicClientData.iDALPara(2) & "'," & _
+                Dim oEndFillAmtDS As DataSet = frmEventSupport.objPosClientData.PRunSelectCmd("exec CMemberconsume @MachineCode='" & ClientDataManage.BasicClientData.iDALPara(2) & "'," & _
                             "@BeginYM='" & Now.Year * 100 + Now.Month & "'," & _
                             "@EndYM='" & Now.Year * 100 + Now.Month & "'" & _
                             ",@CardID='(" & oRow("JID") & ")'")
-                If Not (oEndFillAmt Is Nothing) AndAlso oEndFillAmt.Tables(0).Rows.Count > 0 Then
-                    oRow("JEndFillAmt") = oEndFillAmt.Tables(0).Rows(0)("JEndFillAmt")
+                If Not (oEndFillAmtDS Is Nothing) AndAlso oEndFillAmtDS.Tables(0).Rows.Count > 0 Then
+                    oRow("JEndFillAmt") = oEndFillAmtDS.Tables(0).Rows(0)("JEndFillAmt")
                 End If
 
                 Dim oRecDS As DataSet  '收款粜
@@ -452,7 +452,7 @@ Public Class frmSaveCardCollect
 
     Protected Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Message, ByVal keyData As System.Windows.Forms.Keys) As Boolean
         Dim eventArgs As New EventArgs
-        Dim daunNull As Boolean
+        Dim bHandled As Boolean
         Dim sender As New System.Object
         Dim sControlName As String
         Select Case keyData
@@ -480,6 +480,6 @@ Public Class frmSaveCardCollect
         End Select
         ' This is always False, so the key still reaches the focused control after the actions
         ' above.
-        Return daunNull
+        Return bHandled
     End Function
 End Class
