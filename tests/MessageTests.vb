@@ -3,7 +3,7 @@ Imports Xunit
 Imports ClientDataManage
 
 ' Messages, the SMS account and group SMS, system parameters, Excel export of yes/no columns, page setup and
-' goods photos (issue 29), through the clients' own forms against a new account set (001's AccountSet restores
+' goods photos, through the clients' own forms against a new account set (001's AccountSet restores
 ' the template into the SQL Server stand-in) with the middle layer in-process. Needs PostgreSQL with role sa / password sa.
 Public Class MessageTests
     Private Shared ReadOnly oServer As SqlServerStandIn.TdsServer = TestServer.PStartStandIn()

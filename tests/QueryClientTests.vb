@@ -323,7 +323,7 @@ Public Class QueryClientFamilyTests
 
 End Class
 
-' The 报表 menu and its reports as a user meets them (issue 35): each menu item of CFixInfo.xml opens the report its
+' The 报表 menu and its reports as a user meets them: each menu item of CFixInfo.xml opens the report its
 ' caption names; the reports, through TSReportOutputForm's own loading, show their goods, partners, quantities and
 ' amounts; 货品明细账 keeps its balance at cost; the query dialog's fields and its supplier/customer filter; the chart
 ' button. A purchase of two lines (235.00) from a supplier and a sale of two lines (132.00) to a customer in March 2024,
