@@ -1,6 +1,6 @@
 Imports Xunit
 
-' The account-set template (001_DataAccess/src/MELVARIXNew.TS) restored by AccountSet's own code into the
+' The account-set template (DataAccess/src/MELVARIXNew.TS) restored by AccountSet's own code into the
 ' SQL Server stand-in, and the log-in's reads against it. Needs PostgreSQL with role sa / password sa.
 Public Class SchemaTests
     Implements IClassFixture(Of SchemaTests.AccountSetOne)

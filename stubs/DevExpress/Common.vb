@@ -1,5 +1,5 @@
 ' Stand-in for DevExpress.Utils, DevExpress.LookAndFeel and DevExpress.XtraEditors (Controls, Repository):
-' the appearance, skin and repository-item settings the designers of 013_CALDETRO and 014_MELVARIX make are
+' the appearance, skin and repository-item settings the designers of CALDETRO and MELVARIX make are
 ' kept and draw nothing; the windows keep the plain Windows Forms look.
 Imports System.ComponentModel
 Imports System.Drawing.Drawing2D
