@@ -270,7 +270,7 @@ Public Class QueryClientFamilyTests
         Assert.Equal({5D, 4D}, {PValue(t, "CG02", "JStockQty"), PValue(t, "XS01", "JStockQty")}) ' after 2 + 3 bought, after 1 sold
     End Sub
 
-    ' 账务：科目汇总表 opened as CALDETRO opens it (MDIForm.4: bMemSys, the query dialog answered with March) in this
+    ' 账务：科目汇总表 opened as CALDETRO opens it (MDIForm.AccMenus: bMemSys, the query dialog answered with March) in this
     ' account set, which has no accounts yet (TAccount empty): no account rows, and no message
     <Fact>
     Public Sub AccountSummaryOfASetWithoutAccountsOpensEmpty()
@@ -323,7 +323,7 @@ Public Class QueryClientFamilyTests
 
 End Class
 
-' The 报表 menu and its reports as a user meets them (issue 35): each menu item of CFixInfo.xml opens the report its
+' The 报表 menu and its reports as a user meets them: each menu item of CFixInfo.xml opens the report its
 ' caption names; the reports, through TSReportOutputForm's own loading, show their goods, partners, quantities and
 ' amounts; 货品明细账 keeps its balance at cost; the query dialog's fields and its supplier/customer filter; the chart
 ' button. A purchase of two lines (235.00) from a supplier and a sale of two lines (132.00) to a customer in March 2024,
