@@ -62,7 +62,7 @@ Public Class AccReportsTests
         Return oTimer
     End Function
 
-    ' The report as CALDETRO opens it (MDIForm.AccMenus: iReportJID, bMemSys; the query dialog answered), its grid.
+    ' The report as CALDETRO opens it (MDIForm_AccMenus: iReportJID, bMemSys; the query dialog answered), its grid.
     Private Shared Function POpenReport(ByVal iReportJID As Integer) As C1.Win.C1FlexGrid.C1FlexGrid
         Dim f As New QueryClient.TSReportOutputForm With {.iReportJID = iReportJID, .bMemSys = True}
         Using PAnswer()

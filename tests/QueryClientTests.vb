@@ -270,7 +270,7 @@ Public Class QueryClientFamilyTests
         Assert.Equal({5D, 4D}, {PValue(t, "CG02", "JStockQty"), PValue(t, "XS01", "JStockQty")}) ' after 2 + 3 bought, after 1 sold
     End Sub
 
-    ' 账务：科目汇总表 opened as CALDETRO opens it (MDIForm.AccMenus: bMemSys, the query dialog answered with March) in this
+    ' 账务：科目汇总表 opened as CALDETRO opens it (MDIForm_AccMenus: bMemSys, the query dialog answered with March) in this
     ' account set, which has no accounts yet (TAccount empty): no account rows, and no message
     <Fact>
     Public Sub AccountSummaryOfASetWithoutAccountsOpensEmpty()

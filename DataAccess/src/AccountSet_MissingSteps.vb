@@ -1,7 +1,7 @@
 Partial Public Class AccountSet
 
 #Region "缺失的升级步骤"
-    ' PUpgradeDatabase (AccountSet.UpgradeDatabase) calls these steps; the first commit holds no body for them and
+    ' PUpgradeDatabase (AccountSet_UpgradeDatabase) calls these steps; the first commit holds no body for them and
     ' nothing in the code shows what they changed, so each is empty, like PAfterCreate4_8_20050921.
     Private Sub PAfterCreate4_6_20050711()
 

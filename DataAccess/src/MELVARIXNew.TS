@@ -9857,7 +9857,7 @@ CREATE VIEW VBuildPurchOrderGridBrow AS SELECT TOrderGrid.JID, TOrderGrid.JBillI
   WHERE TOrderBill1.JBillType = 1301 AND TOrderBill1.JUseID >= 0 AND TOrderGrid1.JUseID = TOrderBill.JID
   AND TOrderGrid1.JGoodsID = TOrderGrid.JGoodsID);
 INSERT INTO tds.names (lname, name) VALUES ('vbuildpurchordergridbrow', 'VBuildPurchOrderGridBrow') ON CONFLICT DO NOTHING;
--- TBillInfo: the bill types that step 2009_12_20091221 (AccountSet.AfterCreate2009_12_20091221) gives a JBillTable and that no step inserts, in the form
+-- TBillInfo: the bill types that step 2009_12_20091221 (AccountSet_AfterCreate2009_12_20091221) gives a JBillTable and that no step inserts, in the form
 -- of the steps' own inserts (JID, JName, JCode, JBillLastNO, JBillTable). JName is the menu's name (CFixInfo.xml);
 -- JCode is a guess: the code holds none for these types, only that it is two letters (TransBill.PUpdateAddBill
 -- reads the month at position 8 of JCode + dept(3) + yyMM; AuditingTips matches a code's first two letters).
@@ -10421,7 +10421,7 @@ DROP TABLE tmpAdminRights;
 -- Procedures whose result columns come from their arguments (@sFields, @sCon): SQL Server's EXEC(@SQL) of a
 -- statement built from them. Each returns that statement, in T-SQL as the step builds it, as column tds_exec,
 -- which the SQL Server stand-in runs in the caller's session and returns as the procedure's result.
--- CGoodsStock2 (AccountSet.AfterCreate2011_01_20110115, 2011_01; TransData.PImportGoodsBySort): each goods' stock in one store up to
+-- CGoodsStock2 (AccountSet_AfterCreate2011_01_20110115, 2011_01; TransData.PImportGoodsBySort): each goods' stock in one store up to
 -- @sEndDate (opening, the open and next month's bills, POS sales, held orders and unsent contracts), TGoods'
 -- columns beside it; the temporary table tmpGoodsStock of the step is a derived table here.
 CREATE FUNCTION CGoodsStock2(sEndDate varchar DEFAULT '2007-12-31', sFields varchar DEFAULT '* ', sCon varchar DEFAULT '', iStockID int DEFAULT 0)
@@ -10524,7 +10524,7 @@ BEGIN
   tmpGoodsStock.JGoodsID=TGoods.JID left outer join (select * from tgoodsauxatt where jfunctionid=30020) b on TGoods.JColorID=b.JID) as A ' || sCon;
 END $$;
 INSERT INTO tds.names (lname, name) VALUES ('cgoodsstock2', 'CGoodsStock2') ON CONFLICT DO NOTHING;
--- CGoodsIOQueue (AccountSet.AfterCreate2008_0_20080718_5-2008_0_20080719; PRunProc, the month-end's cost queue, the goods ledgers): each goods line in and out
+-- CGoodsIOQueue (AccountSet_AfterCreate2008_0_20080718_5-2008_0_20080719; PRunProc, the month-end's cost queue, the goods ledgers): each goods line in and out
 -- (stock bills, transfers, construction bills, POS sales) with its summary text, @sCon applied to each part.
 CREATE FUNCTION CGoodsIOQueue(sFields varchar DEFAULT '*', sCon varchar DEFAULT 'where JBillDate>=''1990-01-01''')
 RETURNS TABLE (tds_exec text) LANGUAGE plpgsql AS $$
@@ -10627,7 +10627,7 @@ BEGIN
     by convert(char(10),JBillDate,102),JQueueID,JBillDate,JID,JGridID';
 END $$;
 INSERT INTO tds.names (lname, name) VALUES ('cgoodsioqueue', 'CGoodsIOQueue') ON CONFLICT DO NOTHING;
--- CSaleStatus (AccountSet.AfterCreate2011_03_20110315, 2011_03; QueryData's sales reports): the sales lines of VSaleStatus with the goods'
+-- CSaleStatus (AccountSet_AfterCreate2011_03_20110315, 2011_03; QueryData's sales reports): the sales lines of VSaleStatus with the goods'
 -- multiple unit; with @iNeedCost (and @iCostMethod 0) their average cost (CCostPriceForAvg's tmp<machine>CostPrice)
 -- and gross profit, and for @iGroupID 6 the lines' auxiliary quantities. The step's temporary tables #SaleStatus and
 -- #VSaleStatus are derived tables here.
@@ -10675,7 +10675,7 @@ INSERT INTO tds.names (lname, name) VALUES ('csalestatus', 'CSaleStatus') ON CON
 ALTER TABLE TPosBill ADD COLUMN IF NOT EXISTS JTakeMethod int DEFAULT 0, ADD COLUMN IF NOT EXISTS JAccBillID int DEFAULT 0;
 ALTER TABLE TPosBillHist ADD COLUMN IF NOT EXISTS JTakeMethod int DEFAULT 0;
 INSERT INTO tds.names (lname, name) VALUES ('jtakemethod', 'JTakeMethod') ON CONFLICT DO NOTHING;
--- CPosBillListCount (AccountSet.AfterCreate2011_01_20110125, 2011_01; 011's POS sales report): the POS lines (open and closed bills, @DateCon) into
+-- CPosBillListCount (AccountSet_AfterCreate2011_01_20110125, 2011_01; 011's POS sales report): the POS lines (open and closed bills, @DateCon) into
 -- tmp<machine>CorePosBill, with goods, store, member, seller and supplier (and with @iNeedCost their average cost,
 -- CCostPriceForAvg) into tmp<machine>PosBillCount, then @Fields grouped by @GroupFields; by department with the collection
 -- discounts, or with each bill's average (@iGroupID 1). The statements run in one batch after the cost prices are made.
@@ -10763,7 +10763,7 @@ BEGIN
   RETURN QUERY SELECT sql;
 END $$;
 INSERT INTO tds.names (lname, name) VALUES ('cposbilllistcount', 'CPosBillListCount') ON CONFLICT DO NOTHING;
--- CAuxGoodsStock2 (AccountSet.AfterCreate2011_03_20110316, 2011_03; TransData.PImportGoodsBySort for the clothing versions): as CGoodsStock2, per
+-- CAuxGoodsStock2 (AccountSet_AfterCreate2011_03_20110316, 2011_03; TransData.PImportGoodsBySort for the clothing versions): as CGoodsStock2, per
 -- goods, colour and size (TStockAuxAcc, TStockIOGridAux ...) in every store; tmpAuxGoodsStock is a derived table here.
 CREATE FUNCTION CAuxGoodsStock2(sEndDate varchar DEFAULT '2007-12-31', sFields varchar DEFAULT '* ', sCon varchar DEFAULT '')
 RETURNS TABLE (tds_exec text) LANGUAGE plpgsql AS $$
@@ -10843,7 +10843,7 @@ BEGIN
     ' || sCon;
 END $$;
 INSERT INTO tds.names (lname, name) VALUES ('cauxgoodsstock2', 'CAuxGoodsStock2') ON CONFLICT DO NOTHING;
--- CPClientBillAnalyse (AccountSet.AfterCreate2009_2_20090210-20090310; 011's department sales meeting report): each POS bill (open and closed) with its
+-- CPClientBillAnalyse (AccountSet_AfterCreate2009_2_20090210-20090310; 011's department sales meeting report): each POS bill (open and closed) with its
 -- department, its share of the amount and of the bill count, and the average price over all; the step's #tmp and
 -- its variables are a derived table and window sums here.
 CREATE FUNCTION CPClientBillAnalyse(sConditioin varchar DEFAULT '')
@@ -10863,7 +10863,7 @@ BEGIN
     || sConditioin || ') as tmp order by JDeptName, JBillDate';
 END $$;
 INSERT INTO tds.names (lname, name) VALUES ('cpclientbillanalyse', 'CPClientBillAnalyse') ON CONFLICT DO NOTHING;
--- CBankAccGather (AccountSet.AfterCreate2010_7_20100720, 2010_7; 011's bank journal and cash reports): per bank account the balance before
+-- CBankAccGather (AccountSet_AfterCreate2010_7_20100720, 2010_7; 011's bank journal and cash reports): per bank account the balance before
 -- @sBeginDate (the month's opening from TBankAcc or TBankAccHist plus that month's moves before the day) and the moves
 -- from @sBeginDate to @sEndDate, of the accounts, classes and departments asked for; the step's table
 -- tmp<machine>BankAccGather is a derived table here, named where TBank has a JBankID too. @sMachineCode comes as a number.
