@@ -51,6 +51,33 @@ Public Class ClientDataManageTests
         Assert.Same(src, oClient.PDecompressDataSet(src)) ' not compressed: passed on as it is
     End Sub
 
+    <Serializable> Public Class NotADataSet
+        Public Shared bBuilt As Boolean
+        <Runtime.Serialization.OnDeserialized> Private Sub PBuilt(ByVal c As Runtime.Serialization.StreamingContext)
+            bBuilt = True
+        End Sub
+    End Class
+
+    ' The server's compressed DataSets, with columns of the usual types and nulls, come back whole; bytes that
+    ' hold no DataSet build nothing.
+    <Fact>
+    Public Sub CompressedDataSetsOnlyBuildDataSets()
+        Dim src As New DataSet
+        Dim t = src.Tables.Add("TBill")
+        For Each c In {GetType(Decimal), GetType(Date), GetType(Boolean), GetType(Byte()), GetType(Long), GetType(Double)} : t.Columns.Add(c.Name, c) : Next
+        t.Rows.Add(1.5D, #3/16/2011#, True, New Byte() {1, 2}, 7L, 0.5) : t.Rows.Add()
+        Dim ds = New ClientData().PDecompressDataSet(New DataAccess.TransBasic().PCompressDataSet(src.Copy))
+        Assert.Equal(1.5D, ds.Tables("TBill").Rows(0)("Decimal"))
+        Assert.Equal(#3/16/2011#, ClientData.PDecompressPosDataSet(New DataAccess.TransBasic().PCompressPosDataset(src)).Tables(0).Rows(0)("DateTime"))
+        Assert.True(IsDBNull(ds.Tables("TBill").Rows(1)("Int64")))
+        Dim ms As New IO.MemoryStream
+        Using z As New IO.Compression.GZipStream(ms, IO.Compression.CompressionMode.Compress, True)
+            Call New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(z, New NotADataSet)
+        End Using
+        Assert.Null(ClientData.PDecompressPosDataSet(ms.ToArray))
+        Assert.False(NotADataSet.bBuilt)
+    End Sub
+
     <Fact>
     Public Sub AccountSetStationCheckOverRemoting()
         Dim t = New DataSet().Tables.Add()

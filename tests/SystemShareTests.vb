@@ -34,6 +34,8 @@ Public Class SystemShareTests
         Dim o As New SystemLogic
         Dim back As DataSet = o.DeCompressObject(o.CompressObject(ds))
         Assert.Equal("货品A", back.Tables("TGoods").Rows(0)("JName"))
+        ' only a DataSet is built from the bytes
+        Assert.Throws(Of Runtime.Serialization.SerializationException)(Function() o.DeCompressObject(o.CompressObject(New Dictionary(Of String, Integer))))
     End Sub
 
     <Fact>

@@ -145,4 +145,18 @@ Public Class UserManageTests
         End Try
     End Sub
 
+    ' A group's stored add/edit right (35010) of a function whose list holds only the edit item shows ticked.
+    <Fact>
+    Public Sub StoredEditRightShowsTicked()
+        Dim t As New DataTable
+        t.Columns.Add("JOperationID", GetType(Integer)) : t.Rows.Add(35010)
+        Dim f = WithServer(Function() New UserGroupFunctionForm)
+        For Each iFunc In {70010, 85042, 85043}
+            Dim l As New Windows.Forms.CheckedListBox
+            GetType(UserGroupFunctionForm).GetMethod("PGetPower", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {l, t.Select(), iFunc})
+            Assert.Equal(1, l.Items.Count)
+            Assert.True(l.GetItemChecked(0))
+        Next
+    End Sub
+
 End Class

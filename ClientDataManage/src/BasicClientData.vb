@@ -566,6 +566,7 @@ Public Class BasicClientData
                     Dim m As New IO.MemoryStream(MyBytes)
                     ' DeCode the Object Block
                     Dim b As New Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+                    b.Binder = New DataSetBinder
                     Dim DsObj As Object = b.Deserialize(m)
 
                     CompressDataSet = CType(DsObj, DataSet)

@@ -365,6 +365,7 @@ Partial Public Class ClientData
             MS.Close()
             Dim ms2 As New System.IO.MemoryStream(bReturnByte)
             Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+            formatter.Binder = New DataSetBinder
             Dim returnobj As Object = formatter.Deserialize(ms2)
             objDataSet = CType(returnobj, DataSet)
             Return objDataSet

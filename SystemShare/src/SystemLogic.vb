@@ -1205,6 +1205,7 @@ Next1:
             OpenStream.Seek(0, SeekOrigin.Begin)
 
             Dim bin1 As New BinaryFormatter()
+            bin1.Binder = New DataSetBinder
             Dim AnyObject As Object
             AnyObject = bin1.Deserialize(myStream)
 
@@ -1235,6 +1236,7 @@ Next1:
             stream.Seek(0, SeekOrigin.Begin)
 
             Dim bin1 As New BinaryFormatter()
+            bin1.Binder = New DataSetBinder
             Dim AnyObject As Object
             AnyObject = bin1.Deserialize(myStream)
 
@@ -2073,4 +2075,18 @@ Next1:
 #End Region
 
 #End Region
+End Class
+
+' Lets the binary formatter build a DataSet and only the types that a DataSet's own serialized
+' form holds (its values of the usual column types travel as arrays, which need no binding).
+Public Class DataSetBinder
+    Inherits SerializationBinder
+    Private Shared ReadOnly aTypes() As Type = {GetType(DataSet), GetType(PropertyCollection), GetType(SerializationFormat), _
+        GetType(Version), GetType(ArrayList), GetType(BitArray), GetType(Hashtable)}
+    Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+        For Each t As Type In aTypes
+            If t.FullName = typeName Then Return t
+        Next
+        Throw New SerializationException(typeName)
+    End Function
 End Class

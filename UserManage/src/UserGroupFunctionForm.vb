@@ -1255,7 +1255,8 @@ Public Class UserGroupFunctionForm
                     (iFunID > 30000 And iFunID < 30699) Or _
                     iFuncID >= 31100 And iFunID <= 31110 Or _
                     (iFunID > 33000 And iFunID < 35000) Or _
-                    (iFunID > 80000 And iFunID < 81000) Or (iFunID >= 11700 And iFunID <= 11999) Then
+                    (iFunID > 80000 And iFunID < 81000) Or (iFunID >= 11700 And iFunID <= 11999) Or _
+                    (iFunID > 70000 And iFunID < 71000) Or iFunID = 85042 Or iFunID = 85043 Then
 
                         If myChlBox.FindStringExact("编辑") >= 0 Then
                             myChlBox.SetItemChecked(myChlBox.FindStringExact("编辑"), True)
