@@ -85,4 +85,23 @@ Public Class DataAccessTests
         IO.File.Delete(IO.Path.Combine(Windows.Forms.Application.StartupPath, "DataAccessTests.xml"))
     End Sub
 
+    ' PRunProc gives the goods queue procedure (CGoodsIOQueue) the condition as its caller wrote it: a quoted date as it
+    ' stands, or with its quotes doubled as the middle layer's own callers write it. Account set 9933.
+    <Fact>
+    Public Sub RunProcTakesTheConditionAsWritten()
+        Dim oServer = TestServer.PStartStandIn(), sError = "", iAcc = 9933
+        Call New AccountSet().PDropDataBase("MELVARIX" & iAcc)
+        Assert.True(TestServer.PCreateAccountSet("MELVARIX" & iAcc, sError) = 1, sError)
+        Try
+            Dim o As New TransBasic, iDALPara = {iAcc, MiddleLayerPara.iClientVer, 0, 0, 0, 0}
+            o.PRunSelectCmdNoReturn("insert into TGoods (JGoodsCode, JGoodsName) values ('G1', '梨') insert into TStockIOBill (JBillDate, JBillType, JBillCode) values ('2025-05-02', 1102, 'RK-1') " &
+                                    "insert into TStockIOGrid (JBillID, JGoodsID, JGridQty, JGridPrice, JGridAmt) select max(TStockIOBill.JID), max(TGoods.JID), 2, 3, 6 from TStockIOBill, TGoods", iDALPara)
+            For Each sCon In {" where JBillDate >= '2025-05-01'", " where JBillDate >= ''2025-05-01''"}
+                Assert.Equal("RK-1", o.PRunProc("CGoodsIOQueue", " JBillCode ", sCon, iDALPara).Tables(0).Rows(0)("JBillCode"))
+            Next
+        Finally
+            Call New AccountSet().PDropDataBase("MELVARIX" & iAcc)
+        End Try
+    End Sub
+
 End Class

@@ -147,6 +147,21 @@ Public Class PosTests
         End Try
     End Sub
 
+    ' The same download for a till of department 1 holds the checked promotions (促销单) whose departments list 1, not
+    ' those of departments 11 or 12 alone.
+    <Fact>
+    Public Sub BasicDataHoldTheDepartmentsOwnPromotions()
+        Assert.True(iCreate = 1, sError)
+        PRunSql("insert into TSecondPromoleBill (JUseDept, JBillCode, JChkrID) values ('12,1', 'CX-1', 1); insert into TSecondPromoleBill (JUseDept, JBillCode, JChkrID) values ('11,12', 'CX-2', 1)")
+        Try
+            ClientPara.iMachineID = 1 : ClientPara.iDeptID = 1 : ClientPara.iDeptGoods = 0
+            Dim ds = New PosClientData().PGetAllDataForPOS(False)
+            Assert.Equal({"CX-1"}, ds.Tables("TSecondPromoleBill").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("JBillCode"))).ToArray())
+        Finally
+            PRunSql("delete from TSecondPromoleBill")
+        End Try
+    End Sub
+
     ' 其他 → 充值卡操作 → 充值卡发放 (and 维护): the form opens on a new issue bill and its collection lines.
     <Fact>
     Public Sub CardIssueFormOpensOnItsBillAndCollectionLines()

@@ -106,11 +106,13 @@ Public Class ServerSettingsTests
             PClick(f, "btnPSure")
             oDS = o.PRunSelectCmd("select TStockIOBill.JBillDate from TStockIOGrid left join TStockIOBill on TStockIOBill.JID = TStockIOGrid.JBillID", 9930)
             Assert.Equal({#6/1/2025#}, oDS.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CDate(r(0))).ToArray())
-            ' 分销数据清除, all of it: every table it names is there, so the bills go
+            ' 分销数据清除, all of it: every table it names is there, so the bills go, and the sales tax history too
+            o.PRunCmd("insert into TSaleTaxHist (JDate) values ('2025-05-31')", 9930)
             f = New RalraRix.BackupAccountForm With {.iOperationID = 3, .oListDS = oList}
             f.Show()
             PClick(f, "btnPSure")
             Assert.Equal(0, CInt(o.PRunSelectCmd("select count(*) from TStockIOBill", 9930).Tables(0).Rows(0)(0)))
+            Assert.Equal(0, CInt(o.PRunSelectCmd("select count(*) from TSaleTaxHist", 9930).Tables(0).Rows(0)(0)))
             ' an account set whose database is gone: the clear's own error (25026), not one thrown at the window
             Assert.Equal(25026, o.PClearDBData(9939, 2, 0, "", False, "", ""))
         Finally

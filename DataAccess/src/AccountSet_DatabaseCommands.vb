@@ -234,8 +234,8 @@ Partial Public Class AccountSet
                                 sSqlCmd = sSqlCmd & " Delete from " & asBillNames(iCount) & sBackCmd
 
                             Case "TSaleTaxHist"
-                                ' This table is filtered on JDate rather than JBillDate.
-                                sSqlCmd = sSqlCmd & " Delete from TSaleTaxHist Where year(JDate)*100+ month(JDate) <" & iYearMonth
+                                ' This table is filtered on JDate rather than JBillDate; with no cutoff every row goes.
+                                sSqlCmd = sSqlCmd & " Delete from TSaleTaxHist" & Replace(sBackCmd, "JBillDate", "JDate")
 
                             ' Tables with no special case are emptied completely, whatever the
                             ' cutoff.

@@ -373,9 +373,9 @@ Partial Public Class SingleInstance
             sConArray(28) = "select * from " & sTName(28) & " where JBillID in (select jid from " & sTName(27) & " where JChkrID>0) "
             sConArray(29) = " select * from " & sTName(29) & " where jmachineid=" & iMachineID
 
-            sConArray(30) = "SELECT * FROM TSecondPromoleBill WHERE JChkrID>0 AND JUseID>=0 and JUseDept like '%" & iDeptID & "%'"
+            sConArray(30) = "SELECT * FROM TSecondPromoleBill WHERE JChkrID>0 AND JUseID>=0 and ','+JUseDept+',' like '%," & iDeptID & ",%'"
             ' Must repeat the bill filter of slot 30 exactly so grid rows match the bills sent.
-            sConArray(31) = "SELECT * FROM TSecondPromoleGrid WHERE JBillID IN (SELECT jid FROM TSecondPromoleBill WHERE JChkrID>0 AND JUseID>=0 and JUseDept like '%" & iDeptID & "%')"
+            sConArray(31) = "SELECT * FROM TSecondPromoleGrid WHERE JBillID IN (SELECT jid FROM TSecondPromoleBill WHERE JChkrID>0 AND JUseID>=0 and ','+JUseDept+',' like '%," & iDeptID & ",%')"
 
             sConArray(32) = " CMembercardIntegralBalance @BalanceType = 1, @sFields = ' JMemberCardID,JYearCustomAmt,JEndQty ' "
 

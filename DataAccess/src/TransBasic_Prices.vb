@@ -65,10 +65,10 @@ Partial Public Class TransBasic
 
     '获取商品的成本价 结存记录法
     Public Function PGetGoodsCostPrice(ByVal iMyDeptID As Integer, ByVal iMyStockID As Integer, ByVal iMyGoodsID As Integer, ByVal bTrans As Boolean) As DataSet Implements ITransBasic.PGetGoodsCostPrice
-        ' The batch fills tmp1CostPrice, selects it and drops it. All three statements must run
-        ' together, or the table stays behind.
-        Dim oRetSet As DataSet = PSelectWithTrans(" exec CCostPriceForAvg  @sMachineCode='1',@sDeptID =" & iMyDeptID & ",@sGoodsID =" & iMyGoodsID & _
-       "    select * from tmp1CostPrice     drop table tmp1CostPrice", bTrans)
+        ' The batch fills tmp<client machine code>CostPrice, the calling client's own, selects it and drops it. All three
+        ' statements must run together, or the table stays behind.
+        Dim oRetSet As DataSet = PSelectWithTrans(" exec CCostPriceForAvg  @sMachineCode='" & iClientMachineID & "',@sDeptID =" & iMyDeptID & ",@sGoodsID =" & iMyGoodsID & _
+       "    select * from tmp" & iClientMachineID & "CostPrice     drop table tmp" & iClientMachineID & "CostPrice", bTrans)
         ' Callers find the result under the name VCurCostPrice.
         oRetSet.Tables(0).TableName = "VCurCostPrice"
         Return oRetSet

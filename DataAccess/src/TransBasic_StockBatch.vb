@@ -15,12 +15,22 @@ Partial Public Class TransBasic
 
 #End Region
     Public Function PRunProc(ByVal sProcName As String, ByVal sFields As String, ByVal sVSelectCondition As String, ByVal iDALPara() As Integer, Optional ByVal bCompress As Boolean = False) As DataSet Implements ITransBasic.PRunProc
-        Dim sSQLString As String = "exec " & sProcName & " @sFields='" & sFields & "',@sCon='" & sVSelectCondition & "'"
-        Dim dsTemp As DataSet
+        ' The procedure is named as a quoted name. The field list and the condition, which callers write as the text of a
+        ' quoted string (quotes doubled), go to it as parameters holding what that string stands for.
+        Dim sSQLString As String = "exec [" & Replace(sProcName, "]", "]]") & "] @sFields=@Fields,@sCon=@Con"
+        Dim dsTemp As DataSet = Nothing
         Try
-            dsTemp = PRunSelectCmd(sSQLString, iDALPara, False)
+            If PBuildString(iDALPara) >= 0 Then
+                objDataAdapter.SelectCommand = New SqlClient.SqlCommand(sSQLString, objConnection)
+                objDataAdapter.SelectCommand.CommandTimeout = iSeleTimeOut
+                objDataAdapter.SelectCommand.Parameters.AddWithValue("@Fields", Replace(sFields, "''", "'"))
+                objDataAdapter.SelectCommand.Parameters.AddWithValue("@Con", Replace(sVSelectCondition, "''", "'"))
+                dsTemp = New DataSet
+                objDataAdapter.Fill(dsTemp)
+            End If
         Catch ex As Exception
             dsTemp = Nothing
+            PSqlExceptionHandle(sSQLString + "错误" + ex.ToString)
         End Try
         If bCompress Then
             Return PCompressDataSet(dsTemp)
