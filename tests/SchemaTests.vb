@@ -27,6 +27,13 @@ Public Class SchemaTests
         Return New DataAccess.QueryData().PSelectByOrderFields(sTable, " * ", sCondition, "", {iAccID, DataAccess.MiddleLayerPara.iClientVer, 0, 0, 0, 0}, False)
     End Function
 
+    Private Shared Sub PExecute(ByVal sSql As String)
+        Using c As New Data.SqlClient.SqlConnection("data source=127.0.0.1," & oServer.iPort & ";initial Catalog=MELVARIX" & iAccID & ";user id=sa;password=sa")
+            c.Open()
+            Using cmd As New Data.SqlClient.SqlCommand(sSql, c) : cmd.ExecuteNonQuery() : End Using
+        End Using
+    End Sub
+
     <Fact>
     Public Sub NewAccountSetServesTheLogIn()
         Assert.True(iCreate = 1, sError)
@@ -53,5 +60,32 @@ Public Class SchemaTests
         Dim ds = PSelect("TSystemPara", " Where JID = 41010")
         Assert.Equal(SystemShare.AboutSoftWare.sServerVer, ds.Tables(0).Rows(0)("JParaText"))
         Assert.Equal(Now.Year, PSelect("TSystemPara", " Where JID = 41006").Tables(0).Rows(0)("JPara"))
+    End Sub
+
+    ' Report 61406's 货品编码 column and the collection list's (61782) client columns name the fields their data gives.
+    <Fact>
+    Public Sub ReportColumnsBindTheirOwnFields()
+        Assert.Equal("JGoodsCode", PSelect("TBodyCol", " Where JFunctionID = 61406 and JNameNumber = 20").Tables(0).Rows(0)("JFieldName"))
+        Dim t = PSelect("TBodyCol", " Where JFunctionID = 61782 and JNameNumber in (30,40) Order by JNameNumber").Tables(0)
+        Assert.Equal({"JSupClientCode", "JSupClientName"}, t.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("JFieldName"))))
+    End Sub
+
+    ' A stored-value card's amount keeps its cents.
+    <Fact>
+    Public Sub SaveCardAmountKeepsCents()
+        PExecute("INSERT TSaveCard (JSaveCardCode,JCustomAmt) VALUES ('SV-01',12.34)")
+        Assert.Equal(12.34D, CDec(PSelect("TSaveCard", " Where JSaveCardCode = 'SV-01'").Tables(0).Rows(0)("JCustomAmt")))
+    End Sub
+
+    ' Brand return contracts (1312, type 3) on sales of 1500 and 800 against a target of 1000 at 5% within and 10% beyond.
+    <Fact>
+    Public Sub BrandReturnContractEarnsItsRates()
+        PExecute("INSERT TGoods (JGoodsCode,JGoodsName,JBrandID) VALUES ('BR-A','A',901),('BR-B','B',902) " &
+                 "INSERT TContractBill (JBillCode,JBillType,JReturnType,JDeptID,JSupClientID,JUseID) VALUES ('HT-A',1312,3,1,1,0),('HT-B',1312,3,1,1,0) " &
+                 "INSERT TReturnContractBrandGrid (JBillID,JBrandID,JReturnAmt,JReturnRate,JReturnRate2) SELECT JID,CASE JBillCode WHEN 'HT-A' THEN 901 ELSE 902 END,1000,5,10 FROM TContractBill WHERE JBillCode LIKE 'HT-_' " &
+                 "INSERT TStockIOBill (JBillCode,JBillType,JDeptID,JSecondDeptID,JUseID) VALUES ('NX-01',1206,1,1,0) " &
+                 "INSERT TStockIOGrid (JBillID,JGoodsID,JGridAmt) SELECT b.JID,g.JID,CASE g.JGoodsCode WHEN 'BR-A' THEN 1500 ELSE 800 END FROM TStockIOBill b, TGoods g WHERE b.JBillCode = 'NX-01' AND g.JGoodsCode LIKE 'BR-_'")
+        Dim t = PSelect("VContractReturn1312", " Where JBillCode LIKE 'HT-_' Order by JBillCode").Tables(0)
+        Assert.Equal({100D, 40D}, t.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("JReturnProfitByAmt"))))
     End Sub
 End Class

@@ -430,14 +430,14 @@ Partial Public Class AccountSet
 
     Private Sub PAfterCreate2009_2_20090310()
         Dim sSql As String = ""
-        ' decimal with no precision is decimal(18,0) in SQL Server, so these three columns hold
+        ' decimal with no precision is decimal(18,0) in SQL Server, so the two quantity columns hold
         ' whole numbers only.
         sSql = " if not exists(select name from syscolumns where name = 'JConsumeCount' and id =(select id from sysobjects where name = 'TSaveCard')) " & _
                " alter table TSaveCard add JConsumeCount integer default 0 " & _
                " if not exists(select name from syscolumns where name = 'JCurrentInQty' and id =(select id from sysobjects where name = 'TSaveCard')) " & _
                " alter table TSaveCard add JCurrentInQty decimal default 0 " & _
                " if not exists(select name from syscolumns where name = 'JCustomAmt' and id =(select id from sysobjects where name = 'TSaveCard')) " & _
-               " alter table TSaveCard add JCustomAmt decimal default 0 " & _
+               " alter table TSaveCard add JCustomAmt decimal(18,6) default 0 " & _
                " if not exists(select name from syscolumns where name = 'JEndQty' and id =(select id from sysobjects where name = 'TSaveCard')) " & _
                " alter table TSaveCard add JEndQty decimal default 0 "
         PRunTransCmd(sSql)

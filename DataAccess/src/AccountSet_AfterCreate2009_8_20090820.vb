@@ -50,7 +50,7 @@ Partial Public Class AccountSet
 
         ' Report columns for 61406, numbered in steps of 10 so later columns can be slotted in
         ' between.
-        strSql = "insert tbodycol values(61406,10,'JGoodsClass','货品分类','',30,1,1,0) insert tbodycol values(61406,20,'JGoodsName','货品编码','',30,1,1,0) insert tbodycol values(61406,30,'JGoodsName','货品名称','',30,1,1,0) insert tbodycol values(61406,40,'JPreStockQty','上日库存','',30,1,1,0) insert tbodycol values(61406,50,'JInCostQty','进货成本(数量)','',30,1,1,0) insert tbodycol values(61406,60,'JInCostAmt','进货成本(金额)','',30,1,1,0) insert tbodycol values(61406,70,'JChangeAmt','变动成本(运费)','',30,1,1,0) insert tbodycol values(61406,80,'JChangePrice','变动成本(均价)','',30,1,1,0) insert tbodycol values(61406,90,'JPDASaleQty','门市展销(数量)','',30,1,1,0) insert tbodycol values(61406,100,'JPDASalePrice','门市展销(售价)','',30,1,1,0) insert tbodycol values(61406,110,'JPDASaleAmt','门市展销(金额)','',30,1,1,0) insert tbodycol values(61406,120,'JDayQty','报损(数量)','',30,1,1,0) insert tbodycol values(61406,130,'JMonthQty','报损(本月累计数量)','',30,1,1,0) insert tbodycol values(61406,140,'JPandLQty','盈亏(数量)','',30,1,1,0) insert tbodycol values(61406,150,'JPandLTotalQty','盈亏(累计数量)','',30,1,1,0) insert tbodycol values(61406,160,'JCurStockQty','当天结存库存','',30,1,1,0) insert tbodycol values(61406,170,'JPandLAmt','损益','',30,1,1,0) insert tbodycol values(61406,180,'JPrePandLAmt','前日累计损益','',30,1,1,0) insert tbodycol values(61406,190,'JMonthPandLAmt','本月损益','',30,1,1,0) "
+        strSql = "insert tbodycol values(61406,10,'JGoodsClass','货品分类','',30,1,1,0) insert tbodycol values(61406,20,'JGoodsCode','货品编码','',30,1,1,0) insert tbodycol values(61406,30,'JGoodsName','货品名称','',30,1,1,0) insert tbodycol values(61406,40,'JPreStockQty','上日库存','',30,1,1,0) insert tbodycol values(61406,50,'JInCostQty','进货成本(数量)','',30,1,1,0) insert tbodycol values(61406,60,'JInCostAmt','进货成本(金额)','',30,1,1,0) insert tbodycol values(61406,70,'JChangeAmt','变动成本(运费)','',30,1,1,0) insert tbodycol values(61406,80,'JChangePrice','变动成本(均价)','',30,1,1,0) insert tbodycol values(61406,90,'JPDASaleQty','门市展销(数量)','',30,1,1,0) insert tbodycol values(61406,100,'JPDASalePrice','门市展销(售价)','',30,1,1,0) insert tbodycol values(61406,110,'JPDASaleAmt','门市展销(金额)','',30,1,1,0) insert tbodycol values(61406,120,'JDayQty','报损(数量)','',30,1,1,0) insert tbodycol values(61406,130,'JMonthQty','报损(本月累计数量)','',30,1,1,0) insert tbodycol values(61406,140,'JPandLQty','盈亏(数量)','',30,1,1,0) insert tbodycol values(61406,150,'JPandLTotalQty','盈亏(累计数量)','',30,1,1,0) insert tbodycol values(61406,160,'JCurStockQty','当天结存库存','',30,1,1,0) insert tbodycol values(61406,170,'JPandLAmt','损益','',30,1,1,0) insert tbodycol values(61406,180,'JPrePandLAmt','前日累计损益','',30,1,1,0) insert tbodycol values(61406,190,'JMonthPandLAmt','本月损益','',30,1,1,0) "
         PRunTransCmd(strSql)
         strSql = "insert tpagesetup values(61406,'A4',1,150,150,200,200) "
         PRunTransCmd(strSql)
@@ -426,9 +426,9 @@ Partial Public Class AccountSet
                     " as  " & _
                     "  SET NOCOUNT ON  " & _
                     "  " & _
-                    "  declare @sSeleCon varchar(200)  " & _
-                    "  declare @sSeleCon2 varchar(200) " & _
-                    "  declare @sSql varchar(5000)  " & _
+                    "  declare @sSeleCon varchar(8000)  " & _
+                    "  declare @sSeleCon2 varchar(8000) " & _
+                    "  declare @sSql varchar(8000)  " & _
                     "  declare @sBuildTable varchar(100)  " & _
                     "  declare @sBuildTableStr varchar(100)  " & _
                     "  set @sSeleCon=''  " & _

@@ -310,7 +310,7 @@ Partial Public Class AccountSet
                  "                                   set nocount on  " & _
                  "                                   declare @sBuildTableStr varchar(50)  " & _
                  "                                    declare @sCostPriceTable varchar(50)  " & _
-                 "                                   declare @sSeleCon varchar(200) " & _
+                 "                                   declare @sSeleCon varchar(8000) " & _
                  "                                    declare @sSQL varchar(8000) " & _
                  "                                    if @sBuildTable<>''  " & _
                  "                                   begin  " & _

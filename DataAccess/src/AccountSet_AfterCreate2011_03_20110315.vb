@@ -1043,7 +1043,7 @@ Partial Public Class AccountSet
         '修改存储过程 CCoreAuxGoodsStockCost
         CreateSql = "alter  proc CCoreAuxGoodsStockCost        (@sMachineCode varchar(100)='1',@sDeptID varchar(200)='',@sStockID varchar(200)='',        " & _
                     "@sGoodsID varchar(500)='',@sBuildTable varchar(50)='',@NeedCost int=1)                as         set nocount on        declare @sBuildTableStr varchar(50)          " & _
-                    "declare @sCostPriceTable varchar(50)         declare @sSeleCon varchar(200)          declare @sSQL varchar(8000)          if @sBuildTable<>''        begin          " & _
+                    "declare @sCostPriceTable varchar(50)         declare @sSeleCon varchar(8000)          declare @sSQL varchar(8000)          if @sBuildTable<>''        begin          " & _
                     "set @sSQL='if exists(select * from sysobjects where name =''' + @sBuildTable +''')                   drop table ' + @sBuildTable          exec (@sSQL)        end        " & _
                     "if @sBuildTable<>''          set @sBuildTableStr=' into ' +@sBuildTable        else          set @sBuildTableStr=''        set  @sSeleCon =''        " & _
                     "if @sDeptID<>'' and @sDeptID<>'0'        set  @sSeleCon =' and JDeptID in (' +@sDeptID +')'        if @sStockID<>'' and @sStockID<>'0'        " & _
