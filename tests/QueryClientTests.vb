@@ -38,6 +38,21 @@ Public Class QueryClientTests
         End Using
     End Sub
 
+    ' 加粗、倾斜、下划线按钮：所选格的字体随之改变
+    <Fact>
+    Public Sub FontButtonsChangeTheFontStyle()
+        Using f As New QueryClient.frmUserReport
+            Dim r = CType(GetType(QueryClient.frmBasicReport).GetProperty("flgReport", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), C1.Win.C1FlexGrid.C1FlexGrid)
+            r.Rows.Count = 3 : r.Cols.Count = 3 : r.Row = 1 : r.Col = 1
+            r.Selection.Style = r.Styles.Add("FontShape")
+            Dim t = CType(f.Controls.Find("tlbFont", True).Single(), ToolBar)
+            For Each s In {"PBold", "PItalic", "PUnderline"}
+                GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(t, {New ToolBarButtonClickEventArgs(t.Buttons.Cast(Of ToolBarButton).Single(Function(x) CStr(x.Tag) = s))})
+            Next
+            Assert.Equal(FontStyle.Bold Or FontStyle.Italic Or FontStyle.Underline, r.Selection.Style.Font.Style)
+        End Using
+    End Sub
+
     ' 科目余额：上级科目取下级之和，记层次与末级
     <Fact>
     Public Sub AccountBalanceRollsUpToParents()
@@ -319,6 +334,18 @@ Public Class QueryClientFamilyTests
         Assert.Equal(20D, CDec(t.Rows(0)("JBalanceAmt")))
         Assert.Equal(30D, PValue(t, "CG02", "JGoodsAmt"))
         Assert.Equal(25D, PValue(t, "FK01", "JPayAmt"))
+    End Sub
+
+    ' 账务：明细账 whose queries fail (the account set's database is gone) hands the failure on, to be told, instead of
+    ' returning what it had as the report
+    <Fact>
+    Public Sub AccountListHandsOnAFailedQuery()
+        Assert.True(iCreate = 1, sError)
+        ClientDataManage.BasicClientData.iDALPara(0) = 9989 ' no such database
+        Using f As New QueryClient.TSReportOutputForm With {.iReportJID = 61753, .sJYear1 = "2024", .sJMonth1 = "3", .sJYear2 = "2024", .sJMonth2 = "3"}
+            Assert.Throws(Of TargetInvocationException)(Function() GetType(QueryClient.TSReportOutputForm).GetMethod("PGetAccList", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, Nothing))
+        End Using
+        PUseAccountSet(9940)
     End Sub
 
 End Class

@@ -60,4 +60,21 @@ Public Class RalraRixTests
         Assert.Equal("1 True 3 8088", d.GetData("login"))
         AppDomain.Unload(d)
     End Sub
+
+    ' New account set: a code whose database exists (MELVARIX2, and MELVARIX3 too) moves on to the next free number.
+    <Fact>
+    Public Sub TakenAccountCodeMovesToTheNextFreeNumber()
+        Dim ds As New DataSet, t = ds.Tables.Add(), a As New DataTable
+        t.Columns.Add("name") : t.Rows.Add("MELVARIX2") : t.Rows.Add("MELVARIX3")
+        a.Columns.Add("JDBName") : a.Columns.Add("JAccountSetID")
+        Using f As New RalraRix.CreateAccountForm, oTimer As New Timer With {.Interval = 100}
+            AddHandler oTimer.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList.ForEach(Sub(x) x.Close()) ' the message
+            oTimer.Start()
+            GetType(RalraRix.CreateAccountForm).GetField("oDBDS", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(f, ds)
+            GetType(RalraRix.UISer).GetField("objRow", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(f, a.NewRow)
+            f.Controls.Find("txtAccountCode", True).Single().Text = "2"
+            GetType(RalraRix.CreateAccountForm).GetMethod("txtAccountCode_Leave", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, {f, EventArgs.Empty})
+            Assert.Equal("MELVARIX4", f.Controls.Find("txtDataName", True).Single().Text)
+        End Using
+    End Sub
 End Class

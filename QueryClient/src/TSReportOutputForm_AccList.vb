@@ -123,8 +123,8 @@ Partial Public Class TSReportOutputForm
             If dssource.Tables(0).Rows.Count > 0 Then
                 ' The opening-balance row is the one where JYear equals JYear/1000*1000. Its JDCID
                 ' sets the balance direction, and its JDCEndAmt is the signed starting balance. If
-                ' no row matches, indexing (0) throws, and the Catch below returns dssource as it
-                ' stands.
+                ' no row matches, indexing (0) throws, and the Catch below hands the error to the
+                ' caller.
                 iLastFlag = dssource.Tables(0).Select("JYear=JYear/1000*1000")(0)("JDCID")
                 iStartBalance = dssource.Tables(0).Select("JYear=JYear/1000*1000")(0)("JDCEndAmt")
                 If iReportJID = 61753 Then iStartQtyBalance = dssource.Tables(0).Select("JYear=JYear/1000*1000")(0)("JDCEndQty")
@@ -166,6 +166,7 @@ Partial Public Class TSReportOutputForm
             End If
             dssource.Merge(nextds)
         Catch ex As Exception
+            Throw
         End Try
 
         Return dssource

@@ -293,13 +293,13 @@ Public Class frmBasicReport
         Dim iIsFormatButton As Integer
         sButtonName = e.Button.Tag.ToString
         Select Case sButtonName
-            Case "PBold", "PItalic", "PUnderLine"
+            Case "PBold", "PItalic", "PUnderline"
                 iIsFormatButton = 1
             Case Else
                 iIsFormatButton = 0
         End Select
         If iIsFormatButton Then
-            PSetTextAlign(CStr(e.Button.Tag).Substring(1))
+            PSetFontShape(CStr(e.Button.Tag).Substring(1))
         Else
             Select Case sButtonName
                 Case "PLeftCenter", "PCenterCenter", "PRightCenter"
@@ -336,7 +336,7 @@ Public Class frmBasicReport
     Private Sub PSetFontShape(ByVal sShapeName As String)
         Dim oSeleCellRange As CellRange = flgReport.Selection
         Dim iFontStyle As FontStyle
-        iFontStyle = sShapeName
+        iFontStyle = [Enum].Parse(GetType(FontStyle), sShapeName)
         Select Case sShapeName
             Case "PBold"
                 '处理加粗
@@ -345,6 +345,7 @@ Public Class frmBasicReport
             Case "PUnderline"
                 '处理下划线
         End Select
+        oSeleCellRange.Style.Font = New Font(oSeleCellRange.Style.Font, oSeleCellRange.Style.Font.Style Xor iFontStyle)
     End Sub
     Private Sub PSetTextAlign(ByVal sAlignName As String)
         flgReport.GetCellRange(5, 5).StyleDisplay.TextAlign() = TextAlignEnum.GeneralCenter

@@ -646,11 +646,13 @@ Partial Public Class CreateAccountForm
                 Exit Sub
             End Try
 
-            ' If oDBDS already lists that database name, message 25232 shows. The name is still
-            ' assigned below.
-            If PMaxTSNETADDONE(oDBDS, Convert.ToInt32(txtAccountCode.Text)) Then
+            ' If oDBDS already lists that database name, message 25232 shows and the code becomes
+            ' the next number that has no database, whose name is assigned below.
+            Dim iAccountCode As Integer = Convert.ToInt32(txtAccountCode.Text)
+            If PMaxTSNETADDONE(oDBDS, iAccountCode) Then
                 '账套跟数据库中存在报错
                 clsPublicFun.PMsgIDFromXml(25232)
+                txtAccountCode.Text = CStr(iAccountCode)
             End If
             txtDataName.Text = "MELVARIX" & txtAccountCode.Text
             sDBName = "MELVARIX" & txtAccountCode.Text
