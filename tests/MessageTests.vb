@@ -12,7 +12,7 @@ Public Class MessageTests
 
     Shared Sub New()
         iCreate = TestServer.PCreateAccountSet("MELVARIX9950", sError)
-        PExecute("INSERT TUser (JUserCode,JUserName,JUserGroupID,JSendInformID) VALUES ('u2','张三',1,1),('u3','李四',1,1) " &
+        PExecute(oServer, "MELVARIX9950", "INSERT TUser (JUserCode,JUserName,JUserGroupID,JSendInformID) VALUES ('u2','张三',1,1),('u3','李四',1,1) " &
                  "INSERT TMemberCard (JEmpCode,JEmpName,JMobileNumber) VALUES ('M01','王五','13800000001'),('M02','赵六','13800000002')")
         TestServer.PUseMiddleLayer(9950, 1)
         For Each f In GetType(BasicClientData).GetFields().Where(Function(x) x.IsStatic AndAlso x.FieldType.IsInterface)
@@ -20,13 +20,6 @@ Public Class MessageTests
         Next
         ClientPara.iUserID = 1 : ClientPara.sUserName = "admin"
         ClientPara.iCurYear = 2024 : ClientPara.iCurMonth = 3
-    End Sub
-
-    Private Shared Sub PExecute(ByVal sSql As String)
-        Using c As New Data.SqlClient.SqlConnection("data source=127.0.0.1," & oServer.iPort & ";initial Catalog=MELVARIX9950;user id=sa;password=sa")
-            c.Open()
-            Using cmd As New Data.SqlClient.SqlCommand(sSql, c) : cmd.ExecuteNonQuery() : End Using
-        End Using
     End Sub
 
     ' Modal windows (message boxes, the photo window) are closed after a while; oShown gets each one's text.
@@ -119,7 +112,7 @@ Public Class MessageTests
                                        btn.PerformClick() ' no password yet
                                        sRefused = oShown.LastOrDefault
                                        bSentRefused = IO.File.Exists("JL_ISP_Sent.txt")
-                                       PExecute("UPDATE TSystemPara SET JParaText = 'secret' WHERE JID = 41103")
+                                       PExecute(oServer, "MELVARIX9950", "UPDATE TSystemPara SET JParaText = 'secret' WHERE JID = 41103")
                                        btn.PerformClick()
                                    End Using
                                End Sub)
@@ -200,7 +193,7 @@ Public Class MessageTests
     <Fact>
     Public Sub MonthDeleteTakesLaterHistoryDetailRows()
         Assert.True(iCreate = 1, sError)
-        PExecute("INSERT TPosBillHist (JBillID,JBillDate) VALUES (99504,'2024-04-10') INSERT TPosGridHist (JBillID,JGoodsID) VALUES (99504,1)")
+        PExecute(oServer, "MELVARIX9950", "INSERT TPosBillHist (JBillID,JBillDate) VALUES (99504,'2024-04-10') INSERT TPosGridHist (JBillID,JGoodsID) VALUES (99504,1)")
         MELVARIX.MDIForm5.objClientData = ClientShare.UISupportForm.objClientData
         Dim oShown As New List(Of String)
         PRunWithModals(oShown, Sub()

@@ -27,13 +27,6 @@ Public Class SchemaTests
         Return New DataAccess.QueryData().PSelectByOrderFields(sTable, " * ", sCondition, "", {iAccID, DataAccess.MiddleLayerPara.iClientVer, 0, 0, 0, 0}, False)
     End Function
 
-    Private Shared Sub PExecute(ByVal sSql As String)
-        Using c As New Data.SqlClient.SqlConnection("data source=127.0.0.1," & oServer.iPort & ";initial Catalog=MELVARIX" & iAccID & ";user id=sa;password=sa")
-            c.Open()
-            Using cmd As New Data.SqlClient.SqlCommand(sSql, c) : cmd.ExecuteNonQuery() : End Using
-        End Using
-    End Sub
-
     <Fact>
     Public Sub NewAccountSetServesTheLogIn()
         Assert.True(iCreate = 1, sError)
@@ -73,14 +66,14 @@ Public Class SchemaTests
     ' A stored-value card's amount keeps its cents.
     <Fact>
     Public Sub SaveCardAmountKeepsCents()
-        PExecute("INSERT TSaveCard (JSaveCardCode,JCustomAmt) VALUES ('SV-01',12.34)")
+        PExecute(oServer, "MELVARIX" & iAccID, "INSERT TSaveCard (JSaveCardCode,JCustomAmt) VALUES ('SV-01',12.34)")
         Assert.Equal(12.34D, CDec(PSelect("TSaveCard", " Where JSaveCardCode = 'SV-01'").Tables(0).Rows(0)("JCustomAmt")))
     End Sub
 
     ' Brand return contracts (1312, type 3) on sales of 1500 and 800 against a target of 1000 at 5% within and 10% beyond.
     <Fact>
     Public Sub BrandReturnContractEarnsItsRates()
-        PExecute("INSERT TGoods (JGoodsCode,JGoodsName,JBrandID) VALUES ('BR-A','A',901),('BR-B','B',902) " &
+        PExecute(oServer, "MELVARIX" & iAccID, "INSERT TGoods (JGoodsCode,JGoodsName,JBrandID) VALUES ('BR-A','A',901),('BR-B','B',902) " &
                  "INSERT TContractBill (JBillCode,JBillType,JReturnType,JDeptID,JSupClientID,JUseID) VALUES ('HT-A',1312,3,1,1,0),('HT-B',1312,3,1,1,0) " &
                  "INSERT TReturnContractBrandGrid (JBillID,JBrandID,JReturnAmt,JReturnRate,JReturnRate2) SELECT JID,CASE JBillCode WHEN 'HT-A' THEN 901 ELSE 902 END,1000,5,10 FROM TContractBill WHERE JBillCode LIKE 'HT-_' " &
                  "INSERT TStockIOBill (JBillCode,JBillType,JDeptID,JSecondDeptID,JUseID) VALUES ('NX-01',1206,1,1,0) " &

@@ -23,6 +23,14 @@ Friend Module TestServer
         Return New DataAccess.AccountSet().CreAccSet(sDBName, IO.Path.GetDirectoryName(GetType(DataAccess.AccountSet).Assembly.Location), sError)
     End Function
 
+    ' A statement run straight on an account set's database through the stand-in.
+    Friend Sub PExecute(ByVal oServer As SqlServerStandIn.TdsServer, ByVal sDBName As String, ByVal sSql As String)
+        Using c As New Data.SqlClient.SqlConnection("data source=127.0.0.1," & oServer.iPort & ";initial Catalog=" & sDBName & ";user id=sa;password=sa")
+            c.Open()
+            Using cmd As New Data.SqlClient.SqlCommand(sSql, c) : cmd.ExecuteNonQuery() : End Using
+        End Using
+    End Sub
+
     ' The form's own (protected) load or save step.
     Friend Function PRun(ByVal oForm As Object, ByVal sMethod As String) As Object
         Return oForm.GetType().GetMethod(sMethod, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oForm, Nothing)
