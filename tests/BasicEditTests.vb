@@ -274,4 +274,19 @@ Public Class BasicEditTests
             Assert.Equal(0, PSelect("TGoods", " where JGoodsName = '无编码货品'").Rows.Count)
         End Using
     End Sub
+
+    ' Goods imported from Excel into a bill (006's PImportGoodsByExcel, 001's PSelectGoodsByImportExcel) with new goods
+    ' added first: a new item that can't be added (its class cell blank) tells why, not only that its row matched nothing.
+    <Fact>
+    Public Sub ImportedGoodsThatCannotBeAddedSayWhy()
+        Assert.True(iCreate = 1, sError)
+        Dim oBill As New DataSet, oGrid As New DataSet, oImport As New DataSet, sRetErrCode = ""
+        oBill.Tables.Add("TStockIOBill").Columns.Add("JBIllType", GetType(Integer)) : oBill.Tables(0).Rows.Add(1101)
+        oGrid.Tables.Add("VStockIOGrid")
+        Dim t = oImport.Tables.Add("Goods")
+        For Each s In {"JGoodsCode", "JGoodsName", "JClassID"} : t.Columns.Add(s) : Next
+        t.Rows.Add("IMP-01", "导入货品", DBNull.Value)
+        CType(ClientShare.UISupportForm.objClientData, ClientData).PImportGoodsByExcel(oBill.Tables(0).Rows(0), oGrid, oImport, sRetErrCode, {"JGoodsCode"}, False, False, False, True, False)
+        Assert.Contains("InvalidCastException", sRetErrCode)
+    End Sub
 End Class

@@ -53,6 +53,22 @@ Public Class QueryClientTests
         End Using
     End Sub
 
+    ' 字体、字号下拉框：所选格尚无框线样式时，也改为所选的字体、字号
+    <Fact>
+    Public Sub FontChosenForACellWithoutBorders()
+        Using f As New QueryClient.frmUserReport
+            Dim r = CType(GetType(QueryClient.frmBasicReport).GetProperty("flgReport", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), C1.Win.C1FlexGrid.C1FlexGrid)
+            GetType(QueryClient.frmBasicReport).GetMethod("PAddStyleForGrid", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, Nothing) ' the form's load
+            r.Rows.Count = 3 : r.Cols.Count = 3 : r.Row = 1 : r.Col = 1
+            Dim n = CType(f.Controls.Find("cmbFontName", True).Single(), ComboBox)
+            n.Items.Add(SystemFonts.DefaultFont.Name) : n.SelectedIndex = 0
+            Assert.Equal(SystemFonts.DefaultFont.Name, r.Selection.Style.Font.Name)
+            r(2, 2) = "x" : r.Row = 2 : r.Col = 2
+            CType(f.Controls.Find("cmbFontSize", True).Single(), ComboBox).SelectedItem = "14"
+            Assert.Equal(14.0F, r.Selection.Style.Font.Size)
+        End Using
+    End Sub
+
     ' 科目余额：上级科目取下级之和，记层次与末级
     <Fact>
     Public Sub AccountBalanceRollsUpToParents()

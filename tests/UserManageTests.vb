@@ -159,4 +159,18 @@ Public Class UserManageTests
         Next
     End Sub
 
+    ' 抵销凭证 (1720) has no 签字 (35045) in its operation list: its tree node shows ticked when every listed operation is granted.
+    <Fact>
+    Public Sub OffsetEntryNodeTickedWithItsListedOperations()
+        Dim ds As New DataSet, t = New DataTable
+        t.Columns.Add("JFunctionID", GetType(Integer)) : t.Columns.Add("JOperationID", GetType(Integer))
+        For Each i In {35010, 35020, 35030, 35040, 35050, 35051, 35060} : t.Rows.Add(1720, i) : Next ' 新增 … 查询, as its list shows them
+        Dim f = WithServer(Function() New UserGroupFunctionForm)
+        ds.Tables.Add(t)
+        GetType(UIUser).GetField("listDataSet", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, ds)
+        Dim n As New Windows.Forms.TreeNode
+        GetType(UserGroupFunctionForm).GetMethod("PAddCheckRow", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {1720, False, n})
+        Assert.True(n.Checked)
+    End Sub
+
 End Class

@@ -132,10 +132,12 @@ Partial Public Class TransData
 
                 End If
                 ' All goods inserts commit or roll back together. Any failure rolls back the whole
-                ' batch with no report, and the import continues with the existing catalogue.
+                ' batch, its cause goes into sRetErrCode, and the import continues with the existing
+                ' catalogue.
                 Me.objTrans.Commit()
             Catch ex As Exception
                 Me.objTrans.Rollback()
+                sRetErrCode = ex.ToString
             Finally
                 Me.objConnection.Close()
             End Try

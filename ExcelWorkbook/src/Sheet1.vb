@@ -33,18 +33,19 @@ Partial Public NotInheritable Class Sheet1
     Private oFormulaExplain As FormulaExplainForm
     Private objTreeDS As DataSet
     ''' <summary>
-    ''' Saves a copy, with the print options, to sBookPath in place of Excel's own save. Saved and
-    ''' Cancel are then set so Excel neither prompts nor saves the workbook itself. They are set even
-    ''' when the copy throws, because that error is swallowed.
+    ''' Saves a copy, with the print options, to sBookPath in place of Excel's own save. Cancel is
+    ''' then set so Excel doesn't save the workbook itself, and Saved so it doesn't prompt. When the
+    ''' copy throws, the user is told and the workbook stays unsaved.
     ''' </summary>
     Private Sub PSave(ByVal SaveUI As Boolean, ByRef Cancel As Boolean) Handles Book.BeforeSave
         sPath = sBookPath + "\" + Book.Name
         Try
             PAddCustomPropery()
             Book.SaveCopyAs(sPath)
+            Book.Saved = True
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
-        Book.Saved = True
         Cancel = True
     End Sub
     Private Sub PSetComment()
@@ -372,6 +373,9 @@ OUT:
         Try
             Book.SaveCopyAs(sPath)
         Catch ex As Exception
+            ' The close goes on with the workbook unsaved, so Excel itself asks whether to save it.
+            MessageBox.Show(ex.Message)
+            Return False
         End Try
 
         If iVstoType = 0 Or iVstoType = 3 Or iVstoType = 4 Then

@@ -313,8 +313,9 @@ Public Class frmBasicReport
         End If
     End Sub
     Private Sub PSetFontName()
-        ' The selection must already carry a style, since its current font is read.
+        ' A selection with no style yet takes the border-less one (every code is registered), whose font is read.
         Dim oSeleCellRange As CellRange = flgReport.Selection
+        If oSeleCellRange.Style Is Nothing Then oSeleCellRange.Style = flgReport.Styles("C00000")
         Dim oSetFont As Font = Nothing
         oSetFont = New Font( _
             cmbFontName.Text, _
@@ -325,6 +326,7 @@ Public Class frmBasicReport
     End Sub
     Private Sub PSetFontSize()
         Dim oSeleCellRange As CellRange = flgReport.Selection
+        If oSeleCellRange.Style Is Nothing Then oSeleCellRange.Style = flgReport.Styles("C00000")
         Dim oSetFont As Font = Nothing
         oSetFont = New Font( _
             oSeleCellRange.Style.Font.Name, _
@@ -335,6 +337,7 @@ Public Class frmBasicReport
     End Sub
     Private Sub PSetFontShape(ByVal sShapeName As String)
         Dim oSeleCellRange As CellRange = flgReport.Selection
+        If oSeleCellRange.Style Is Nothing Then oSeleCellRange.Style = flgReport.Styles("C00000")
         Dim iFontStyle As FontStyle
         iFontStyle = [Enum].Parse(GetType(FontStyle), sShapeName)
         Select Case sShapeName

@@ -563,15 +563,14 @@ Public Class UserGroupFunctionForm
                 sCheckName(6) = "设置"
                 sCheckName(7) = "查询"
             ElseIf iFunID = 1720 Then
-                ReDim sCheckName(7)
+                ReDim sCheckName(6)
                 sCheckName(0) = "新增"
                 sCheckName(1) = "修改"
                 sCheckName(2) = "删除\作废"
                 sCheckName(3) = "审核"
-                sCheckName(4) = "签字"
-                sCheckName(5) = "打印\预览"
-                sCheckName(6) = "设置"
-                sCheckName(7) = "查询"
+                sCheckName(4) = "打印\预览"
+                sCheckName(5) = "设置"
+                sCheckName(6) = "查询"
             ElseIf iFunID >= 1702 And iFunID <= 1705 Then
                 ReDim sCheckName(6)
                 sCheckName(0) = "新增"

@@ -3,7 +3,7 @@
 ' Opens the workbook (a new one when the file is missing), makes each host item of the customization
 ' (the classes marked StartupObject), binds it to the workbook or the sheet of its name (else the first),
 ' runs the runtime's start-up calls, then reads the user's actions from standard input, one a line:
-'   select B5 | type B5 =P_DMEMO() | press <button caption> | save
+'   select B5 | type B5 =P_DMEMO() | press <button caption> | save | close
 ' At the end of the input the host items are shut down.
 Imports System.IO
 Imports System.Reflection
@@ -52,6 +52,7 @@ Module ExcelHost
                     End If
                     oButton.Execute()
                 Case "save" : book.Save()
+                Case "close" : book.Close()
             End Select
             sLine = Console.ReadLine()
         End While
